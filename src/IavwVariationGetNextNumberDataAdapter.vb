@@ -1,0 +1,37 @@
+''' <summary>
+''' There is no Filter property. The only filter input is the Long job ID.
+''' </summary>
+Public Interface IavwVariationGetNextNumberDataAdapter
+
+#Region "Property Declaration"
+
+#End Region
+
+#Region "Method Declaration"
+
+	Function FillPage(ByVal dataSet As avwVariationGetNextNumberDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer
+
+	Function Fill(ByVal dataSet As avwVariationGetNextNumberDataSet) As Integer
+
+	Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer
+
+	Function Fill(ByVal dataSet As DataSet) As Integer
+
+	''' <summary>
+	''' Pass the same job ID as the filtered FillPage and Fill so the count and the rows agree.
+	''' </summary>
+	Function GetRecordCount(ByVal lngJobID As Long) As Integer
+
+	Function FillPage(ByVal dataSet As avwVariationGetNextNumberDataSet, ByVal lngJobID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer
+
+	Function Fill(ByVal dataSet As avwVariationGetNextNumberDataSet, ByVal lngJobID As Long) As Integer
+
+#End Region
+
+#Region "Optional Method Declaration"
+
+'Insert Custom methods in avwVariationGetNextNumberTableAdapterExt.vb
+
+#End Region
+
+End Interface
