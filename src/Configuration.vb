@@ -5,9 +5,9 @@
 ''' </summary>
 Public Class Configuration
 
-    Public Shared ConnectionString As String
+    Public Shared Property ConnectionString As String
 
-    Public Shared ReaderCommandBehavior As CommandBehavior = CommandBehavior.Default
+    Public Shared Property ReaderCommandBehavior As CommandBehavior = CommandBehavior.Default
 
     Shared Sub New()
         System.Data.Common.DbProviderFactories.RegisterFactory("System.Data.SqlClient", System.Data.SqlClient.SqlClientFactory.Instance)

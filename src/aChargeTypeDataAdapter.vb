@@ -64,7 +64,7 @@ Public Class aChargeTypeDataAdapter
   Public Property MissingMappingAction() As System.Data.MissingMappingAction Implements System.Data.IDataAdapter.MissingMappingAction
     Get
       ' The setter ignores assigned values, and the getter always returns Passthrough.
-      Return Data.MissingMappingAction.Passthrough
+      Return System.Data.MissingMappingAction.Passthrough
     End Get
     Set(ByVal Value As System.Data.MissingMappingAction)
       ' do nothing
@@ -73,7 +73,7 @@ Public Class aChargeTypeDataAdapter
 
   Public Property MissingSchemaAction() As System.Data.MissingSchemaAction Implements System.Data.IDataAdapter.MissingSchemaAction
     Get
-      Return Data.MissingSchemaAction.Ignore
+      Return System.Data.MissingSchemaAction.Ignore
     End Get
     Set(ByVal Value As System.Data.MissingSchemaAction)
       ' do nothing

@@ -281,7 +281,7 @@ Public Class aConstructionCodesDataAdapter
     ''' The parameter array is created once and cached. Creating it changes what Fill(dataSet)
     ''' does.
     ''' </summary>
-    Public Overridable Function GetFillParameters() As IDataParameter()
+    Public Overridable Function GetFillParameters() As IDataParameter() Implements IDataAdapter.GetFillParameters
 
         If fillDataParameters Is Nothing Then
             Dim factory As DbProviderFactory = DbProviderFactories.GetFactory("System.Data.SqlClient")

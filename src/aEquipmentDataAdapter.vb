@@ -89,7 +89,7 @@ Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection 
 Get
 ' A new empty collection is returned on every call, so mappings added to it are not
 ' kept.
-Dim tableMappingColl As Data.Common.DataTableMappingCollection = New Data.Common.DataTableMappingCollection
+Dim tableMappingColl As System.Data.Common.DataTableMappingCollection = New System.Data.Common.DataTableMappingCollection
 Return tableMappingColl
 End Get
 End Property

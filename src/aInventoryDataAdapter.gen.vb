@@ -1035,7 +1035,7 @@ Public Class aInventoryDataAdapter
         ' data slot, so calls on that thread join it. The value is then kept on the adapter, and
         ' later calls reuse it even if the slot changes.
         If Transaction Is Nothing Then
-            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(Deklarit.Data.DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
 

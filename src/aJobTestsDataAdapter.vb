@@ -1241,7 +1241,7 @@ Public Class aJobTestsDataAdapter
 		' the adapter joins the caller's DeKlarit transaction.
 		If Transaction Is Nothing Then
 			Transaction = CType(System.Threading.Thread.GetData( _
-				System.Threading.Thread.GetNamedDataSlot( Deklarit.Data.DeklaritTransaction.TransactionSlotName)), _
+				System.Threading.Thread.GetNamedDataSlot( DeklaritTransaction.TransactionSlotName)), _
 				IDbTransaction)
 		End If
 		

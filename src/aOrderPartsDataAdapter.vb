@@ -60,10 +60,10 @@ Public Class aOrderPartsDataAdapter
     Private dsDefault As Deklarit.Data.DataStore
 
     'Resource manager for error handling
-    Private resourceManager As ResourceManager
+    Private resourceManager As System.Resources.ResourceManager
 
     'Tables resources
-    Private resourceManagerTables As ResourceManager
+    Private resourceManagerTables As System.Resources.ResourceManager
 
     'connection used by every command
     Private connDefault As Deklarit.Data.ReadWriteConnection
@@ -1482,7 +1482,7 @@ Public Class aOrderPartsDataAdapter
         'initializes resource manager
         resourceManager = Deklarit.Utils.ResourceManager.Instance
         'initializes resource manager for tables
-        resourceManagerTables = New ResourceManager("Tables", System.Reflection.Assembly.GetExecutingAssembly())
+        resourceManagerTables = New System.Resources.ResourceManager("Tables", System.Reflection.Assembly.GetExecutingAssembly())
 
         'RcdFound 
         RcdFound66 = 0

@@ -72,8 +72,8 @@ Public Class aOrderSuppliersDataAdapter
         dsDefault = New Deklarit.Data.DataStore( _
             New Deklarit.Data.SqlServer2005Handler(), _
             "System.Data.SqlClient", _
-            Deklarit.Data.Configuration.ConnectionString, _
-            Deklarit.Data.DeklaritTransaction.TransactionSlotName)
+            Configuration.ConnectionString, _
+            DeklaritTransaction.TransactionSlotName)
 
     End Sub 'InitializeMembers
 #End Region
@@ -1053,7 +1053,7 @@ Public Class aOrderSuppliersDataAdapter
         ' A transaction set by the caller wins; otherwise one stored in the thread's named slot is
         ' adopted, so work begun elsewhere on the same thread joins that transaction.
         If (Me.Transaction Is Nothing) Then
-            Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(Deklarit.Data.DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
     End Sub
 #End Region

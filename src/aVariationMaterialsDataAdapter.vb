@@ -6,7 +6,6 @@ Imports System.Resources
 Imports System.Data.Common
 Imports System.Runtime.Serialization
 Imports Deklarit.Data
-Imports deklarit = Deklarit
 Imports deklarit.Utils
 
 ''' <summary>

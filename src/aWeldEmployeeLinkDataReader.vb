@@ -129,7 +129,7 @@ Public Class aWeldEmployeeLinkDataReader
 				' The connection is closed and the data store is disposed even if closing the
 				' reader throws.
 				Try
-					CType(connDefault, Connection).Close()
+					connDefault.Close()
 				Finally
 					Cleanup()
 				End Try

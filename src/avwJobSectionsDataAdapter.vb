@@ -23,7 +23,7 @@ Public Class avwJobSectionsDataAdapter
 	''' so an Order set after construction still takes effect.
 	''' </summary>
 	Public Sub New()
-		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, Deklarit.Data.DeklaritTransaction.TransactionSlotName)
+		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 		Init_order_Ajobsections()
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
@@ -503,7 +503,7 @@ End Enum
 		' Without an explicit transaction, the one stored in the DeKlarit named thread slot is
 		' used, so calls on the same thread join it. Once set, it is kept for later calls.
 		If Transaction Is Nothing Then
-            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(Deklarit.Data.DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
 	End Sub

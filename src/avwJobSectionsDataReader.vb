@@ -30,7 +30,7 @@ Public Class avwJobSectionsDataReader
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
 
-		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, Deklarit.Data.DeklaritTransaction.TransactionSlotName)
+		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 		m_Disposed = False
 		m_Closed = True
 	End Sub
@@ -205,7 +205,7 @@ End Enum
 		' Without an explicit transaction, the one in the DeKlarit named thread slot is used and
 		' kept for later Opens.
 		If Transaction Is Nothing Then
-            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(Deklarit.Data.DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
         End If
 
 	End Sub

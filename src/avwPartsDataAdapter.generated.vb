@@ -311,7 +311,7 @@ Public Class avwPartsDataAdapter
 		scmdbuf = scmdbuf & sWhereString
 
 		cmaPartsSelect1 = connDefault.GetCommand(scmdbuf, False)
-		cmaPartsSelect1.ErrorMask = cmaPartsSelect1.ErrorMask Or DataStore.ErrorMaskRecordNotFound
+		cmaPartsSelect1.ErrorMask = cmaPartsSelect1.ErrorMask Or ErrorMask.RecordNotFound
 
 		aPartsSelect1 = cmaPartsSelect1.FetchData
 
@@ -436,7 +436,7 @@ Public Class avwPartsDataAdapter
 		End If
 
 		cmaPartsSelect2 = connDefault.GetCommand(scmdbuf, False)
-		cmaPartsSelect2.ErrorMask = cmaPartsSelect2.ErrorMask Or DataStore.ErrorMaskRecordNotFound
+		cmaPartsSelect2.ErrorMask = cmaPartsSelect2.ErrorMask Or ErrorMask.RecordNotFound
 
 		aPartsSelect2 = cmaPartsSelect2.FetchData
 

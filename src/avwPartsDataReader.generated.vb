@@ -92,7 +92,7 @@ Public Class avwPartsDataReader
 		End If
 
 		cmaPartsSelect3 = connDefault.GetCommand(scmdbuf, False)
-		cmaPartsSelect3.ErrorMask = cmaPartsSelect3.ErrorMask Or DataStore.ErrorMaskRecordNotFound
+		cmaPartsSelect3.ErrorMask = cmaPartsSelect3.ErrorMask Or ErrorMask.RecordNotFound
 		' The configured command behavior applies only outside a transaction; inside one the
 		' default behavior is used.
 		aPartsSelect3 = cmaPartsSelect3.ExecuteReader(IIf(daCurrentTransaction Is Nothing, Configuration.ReaderCommandBehavior, CommandBehavior.Default))

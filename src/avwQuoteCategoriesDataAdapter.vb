@@ -143,7 +143,7 @@ Public Sub New()
     MyBase.New()
         ' The data store is tied to SQL Server and to the transaction slot that Initialize reads
         ' from.
-        dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Deklarit.Utils.Configuration.ConnectionString, TransactionSlotName)
+        dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, TransactionSlotName)
 
         ' The default order is section, then quote order, both ascending.
         Init_order_Aquotes()

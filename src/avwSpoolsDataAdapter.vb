@@ -327,7 +327,7 @@ Public Class avwSpoolsDataAdapter
         cmaSpoolsSelect1.SetParameter(1, lV9strNumb)
         cmaSpoolsSelect1.SetParameter(2, lV10strDra)
 
-        cmaSpoolsSelect1.ErrorMask = cmaSpoolsSelect1.ErrorMask Or CType(ReaderErrorMask.NoDataMask, ErrorMask)
+        cmaSpoolsSelect1.ErrorMask = cmaSpoolsSelect1.ErrorMask Or ErrorMask.NoDataMask
 
         aSpoolsSelect1 = cmaSpoolsSelect1.FetchData
         ' A null count is read as zero.
@@ -447,7 +447,7 @@ Public Class avwSpoolsDataAdapter
         cmaSpoolsSelect2.SetParameter(2, lV10strDra)
         ' NoDataMask is added to the command's error mask so that an empty result is not treated
         ' as an error.
-        cmaSpoolsSelect2.ErrorMask = cmaSpoolsSelect2.ErrorMask Or CType(ReaderErrorMask.NoDataMask, ErrorMask)
+        cmaSpoolsSelect2.ErrorMask = cmaSpoolsSelect2.ErrorMask Or ErrorMask.NoDataMask
 
         aSpoolsSelect2 = cmaSpoolsSelect2.FetchData
 

@@ -198,7 +198,7 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
     ''' An intID of 0 means no filter, and all rows are loaded. The return value is always 0, not
     ''' the number of rows.
     ''' </summary>
-    Public Overridable Function Fill( _
+    Public Overridable Overloads Function Fill( _
             dataSet As avwVariationMaterialCalcAmountDataSet, _
             intID As Int64) As Integer Implements IavwVariationMaterialCalcAmountDataAdapter.Fill
 
@@ -233,7 +233,7 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
     ''' <summary>
     ''' startRow is zero-based and maxRows is the page size. The row filter works as in Fill.
     ''' </summary>
-    Public Overridable Function FillPage( _
+    Public Overridable Overloads Function FillPage( _
             dataSet As avwVariationMaterialCalcAmountDataSet, _
             intID As Int64, _
             startRow As Integer, _

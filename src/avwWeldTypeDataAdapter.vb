@@ -433,7 +433,7 @@ Public Class avwWeldTypeDataAdapter
 	Private Sub Initialize()
 
 		resourceManager = Deklarit.Utils.ResourceManager.Instance
-		resourceManagerTables = New ResourceManager("Tables", System.Reflection.Assembly.GetExecutingAssembly)
+		resourceManagerTables = New System.Resources.ResourceManager("Tables", System.Reflection.Assembly.GetExecutingAssembly)
 		AV8strType = ""
 		scmdbuf = ""
 		m_WhereString = ""

@@ -91,7 +91,7 @@ Public Class vwcContactsDataAdapter
  
 #Region "Public Properties"
 
-	Public Property Transaction() As IDbTransaction Implements System.Data.IDataAdapter.Transaction, IvwcContactsDataAdapter.Transaction
+	Public Property Transaction() As IDbTransaction Implements IvwcContactsDataAdapter.Transaction
 		Get
 			Return daCurrentTransaction
 		End Get

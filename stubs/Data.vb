@@ -137,7 +137,7 @@ Namespace Deklarit.Data
             End If
         End Sub
 
-        Public Function GetCommand(sql As String, reuse As Boolean) As ReadWriteCommand
+        Public Function GetCommand(sql As String, Optional reuse As Boolean = False) As ReadWriteCommand
             Dim command As SqliteCommand = m_Connection.CreateCommand()
             command.CommandText = m_Handler.Rewrite(sql)
             command.Transaction = m_Transaction
@@ -248,14 +248,16 @@ Namespace Deklarit.Data
             End Try
         End Function
 
-        Public Sub ExecuteStmt()
+        ' Runs the statement and gives the number of rows it changed.
+        Public Function ExecuteStmt() As Integer
             ClearFlags()
             Try
-                m_Command.ExecuteNonQuery()
+                Return m_Command.ExecuteNonQuery()
             Catch ex As SqliteException
                 If Not Masked(ex) Then Throw
+                Return 0
             End Try
-        End Sub
+        End Function
 
         Public Function ExecuteReader(behavior As CommandBehavior) As IDataReader
             Return m_Command.ExecuteReader(behavior)

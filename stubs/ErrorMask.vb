@@ -104,7 +104,8 @@ Namespace Deklarit.Data
         SqlForeignKeyConstraintViolationError = 1
         SqlNoRows = 1
         SqlUniqueConstraintViolationError = 1
-        T = 1
+        T2 = 1
+        T99 = 1
         ThrowOnRowNotPresent = 1
         UniqueConstraint = 1
         UniqueIndex = 1
