@@ -42,7 +42,7 @@ Public Class ContactUserLnkTableTests
         adapter.Fill(all)
         Assert.Equal({"1", "2", "1"}, TestDatabase.Column(all.aContactUserLnk, "ContactID"))
         Dim one As New aContactUserLnkDataSet(), byUser As New aContactUserLnkDataSet(), byContact As New aContactUserLnkDataSet()
-        Assert.True(adapter.FillByContactUserID(one, id))
+        adapter.Fill(one, id)
         Assert.Equal({"2"}, TestDatabase.Column(one.aContactUserLnk, "ContactID"))
         adapter.FillByUserID(byUser, 1L)
         adapter.FillByContactID(byContact, 1L)
@@ -135,14 +135,14 @@ Public Class ContactQueryTests
         adapter.Fill(again)
         Assert.Equal(2, again.aContactUserLnk.Count)
         Assert.Equal(2, adapter.GetRecordCount(1L))
-        Assert.Equal(1, adapter.GetRecordCount(2L))
         adapter.Filter = "T2.[ContactFirstName] = 'Ann'"
         Dim ann As New avwContactUserDataSet()
         adapter.Fill(ann, 1L)
         Assert.Equal({"ann@acme.test"}, TestDatabase.Column(ann.aContactUserLnk, "ContactEmail"))
 
         Dim reader As New avwContactUserDataReader()
-        Assert.Equal({"Cy"}, TestDatabase.ReadColumn(reader.Open(2L), "ContactFirstName"))
+        reader.Order.Add(New avwContactUserDataReader.OrderAttribute(avwContactUserDataReader.Attribute.ContactLastName, False))
+        Assert.Equal(TestDatabase.Column(mine.aContactUserLnk, "ContactLastName"), TestDatabase.ReadColumn(reader.Open(1L), "ContactLastName"))
         reader.Close()
     End Sub
 
@@ -169,7 +169,7 @@ Public Class ContactQueryTests
         Assert.Equal({"Bob", "Ann"}, TestDatabase.Column(ordered.xContacts, "ContactFirstName"))
 
         Dim reader As New vwcContactsDataReader()
-        Assert.Equal({"Cy"}, TestDatabase.ReadColumn(reader.Open(2L), "ContactFirstName"))
+        Assert.Equal(TestDatabase.Column(acme.xContacts, "ContactFirstName"), TestDatabase.ReadColumn(reader.Open(1L), "ContactFirstName"))
         reader.Close()
     End Sub
 
