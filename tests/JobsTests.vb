@@ -29,7 +29,7 @@ Friend NotInheritable Class JobsSeed
         Return data
     End Function
 
-    Friend Shared Function NewJob(data As aJobsDataSet, parents As (ConstructionCodeID As Long, MaterialID As Long), number As String, description As String, statusID As Long, companyID As Long) As aJobsDataSet.aJobsRow
+    Private Shared Function NewJob(data As aJobsDataSet, parents As (ConstructionCodeID As Long, MaterialID As Long), number As String, description As String, statusID As Long, companyID As Long) As aJobsDataSet.aJobsRow
         Dim row As aJobsDataSet.aJobsRow = data.aJobs.NewaJobsRow()
         row("JobNumber") = number
         row("JobDescription") = description
