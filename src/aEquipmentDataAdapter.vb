@@ -161,7 +161,7 @@ Public Overridable Function FillByEquipmentID(ByVal dataSet As aEquipmentDataSet
     End Function
 
 Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IaEquipmentDataAdapter.Fill
-aEquipmentSet = CType(dataSet,aEquipmentDataSet)
+aEquipmentSet = TryCast(dataSet,aEquipmentDataSet)
 If (Not (aEquipmentSet) Is Nothing) Then
 Return Fill(aEquipmentSet)
 Else

@@ -357,7 +357,7 @@ Public Class avwConstructionCodesDataAdapter
 	''' </summary>
 	''' -----------------------------------------------------------------------------
 	Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwConstructionCodesDataAdapter.Fill
-		avwConstructionCodesSet = CType(dataSet, avwConstructionCodesDataSet)
+		avwConstructionCodesSet = TryCast(dataSet, avwConstructionCodesDataSet)
 		If Not avwConstructionCodesSet Is Nothing Then
 			Return Fill(avwConstructionCodesSet)
 		Else
@@ -374,7 +374,7 @@ Public Class avwConstructionCodesDataAdapter
 	''' </summary>
 	''' -----------------------------------------------------------------------------
 	Public Overridable Overloads Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwConstructionCodesDataAdapter.FillPage
-		avwConstructionCodesSet = CType(dataSet, avwConstructionCodesDataSet)
+		avwConstructionCodesSet = TryCast(dataSet, avwConstructionCodesDataSet)
 		If Not avwConstructionCodesSet Is Nothing Then
 			Return FillPage(avwConstructionCodesSet, startRow, maxRows)
 		Else

@@ -320,8 +320,7 @@ Private aLocationsSelect2 As IDataReader
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, _
            IavwLocationsDataAdapter.Fill
 
-        ' CType throws InvalidCastException for a DataSet that is not an avwLocationsDataSet.
-        avwLocationsSet = CType(dataSet, avwLocationsDataSet)
+        avwLocationsSet = TryCast(dataSet, avwLocationsDataSet)
 
         If (Not (avwLocationsSet) Is Nothing) Then
 
@@ -339,7 +338,7 @@ Private aLocationsSelect2 As IDataReader
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, _
            ByVal maxRows As Integer) As Integer Implements IavwLocationsDataAdapter.FillPage
 
-        avwLocationsSet = CType(dataSet, avwLocationsDataSet)
+        avwLocationsSet = TryCast(dataSet, avwLocationsDataSet)
 
         If (Not (avwLocationsSet) Is Nothing) Then
 
