@@ -1,0 +1,427 @@
+Imports RalroLix
+
+' Parent and sample rows for the spool, weld and NDT tests, saved through the library's adapters.
+Friend Module SpoolsWeldsData
+
+    Friend Function SaveJob(number As String) As Long
+        Dim data As New aJobsDataSet()
+        Dim row As aJobsDataSet.aJobsRow = data.aJobs.NewaJobsRow()
+        row("JobNumber") = number
+        data.aJobs.AddaJobsRow(row)
+        Call New aJobsDataAdapter().Update(data)
+        Return row.JobID
+    End Function
+
+    Friend Function SaveTest(description As String) As Long
+        Dim data As New aTestsDataSet()
+        Dim row As aTestsDataSet.aTestsRow = data.aTests.NewaTestsRow()
+        row("TestDescription") = description
+        data.aTests.AddaTestsRow(row)
+        Call New aTestsDataAdapter().Update(data)
+        Return row.TestID
+    End Function
+
+    Friend Function SaveSpools(jobID As Long, ParamArray numbers As String()) As aSpoolsDataSet
+        Dim data As New aSpoolsDataSet()
+        For Each number As String In numbers
+            Dim row As aSpoolsDataSet.aSpoolsRow = data.aSpools.NewaSpoolsRow()
+            row("SpoolNumber") = number
+            row("SpoolDrawing") = "DWG-" & number
+            row("SpoolDate") = New Date(2024, 3, 1)
+            row.JobID = jobID
+            data.aSpools.AddaSpoolsRow(row)
+        Next
+        Call New aSpoolsDataAdapter().Update(data)
+        Return data
+    End Function
+
+    Friend Function SaveSpool(number As String) As Long
+        Return SaveSpools(SaveJob("J-" & number), number).aSpools(0).SpoolID
+    End Function
+
+    Friend Function SaveWeldTypes(ParamArray descriptions As String()) As aWeldTypesDataSet
+        Dim data As New aWeldTypesDataSet()
+        For Each description As String In descriptions
+            Dim row As aWeldTypesDataSet.aWeldTypesRow = data.aWeldTypes.NewaWeldTypesRow()
+            row("WeldTypeDescription") = description
+            data.aWeldTypes.AddaWeldTypesRow(row)
+        Next
+        Call New aWeldTypesDataAdapter().Update(data)
+        Return data
+    End Function
+
+    Friend Function SaveWelds(spoolID As Long, weldTypeID As Long, ParamArray numbers As String()) As aWeldsDataSet
+        Dim data As New aWeldsDataSet()
+        Dim order As Integer = 0
+        For Each number As String In numbers
+            order += 1
+            Dim row As aWeldsDataSet.aWeldsRow = data.aWelds.NewaWeldsRow()
+            row("WeldNumber") = number
+            row("WeldDate") = New Date(2024, 3, 2)
+            row("WeldIsActive") = True
+            row("WeldOrder") = order
+            row.SpoolID = spoolID
+            row.WeldTypeID = weldTypeID
+            data.aWelds.AddaWeldsRow(row)
+        Next
+        Call New aWeldsDataAdapter().Update(data)
+        Return data
+    End Function
+
+    Friend Function SaveWeld(number As String) As Long
+        Return SaveWelds(SaveSpool("S-" & number), SaveWeldTypes("Butt").aWeldTypes(0).WeldTypeID, number).aWelds(0).WeldID
+    End Function
+
+End Module
+
+Public Class SpoolTableTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    <Fact>
+    Public Sub SpoolsAdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim jobID As Long = SaveJob("J1"), otherJobID As Long = SaveJob("J2")
+        Dim saved As aSpoolsDataSet = SaveSpools(jobID, "S1", "S2", "S3")
+        SaveSpools(otherJobID, "S4")
+        Dim id As Long = saved.aSpools(1).SpoolID
+        Dim adapter As New aSpoolsDataAdapter()
+
+        Dim all As New aSpoolsDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"S1", "S2", "S3", "S4"}, TestDatabase.Column(all.aSpools, "SpoolNumber"))
+        Dim one As New aSpoolsDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal("S2", CStr(one.aSpools(0)("SpoolNumber")))
+        Assert.Equal(New Date(2024, 3, 1), CDate(one.aSpools(0)("SpoolDate")))
+        Dim byJob As New aSpoolsDataSet()
+        adapter.FillByJobID(byJob, jobID)
+        Assert.Equal(3, byJob.aSpools.Count)
+        Dim page As New aSpoolsDataSet()
+        adapter.FillPage(page, 1, 2)
+        Assert.Equal({"S2", "S3"}, TestDatabase.Column(page.aSpools, "SpoolNumber"))
+        Dim jobPage As New aSpoolsDataSet()
+        adapter.FillPageByJobID(jobPage, jobID, 2, 5)
+        Assert.Equal({"S3"}, TestDatabase.Column(jobPage.aSpools, "SpoolNumber"))
+        Assert.Equal(4, adapter.GetRecordCount())
+        Assert.Equal(3, adapter.GetRecordCountByJobID(jobID))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aSpoolsDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal(id, byParameter.aSpools(0).SpoolID)
+
+        all.aSpools(0)("SpoolNote") = "Checked"
+        all.aSpools(2).Delete()
+        Call New aSpoolsDataAdapter().Update(all)
+        Dim reader As New aSpoolsDataReader()
+        Assert.Equal({"S1", "S2", "S4"}, TestDatabase.ReadColumn(reader.Open(), "SpoolNumber"))
+        reader.Close()
+        reader = New aSpoolsDataReader()
+        Assert.Equal({"Checked"}, TestDatabase.ReadColumn(reader.OpenBySpoolID(all.aSpools(0).SpoolID), "SpoolNote"))
+        reader.Close()
+        reader = New aSpoolsDataReader()
+        Assert.Equal({"S1", "S2"}, TestDatabase.ReadColumn(reader.OpenByJobID(jobID), "SpoolNumber"))
+        reader.Close()
+        reader = New aSpoolsDataReader()
+        Assert.Equal(1, reader.DeleteByJobID(otherJobID))
+        reader.Close()
+        Assert.Equal(2, New aSpoolsDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub SpoolsFillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aSpoolsDataAdapter.aSpoolsNotFoundException)(Sub() Call New aSpoolsDataAdapter().Fill(New aSpoolsDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub SpoolsSaveWithMissingJobThrowsForeignKeyNotFound()
+        Assert.Throws(Of aSpoolsDataAdapter.aJobsForeignKeyNotFoundException)(Sub() SaveSpools(99L, "S1"))
+    End Sub
+
+    <Fact>
+    Public Sub SpoolsUpdateOfRowChangedSinceReadThrowsDataChanged()
+        SaveSpools(SaveJob("J1"), "S1")
+        Dim mine As New aSpoolsDataSet(), theirs As New aSpoolsDataSet()
+        Call New aSpoolsDataAdapter().Fill(mine)
+        Call New aSpoolsDataAdapter().Fill(theirs)
+        theirs.aSpools(0)("SpoolRevision") = "B"
+        Call New aSpoolsDataAdapter().Update(theirs)
+
+        mine.aSpools(0)("SpoolRevision") = "C"
+        Assert.Throws(Of aSpoolsDataAdapter.aSpoolsDataChangedException)(Sub() Call New aSpoolsDataAdapter().Update(mine))
+    End Sub
+
+    <Fact>
+    Public Sub SpoolsDeleteOfSpoolWithWeldsThrowsInvalidDelete()
+        Dim spoolID As Long = SaveSpool("S1")
+        SaveWelds(spoolID, SaveWeldTypes("Butt").aWeldTypes(0).WeldTypeID, "W1")
+        Dim data As New aSpoolsDataSet()
+        Call New aSpoolsDataAdapter().Fill(data, spoolID)
+        data.aSpools(0).Delete()
+        Assert.Throws(Of aSpoolsDataAdapter.aWeldsInvalidDeleteException)(Sub() Call New aSpoolsDataAdapter().Update(data))
+    End Sub
+
+    <Fact>
+    Public Sub SpoolTestsAdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim spoolID As Long = SaveSpool("S1"), otherSpoolID As Long = SaveSpool("S2")
+        Dim testID As Long = SaveTest("X-ray"), otherTestID As Long = SaveTest("Hydro")
+        Dim saved As New aSpoolTestsDataSet()
+        For Each pair As Long() In {New Long() {spoolID, testID}, New Long() {spoolID, otherTestID}, New Long() {otherSpoolID, testID}}
+            Dim row As aSpoolTestsDataSet.aSpoolTestsRow = saved.aSpoolTests.NewaSpoolTestsRow()
+            row.SpoolID = pair(0)
+            row.TestID = pair(1)
+            saved.aSpoolTests.AddaSpoolTestsRow(row)
+        Next
+        Call New aSpoolTestsDataAdapter().Update(saved)
+        Dim id As Long = saved.aSpoolTests(1).SpoolTestID
+        Dim adapter As New aSpoolTestsDataAdapter()
+
+        Dim all As New aSpoolTestsDataSet()
+        adapter.Fill(all)
+        Assert.Equal(3, all.aSpoolTests.Count)
+        Dim one As New aSpoolTestsDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal(otherTestID, one.aSpoolTests(0).TestID)
+        Dim bySpool As New aSpoolTestsDataSet()
+        adapter.FillBySpoolID(bySpool, spoolID)
+        Assert.Equal({testID, otherTestID}, bySpool.aSpoolTests.Cast(Of aSpoolTestsDataSet.aSpoolTestsRow)().Select(Function(r) r.TestID))
+        Dim byTest As New aSpoolTestsDataSet()
+        adapter.FillByTestID(byTest, testID)
+        Assert.Equal({spoolID, otherSpoolID}, byTest.aSpoolTests.Cast(Of aSpoolTestsDataSet.aSpoolTestsRow)().Select(Function(r) r.SpoolID))
+        Dim page As New aSpoolTestsDataSet()
+        adapter.FillPage(page, 2, 2)
+        Assert.Equal(otherSpoolID, page.aSpoolTests(0).SpoolID)
+        Dim spoolPage As New aSpoolTestsDataSet()
+        adapter.FillPageBySpoolID(spoolPage, spoolID, 1, 1)
+        Assert.Equal(id, spoolPage.aSpoolTests(0).SpoolTestID)
+        Dim testPage As New aSpoolTestsDataSet()
+        adapter.FillPageByTestID(testPage, testID, 0, 1)
+        Assert.Equal(spoolID, testPage.aSpoolTests(0).SpoolID)
+        Assert.Equal(3, adapter.GetRecordCount())
+        Assert.Equal(2, adapter.GetRecordCountBySpoolID(spoolID))
+        Assert.Equal(2, adapter.GetRecordCountByTestID(testID))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aSpoolTestsDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal(id, byParameter.aSpoolTests(0).SpoolTestID)
+
+        all.aSpoolTests(0).TestID = otherTestID
+        all.aSpoolTests(2).Delete()
+        Call New aSpoolTestsDataAdapter().Update(all)
+        Dim reader As New aSpoolTestsDataReader()
+        Assert.Equal({otherTestID.ToString(), otherTestID.ToString()}, TestDatabase.ReadColumn(reader.Open(), "TestID"))
+        reader.Close()
+        reader = New aSpoolTestsDataReader()
+        Assert.Equal({spoolID.ToString()}, TestDatabase.ReadColumn(reader.OpenBySpoolTestID(id), "SpoolID"))
+        reader.Close()
+        reader = New aSpoolTestsDataReader()
+        Assert.Equal(2, TestDatabase.ReadColumn(reader.OpenBySpoolID(spoolID), "SpoolTestID").Count)
+        reader.Close()
+        reader = New aSpoolTestsDataReader()
+        Assert.Equal(2, TestDatabase.ReadColumn(reader.OpenByTestID(otherTestID), "SpoolTestID").Count)
+        reader.Close()
+        reader = New aSpoolTestsDataReader()
+        Assert.Equal(0, reader.DeleteByTestID(testID))
+        reader.Close()
+        reader = New aSpoolTestsDataReader()
+        Assert.Equal(2, reader.DeleteBySpoolID(spoolID))
+        reader.Close()
+        Assert.Equal(0, New aSpoolTestsDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub SpoolTestsFillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aSpoolTestsDataAdapter.aSpoolTestsNotFoundException)(Sub() Call New aSpoolTestsDataAdapter().Fill(New aSpoolTestsDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub SpoolTestsSaveWithMissingSpoolThrowsForeignKeyNotFound()
+        Dim data As New aSpoolTestsDataSet()
+        Dim row As aSpoolTestsDataSet.aSpoolTestsRow = data.aSpoolTests.NewaSpoolTestsRow()
+        row.SpoolID = 99L
+        row.TestID = SaveTest("X-ray")
+        data.aSpoolTests.AddaSpoolTestsRow(row)
+        Assert.Throws(Of aSpoolTestsDataAdapter.aSpoolsForeignKeyNotFoundException)(Sub() Call New aSpoolTestsDataAdapter().Update(data))
+    End Sub
+
+    <Fact>
+    Public Sub SpoolTestsUpdateOfRowChangedSinceReadThrowsDataChanged()
+        Dim spoolID As Long = SaveSpool("S1")
+        Dim saved As New aSpoolTestsDataSet()
+        Dim row As aSpoolTestsDataSet.aSpoolTestsRow = saved.aSpoolTests.NewaSpoolTestsRow()
+        row.SpoolID = spoolID
+        row.TestID = SaveTest("X-ray")
+        saved.aSpoolTests.AddaSpoolTestsRow(row)
+        Call New aSpoolTestsDataAdapter().Update(saved)
+        Dim otherTestID As Long = SaveTest("Hydro")
+        Dim mine As New aSpoolTestsDataSet(), theirs As New aSpoolTestsDataSet()
+        Call New aSpoolTestsDataAdapter().Fill(mine)
+        Call New aSpoolTestsDataAdapter().Fill(theirs)
+        theirs.aSpoolTests(0).TestID = otherTestID
+        Call New aSpoolTestsDataAdapter().Update(theirs)
+
+        mine.aSpoolTests(0).Delete()
+        Assert.Throws(Of aSpoolTestsDataAdapter.aSpoolTestsDataChangedException)(Sub() Call New aSpoolTestsDataAdapter().Update(mine))
+    End Sub
+
+End Class
+
+Public Class WeldTableTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    <Fact>
+    Public Sub WeldTypesAdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim saved As aWeldTypesDataSet = SaveWeldTypes("Butt", "Fillet", "Socket")
+        Dim id As Long = saved.aWeldTypes(1).WeldTypeID
+        Dim adapter As New aWeldTypesDataAdapter()
+
+        Dim all As New aWeldTypesDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"Butt", "Fillet", "Socket"}, TestDatabase.Column(all.aWeldTypes, "WeldTypeDescription"))
+        Dim one As New aWeldTypesDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal("Fillet", CStr(one.aWeldTypes(0)("WeldTypeDescription")))
+        Dim page As New aWeldTypesDataSet()
+        adapter.FillPage(page, 2, 5)
+        Assert.Equal({"Socket"}, TestDatabase.Column(page.aWeldTypes, "WeldTypeDescription"))
+        Assert.Equal(3, adapter.GetRecordCount())
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aWeldTypesDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal(id, byParameter.aWeldTypes(0).WeldTypeID)
+
+        all.aWeldTypes(0)("WeldTypeDescription") = "Butt joint"
+        all.aWeldTypes(2).Delete()
+        Call New aWeldTypesDataAdapter().Update(all)
+        Dim after As New aWeldTypesDataSet()
+        Call New aWeldTypesDataAdapter().Fill(after)
+        Assert.Equal({"Butt joint", "Fillet"}, TestDatabase.Column(after.aWeldTypes, "WeldTypeDescription"))
+    End Sub
+
+    <Fact>
+    Public Sub WeldTypesFillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aWeldTypesDataAdapter.aWeldTypesNotFoundException)(Sub() Call New aWeldTypesDataAdapter().Fill(New aWeldTypesDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub WeldTypesUpdateOfRowChangedSinceReadThrowsDataChanged()
+        SaveWeldTypes("Butt")
+        Dim mine As New aWeldTypesDataSet(), theirs As New aWeldTypesDataSet()
+        Call New aWeldTypesDataAdapter().Fill(mine)
+        Call New aWeldTypesDataAdapter().Fill(theirs)
+        theirs.aWeldTypes(0)("WeldTypeDescription") = "Fillet"
+        Call New aWeldTypesDataAdapter().Update(theirs)
+
+        mine.aWeldTypes(0)("WeldTypeDescription") = "Socket"
+        Assert.Throws(Of aWeldTypesDataAdapter.aWeldTypesDataChangedException)(Sub() Call New aWeldTypesDataAdapter().Update(mine))
+    End Sub
+
+    <Fact>
+    Public Sub WeldTypesDeleteOfTypeWithWeldsThrowsInvalidDelete()
+        Dim types As aWeldTypesDataSet = SaveWeldTypes("Butt")
+        SaveWelds(SaveSpool("S1"), types.aWeldTypes(0).WeldTypeID, "W1")
+        types.aWeldTypes(0).Delete()
+        Assert.Throws(Of aWeldTypesDataAdapter.aWeldsInvalidDeleteException)(Sub() Call New aWeldTypesDataAdapter().Update(types))
+    End Sub
+
+    <Fact>
+    Public Sub WeldsAdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim spoolID As Long = SaveSpool("S1"), otherSpoolID As Long = SaveSpool("S2")
+        Dim types As aWeldTypesDataSet = SaveWeldTypes("Butt", "Fillet")
+        Dim buttID As Long = types.aWeldTypes(0).WeldTypeID, filletID As Long = types.aWeldTypes(1).WeldTypeID
+        Dim saved As aWeldsDataSet = SaveWelds(spoolID, buttID, "W1", "W2", "W3")
+        SaveWelds(otherSpoolID, filletID, "W4")
+        Dim id As Long = saved.aWelds(1).WeldID
+        Dim adapter As New aWeldsDataAdapter()
+
+        Dim all As New aWeldsDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"W1", "W2", "W3", "W4"}, TestDatabase.Column(all.aWelds, "WeldNumber"))
+        Dim one As New aWeldsDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal("W2", CStr(one.aWelds(0)("WeldNumber")))
+        Assert.Equal(2, CInt(one.aWelds(0)("WeldOrder")))
+        Dim bySpool As New aWeldsDataSet()
+        adapter.FillBySpoolID(bySpool, spoolID)
+        Assert.Equal({"W1", "W2", "W3"}, TestDatabase.Column(bySpool.aWelds, "WeldNumber"))
+        Dim byType As New aWeldsDataSet()
+        adapter.FillByWeldTypeID(byType, filletID)
+        Assert.Equal({"W4"}, TestDatabase.Column(byType.aWelds, "WeldNumber"))
+        Dim page As New aWeldsDataSet()
+        adapter.FillPage(page, 1, 2)
+        Assert.Equal({"W2", "W3"}, TestDatabase.Column(page.aWelds, "WeldNumber"))
+        Dim spoolPage As New aWeldsDataSet()
+        adapter.FillPageBySpoolID(spoolPage, spoolID, 2, 2)
+        Assert.Equal({"W3"}, TestDatabase.Column(spoolPage.aWelds, "WeldNumber"))
+        Dim typePage As New aWeldsDataSet()
+        adapter.FillPageByWeldTypeID(typePage, buttID, 0, 2)
+        Assert.Equal({"W1", "W2"}, TestDatabase.Column(typePage.aWelds, "WeldNumber"))
+        Assert.Equal(4, adapter.GetRecordCount())
+        Assert.Equal(3, adapter.GetRecordCountBySpoolID(spoolID))
+        Assert.Equal(1, adapter.GetRecordCountByWeldTypeID(filletID))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aWeldsDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal(id, byParameter.aWelds(0).WeldID)
+
+        all.aWelds(0)("WeldNote") = "Ground flush"
+        all.aWelds(2).Delete()
+        Call New aWeldsDataAdapter().Update(all)
+        Dim reader As New aWeldsDataReader()
+        Assert.Equal({"W1", "W2", "W4"}, TestDatabase.ReadColumn(reader.Open(), "WeldNumber"))
+        reader.Close()
+        reader = New aWeldsDataReader()
+        Assert.Equal({"Ground flush"}, TestDatabase.ReadColumn(reader.OpenByWeldID(all.aWelds(0).WeldID), "WeldNote"))
+        reader.Close()
+        reader = New aWeldsDataReader()
+        Assert.Equal({"W1", "W2"}, TestDatabase.ReadColumn(reader.OpenBySpoolID(spoolID), "WeldNumber"))
+        reader.Close()
+        reader = New aWeldsDataReader()
+        Assert.Equal({"W4"}, TestDatabase.ReadColumn(reader.OpenByWeldTypeID(filletID), "WeldNumber"))
+        reader.Close()
+        reader = New aWeldsDataReader()
+        Assert.Equal(1, reader.DeleteByWeldTypeID(filletID))
+        reader.Close()
+        reader = New aWeldsDataReader()
+        Assert.Equal(2, reader.DeleteBySpoolID(spoolID))
+        reader.Close()
+        Assert.Equal(0, New aWeldsDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub WeldsFillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aWeldsDataAdapter.aWeldsNotFoundException)(Sub() Call New aWeldsDataAdapter().Fill(New aWeldsDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub WeldsSaveWithMissingSpoolThrowsForeignKeyNotFound()
+        Dim weldTypeID As Long = SaveWeldTypes("Butt").aWeldTypes(0).WeldTypeID
+        Assert.Throws(Of aWeldsDataAdapter.aSpoolsForeignKeyNotFoundException)(Sub() SaveWelds(99L, weldTypeID, "W1"))
+    End Sub
+
+    <Fact>
+    Public Sub WeldsUpdateOfRowChangedSinceReadThrowsDataChanged()
+        SaveWeld("W1")
+        Dim mine As New aWeldsDataSet(), theirs As New aWeldsDataSet()
+        Call New aWeldsDataAdapter().Fill(mine)
+        Call New aWeldsDataAdapter().Fill(theirs)
+        theirs.aWelds(0)("WeldPart1HeatNumber") = "H-100"
+        Call New aWeldsDataAdapter().Update(theirs)
+
+        mine.aWelds(0)("WeldPart1HeatNumber") = "H-200"
+        Assert.Throws(Of aWeldsDataAdapter.aWeldsDataChangedException)(Sub() Call New aWeldsDataAdapter().Update(mine))
+    End Sub
+
+End Class
