@@ -425,3 +425,283 @@ Public Class WeldTableTests
     End Sub
 
 End Class
+
+Public Class WeldDetailTableTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    Private Shared Function SaveWeldTests(weldID As Long, ParamArray testIDs As Long()) As aWeldTestsDataSet
+        Dim data As New aWeldTestsDataSet()
+        For Each testID As Long In testIDs
+            Dim row As aWeldTestsDataSet.aWeldTestsRow = data.aWeldTests.NewaWeldTestsRow()
+            row("WeldTestTestID") = testID
+            row.WeldID = weldID
+            data.aWeldTests.AddaWeldTestsRow(row)
+        Next
+        Call New aWeldTestsDataAdapter().Update(data)
+        Return data
+    End Function
+
+    Private Shared Function SaveLinks(weldID As Long, ParamArray employeeIDs As Long()) As aWeldEmployeeLinkDataSet
+        Dim data As New aWeldEmployeeLinkDataSet()
+        For Each employeeID As Long In employeeIDs
+            Dim row As aWeldEmployeeLinkDataSet.aWeldEmployeeLinkRow = data.aWeldEmployeeLink.NewaWeldEmployeeLinkRow()
+            row("WeldEmployeeLinkEmployeeID") = employeeID
+            row("WeldEmployeeLinkProcessID") = 1L
+            row("WeldEmployeeLinkPassID") = 2L
+            row.WeldID = weldID
+            data.aWeldEmployeeLink.AddaWeldEmployeeLinkRow(row)
+        Next
+        Call New aWeldEmployeeLinkDataAdapter().Update(data)
+        Return data
+    End Function
+
+    Private Shared Function SaveRequests(weldID As Long, ParamArray weldNumbers As String()) As aNDTRequestDataSet
+        Dim data As New aNDTRequestDataSet()
+        For Each weldNumber As String In weldNumbers
+            Dim row As aNDTRequestDataSet.aNDTRequestRow = data.aNDTRequest.NewaNDTRequestRow()
+            row("NDTRequestWeldNo") = weldNumber
+            row("NDTRequestDate") = New Date(2024, 3, 5)
+            row("NDTRequestOD") = 168.3D
+            row("NDTRequestIsComplete") = False
+            row.WeldID = weldID
+            data.aNDTRequest.AddaNDTRequestRow(row)
+        Next
+        Call New aNDTRequestDataAdapter().Update(data)
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub WeldTestsAdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim weldID As Long = SaveWeld("W1"), otherWeldID As Long = SaveWeld("W2")
+        Dim saved As aWeldTestsDataSet = SaveWeldTests(weldID, 11L, 12L, 13L)
+        SaveWeldTests(otherWeldID, 14L)
+        Dim id As Long = saved.aWeldTests(1).WeldTestID
+        Dim adapter As New aWeldTestsDataAdapter()
+
+        Dim all As New aWeldTestsDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"11", "12", "13", "14"}, TestDatabase.Column(all.aWeldTests, "WeldTestTestID"))
+        Dim one As New aWeldTestsDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal(12L, CLng(one.aWeldTests(0)("WeldTestTestID")))
+        Dim byWeld As New aWeldTestsDataSet()
+        adapter.FillByWeldID(byWeld, weldID)
+        Assert.Equal({"11", "12", "13"}, TestDatabase.Column(byWeld.aWeldTests, "WeldTestTestID"))
+        Dim page As New aWeldTestsDataSet()
+        adapter.FillPage(page, 3, 2)
+        Assert.Equal({"14"}, TestDatabase.Column(page.aWeldTests, "WeldTestTestID"))
+        Dim weldPage As New aWeldTestsDataSet()
+        adapter.FillPageByWeldID(weldPage, weldID, 1, 1)
+        Assert.Equal({"12"}, TestDatabase.Column(weldPage.aWeldTests, "WeldTestTestID"))
+        Assert.Equal(4, adapter.GetRecordCount())
+        Assert.Equal(3, adapter.GetRecordCountByWeldID(weldID))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aWeldTestsDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal(id, byParameter.aWeldTests(0).WeldTestID)
+
+        all.aWeldTests(0)("WeldTestTestID") = 21L
+        all.aWeldTests(2).Delete()
+        Call New aWeldTestsDataAdapter().Update(all)
+        Dim reader As New aWeldTestsDataReader()
+        Assert.Equal({"21", "12", "14"}, TestDatabase.ReadColumn(reader.Open(), "WeldTestTestID"))
+        reader.Close()
+        reader = New aWeldTestsDataReader()
+        Assert.Equal({"12"}, TestDatabase.ReadColumn(reader.OpenByWeldTestID(id), "WeldTestTestID"))
+        reader.Close()
+        reader = New aWeldTestsDataReader()
+        Assert.Equal({"21", "12"}, TestDatabase.ReadColumn(reader.OpenByWeldID(weldID), "WeldTestTestID"))
+        reader.Close()
+        reader = New aWeldTestsDataReader()
+        Assert.Equal(2, reader.DeleteByWeldID(weldID))
+        reader.Close()
+        Assert.Equal(1, New aWeldTestsDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub WeldTestsFillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aWeldTestsDataAdapter.aWeldTestsNotFoundException)(Sub() Call New aWeldTestsDataAdapter().Fill(New aWeldTestsDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub WeldTestsSaveWithMissingWeldThrowsForeignKeyNotFound()
+        Assert.Throws(Of aWeldTestsDataAdapter.aWeldsForeignKeyNotFoundException)(Sub() SaveWeldTests(99L, 11L))
+    End Sub
+
+    <Fact>
+    Public Sub WeldTestsUpdateOfRowChangedSinceReadThrowsDataChanged()
+        SaveWeldTests(SaveWeld("W1"), 11L)
+        Dim mine As New aWeldTestsDataSet(), theirs As New aWeldTestsDataSet()
+        Call New aWeldTestsDataAdapter().Fill(mine)
+        Call New aWeldTestsDataAdapter().Fill(theirs)
+        theirs.aWeldTests(0)("WeldTestTestID") = 12L
+        Call New aWeldTestsDataAdapter().Update(theirs)
+
+        mine.aWeldTests(0)("WeldTestTestID") = 13L
+        Assert.Throws(Of aWeldTestsDataAdapter.aWeldTestsDataChangedException)(Sub() Call New aWeldTestsDataAdapter().Update(mine))
+    End Sub
+
+    <Fact>
+    Public Sub WeldEmployeeLinkAdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim weldID As Long = SaveWeld("W1"), otherWeldID As Long = SaveWeld("W2")
+        Dim saved As aWeldEmployeeLinkDataSet = SaveLinks(weldID, 31L, 32L, 33L)
+        SaveLinks(otherWeldID, 34L)
+        Dim id As Long = saved.aWeldEmployeeLink(1).WeldEmployeeLinkID
+        Dim adapter As New aWeldEmployeeLinkDataAdapter()
+
+        Dim all As New aWeldEmployeeLinkDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"31", "32", "33", "34"}, TestDatabase.Column(all.aWeldEmployeeLink, "WeldEmployeeLinkEmployeeID"))
+        Dim one As New aWeldEmployeeLinkDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal({"32"}, TestDatabase.Column(one.aWeldEmployeeLink, "WeldEmployeeLinkEmployeeID"))
+        Assert.Equal({"2"}, TestDatabase.Column(one.aWeldEmployeeLink, "WeldEmployeeLinkPassID"))
+        Dim byWeld As New aWeldEmployeeLinkDataSet()
+        adapter.FillByWeldID(byWeld, otherWeldID)
+        Assert.Equal({"34"}, TestDatabase.Column(byWeld.aWeldEmployeeLink, "WeldEmployeeLinkEmployeeID"))
+        Dim page As New aWeldEmployeeLinkDataSet()
+        adapter.FillPage(page, 0, 2)
+        Assert.Equal({"31", "32"}, TestDatabase.Column(page.aWeldEmployeeLink, "WeldEmployeeLinkEmployeeID"))
+        Dim weldPage As New aWeldEmployeeLinkDataSet()
+        adapter.FillPageByWeldID(weldPage, weldID, 2, 2)
+        Assert.Equal({"33"}, TestDatabase.Column(weldPage.aWeldEmployeeLink, "WeldEmployeeLinkEmployeeID"))
+        Assert.Equal(4, adapter.GetRecordCount())
+        Assert.Equal(3, adapter.GetRecordCountByWeldID(weldID))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aWeldEmployeeLinkDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal(id, byParameter.aWeldEmployeeLink(0).WeldEmployeeLinkID)
+
+        all.aWeldEmployeeLink(0)("WeldEmployeeLinkEmployeeID") = 41L
+        all.aWeldEmployeeLink(2).Delete()
+        Call New aWeldEmployeeLinkDataAdapter().Update(all)
+        Dim reader As New aWeldEmployeeLinkDataReader()
+        Assert.Equal({"41", "32", "34"}, TestDatabase.ReadColumn(reader.Open(), "WeldEmployeeLinkEmployeeID"))
+        reader.Close()
+        reader = New aWeldEmployeeLinkDataReader()
+        Assert.Equal({"32"}, TestDatabase.ReadColumn(reader.OpenByWeldEmployeeLinkID(id), "WeldEmployeeLinkEmployeeID"))
+        reader.Close()
+        reader = New aWeldEmployeeLinkDataReader()
+        Assert.Equal({"41", "32"}, TestDatabase.ReadColumn(reader.OpenByWeldID(weldID), "WeldEmployeeLinkEmployeeID"))
+        reader.Close()
+        reader = New aWeldEmployeeLinkDataReader()
+        Assert.Equal(2, reader.DeleteByWeldID(weldID))
+        reader.Close()
+        Assert.Equal(1, New aWeldEmployeeLinkDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub WeldEmployeeLinkFillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aWeldEmployeeLinkDataAdapter.aWeldEmployeeLinkNotFoundException)(Sub() Call New aWeldEmployeeLinkDataAdapter().Fill(New aWeldEmployeeLinkDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub WeldEmployeeLinkSaveWithMissingWeldThrowsForeignKeyNotFound()
+        Assert.Throws(Of aWeldEmployeeLinkDataAdapter.aWeldsForeignKeyNotFoundException)(Sub() SaveLinks(99L, 31L))
+    End Sub
+
+    <Fact>
+    Public Sub WeldEmployeeLinkUpdateOfRowChangedSinceReadThrowsDataChanged()
+        SaveLinks(SaveWeld("W1"), 31L)
+        Dim mine As New aWeldEmployeeLinkDataSet(), theirs As New aWeldEmployeeLinkDataSet()
+        Call New aWeldEmployeeLinkDataAdapter().Fill(mine)
+        Call New aWeldEmployeeLinkDataAdapter().Fill(theirs)
+        theirs.aWeldEmployeeLink(0)("WeldEmployeeLinkPassID") = 3L
+        Call New aWeldEmployeeLinkDataAdapter().Update(theirs)
+
+        mine.aWeldEmployeeLink(0)("WeldEmployeeLinkPassID") = 4L
+        Assert.Throws(Of aWeldEmployeeLinkDataAdapter.aWeldEmployeeLinkDataChangedException)(Sub() Call New aWeldEmployeeLinkDataAdapter().Update(mine))
+    End Sub
+
+    <Fact>
+    Public Sub NDTRequestAdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim weldID As Long = SaveWeld("W1"), otherWeldID As Long = SaveWeld("W2")
+        Dim saved As aNDTRequestDataSet = SaveRequests(weldID, "W1-a", "W1-b", "W1-c")
+        SaveRequests(otherWeldID, "W2-a")
+        Dim id As Long = saved.aNDTRequest(1).NDTRequestID
+        Dim adapter As New aNDTRequestDataAdapter()
+
+        Dim all As New aNDTRequestDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"W1-a", "W1-b", "W1-c", "W2-a"}, TestDatabase.Column(all.aNDTRequest, "NDTRequestWeldNo"))
+        Dim one As New aNDTRequestDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal("W1-b", CStr(one.aNDTRequest(0)("NDTRequestWeldNo")))
+        Assert.Equal(168.3D, CDec(one.aNDTRequest(0)("NDTRequestOD")))
+        Dim byWeld As New aNDTRequestDataSet()
+        adapter.FillByWeldID(byWeld, otherWeldID)
+        Assert.Equal({"W2-a"}, TestDatabase.Column(byWeld.aNDTRequest, "NDTRequestWeldNo"))
+        Dim page As New aNDTRequestDataSet()
+        adapter.FillPage(page, 1, 2)
+        Assert.Equal({"W1-b", "W1-c"}, TestDatabase.Column(page.aNDTRequest, "NDTRequestWeldNo"))
+        Dim weldPage As New aNDTRequestDataSet()
+        adapter.FillPageByWeldID(weldPage, weldID, 0, 1)
+        Assert.Equal({"W1-a"}, TestDatabase.Column(weldPage.aNDTRequest, "NDTRequestWeldNo"))
+        Assert.Equal(4, adapter.GetRecordCount())
+        Assert.Equal(3, adapter.GetRecordCountByWeldID(weldID))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aNDTRequestDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal(id, byParameter.aNDTRequest(0).NDTRequestID)
+
+        all.aNDTRequest(0)("NDTRequestComment") = "Urgent"
+        all.aNDTRequest(2).Delete()
+        Call New aNDTRequestDataAdapter().Update(all)
+        Dim reader As New aNDTRequestDataReader()
+        Assert.Equal({"W1-a", "W1-b", "W2-a"}, TestDatabase.ReadColumn(reader.Open(), "NDTRequestWeldNo"))
+        reader.Close()
+        reader = New aNDTRequestDataReader()
+        Assert.Equal({"Urgent"}, TestDatabase.ReadColumn(reader.OpenByNDTRequestID(all.aNDTRequest(0).NDTRequestID), "NDTRequestComment"))
+        reader.Close()
+        reader = New aNDTRequestDataReader()
+        Assert.Equal({"W1-a", "W1-b"}, TestDatabase.ReadColumn(reader.OpenByWeldID(weldID), "NDTRequestWeldNo"))
+        reader.Close()
+        reader = New aNDTRequestDataReader()
+        Assert.Equal(2, reader.DeleteByWeldID(weldID))
+        reader.Close()
+        Assert.Equal(1, New aNDTRequestDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub NDTRequestFillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aNDTRequestDataAdapter.aNDTRequestNotFoundException)(Sub() Call New aNDTRequestDataAdapter().Fill(New aNDTRequestDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub NDTRequestSaveWithMissingWeldThrowsForeignKeyNotFound()
+        Assert.Throws(Of aNDTRequestDataAdapter.aWeldsForeignKeyNotFoundException)(Sub() SaveRequests(99L, "W1-a"))
+    End Sub
+
+    <Fact>
+    Public Sub NDTRequestUpdateOfRowChangedSinceReadThrowsDataChanged()
+        SaveRequests(SaveWeld("W1"), "W1-a")
+        Dim mine As New aNDTRequestDataSet(), theirs As New aNDTRequestDataSet()
+        Call New aNDTRequestDataAdapter().Fill(mine)
+        Call New aNDTRequestDataAdapter().Fill(theirs)
+        theirs.aNDTRequest(0)("NDTRequestWT") = 7.11D
+        Call New aNDTRequestDataAdapter().Update(theirs)
+
+        mine.aNDTRequest(0)("NDTRequestWT") = 8.18D
+        Assert.Throws(Of aNDTRequestDataAdapter.aNDTRequestDataChangedException)(Sub() Call New aNDTRequestDataAdapter().Update(mine))
+    End Sub
+
+    <Fact>
+    Public Sub WeldsDeleteOfWeldWithRequestsThrowsInvalidDelete()
+        Dim weldID As Long = SaveWeld("W1")
+        SaveRequests(weldID, "W1-a")
+        Dim data As New aWeldsDataSet()
+        Call New aWeldsDataAdapter().Fill(data, weldID)
+        data.aWelds(0).Delete()
+        Assert.Throws(Of aWeldsDataAdapter.aNDTRequestInvalidDeleteException)(Sub() Call New aWeldsDataAdapter().Update(data))
+    End Sub
+
+End Class
