@@ -705,3 +705,376 @@ Public Class WeldDetailTableTests
     End Sub
 
 End Class
+
+Public Class SpoolQueryTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    <Fact>
+    Public Sub SpoolsQueryFiltersPagesCountsAndOrders()
+        Dim jobID As Long = SaveJob("J1")
+        SaveSpools(jobID, "S-10", "S-11", "T-12", "S-14")
+        SaveSpools(SaveJob("J2"), "S-13")
+        Dim adapter As New avwSpoolsDataAdapter()
+        adapter.Order.Clear()
+        adapter.Order.Add(New avwSpoolsDataAdapter.OrderAttribute(avwSpoolsDataAdapter.Attribute.SpoolNumber, False))
+
+        Dim found As New avwSpoolsDataSet()
+        adapter.Fill(found, jobID, "S-1", "")
+        Assert.Equal({"S-14", "S-11", "S-10"}, TestDatabase.Column(found.aSpools, "SpoolNumber"))
+        Dim page As New avwSpoolsDataSet()
+        adapter.FillPage(page, jobID, "", "", 1, 2)
+        Assert.Equal({"S-14", "S-11"}, TestDatabase.Column(page.aSpools, "SpoolNumber"))
+        Assert.Equal(3, adapter.GetRecordCount(jobID, "S-1", ""))
+        Assert.Equal(1, adapter.GetRecordCount(jobID, "", "T-12"))
+        Dim again As New avwSpoolsDataSet()
+        adapter.Fill(again)
+        Assert.Equal({"S-14", "S-11", "S-10"}, TestDatabase.Column(again.aSpools, "SpoolNumber"))
+        adapter.Filter = "TM1.[SpoolNumber] <> 'S-11'"
+        Dim filtered As New avwSpoolsDataSet()
+        adapter.Fill(filtered, jobID, "S-1", "DWG")
+        Assert.Equal({"S-14", "S-10"}, TestDatabase.Column(filtered.aSpools, "SpoolNumber"))
+
+        Dim reader As New avwSpoolsDataReader()
+        Assert.Equal({"S-10", "S-11", "S-14"}, TestDatabase.ReadColumn(reader.Open(jobID, "S-1", ""), "SpoolNumber"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SpoolTestsQueryFiltersPagesAndCounts()
+        Dim spoolID As Long = SaveSpool("S1")
+        Dim testID As Long = SaveTest("X-ray"), otherTestID As Long = SaveTest("Hydro")
+        Dim saved As New aSpoolTestsDataSet()
+        For Each id As Long In {testID, otherTestID, testID}
+            Dim row As aSpoolTestsDataSet.aSpoolTestsRow = saved.aSpoolTests.NewaSpoolTestsRow()
+            row.SpoolID = spoolID
+            row.TestID = id
+            saved.aSpoolTests.AddaSpoolTestsRow(row)
+        Next
+        Call New aSpoolTestsDataAdapter().Update(saved)
+        Dim adapter As New avwSpoolTestsDataAdapter()
+
+        Dim found As New avwSpoolTestsDataSet()
+        adapter.Fill(found, spoolID, testID)
+        Assert.Equal({saved.aSpoolTests(0).SpoolTestID.ToString(), saved.aSpoolTests(2).SpoolTestID.ToString()}, TestDatabase.Column(found.aSpoolTests, "SpoolTestID"))
+        Dim page As New avwSpoolTestsDataSet()
+        adapter.FillPage(page, spoolID, testID, 1, 5)
+        Assert.Equal(1, page.aSpoolTests.Count)
+        Assert.Equal(2, adapter.GetRecordCount(spoolID, testID))
+        Assert.Equal(1, adapter.GetRecordCount(spoolID, otherTestID))
+        Dim again As New avwSpoolTestsDataSet()
+        adapter.Fill(again)
+        Assert.Equal(2, again.aSpoolTests.Count)
+
+        Dim reader As New avwSpoolTestsDataReader()
+        Assert.Equal({otherTestID.ToString()}, TestDatabase.ReadColumn(reader.Open(spoolID, otherTestID), "TestID"))
+        reader.Close()
+    End Sub
+
+End Class
+
+Public Class WeldQueryTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    Private Shared Function SaveSpoolWelds(ParamArray numbers As String()) As aWeldsDataSet
+        Return SaveWelds(SaveSpool("S1"), SaveWeldTypes("Butt").aWeldTypes(0).WeldTypeID, numbers)
+    End Function
+
+    <Fact>
+    Public Sub WeldsQueryFiltersPagesCountsAndOrders()
+        Dim welds As aWeldsDataSet = SaveSpoolWelds("W1", "W2", "W3", "W4")
+        Dim spoolID As Integer = CInt(welds.aWelds(0).SpoolID)
+        Dim edit As New aWeldsDataSet()
+        Call New aWeldsDataAdapter().Fill(edit, welds.aWelds(3).WeldID)
+        edit.aWelds(0)("WeldIsActive") = False
+        Call New aWeldsDataAdapter().Update(edit)
+        Dim adapter As New avwWeldsDataAdapter()
+        adapter.Order.Clear()
+        adapter.Order.Add(New avwWeldsDataAdapter.OrderAttribute(avwWeldsDataAdapter.Attribute.WeldOrder, False))
+
+        Dim found As New avwWeldsDataSet()
+        adapter.Fill(found, spoolID, True)
+        Assert.Equal({"W3", "W2", "W1"}, TestDatabase.Column(found.aWelds, "WeldNumber"))
+        Dim page As New avwWeldsDataSet()
+        adapter.FillPage(page, spoolID, True, 1, 1)
+        Assert.Equal({"W2"}, TestDatabase.Column(page.aWelds, "WeldNumber"))
+        Assert.Equal(3, adapter.GetRecordCount(spoolID, True))
+        Assert.Equal(1, adapter.GetRecordCount(spoolID, False))
+        Dim again As New avwWeldsDataSet()
+        adapter.Fill(again)
+        Assert.Equal(3, again.aWelds.Count)
+        adapter.Filter = "TM1.[WeldNumber] <> 'W2'"
+        Dim filtered As New avwWeldsDataSet()
+        adapter.Fill(filtered, spoolID, True)
+        Assert.Equal({"W3", "W1"}, TestDatabase.Column(filtered.aWelds, "WeldNumber"))
+    End Sub
+
+    <Fact>
+    Public Sub WeldsAllQueryFiltersPagesCountsAndOrders()
+        Dim welds As aWeldsDataSet = SaveSpoolWelds("W1", "W2", "W3")
+        SaveWelds(SaveSpool("S2"), welds.aWelds(0).WeldTypeID, "W9")
+        Dim spoolID As Long = welds.aWelds(0).SpoolID
+        Dim adapter As New avwWeldsAllDataAdapter()
+        adapter.Order.Clear()
+        adapter.Order.Add(New avwWeldsAllDataAdapter.OrderAttribute(avwWeldsAllDataAdapter.Attribute.WeldNumber, False))
+
+        Dim found As New avwWeldsAllDataSet()
+        adapter.Fill(found, spoolID)
+        Assert.Equal({"W3", "W2", "W1"}, TestDatabase.Column(found.aWelds, "WeldNumber"))
+        Assert.Equal({"3", "2", "1"}, TestDatabase.Column(found.aWelds, "WeldOrder"))
+        Dim page As New avwWeldsAllDataSet()
+        adapter.FillPage(page, spoolID, 2, 2)
+        Assert.Equal({"W1"}, TestDatabase.Column(page.aWelds, "WeldNumber"))
+        Assert.Equal(3, adapter.GetRecordCount(spoolID))
+        Dim again As New avwWeldsAllDataSet()
+        adapter.Fill(again)
+        Assert.Equal(3, again.aWelds.Count)
+        adapter.Filter = "TM1.[WeldOrder] > 1"
+        Dim filtered As New avwWeldsAllDataSet()
+        adapter.Fill(filtered, spoolID)
+        Assert.Equal({"W3", "W2"}, TestDatabase.Column(filtered.aWelds, "WeldNumber"))
+
+        Dim reader As New avwWeldsAllDataReader()
+        Assert.Equal({"W1", "W2", "W3"}, TestDatabase.ReadColumn(reader.Open(spoolID), "WeldNumber"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WeldTypeQueryFiltersPagesCountsAndOrders()
+        SaveWeldTypes("Butt", "Fillet", "Butt socket", "Butt branch")
+        Dim adapter As New avwWeldTypeDataAdapter()
+        adapter.Order.Add(New avwWeldTypeDataAdapter.OrderAttribute(avwWeldTypeDataAdapter.Attribute.WeldTypeDescription, True))
+
+        Dim found As New avwWeldTypeDataSet()
+        adapter.Fill(found, "Butt")
+        Assert.Equal({"Butt", "Butt branch", "Butt socket"}, TestDatabase.Column(found.aWeldTypes, "WeldTypeDescription"))
+        Dim page As New avwWeldTypeDataSet()
+        adapter.FillPage(page, "Butt", 1, 5)
+        Assert.Equal({"Butt branch", "Butt socket"}, TestDatabase.Column(page.aWeldTypes, "WeldTypeDescription"))
+        Assert.Equal(3, adapter.GetRecordCount("Butt"))
+        Dim everything As New avwWeldTypeDataSet()
+        Call New avwWeldTypeDataAdapter().Fill(everything, "")
+        Assert.Equal(4, everything.aWeldTypes.Count)
+        Dim again As New avwWeldTypeDataSet()
+        adapter.Fill(again)
+        Assert.Equal(3, again.aWeldTypes.Count)
+        adapter.Filter = "TM1.[WeldTypeDescription] <> 'Butt'"
+        Dim filtered As New avwWeldTypeDataSet()
+        adapter.Fill(filtered, "Butt")
+        Assert.Equal({"Butt branch", "Butt socket"}, TestDatabase.Column(filtered.aWeldTypes, "WeldTypeDescription"))
+
+        Dim reader As New avwWeldTypeDataReader()
+        Assert.Equal({"Butt", "Butt socket", "Butt branch"}, TestDatabase.ReadColumn(reader.Open("Butt"), "WeldTypeDescription"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WeldIDQueryFiltersPagesCountsAndOrders()
+        Dim welds As aWeldsDataSet = SaveSpoolWelds("A-1", "A-2", "B-1", "A-3")
+        Dim spoolID As Long = welds.aWelds(0).SpoolID
+        Dim adapter As New avwWeldIDDataAdapter()
+        adapter.Order.Clear()
+        adapter.Order.Add(New avwWeldIDDataAdapter.OrderAttribute(avwWeldIDDataAdapter.Attribute.WeldNumber, False))
+
+        Dim found As New avwWeldIDDataSet()
+        adapter.Fill(found, spoolID, "A")
+        Assert.Equal({"A-3", "A-2", "A-1"}, TestDatabase.Column(found.aWelds, "WeldNumber"))
+        Assert.Equal(welds.aWelds(3).WeldID.ToString(), TestDatabase.Column(found.aWelds, "WeldID")(0))
+        Dim page As New avwWeldIDDataSet()
+        adapter.FillPage(page, spoolID, "A", 1, 1)
+        Assert.Equal({"A-2"}, TestDatabase.Column(page.aWelds, "WeldNumber"))
+        Assert.Equal(3, adapter.GetRecordCount(spoolID, "A"))
+        Assert.Equal(4, adapter.GetRecordCount(spoolID, ""))
+        Dim again As New avwWeldIDDataSet()
+        adapter.Fill(again)
+        Assert.Equal(3, again.aWelds.Count)
+        adapter.Filter = "TM1.[WeldNumber] <> 'A-2'"
+        Dim filtered As New avwWeldIDDataSet()
+        adapter.Fill(filtered, spoolID, "A")
+        Assert.Equal({"A-3", "A-1"}, TestDatabase.Column(filtered.aWelds, "WeldNumber"))
+
+        Dim reader As New avwWeldIDDataReader()
+        Assert.Equal({"A-1", "A-2", "A-3"}, TestDatabase.ReadColumn(reader.Open(spoolID, "A"), "WeldNumber"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WeldNumberQueryFiltersPagesCountsAndOrders()
+        Dim welds As aWeldsDataSet = SaveSpoolWelds("A-1", "A-2", "B-1", "A-3")
+        Dim spoolID As Long = welds.aWelds(0).SpoolID
+        Dim edit As New aWeldsDataSet()
+        Call New aWeldsDataAdapter().Fill(edit, welds.aWelds(1).WeldID)
+        edit.aWelds(0)("WeldIsActive") = False
+        Call New aWeldsDataAdapter().Update(edit)
+        Dim adapter As New avwWeldNumberDataAdapter()
+        adapter.Order.Clear()
+        adapter.Order.Add(New avwWeldNumberDataAdapter.OrderAttribute(avwWeldNumberDataAdapter.Attribute.WeldOrder, False))
+
+        Dim found As New avwWeldNumberDataSet()
+        adapter.Fill(found, spoolID, "A", True)
+        Assert.Equal({"A-3", "A-1"}, TestDatabase.Column(found.aWelds, "WeldNumber"))
+        Dim all As New avwWeldNumberDataSet()
+        adapter.Fill(all, spoolID, "A", False)
+        Assert.Equal({"A-3", "A-2", "A-1"}, TestDatabase.Column(all.aWelds, "WeldNumber"))
+        Dim page As New avwWeldNumberDataSet()
+        adapter.FillPage(page, spoolID, "", False, 1, 2)
+        Assert.Equal({"B-1", "A-2"}, TestDatabase.Column(page.aWelds, "WeldNumber"))
+        Assert.Equal(2, adapter.GetRecordCount(spoolID, "A", True))
+        Assert.Equal(4, adapter.GetRecordCount(spoolID, "", False))
+        Dim again As New avwWeldNumberDataSet()
+        adapter.Fill(again)
+        Assert.Equal(2, again.aWelds.Count)
+
+        Dim reader As New avwWeldNumberDataReader()
+        Assert.Equal({"A-1", "A-3"}, TestDatabase.ReadColumn(reader.Open(spoolID, "A", True), "WeldNumber"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WeldOrderQueryFiltersPagesCountsAndOrders()
+        Dim welds As aWeldsDataSet = SaveSpoolWelds("A-1", "A-2", "B-1", "A-3")
+        Dim spoolID As Long = welds.aWelds(0).SpoolID
+        Dim adapter As New avwWeldOrderDataAdapter()
+
+        Dim found As New avwWeldOrderDataSet()
+        adapter.Fill(found, spoolID, 0L, "A")
+        Assert.Equal({"A-3", "A-2", "A-1"}, TestDatabase.Column(found.aWelds, "WeldNumber"))
+        Assert.Equal({"4", "2", "1"}, TestDatabase.Column(found.aWelds, "WeldOrder"))
+        Dim one As New avwWeldOrderDataSet()
+        Call New avwWeldOrderDataAdapter().Fill(one, spoolID, welds.aWelds(2).WeldID, "")
+        Assert.Equal({"B-1"}, TestDatabase.Column(one.aWelds, "WeldNumber"))
+        Dim page As New avwWeldOrderDataSet()
+        adapter.FillPage(page, spoolID, 0L, "", 1, 2)
+        Assert.Equal({"B-1", "A-2"}, TestDatabase.Column(page.aWelds, "WeldNumber"))
+        Assert.Equal(3, adapter.GetRecordCount(spoolID, 0L, "A"))
+        Assert.Equal(1, adapter.GetRecordCount(spoolID, welds.aWelds(0).WeldID, ""))
+        Dim again As New avwWeldOrderDataSet()
+        adapter.Fill(again)
+        Assert.Equal(3, again.aWelds.Count)
+
+        Dim reader As New avwWeldOrderDataReader()
+        Assert.Equal({"A-3", "A-2", "A-1"}, TestDatabase.ReadColumn(reader.Open(spoolID, 0L, "A"), "WeldNumber"))
+        reader.Close()
+    End Sub
+
+End Class
+
+Public Class WeldDetailQueryTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    <Fact>
+    Public Sub WeldTestsQueryFiltersPagesCountsAndOrders()
+        Dim weldID As Long = SaveWeld("W1")
+        Dim data As New aWeldTestsDataSet()
+        For Each testID As Long In {11L, 12L, 11L}
+            Dim row As aWeldTestsDataSet.aWeldTestsRow = data.aWeldTests.NewaWeldTestsRow()
+            row("WeldTestTestID") = testID
+            row.WeldID = weldID
+            data.aWeldTests.AddaWeldTestsRow(row)
+        Next
+        Call New aWeldTestsDataAdapter().Update(data)
+        Dim adapter As New avwWeldTestsDataAdapter()
+        adapter.Order.Clear()
+        adapter.Order.Add(New avwWeldTestsDataAdapter.OrderAttribute(avwWeldTestsDataAdapter.Attribute.WeldTestTestID, False))
+
+        Dim found As New avwWeldTestsDataSet()
+        adapter.Fill(found, weldID, 0L)
+        Assert.Equal({"12", "11", "11"}, TestDatabase.Column(found.aWeldTests, "WeldTestTestID"))
+        Dim byTest As New avwWeldTestsDataSet()
+        Call New avwWeldTestsDataAdapter().Fill(byTest, weldID, 11L)
+        Assert.Equal(2, byTest.aWeldTests.Count)
+        Dim page As New avwWeldTestsDataSet()
+        adapter.FillPage(page, weldID, 0L, 1, 5)
+        Assert.Equal({"11", "11"}, TestDatabase.Column(page.aWeldTests, "WeldTestTestID"))
+        Assert.Equal(3, adapter.GetRecordCount(weldID, 0L))
+        Assert.Equal(1, adapter.GetRecordCount(weldID, 12L))
+        Dim again As New avwWeldTestsDataSet()
+        adapter.Fill(again)
+        Assert.Equal(3, again.aWeldTests.Count)
+
+        Dim reader As New avwWeldTestsDataReader()
+        Assert.Equal({"12"}, TestDatabase.ReadColumn(reader.Open(weldID, 12L), "WeldTestTestID"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WeldEmployeeLinkQueryFiltersPagesCountsAndOrders()
+        Dim weldID As Long = SaveWeld("W1"), otherWeldID As Long = SaveWeld("W2")
+        Dim data As New aWeldEmployeeLinkDataSet()
+        For Each pair As Long() In {New Long() {weldID, 31L}, New Long() {weldID, 32L}, New Long() {otherWeldID, 33L}, New Long() {weldID, 34L}}
+            Dim row As aWeldEmployeeLinkDataSet.aWeldEmployeeLinkRow = data.aWeldEmployeeLink.NewaWeldEmployeeLinkRow()
+            row("WeldEmployeeLinkEmployeeID") = pair(1)
+            row.WeldID = pair(0)
+            data.aWeldEmployeeLink.AddaWeldEmployeeLinkRow(row)
+        Next
+        Call New aWeldEmployeeLinkDataAdapter().Update(data)
+        Dim adapter As New avwWeldEmployeeLinkDataAdapter()
+        adapter.Order.Clear()
+        adapter.Order.Add(New avwWeldEmployeeLinkDataAdapter.OrderAttribute(avwWeldEmployeeLinkDataAdapter.Attribute.WeldEmployeeLinkEmployeeID, False))
+
+        Dim found As New avwWeldEmployeeLinkDataSet()
+        adapter.Fill(found, weldID)
+        Assert.Equal({"34", "32", "31"}, TestDatabase.Column(found.aWeldEmployeeLink, "WeldEmployeeLinkEmployeeID"))
+        Dim page As New avwWeldEmployeeLinkDataSet()
+        adapter.FillPage(page, weldID, 1, 1)
+        Assert.Equal({"32"}, TestDatabase.Column(page.aWeldEmployeeLink, "WeldEmployeeLinkEmployeeID"))
+        Assert.Equal(3, adapter.GetRecordCount(weldID))
+        Dim again As New avwWeldEmployeeLinkDataSet()
+        adapter.Fill(again)
+        Assert.Equal(3, again.aWeldEmployeeLink.Count)
+        adapter.Filter = "TM1.[WeldEmployeeLinkEmployeeID] < 34"
+        Dim filtered As New avwWeldEmployeeLinkDataSet()
+        adapter.Fill(filtered, weldID)
+        Assert.Equal({"32", "31"}, TestDatabase.Column(filtered.aWeldEmployeeLink, "WeldEmployeeLinkEmployeeID"))
+
+        Dim reader As New avwWeldEmployeeLinkDataReader()
+        Assert.Equal({"33"}, TestDatabase.ReadColumn(reader.Open(otherWeldID), "WeldEmployeeLinkEmployeeID"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub NDTRequestQueryFiltersPagesCountsAndOrders()
+        Dim weldID As Long = SaveWeld("W1"), otherWeldID As Long = SaveWeld("W2")
+        Dim data As New aNDTRequestDataSet()
+        For Each values As Object() In {New Object() {weldID, "R1", False, 7L}, New Object() {weldID, "R2", True, 7L}, New Object() {otherWeldID, "R3", False, 8L}, New Object() {weldID, "R4", False, 8L}}
+            Dim row As aNDTRequestDataSet.aNDTRequestRow = data.aNDTRequest.NewaNDTRequestRow()
+            row.WeldID = CLng(values(0))
+            row("NDTRequestWeldNo") = values(1)
+            row("NDTRequestIsComplete") = values(2)
+            row("NDTRequestIsCancelled") = False
+            row("NDTRequestJobID") = values(3)
+            data.aNDTRequest.AddaNDTRequestRow(row)
+        Next
+        Call New aNDTRequestDataAdapter().Update(data)
+        Dim adapter As New avwNDTRequestDataAdapter()
+        adapter.Order.Add(New avwNDTRequestDataAdapter.OrderAttribute(avwNDTRequestDataAdapter.Attribute.NDTRequestWeldNo, False))
+
+        Dim open As New avwNDTRequestDataSet()
+        adapter.Fill(open, 0L, False, False, 0L)
+        Assert.Equal({"R4", "R3", "R1"}, TestDatabase.Column(open.aNDTRequest, "NDTRequestWeldNo"))
+        Dim byWeldAndJob As New avwNDTRequestDataSet()
+        adapter.Fill(byWeldAndJob, weldID, False, False, 8L)
+        Assert.Equal({"R4"}, TestDatabase.Column(byWeldAndJob.aNDTRequest, "NDTRequestWeldNo"))
+        Dim page As New avwNDTRequestDataSet()
+        adapter.FillPage(page, weldID, False, False, 0L, 1, 5)
+        Assert.Equal({"R1"}, TestDatabase.Column(page.aNDTRequest, "NDTRequestWeldNo"))
+        Assert.Equal(3, adapter.GetRecordCount(0L, False, False, 0L))
+        Assert.Equal(1, adapter.GetRecordCount(weldID, True, False, 7L))
+        Dim again As New avwNDTRequestDataSet()
+        adapter.Fill(again)
+        Assert.Equal({"R2"}, TestDatabase.Column(again.aNDTRequest, "NDTRequestWeldNo"))
+
+        Dim reader As New avwNDTRequestDataReader()
+        Assert.Equal({"R1", "R4"}, TestDatabase.ReadColumn(reader.Open(weldID, False, False, 0L), "NDTRequestWeldNo"))
+        reader.Close()
+    End Sub
+
+End Class
