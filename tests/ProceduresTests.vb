@@ -322,4 +322,354 @@ Public Class EmployeeProceduresTests
         Assert.Throws(Of aEmployeeProceduresDataAdapter.aEmployeeProceduresDataChangedException)(Sub() Call New aEmployeeProceduresDataAdapter().Update(mine))
     End Sub
 
+    ' Ann (company 1) holds WPS-01 and PQR-02, Bob (company 2) holds WPS-03; returns their keys.
+    Private Shared Function SaveHoldings() As (Ann As Long, Bob As Long, Wps1 As Long, Pqr2 As Long)
+        Dim procedures As aProceduresDataSet = ProceduresTests.Save("WPS-01", "PQR-02", "WPS-03")
+        Dim ann As Long = AddContact("Ann", "Lee", 1), bob As Long = AddContact("Bob", "Ray", 2)
+        Save(ann, procedures.aProcedures(0).ProcedureID, #2030-01-31#)
+        Save(ann, procedures.aProcedures(1).ProcedureID, #2031-02-28#)
+        Save(bob, procedures.aProcedures(2).ProcedureID, #2032-03-31#)
+        Return (ann, bob, procedures.aProcedures(0).ProcedureID, procedures.aProcedures(1).ProcedureID)
+    End Function
+
+    <Fact>
+    Public Sub EmployeeQueryFiltersByContactPagesCountsAndOrders()
+        Dim keys = SaveHoldings()
+        Dim adapter As New avwEmployeeProceduresDataAdapter()
+        adapter.Order.Add(New avwEmployeeProceduresDataAdapter.OrderAttribute(avwEmployeeProceduresDataAdapter.Attribute.ProcedureDescription, False))
+
+        Dim found As New avwEmployeeProceduresDataSet()
+        adapter.Fill(found, CInt(keys.Ann))
+        Assert.Equal({"WPS-01", "PQR-02"}, TestDatabase.Column(found.aEmployeeProcedures, "ProcedureDescription"))
+        Assert.Equal({"1", "1"}, TestDatabase.Column(found.aEmployeeProcedures, "CompanyID"))
+        Dim page As New avwEmployeeProceduresDataSet()
+        adapter.FillPage(page, 0, 1, 5)
+        Assert.Equal({"WPS-01", "PQR-02"}, TestDatabase.Column(page.aEmployeeProcedures, "ProcedureDescription"))
+        Dim first As New avwEmployeeProceduresDataSet()
+        adapter.FillPage(first, 0, 0, 1)
+        Assert.Equal({"WPS-03"}, TestDatabase.Column(first.aEmployeeProcedures, "ProcedureDescription"))
+        Assert.Equal(2, adapter.GetRecordCount(CInt(keys.Ann)))
+        Assert.Equal(3, adapter.GetRecordCount(0))
+        Dim again As New avwEmployeeProceduresDataSet()
+        adapter.Fill(CType(again, DataSet))
+        Assert.Equal(2, again.aEmployeeProcedures.Count)
+        Dim everything As New avwEmployeeProceduresDataSet()
+        adapter.Fill(everything, 0)
+        Assert.Equal(3, everything.aEmployeeProcedures.Count)
+
+        Dim reader As New avwEmployeeProceduresDataReader()
+        reader.Order.Add(New avwEmployeeProceduresDataReader.OrderAttribute(avwEmployeeProceduresDataReader.Attribute.ProcedureDescription))
+        Assert.Equal({"PQR-02", "WPS-01"}, TestDatabase.ReadColumn(reader.Open(CInt(keys.Ann)), "ProcedureDescription"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ContactProcedureQueryFiltersPagesCountsAndOrders()
+        Dim keys = SaveHoldings()
+        Dim adapter As New avwcEmployeeProceduresDataAdapter()
+        adapter.Order.Add(New avwcEmployeeProceduresDataAdapter.OrderAttribute(avwcEmployeeProceduresDataAdapter.Attribute.EmployeeProcedureExpireDate, False))
+
+        Dim found As New avwcEmployeeProceduresDataSet()
+        adapter.Fill(found, CInt(keys.Ann), 0)
+        Assert.Equal({"PQR-02", "WPS-01"}, TestDatabase.Column(found.aEmployeeProcedures, "ProcedureDescription"))
+        Dim one As New avwcEmployeeProceduresDataSet()
+        adapter.Fill(one, CInt(keys.Ann), CInt(keys.Wps1))
+        Assert.Equal({"WPS-01"}, TestDatabase.Column(one.aEmployeeProcedures, "ProcedureDescription"))
+        Dim page As New avwcEmployeeProceduresDataSet()
+        adapter.FillPage(page, 0, 0, 1, 5)
+        Assert.Equal({"PQR-02", "WPS-01"}, TestDatabase.Column(page.aEmployeeProcedures, "ProcedureDescription"))
+        Dim first As New avwcEmployeeProceduresDataSet()
+        adapter.FillPage(first, CInt(keys.Ann), 0, 0, 1)
+        Assert.Equal({"PQR-02"}, TestDatabase.Column(first.aEmployeeProcedures, "ProcedureDescription"))
+        Assert.Equal(2, adapter.GetRecordCount(CInt(keys.Ann), 0))
+        Assert.Equal(1, adapter.GetRecordCount(0, CInt(keys.Pqr2)))
+        Assert.Equal(3, adapter.GetRecordCount(0, 0))
+        Dim again As New avwcEmployeeProceduresDataSet()
+        adapter.FillPage(again, 0, 5)
+        Assert.Equal(2, again.aEmployeeProcedures.Count)
+        Dim everything As New avwcEmployeeProceduresDataSet()
+        adapter.Fill(everything, 0, 0)
+        Assert.Equal(3, everything.aEmployeeProcedures.Count)
+
+        Dim reader As New avwcEmployeeProceduresDataReader()
+        reader.Order.Add(New avwcEmployeeProceduresDataReader.OrderAttribute(avwcEmployeeProceduresDataReader.Attribute.EmployeeProcedureExpireDate, False))
+        Assert.Equal({"PQR-02", "WPS-01"}, TestDatabase.ReadColumn(reader.Open(CInt(keys.Ann), 0), "ProcedureDescription"))
+        reader.Close()
+        reader = New avwcEmployeeProceduresDataReader()
+        Assert.Equal({"PQR-02"}, TestDatabase.ReadColumn(reader.Open(0, CInt(keys.Pqr2)), "ProcedureDescription"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub HolderQueryFiltersByKeyPagesAndCounts()
+        SaveHoldings()
+        Dim all As New aEmployeeProceduresDataSet()
+        Call New aEmployeeProceduresDataAdapter().Fill(all)
+        Dim bobs As Long = all.aEmployeeProcedures(2).EmployeeProcedureID
+        Dim adapter As New avwc1EmployeeProceduresDataAdapter()
+
+        Dim found As New avwc1EmployeeProceduresDataSet()
+        adapter.Fill(found, bobs)
+        Assert.Equal({"Ray"}, TestDatabase.Column(found.aEmployeeProcedures, "ContactLastName"))
+        Dim page As New avwc1EmployeeProceduresDataSet()
+        adapter.FillPage(page, bobs, 0, 1)
+        Assert.Equal({"Bob"}, TestDatabase.Column(page.aEmployeeProcedures, "ContactFirstName"))
+        Dim beyond As New avwc1EmployeeProceduresDataSet()
+        adapter.FillPage(beyond, bobs, 1, 1)
+        Assert.Equal(0, beyond.aEmployeeProcedures.Count)
+        Assert.Equal(1, adapter.GetRecordCount(bobs))
+        Assert.Equal(0, adapter.GetRecordCount(99L))
+        Dim again As New avwc1EmployeeProceduresDataSet()
+        adapter.Fill(again)
+        Assert.Equal({bobs.ToString()}, TestDatabase.Column(again.aEmployeeProcedures, "EmployeeProcedureID"))
+
+        Dim reader As New avwc1EmployeeProceduresDataReader()
+        Assert.Equal({"Bob"}, TestDatabase.ReadColumn(reader.Open(bobs), "ContactFirstName"))
+        reader.Close()
+    End Sub
+
+End Class
+
+Public Class TestTypesTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    Friend Shared Function Save(ParamArray descriptions As String()) As aTestTypesDataSet
+        Dim data As New aTestTypesDataSet()
+        For Each description As String In descriptions
+            Dim row As aTestTypesDataSet.aTestTypesRow = data.aTestTypes.NewaTestTypesRow()
+            row("TestTypeDescription") = description
+            data.aTestTypes.AddaTestTypesRow(row)
+        Next
+        Call New aTestTypesDataAdapter().Update(data)
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim saved As aTestTypesDataSet = Save("Radiography", "Ultrasonic", "Magnetic particle")
+        Dim id As Long = saved.aTestTypes(1).TestTypeID
+        Dim adapter As New aTestTypesDataAdapter()
+
+        Dim all As New aTestTypesDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"Radiography", "Ultrasonic", "Magnetic particle"}, TestDatabase.Column(all.aTestTypes, "TestTypeDescription"))
+        Dim one As New aTestTypesDataSet()
+        Assert.True(adapter.FillByTestTypeID(one, id))
+        Assert.Equal("Ultrasonic", CStr(one.aTestTypes(0)("TestTypeDescription")))
+        Dim page As New aTestTypesDataSet()
+        adapter.FillPage(page, 1, 1)
+        Assert.Equal({"Ultrasonic"}, TestDatabase.Column(page.aTestTypes, "TestTypeDescription"))
+        Assert.Equal(3, adapter.GetRecordCount())
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aTestTypesDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal(id, byParameter.aTestTypes(0).TestTypeID)
+
+        all.aTestTypes(0)("TestTypeDescription") = "X-ray"
+        all.aTestTypes(2).Delete()
+        Call New aTestTypesDataAdapter().Update(all)
+        Dim reader As New aTestTypesDataReader()
+        Assert.Equal({"X-ray", "Ultrasonic"}, TestDatabase.ReadColumn(reader.Open(), "TestTypeDescription"))
+        reader.Close()
+        reader = New aTestTypesDataReader()
+        Assert.Equal({"Ultrasonic"}, TestDatabase.ReadColumn(reader.OpenByTestTypeID(id), "TestTypeDescription"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aTestTypesDataAdapter.aTestTypesNotFoundException)(Sub() Call New aTestTypesDataAdapter().Fill(New aTestTypesDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
+        Save("Radiography")
+        Dim mine As New aTestTypesDataSet(), theirs As New aTestTypesDataSet()
+        Call New aTestTypesDataAdapter().Fill(mine)
+        Call New aTestTypesDataAdapter().Fill(theirs)
+        theirs.aTestTypes(0)("TestTypeDescription") = "X-ray"
+        Call New aTestTypesDataAdapter().Update(theirs)
+
+        mine.aTestTypes(0)("TestTypeDescription") = "Gamma"
+        Assert.Throws(Of aTestTypesDataAdapter.aTestTypesDataChangedException)(Sub() Call New aTestTypesDataAdapter().Update(mine))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteOfTypeUsedByTestThrowsInvalidDelete()
+        Dim types As aTestTypesDataSet = Save("Radiography")
+        TestsTests.Save(types.aTestTypes(0).TestTypeID, "RT 10%")
+
+        types.aTestTypes(0).Delete()
+        Assert.Throws(Of aTestTypesDataAdapter.aTestsInvalidDeleteException)(Sub() Call New aTestTypesDataAdapter().Update(types))
+        Assert.Equal(1, New aTestTypesDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub QueryFiltersPagesCountsAndOrders()
+        Save("Radiography", "Ultrasonic", "Phased array ultrasonic", "Ultrasonic thickness")
+        Dim adapter As New avwTestTypesDataAdapter()
+        adapter.Order.Add(New avwTestTypesDataAdapter.OrderAttribute(avwTestTypesDataAdapter.Attribute.TestTypeDescription, False))
+
+        Dim found As New avwTestTypesDataSet()
+        adapter.Fill(found, "ultrasonic")
+        Assert.Equal({"Ultrasonic thickness", "Ultrasonic", "Phased array ultrasonic"}, TestDatabase.Column(found.aTestTypes, "TestTypeDescription"))
+        Dim page As New avwTestTypesDataSet()
+        adapter.FillPage(page, "ultrasonic", 1, 5)
+        Assert.Equal({"Ultrasonic", "Phased array ultrasonic"}, TestDatabase.Column(page.aTestTypes, "TestTypeDescription"))
+        Assert.Equal(3, adapter.GetRecordCount("ultrasonic"))
+        Dim again As New avwTestTypesDataSet()
+        adapter.Fill(again)
+        Assert.Equal(3, again.aTestTypes.Count)
+        Dim everything As New avwTestTypesDataSet()
+        adapter.Fill(everything, "")
+        Assert.Equal(4, everything.aTestTypes.Count)
+
+        Dim reader As New avwTestTypesDataReader()
+        reader.Order.Add(New avwTestTypesDataReader.OrderAttribute(avwTestTypesDataReader.Attribute.TestTypeDescription))
+        Assert.Equal({"Phased array ultrasonic", "Ultrasonic", "Ultrasonic thickness"}, TestDatabase.ReadColumn(reader.Open("ultrasonic"), "TestTypeDescription"))
+        reader.Close()
+    End Sub
+
+End Class
+
+Public Class TestsTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    Friend Shared Function Save(testTypeID As Long, ParamArray descriptions As String()) As aTestsDataSet
+        Dim data As New aTestsDataSet()
+        For Each description As String In descriptions
+            Dim row As aTestsDataSet.aTestsRow = data.aTests.NewaTestsRow()
+            row("TestDescription") = description
+            row("TestWeldType") = "Butt"
+            row.TestTypeID = testTypeID
+            data.aTests.AddaTestsRow(row)
+        Next
+        Call New aTestsDataAdapter().Update(data)
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim types As aTestTypesDataSet = TestTypesTests.Save("Radiography", "Ultrasonic")
+        Dim rt As Long = types.aTestTypes(0).TestTypeID, ut As Long = types.aTestTypes(1).TestTypeID
+        Save(rt, "RT 10%", "RT 100%")
+        Save(ut, "UT 10%")
+        Dim adapter As New aTestsDataAdapter()
+
+        Dim all As New aTestsDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"RT 10%", "RT 100%", "UT 10%"}, TestDatabase.Column(all.aTests, "TestDescription"))
+        Dim id As Long = all.aTests(1).TestID
+        Dim one As New aTestsDataSet()
+        Assert.True(adapter.FillByTestID(one, id))
+        Assert.Equal("RT 100%", CStr(one.aTests(0)("TestDescription")))
+        Dim byType As New aTestsDataSet()
+        adapter.FillByTestTypeID(byType, rt)
+        Assert.Equal({"RT 10%", "RT 100%"}, TestDatabase.Column(byType.aTests, "TestDescription"))
+        Dim page As New aTestsDataSet()
+        adapter.FillPage(page, 1, 1)
+        Assert.Equal({"RT 100%"}, TestDatabase.Column(page.aTests, "TestDescription"))
+        Dim typePage As New aTestsDataSet()
+        adapter.FillPageByTestTypeID(typePage, rt, 1, 5)
+        Assert.Equal({"RT 100%"}, TestDatabase.Column(typePage.aTests, "TestDescription"))
+        Assert.Equal(3, adapter.GetRecordCount())
+        Assert.Equal(2, adapter.GetRecordCountByTestTypeID(rt))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aTestsDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal(id, byParameter.aTests(0).TestID)
+
+        all.aTests(0)("TestDescription") = "RT 20%"
+        all.aTests(1).TestTypeID = ut
+        all.aTests(2).Delete()
+        Call New aTestsDataAdapter().Update(all)
+        Dim reader As New aTestsDataReader()
+        Assert.Equal({"RT 20%", "RT 100%"}, TestDatabase.ReadColumn(reader.Open(), "TestDescription"))
+        reader.Close()
+        reader = New aTestsDataReader()
+        Assert.Equal({"RT 100%"}, TestDatabase.ReadColumn(reader.OpenByTestID(id), "TestDescription"))
+        reader.Close()
+        reader = New aTestsDataReader()
+        Assert.Equal({"RT 100%"}, TestDatabase.ReadColumn(reader.OpenByTestTypeID(ut), "TestDescription"))
+        reader.Close()
+        reader = New aTestsDataReader()
+        Assert.Equal(1, reader.DeleteByTestTypeID(rt))
+        reader.Close()
+        Assert.Equal(1, New aTestsDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub FillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aTestsDataAdapter.aTestsNotFoundException)(Sub() Call New aTestsDataAdapter().Fill(New aTestsDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub SaveWithUnknownTestTypeThrowsForeignKeyNotFound()
+        Assert.Throws(Of aTestsDataAdapter.aTestTypesForeignKeyNotFoundException)(Sub() Save(99L, "RT 10%"))
+        Assert.Equal(0, New aTestsDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
+        Save(TestTypesTests.Save("Radiography").aTestTypes(0).TestTypeID, "RT 10%")
+        Dim mine As New aTestsDataSet(), theirs As New aTestsDataSet()
+        Call New aTestsDataAdapter().Fill(mine)
+        Call New aTestsDataAdapter().Fill(theirs)
+        theirs.aTests(0)("TestWeldType") = "Fillet"
+        Call New aTestsDataAdapter().Update(theirs)
+
+        mine.aTests(0)("TestDescription") = "RT 20%"
+        Assert.Throws(Of aTestsDataAdapter.aTestsDataChangedException)(Sub() Call New aTestsDataAdapter().Update(mine))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteOfTestUsedByJobThrowsInvalidDelete()
+        Dim tests As aTestsDataSet = Save(TestTypesTests.Save("Radiography").aTestTypes(0).TestTypeID, "RT 10%")
+        TestDatabase.Execute("INSERT INTO [aJobs] ([JobNumber]) VALUES ('J-1'); INSERT INTO [aJobTests] ([JobTestPercentage], [TestID], [JobID]) VALUES (10, " & tests.aTests(0).TestID & ", last_insert_rowid())")
+
+        tests.aTests(0).Delete()
+        Assert.Throws(Of aTestsDataAdapter.aJobTestsInvalidDeleteException)(Sub() Call New aTestsDataAdapter().Update(tests))
+        Assert.Equal(1, New aTestsDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub QueryFiltersPagesCountsAndOrders()
+        Dim types As aTestTypesDataSet = TestTypesTests.Save("Radiography", "Ultrasonic")
+        Dim rt As Long = types.aTestTypes(0).TestTypeID, ut As Long = types.aTestTypes(1).TestTypeID
+        Save(rt, "Spot 10%", "Full 100%", "Spot 5%")
+        Save(ut, "Spot 10%", "Full 100%")
+        Dim adapter As New avwTestsDataAdapter()
+        adapter.Order.Add(New avwTestsDataAdapter.OrderAttribute(avwTestsDataAdapter.Attribute.TestDescription, False))
+
+        Dim found As New avwTestsDataSet()
+        adapter.Fill(found, "spot", "radio")
+        Assert.Equal({"Spot 5%", "Spot 10%"}, TestDatabase.Column(found.aTests, "TestDescription"))
+        Assert.Equal({"Radiography", "Radiography"}, TestDatabase.Column(found.aTests, "TestTypeDescription"))
+        Dim page As New avwTestsDataSet()
+        adapter.FillPage(page, "spot", "", 1, 5)
+        Assert.Equal({"Spot 10%", "Spot 10%"}, TestDatabase.Column(page.aTests, "TestDescription"))
+        Assert.Equal(3, adapter.GetRecordCount("spot", ""))
+        Assert.Equal(2, adapter.GetRecordCount("", "ultra"))
+        Dim again As New avwTestsDataSet()
+        adapter.Fill(again)
+        Assert.Equal({"Spot 10%", "Full 100%"}, TestDatabase.Column(again.aTests, "TestDescription"))
+        Dim everything As New avwTestsDataSet()
+        adapter.Fill(everything, "", "")
+        Assert.Equal(5, everything.aTests.Count)
+
+        Dim reader As New avwTestsDataReader()
+        Assert.Equal({"Spot 10%", "Full 100%"}, TestDatabase.ReadColumn(reader.Open("", "ultra"), "TestDescription"))
+        reader.Close()
+    End Sub
+
 End Class
