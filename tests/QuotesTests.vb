@@ -1,0 +1,234 @@
+Imports RalroLix
+
+' Parent rows of other areas, saved through their own adapters.
+Friend Module QuoteParents
+
+    Friend Function SaveJob(number As String) As Long
+        Dim data As New aJobsDataSet()
+        Dim row As aJobsDataSet.aJobsRow = data.aJobs.NewaJobsRow()
+        row("JobNumber") = number
+        data.aJobs.AddaJobsRow(row)
+        Call New aJobsDataAdapter().Update(data)
+        Return row.JobID
+    End Function
+
+    Friend Function SaveJobSection(jobID As Long, description As String) As Long
+        Dim data As New aJobSectionsDataSet()
+        Dim row As aJobSectionsDataSet.aJobSectionsRow = data.aJobSections.NewaJobSectionsRow()
+        row("JobSectionDescription") = description
+        row.JobID = jobID
+        data.aJobSections.AddaJobSectionsRow(row)
+        Call New aJobSectionsDataAdapter().Update(data)
+        Return row.JobSectionID
+    End Function
+
+    Friend Function SavePart(number As String) As Long
+        Dim data As New aPartsDataSet()
+        Dim row As aPartsDataSet.aPartsRow = data.aParts.NewaPartsRow()
+        row("PartNumber") = number
+        data.aParts.AddaPartsRow(row)
+        Call New aPartsDataAdapter().Update(data)
+        Return row.PartID
+    End Function
+
+End Module
+
+Public Class QuoteSectionsTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    Friend Shared Function Save(ParamArray descriptions As String()) As aQuoteSectionsDataSet
+        Dim data As New aQuoteSectionsDataSet()
+        For Each description As String In descriptions
+            data.aQuoteSections.AddaQuoteSectionsRow(description, description.Substring(0, 3).ToUpperInvariant())
+        Next
+        Call New aQuoteSectionsDataAdapter().Update(data)
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim saved As aQuoteSectionsDataSet = Save("Piping", "Structural", "Painting")
+        Dim id As Long = saved.aQuoteSections(1).QuoteSectionID
+        Dim adapter As New aQuoteSectionsDataAdapter()
+
+        Dim all As New aQuoteSectionsDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"Piping", "Structural", "Painting"}, TestDatabase.Column(all.aQuoteSections, "QuoteSectionDescription"))
+        Dim one As New aQuoteSectionsDataSet()
+        Assert.True(adapter.FillByQuoteSectionID(one, id))
+        Assert.Equal("STR", one.aQuoteSections(0).QuoteSectionCode)
+        Dim page As New aQuoteSectionsDataSet()
+        adapter.FillPage(page, 1, 1)
+        Assert.Equal(id, page.aQuoteSections(0).QuoteSectionID)
+        Assert.Equal(3, adapter.GetRecordCount())
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aQuoteSectionsDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal({id.ToString()}, TestDatabase.Column(byParameter.aQuoteSections, "QuoteSectionID"))
+
+        all.aQuoteSections(0).QuoteSectionDescription = "Pipework"
+        all.aQuoteSections(2).Delete()
+        Call New aQuoteSectionsDataAdapter().Update(all)
+        Dim again As New aQuoteSectionsDataSet()
+        Call New aQuoteSectionsDataAdapter().Fill(again)
+        Assert.Equal({"Pipework", "Structural"}, TestDatabase.Column(again.aQuoteSections, "QuoteSectionDescription"))
+    End Sub
+
+    <Fact>
+    Public Sub FillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aQuoteSectionsDataAdapter.aQuoteSectionsNotFoundException)(Sub() Call New aQuoteSectionsDataAdapter().Fill(New aQuoteSectionsDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
+        Save("Piping")
+        Dim mine As New aQuoteSectionsDataSet(), theirs As New aQuoteSectionsDataSet()
+        Call New aQuoteSectionsDataAdapter().Fill(mine)
+        Call New aQuoteSectionsDataAdapter().Fill(theirs)
+        theirs.aQuoteSections(0).QuoteSectionCode = "PIX"
+        Call New aQuoteSectionsDataAdapter().Update(theirs)
+
+        mine.aQuoteSections(0).QuoteSectionDescription = "Pipes"
+        Assert.Throws(Of aQuoteSectionsDataAdapter.aQuoteSectionsDataChangedException)(Sub() Call New aQuoteSectionsDataAdapter().Update(mine))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteOfSectionThatQuotesUseThrowsInvalidDelete()
+        Dim sections As aQuoteSectionsDataSet = Save("Piping")
+        QuotesTests.Save(sections.aQuoteSections(0).QuoteSectionID, Nothing, "Cut pipe")
+
+        sections.aQuoteSections(0).Delete()
+        Assert.Throws(Of aQuoteSectionsDataAdapter.aQuotesInvalidDeleteException)(Sub() Call New aQuoteSectionsDataAdapter().Update(sections))
+    End Sub
+
+End Class
+
+Public Class QuotesTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    ' Saves one quote per description, in the given quote section and job section (Nothing leaves it empty).
+    Friend Shared Function Save(quoteSectionID As Long, jobSectionID As Long?, ParamArray descriptions As String()) As aQuotesDataSet
+        Dim data As New aQuotesDataSet()
+        Dim order As Integer = 0
+        For Each description As String In descriptions
+            order += 1
+            Dim row As aQuotesDataSet.aQuotesRow = data.aQuotes.NewaQuotesRow()
+            row.QuoteDescription = description
+            row.QuoteOperation = "Op " & description
+            row.QuoteRate = 85.5D
+            row.QuoteUnit = 2D
+            row.QuoteExt = 171D
+            row.QuoteExtValue = 171D
+            row.QuoteSubbie = 0D
+            row.QuoteERW = 0D
+            row.QuoteLabour = 10D
+            row.QuoteGroup = 1D
+            row.QuoteOrder = order
+            row.QuoteSectionID = quoteSectionID
+            If jobSectionID.HasValue Then row.JobSectionID = jobSectionID.Value
+            data.aQuotes.AddaQuotesRow(row)
+        Next
+        Call New aQuotesDataAdapter().Update(data)
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim sections As aQuoteSectionsDataSet = QuoteSectionsTests.Save("Piping", "Structural")
+        Dim piping As Long = sections.aQuoteSections(0).QuoteSectionID, structural As Long = sections.aQuoteSections(1).QuoteSectionID
+        Dim jobSection As Long = SaveJobSection(SaveJob("J100"), "Area 1")
+        Dim otherJobSection As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Save(piping, jobSection, "Cut", "Bevel")
+        Dim saved As aQuotesDataSet = Save(structural, otherJobSection, "Weld")
+        Dim id As Long = saved.aQuotes(0).QuoteID
+        Dim adapter As New aQuotesDataAdapter()
+
+        Dim all As New aQuotesDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"Cut", "Bevel", "Weld"}, TestDatabase.Column(all.aQuotes, "QuoteDescription"))
+        Dim one As New aQuotesDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal({"Op Weld"}, TestDatabase.Column(one.aQuotes, "QuoteOperation"))
+        Dim bySection As New aQuotesDataSet()
+        adapter.FillByQuoteSectionID(bySection, piping)
+        Assert.Equal({"Cut", "Bevel"}, TestDatabase.Column(bySection.aQuotes, "QuoteDescription"))
+        Dim byJobSection As New aQuotesDataSet()
+        adapter.FillByJobSectionID(byJobSection, jobSection)
+        Assert.Equal({"Cut", "Bevel"}, TestDatabase.Column(byJobSection.aQuotes, "QuoteDescription"))
+        Dim page As New aQuotesDataSet()
+        adapter.FillPage(page, 1, 1)
+        Assert.Equal({"Bevel"}, TestDatabase.Column(page.aQuotes, "QuoteDescription"))
+        Dim sectionPage As New aQuotesDataSet()
+        adapter.FillPageByQuoteSectionID(sectionPage, piping, 1, 5)
+        Assert.Equal({"Bevel"}, TestDatabase.Column(sectionPage.aQuotes, "QuoteDescription"))
+        Dim jobSectionPage As New aQuotesDataSet()
+        adapter.FillPageByJobSectionID(jobSectionPage, jobSection, 0, 1)
+        Assert.Equal({"Cut"}, TestDatabase.Column(jobSectionPage.aQuotes, "QuoteDescription"))
+        Assert.Equal(3, adapter.GetRecordCount())
+        Assert.Equal(2, adapter.GetRecordCountByQuoteSectionID(piping))
+        Assert.Equal(1, adapter.GetRecordCountByQuoteSectionID(structural))
+        Assert.Equal(2, adapter.GetRecordCountByJobSectionID(jobSection))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aQuotesDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal({id.ToString()}, TestDatabase.Column(byParameter.aQuotes, "QuoteID"))
+
+        all.aQuotes(0).QuoteDescription = "Saw"
+        all.aQuotes(1).Delete()
+        Call New aQuotesDataAdapter().Update(all)
+        Dim reader As New aQuotesDataReader()
+        Assert.Equal({"Saw", "Weld"}, TestDatabase.ReadColumn(reader.Open(), "QuoteDescription"))
+        reader.Close()
+        reader = New aQuotesDataReader()
+        Assert.Equal({"Weld"}, TestDatabase.ReadColumn(reader.OpenByQuoteID(id), "QuoteDescription"))
+        reader.Close()
+        reader = New aQuotesDataReader()
+        Assert.Equal({"Saw"}, TestDatabase.ReadColumn(reader.OpenByJobSectionID(jobSection), "QuoteDescription"))
+        reader.Close()
+        reader = New aQuotesDataReader()
+        Assert.Equal({"Weld"}, TestDatabase.ReadColumn(reader.OpenByQuoteSectionID(structural), "QuoteDescription"))
+        reader.Close()
+
+        reader = New aQuotesDataReader()
+        Assert.Equal(1, reader.DeleteByJobSectionID(jobSection))
+        reader.Close()
+        reader = New aQuotesDataReader()
+        Assert.Equal(1, reader.DeleteByQuoteSectionID(structural))
+        reader.Close()
+        Assert.Equal(0, New aQuotesDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub FillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aQuotesDataAdapter.aQuotesNotFoundException)(Sub() Call New aQuotesDataAdapter().Fill(New aQuotesDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub SaveWithMissingQuoteSectionThrowsForeignKeyNotFound()
+        Assert.Throws(Of aQuotesDataAdapter.aQuoteSectionsForeignKeyNotFoundException)(Sub() Save(99L, Nothing, "Cut"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
+        Save(QuoteSectionsTests.Save("Piping").aQuoteSections(0).QuoteSectionID, SaveJobSection(SaveJob("J100"), "Area 1"), "Cut")
+        Dim mine As New aQuotesDataSet(), theirs As New aQuotesDataSet()
+        Call New aQuotesDataAdapter().Fill(mine)
+        Call New aQuotesDataAdapter().Fill(theirs)
+        theirs.aQuotes(0).QuoteLabour = 12D
+        Call New aQuotesDataAdapter().Update(theirs)
+
+        mine.aQuotes(0).QuoteDescription = "Cut to length"
+        Assert.Throws(Of aQuotesDataAdapter.aQuotesDataChangedException)(Sub() Call New aQuotesDataAdapter().Update(mine))
+    End Sub
+
+End Class
