@@ -232,3 +232,110 @@ Public Class QuotesTests
     End Sub
 
 End Class
+
+Public Class QuoteMaterialsTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    ' Saves one quote material per note, for the given part and job section.
+    Friend Shared Function Save(partID As Long, jobSectionID As Long, ParamArray notes As String()) As aQuoteMaterialsDataSet
+        Dim data As New aQuoteMaterialsDataSet()
+        For Each note As String In notes
+            data.aQuoteMaterials.AddaQuoteMaterialsRow(partID, 4D, 12.5D, 50D, 1.5D, 6D, True, note, 10D, jobSectionID)
+        Next
+        Call New aQuoteMaterialsDataAdapter().Update(data)
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim pipe As Long = SavePart("P-100"), flange As Long = SavePart("F-200")
+        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Save(pipe, area1, "Pipe A", "Pipe B")
+        Dim saved As aQuoteMaterialsDataSet = Save(flange, area2, "Flange")
+        Dim id As Long = saved.aQuoteMaterials(0).QuoteMaterialID
+        Dim adapter As New aQuoteMaterialsDataAdapter()
+
+        Dim all As New aQuoteMaterialsDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"Pipe A", "Pipe B", "Flange"}, TestDatabase.Column(all.aQuoteMaterials, "QuoteMaterialNotes"))
+        Dim one As New aQuoteMaterialsDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal({"Flange"}, TestDatabase.Column(one.aQuoteMaterials, "QuoteMaterialNotes"))
+        Dim byPart As New aQuoteMaterialsDataSet()
+        adapter.FillByPartID(byPart, pipe)
+        Assert.Equal({"Pipe A", "Pipe B"}, TestDatabase.Column(byPart.aQuoteMaterials, "QuoteMaterialNotes"))
+        Dim byJobSection As New aQuoteMaterialsDataSet()
+        adapter.FillByJobSectionID(byJobSection, area2)
+        Assert.Equal({"Flange"}, TestDatabase.Column(byJobSection.aQuoteMaterials, "QuoteMaterialNotes"))
+        Dim page As New aQuoteMaterialsDataSet()
+        adapter.FillPage(page, 2, 5)
+        Assert.Equal({"Flange"}, TestDatabase.Column(page.aQuoteMaterials, "QuoteMaterialNotes"))
+        Dim partPage As New aQuoteMaterialsDataSet()
+        adapter.FillPageByPartID(partPage, pipe, 1, 1)
+        Assert.Equal({"Pipe B"}, TestDatabase.Column(partPage.aQuoteMaterials, "QuoteMaterialNotes"))
+        Dim jobSectionPage As New aQuoteMaterialsDataSet()
+        adapter.FillPageByJobSectionID(jobSectionPage, area1, 0, 1)
+        Assert.Equal({"Pipe A"}, TestDatabase.Column(jobSectionPage.aQuoteMaterials, "QuoteMaterialNotes"))
+        Assert.Equal(3, adapter.GetRecordCount())
+        Assert.Equal(2, adapter.GetRecordCountByPartID(pipe))
+        Assert.Equal(1, adapter.GetRecordCountByJobSectionID(area2))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aQuoteMaterialsDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal({id.ToString()}, TestDatabase.Column(byParameter.aQuoteMaterials, "QuoteMaterialID"))
+
+        all.aQuoteMaterials(0).QuoteMaterialNotes = "Pipe C"
+        all.aQuoteMaterials(1).Delete()
+        Call New aQuoteMaterialsDataAdapter().Update(all)
+        Dim reader As New aQuoteMaterialsDataReader()
+        Assert.Equal({"Pipe C", "Flange"}, TestDatabase.ReadColumn(reader.Open(), "QuoteMaterialNotes"))
+        reader.Close()
+        reader = New aQuoteMaterialsDataReader()
+        Assert.Equal({"Flange"}, TestDatabase.ReadColumn(reader.OpenByQuoteMaterialID(id), "QuoteMaterialNotes"))
+        reader.Close()
+        reader = New aQuoteMaterialsDataReader()
+        Assert.Equal({"Pipe C"}, TestDatabase.ReadColumn(reader.OpenByPartID(pipe), "QuoteMaterialNotes"))
+        reader.Close()
+        reader = New aQuoteMaterialsDataReader()
+        Assert.Equal({"Flange"}, TestDatabase.ReadColumn(reader.OpenByJobSectionID(area2), "QuoteMaterialNotes"))
+        reader.Close()
+
+        reader = New aQuoteMaterialsDataReader()
+        Assert.Equal(1, reader.DeleteByPartID(pipe))
+        reader.Close()
+        reader = New aQuoteMaterialsDataReader()
+        Assert.Equal(1, reader.DeleteByJobSectionID(area2))
+        reader.Close()
+        Assert.Equal(0, New aQuoteMaterialsDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub FillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aQuoteMaterialsDataAdapter.aQuoteMaterialsNotFoundException)(Sub() Call New aQuoteMaterialsDataAdapter().Fill(New aQuoteMaterialsDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub SaveWithMissingPartThrowsForeignKeyNotFound()
+        Dim area As Long = SaveJobSection(SaveJob("J100"), "Area 1")
+        Assert.Throws(Of aQuoteMaterialsDataAdapter.aPartsForeignKeyNotFoundException)(Sub() Save(99L, area, "Pipe"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
+        Save(SavePart("P-100"), SaveJobSection(SaveJob("J100"), "Area 1"), "Pipe")
+        Dim mine As New aQuoteMaterialsDataSet(), theirs As New aQuoteMaterialsDataSet()
+        Call New aQuoteMaterialsDataAdapter().Fill(mine)
+        Call New aQuoteMaterialsDataAdapter().Fill(theirs)
+        theirs.aQuoteMaterials(0).QuoteMaterialMarkup = 15D
+        Call New aQuoteMaterialsDataAdapter().Update(theirs)
+
+        mine.aQuoteMaterials(0).QuoteMaterialNotes = "Pipe, cut"
+        Assert.Throws(Of aQuoteMaterialsDataAdapter.aQuoteMaterialsDataChangedException)(Sub() Call New aQuoteMaterialsDataAdapter().Update(mine))
+    End Sub
+
+End Class
