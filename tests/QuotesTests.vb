@@ -339,3 +339,103 @@ Public Class QuoteMaterialsTests
     End Sub
 
 End Class
+
+Public Class QuotePricesTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    ' Saves one quote price per contingency amount, for the given job.
+    Friend Shared Function Save(jobID As Long, ParamArray contingencies As Decimal()) As aQuotePricesDataSet
+        Dim data As New aQuotePricesDataSet()
+        For Each contingency As Decimal In contingencies
+            Dim row As aQuotePricesDataSet.aQuotePricesRow = data.aQuotePrices.NewaQuotePricesRow()
+            row("QuotePriceContingincy") = contingency
+            row("QuotePriceInsurance") = 2.5D
+            row.JobID = jobID
+            data.aQuotePrices.AddaQuotePricesRow(row)
+        Next
+        Call New aQuotePricesDataAdapter().Update(data)
+        Return data
+    End Function
+
+    Private Shared Function Amounts(values As IEnumerable(Of String)) As String()
+        Return values.Select(Function(v) Decimal.Parse(v, Globalization.CultureInfo.InvariantCulture).ToString("0.##", Globalization.CultureInfo.InvariantCulture)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim job1 As Long = SaveJob("J100"), job2 As Long = SaveJob("J200")
+        Save(job1, 5D, 7D)
+        Dim saved As aQuotePricesDataSet = Save(job2, 9D)
+        Dim id As Long = saved.aQuotePrices(0).QuotePriceID
+        Dim adapter As New aQuotePricesDataAdapter()
+
+        Dim all As New aQuotePricesDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"5", "7", "9"}, Amounts(TestDatabase.Column(all.aQuotePrices, "QuotePriceContingincy")))
+        Dim one As New aQuotePricesDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal({"9"}, Amounts(TestDatabase.Column(one.aQuotePrices, "QuotePriceContingincy")))
+        Dim byJob As New aQuotePricesDataSet()
+        adapter.FillByJobID(byJob, job1)
+        Assert.Equal({"5", "7"}, Amounts(TestDatabase.Column(byJob.aQuotePrices, "QuotePriceContingincy")))
+        Dim page As New aQuotePricesDataSet()
+        adapter.FillPage(page, 1, 1)
+        Assert.Equal({"7"}, Amounts(TestDatabase.Column(page.aQuotePrices, "QuotePriceContingincy")))
+        Dim jobPage As New aQuotePricesDataSet()
+        adapter.FillPageByJobID(jobPage, job1, 1, 5)
+        Assert.Equal({"7"}, Amounts(TestDatabase.Column(jobPage.aQuotePrices, "QuotePriceContingincy")))
+        Assert.Equal(3, adapter.GetRecordCount())
+        Assert.Equal(2, adapter.GetRecordCountByJobID(job1))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aQuotePricesDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal({id.ToString()}, TestDatabase.Column(byParameter.aQuotePrices, "QuotePriceID"))
+
+        all.aQuotePrices(0)("QuotePriceContingincy") = 6D
+        all.aQuotePrices(1).Delete()
+        Call New aQuotePricesDataAdapter().Update(all)
+        Dim reader As New aQuotePricesDataReader()
+        Assert.Equal({"6", "9"}, Amounts(TestDatabase.ReadColumn(reader.Open(), "QuotePriceContingincy")))
+        reader.Close()
+        reader = New aQuotePricesDataReader()
+        Assert.Equal({"9"}, Amounts(TestDatabase.ReadColumn(reader.OpenByQuotePriceID(id), "QuotePriceContingincy")))
+        reader.Close()
+        reader = New aQuotePricesDataReader()
+        Assert.Equal({"6"}, Amounts(TestDatabase.ReadColumn(reader.OpenByJobID(job1), "QuotePriceContingincy")))
+        reader.Close()
+
+        reader = New aQuotePricesDataReader()
+        Assert.Equal(1, reader.DeleteByJobID(job2))
+        reader.Close()
+        Assert.Equal(1, New aQuotePricesDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub FillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aQuotePricesDataAdapter.aQuotePricesNotFoundException)(Sub() Call New aQuotePricesDataAdapter().Fill(New aQuotePricesDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub SaveWithMissingJobThrowsForeignKeyNotFound()
+        Assert.Throws(Of aQuotePricesDataAdapter.aJobsForeignKeyNotFoundException)(Sub() Save(99L, 5D))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
+        Save(SaveJob("J100"), 5D)
+        Dim mine As New aQuotePricesDataSet(), theirs As New aQuotePricesDataSet()
+        Call New aQuotePricesDataAdapter().Fill(mine)
+        Call New aQuotePricesDataAdapter().Fill(theirs)
+        theirs.aQuotePrices(0)("QuotePriceInsurance") = 3D
+        Call New aQuotePricesDataAdapter().Update(theirs)
+
+        mine.aQuotePrices(0)("QuotePriceContingincy") = 8D
+        Assert.Throws(Of aQuotePricesDataAdapter.aQuotePricesDataChangedException)(Sub() Call New aQuotePricesDataAdapter().Update(mine))
+    End Sub
+
+End Class
