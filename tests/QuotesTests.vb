@@ -1,7 +1,12 @@
 Imports RalroLix
 
-' Parent rows of other areas, saved through their own adapters.
+' Parent rows of other areas, saved through their own adapters, and a reading aid.
 Friend Module QuoteParents
+
+    ' Decimal column values as short invariant text: "5.0000" -> "5".
+    Friend Function Amounts(values As IEnumerable(Of String)) As String()
+        Return values.Select(Function(v) Decimal.Parse(v, Globalization.CultureInfo.InvariantCulture).ToString("0.##", Globalization.CultureInfo.InvariantCulture)).ToArray()
+    End Function
 
     Friend Function SaveJob(number As String) As Long
         Dim data As New aJobsDataSet()
@@ -360,10 +365,6 @@ Public Class QuotePricesTests
         Return data
     End Function
 
-    Private Shared Function Amounts(values As IEnumerable(Of String)) As String()
-        Return values.Select(Function(v) Decimal.Parse(v, Globalization.CultureInfo.InvariantCulture).ToString("0.##", Globalization.CultureInfo.InvariantCulture)).ToArray()
-    End Function
-
     <Fact>
     Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
         Dim job1 As Long = SaveJob("J100"), job2 As Long = SaveJob("J200")
@@ -436,6 +437,108 @@ Public Class QuotePricesTests
 
         mine.aQuotePrices(0)("QuotePriceContingincy") = 8D
         Assert.Throws(Of aQuotePricesDataAdapter.aQuotePricesDataChangedException)(Sub() Call New aQuotePricesDataAdapter().Update(mine))
+    End Sub
+
+End Class
+
+Public Class QuoteSummaryTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    Private Shared ReadOnly AmountColumns As String() = {"QuoteSummaryAdministration", "QuoteSummaryQualification", "QuoteSummaryFacility", "QuoteSummaryEquipment", "QuoteSummaryShopFabrication", "QuoteSummarySiteFabrication", "QuoteSummaryDemobilisation", "QuoteSummaryMaterial", "QuoteSummaryAdmin", "QuoteSummaryProfit", "QuoteSummaryContingency", "QuoteSummaryInsurance"}
+
+    ' Saves one quote summary per profit amount, for the given job section.
+    Friend Shared Function Save(jobSectionID As Long, ParamArray profits As Decimal()) As aQuoteSummaryDataSet
+        Dim data As New aQuoteSummaryDataSet()
+        For Each profit As Decimal In profits
+            Dim row As aQuoteSummaryDataSet.aQuoteSummaryRow = data.aQuoteSummary.NewaQuoteSummaryRow()
+            For Each column As String In AmountColumns
+                row(column) = 100D
+            Next
+            row("QuoteSummaryProfit") = profit
+            row.JobSectionID = jobSectionID
+            data.aQuoteSummary.AddaQuoteSummaryRow(row)
+        Next
+        Call New aQuoteSummaryDataAdapter().Update(data)
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim job1 As Long = SaveJob("J100")
+        Dim area1 As Long = SaveJobSection(job1, "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Save(area1, 10D, 20D)
+        Dim saved As aQuoteSummaryDataSet = Save(area2, 30D)
+        Dim id As Long = saved.aQuoteSummary(0).QuoteSummaryID
+        Dim adapter As New aQuoteSummaryDataAdapter()
+
+        Dim all As New aQuoteSummaryDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"10", "20", "30"}, Amounts(TestDatabase.Column(all.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal(job1.ToString(), Convert.ToString(all.aQuoteSummary(0)("JobID")))
+        Dim one As New aQuoteSummaryDataSet()
+        adapter.Fill(one, id)
+        Assert.Equal({"30"}, Amounts(TestDatabase.Column(one.aQuoteSummary, "QuoteSummaryProfit")))
+        Dim byJobSection As New aQuoteSummaryDataSet()
+        adapter.FillByJobSectionID(byJobSection, area1)
+        Assert.Equal({"10", "20"}, Amounts(TestDatabase.Column(byJobSection.aQuoteSummary, "QuoteSummaryProfit")))
+        Dim page As New aQuoteSummaryDataSet()
+        adapter.FillPage(page, 1, 1)
+        Assert.Equal({"20"}, Amounts(TestDatabase.Column(page.aQuoteSummary, "QuoteSummaryProfit")))
+        Dim jobSectionPage As New aQuoteSummaryDataSet()
+        adapter.FillPageByJobSectionID(jobSectionPage, area1, 1, 5)
+        Assert.Equal({"20"}, Amounts(TestDatabase.Column(jobSectionPage.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal(3, adapter.GetRecordCount())
+        Assert.Equal(2, adapter.GetRecordCountByJobSectionID(area1))
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aQuoteSummaryDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal({id.ToString()}, TestDatabase.Column(byParameter.aQuoteSummary, "QuoteSummaryID"))
+
+        all.aQuoteSummary(0)("QuoteSummaryProfit") = 15D
+        all.aQuoteSummary(1).Delete()
+        Call New aQuoteSummaryDataAdapter().Update(all)
+        Dim reader As New aQuoteSummaryDataReader()
+        Assert.Equal({"15", "30"}, Amounts(TestDatabase.ReadColumn(reader.Open(), "QuoteSummaryProfit")))
+        reader.Close()
+        reader = New aQuoteSummaryDataReader()
+        Assert.Equal({"30"}, Amounts(TestDatabase.ReadColumn(reader.OpenByQuoteSummaryID(id), "QuoteSummaryProfit")))
+        reader.Close()
+        reader = New aQuoteSummaryDataReader()
+        Assert.Equal({job1.ToString()}, TestDatabase.ReadColumn(reader.OpenByJobSectionID(area1), "JobID"))
+        reader.Close()
+
+        reader = New aQuoteSummaryDataReader()
+        Assert.Equal(1, reader.DeleteByJobSectionID(area2))
+        reader.Close()
+        Assert.Equal(1, New aQuoteSummaryDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub FillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aQuoteSummaryDataAdapter.aQuoteSummaryNotFoundException)(Sub() Call New aQuoteSummaryDataAdapter().Fill(New aQuoteSummaryDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub SaveWithMissingJobSectionThrowsForeignKeyNotFound()
+        Assert.Throws(Of aQuoteSummaryDataAdapter.aJobSectionsForeignKeyNotFoundException)(Sub() Save(99L, 10D))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
+        Save(SaveJobSection(SaveJob("J100"), "Area 1"), 10D)
+        Dim mine As New aQuoteSummaryDataSet(), theirs As New aQuoteSummaryDataSet()
+        Call New aQuoteSummaryDataAdapter().Fill(mine)
+        Call New aQuoteSummaryDataAdapter().Fill(theirs)
+        theirs.aQuoteSummary(0)("QuoteSummaryInsurance") = 50D
+        Call New aQuoteSummaryDataAdapter().Update(theirs)
+
+        mine.aQuoteSummary(0)("QuoteSummaryProfit") = 12D
+        Assert.Throws(Of aQuoteSummaryDataAdapter.aQuoteSummaryDataChangedException)(Sub() Call New aQuoteSummaryDataAdapter().Update(mine))
     End Sub
 
 End Class
