@@ -542,3 +542,85 @@ Public Class QuoteSummaryTests
     End Sub
 
 End Class
+
+Public Class QuoteTemplatesTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    ' Saves one template per description, numbered in order.
+    Friend Shared Function Save(ParamArray descriptions As String()) As aQuoteTemplatesDataSet
+        Dim data As New aQuoteTemplatesDataSet()
+        Dim order As Integer = 0
+        For Each description As String In descriptions
+            order += 1
+            Dim row As aQuoteTemplatesDataSet.aQuoteTemplatesRow = data.aQuoteTemplates.NewaQuoteTemplatesRow()
+            row("QuoteTemplateDescription") = description
+            row("QuoteTemplateOperation") = "Op " & description
+            For Each column As String In {"QuoteTemplateRate", "QuoteTemplateUnit", "QuoteTemplateExt", "QuoteTemplateExtValue", "QuoteTemplateSubbie", "QuoteTemplateERW", "QuoteTemplateLabour"}
+                row(column) = 1.5D
+            Next
+            row("QuoteTemplateGroup") = 1
+            row("QuoteTemplateOrder") = order
+            row("QuoteTemplateSectionID") = 7L
+            data.aQuoteTemplates.AddaQuoteTemplatesRow(row)
+        Next
+        Call New aQuoteTemplatesDataAdapter().Update(data)
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
+        Dim saved As aQuoteTemplatesDataSet = Save("Cut", "Bevel", "Weld")
+        Dim id As Long = saved.aQuoteTemplates(1).QuoteTemplateID
+        Dim adapter As New aQuoteTemplatesDataAdapter()
+
+        Dim all As New aQuoteTemplatesDataSet()
+        adapter.Fill(all)
+        Assert.Equal({"Cut", "Bevel", "Weld"}, TestDatabase.Column(all.aQuoteTemplates, "QuoteTemplateDescription"))
+        Assert.Equal({"1", "2", "3"}, TestDatabase.Column(all.aQuoteTemplates, "QuoteTemplateOrder"))
+        Dim one As New aQuoteTemplatesDataSet()
+        Assert.True(adapter.FillByQuoteTemplateID(one, id))
+        Assert.Equal({"Op Bevel"}, TestDatabase.Column(one.aQuoteTemplates, "QuoteTemplateOperation"))
+        Dim page As New aQuoteTemplatesDataSet()
+        adapter.FillPage(page, 2, 2)
+        Assert.Equal({"Weld"}, TestDatabase.Column(page.aQuoteTemplates, "QuoteTemplateDescription"))
+        Assert.Equal(3, adapter.GetRecordCount())
+
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = id
+        Dim byParameter As New aQuoteTemplatesDataSet()
+        adapter.Fill(byParameter)
+        Assert.Equal({id.ToString()}, TestDatabase.Column(byParameter.aQuoteTemplates, "QuoteTemplateID"))
+
+        all.aQuoteTemplates(0)("QuoteTemplateDescription") = "Saw"
+        all.aQuoteTemplates(2).Delete()
+        Call New aQuoteTemplatesDataAdapter().Update(all)
+        Dim reader As New aQuoteTemplatesDataReader()
+        Assert.Equal({"Saw", "Bevel"}, TestDatabase.ReadColumn(reader.Open(), "QuoteTemplateDescription"))
+        reader.Close()
+        reader = New aQuoteTemplatesDataReader()
+        Assert.Equal({"Bevel"}, TestDatabase.ReadColumn(reader.OpenByQuoteTemplateID(id), "QuoteTemplateDescription"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FillByUnknownKeyThrowsNotFound()
+        Assert.Throws(Of aQuoteTemplatesDataAdapter.aQuoteTemplatesNotFoundException)(Sub() Call New aQuoteTemplatesDataAdapter().Fill(New aQuoteTemplatesDataSet(), 99L))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
+        Save("Cut")
+        Dim mine As New aQuoteTemplatesDataSet(), theirs As New aQuoteTemplatesDataSet()
+        Call New aQuoteTemplatesDataAdapter().Fill(mine)
+        Call New aQuoteTemplatesDataAdapter().Fill(theirs)
+        theirs.aQuoteTemplates(0)("QuoteTemplateOrder") = 5
+        Call New aQuoteTemplatesDataAdapter().Update(theirs)
+
+        mine.aQuoteTemplates(0)("QuoteTemplateDescription") = "Cut to length"
+        Assert.Throws(Of aQuoteTemplatesDataAdapter.aQuoteTemplatesDataChangedException)(Sub() Call New aQuoteTemplatesDataAdapter().Update(mine))
+    End Sub
+
+End Class
