@@ -624,3 +624,33 @@ Public Class QuoteTemplatesTests
     End Sub
 
 End Class
+
+Public Class QuoteQueryTests
+
+    Public Sub New()
+        TestDatabase.Create()
+    End Sub
+
+    <Fact>
+    Public Sub QuoteSectionsFiltersPagesCountsAndOrders()
+        QuoteSectionsTests.Save("Pipe spools", "Structural", "Pipe supports", "Painting")
+        Dim adapter As New avwQuoteSectionsDataAdapter()
+        adapter.Order.Add(New avwQuoteSectionsDataAdapter.OrderAttribute(avwQuoteSectionsDataAdapter.Attribute.QuoteSectionDescription, False))
+
+        Dim found As New avwQuoteSectionsDataSet()
+        adapter.Fill(found, "Pipe")
+        Assert.Equal({"Pipe supports", "Pipe spools"}, TestDatabase.Column(found.aQuoteSections, "QuoteSectionDescription"))
+        Dim page As New avwQuoteSectionsDataSet()
+        adapter.FillPage(page, "P", 1, 2)
+        Assert.Equal({"Pipe spools", "Painting"}, TestDatabase.Column(page.aQuoteSections, "QuoteSectionDescription"))
+        Assert.Equal(2, adapter.GetRecordCount("Pipe"))
+        Dim everything As New avwQuoteSectionsDataSet()
+        adapter.Fill(everything, "")
+        Assert.Equal(4, everything.aQuoteSections.Count)
+
+        Dim reader As New avwQuoteSectionsDataReader()
+        Assert.Equal({"Pipe spools", "Pipe supports"}, TestDatabase.ReadColumn(reader.Open("Pipe"), "QuoteSectionDescription"))
+        reader.Close()
+    End Sub
+
+End Class
