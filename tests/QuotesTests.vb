@@ -653,4 +653,35 @@ Public Class QuoteQueryTests
         reader.Close()
     End Sub
 
+    <Fact>
+    Public Sub QuoteMaterialsFiltersByJobSectionPagesCountsAndOrders()
+        Dim pipe As Long = SavePart("P-100"), flange As Long = SavePart("F-200")
+        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        QuoteMaterialsTests.Save(pipe, area1, "Pipe A")
+        QuoteMaterialsTests.Save(flange, area1, "Flange A")
+        QuoteMaterialsTests.Save(pipe, area2, "Pipe B")
+        Dim adapter As New avwQuoteMaterialsDataAdapter()
+
+        Dim newestFirst As New avwQuoteMaterialsDataSet()
+        adapter.Fill(newestFirst, area1)
+        Assert.Equal({"Flange A", "Pipe A"}, TestDatabase.Column(newestFirst.aQuoteMaterials, "QuoteMaterialNotes"))
+        Assert.Equal({"F-200", "P-100"}, TestDatabase.Column(newestFirst.aQuoteMaterials, "PartNumber"))
+        adapter.Order = New ArrayList From {New avwQuoteMaterialsDataAdapter.OrderAttribute(avwQuoteMaterialsDataAdapter.Attribute.PartNumber), New avwQuoteMaterialsDataAdapter.OrderAttribute(avwQuoteMaterialsDataAdapter.Attribute.QuoteMaterialID)}
+        Dim everything As New avwQuoteMaterialsDataSet()
+        adapter.Fill(everything, 0L)
+        Assert.Equal({"Flange A", "Pipe A", "Pipe B"}, TestDatabase.Column(everything.aQuoteMaterials, "QuoteMaterialNotes"))
+        Dim page As New avwQuoteMaterialsDataSet()
+        adapter.FillPage(page, 0L, 1, 5)
+        Assert.Equal({"Pipe A", "Pipe B"}, TestDatabase.Column(page.aQuoteMaterials, "QuoteMaterialNotes"))
+        Dim sectionPage As New avwQuoteMaterialsDataSet()
+        adapter.FillPage(sectionPage, area1, 0, 1)
+        Assert.Equal({"Flange A"}, TestDatabase.Column(sectionPage.aQuoteMaterials, "QuoteMaterialNotes"))
+        Assert.Equal(2, adapter.GetRecordCount(area1))
+        Assert.Equal(3, adapter.GetRecordCount(0L))
+
+        Dim reader As New avwQuoteMaterialsDataReader()
+        Assert.Equal({"Flange A", "Pipe A"}, TestDatabase.ReadColumn(reader.Open(area1), "QuoteMaterialNotes"))
+        reader.Close()
+    End Sub
+
 End Class
