@@ -684,4 +684,39 @@ Public Class QuoteQueryTests
         reader.Close()
     End Sub
 
+    <Fact>
+    Public Sub QuoteMaterialCheckFiltersByJobSectionAndPartPagesCountsAndOrders()
+        Dim pipe As Long = SavePart("P-100"), flange As Long = SavePart("F-200")
+        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim ids As New List(Of String)
+        For Each saved As aQuoteMaterialsDataSet In {QuoteMaterialsTests.Save(pipe, area1, "Pipe A"), QuoteMaterialsTests.Save(flange, area1, "Flange A"), QuoteMaterialsTests.Save(pipe, area2, "Pipe B")}
+            ids.Add(saved.aQuoteMaterials(0).QuoteMaterialID.ToString())
+        Next
+        Dim adapter As New avwQuoteMaterialCheckDataAdapter()
+        adapter.Order.Add(New avwQuoteMaterialCheckDataAdapter.OrderAttribute(avwQuoteMaterialCheckDataAdapter.Attribute.QuoteMaterialID, False))
+
+        Dim both As New avwQuoteMaterialCheckDataSet()
+        adapter.Fill(both, area1, pipe)
+        Assert.Equal({ids(0)}, TestDatabase.Column(both.aQuoteMaterials, "QuoteMaterialID"))
+        Dim byPart As New avwQuoteMaterialCheckDataSet()
+        adapter.Fill(byPart, 0L, pipe)
+        Assert.Equal({ids(2), ids(0)}, TestDatabase.Column(byPart.aQuoteMaterials, "QuoteMaterialID"))
+        Dim everything As New avwQuoteMaterialCheckDataSet()
+        adapter.Fill(everything, 0L, 0L)
+        Assert.Equal({ids(2), ids(1), ids(0)}, TestDatabase.Column(everything.aQuoteMaterials, "QuoteMaterialID"))
+        Dim page As New avwQuoteMaterialCheckDataSet()
+        adapter.FillPage(page, 0L, 0L, 1, 1)
+        Assert.Equal({ids(1)}, TestDatabase.Column(page.aQuoteMaterials, "QuoteMaterialID"))
+        Dim sectionPage As New avwQuoteMaterialCheckDataSet()
+        adapter.FillPage(sectionPage, area1, 0L, 0, 5)
+        Assert.Equal({ids(1), ids(0)}, TestDatabase.Column(sectionPage.aQuoteMaterials, "QuoteMaterialID"))
+        Assert.Equal(2, adapter.GetRecordCount(area1, 0L))
+        Assert.Equal(1, adapter.GetRecordCount(area2, pipe))
+        Assert.Equal(3, adapter.GetRecordCount(0L, 0L))
+
+        Dim reader As New avwQuoteMaterialCheckDataReader()
+        Assert.Equal({ids(0), ids(2)}, TestDatabase.ReadColumn(reader.Open(0L, pipe), "QuoteMaterialID"))
+        reader.Close()
+    End Sub
+
 End Class
