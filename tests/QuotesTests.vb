@@ -719,4 +719,34 @@ Public Class QuoteQueryTests
         reader.Close()
     End Sub
 
+    <Fact>
+    Public Sub QuoteCheckFiltersByJobSectionPagesCountsAndOrders()
+        Dim piping As Long = QuoteSectionsTests.Save("Piping").aQuoteSections(0).QuoteSectionID
+        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim first As aQuotesDataSet = QuotesTests.Save(piping, area1, "Cut", "Bevel")
+        Dim other As aQuotesDataSet = QuotesTests.Save(piping, area2, "Weld")
+        Dim cut As String = first.aQuotes(0).QuoteID.ToString(), bevel As String = first.aQuotes(1).QuoteID.ToString(), weld As String = other.aQuotes(0).QuoteID.ToString()
+        Dim adapter As New avwQuoteCheckDataAdapter()
+        adapter.Order.Add(New avwQuoteCheckDataAdapter.OrderAttribute(avwQuoteCheckDataAdapter.Attribute.QuoteID, False))
+
+        Dim found As New avwQuoteCheckDataSet()
+        adapter.Fill(found, area1)
+        Assert.Equal({bevel, cut}, TestDatabase.Column(found.aQuotes, "QuoteID"))
+        Dim everything As New avwQuoteCheckDataSet()
+        adapter.Fill(everything, 0L)
+        Assert.Equal({weld, bevel, cut}, TestDatabase.Column(everything.aQuotes, "QuoteID"))
+        Dim page As New avwQuoteCheckDataSet()
+        adapter.FillPage(page, 0L, 1, 5)
+        Assert.Equal({bevel, cut}, TestDatabase.Column(page.aQuotes, "QuoteID"))
+        Dim sectionPage As New avwQuoteCheckDataSet()
+        adapter.FillPage(sectionPage, area2, 0, 5)
+        Assert.Equal({weld}, TestDatabase.Column(sectionPage.aQuotes, "QuoteID"))
+        Assert.Equal(2, adapter.GetRecordCount(area1))
+        Assert.Equal(3, adapter.GetRecordCount(0L))
+
+        Dim reader As New avwQuoteCheckDataReader()
+        Assert.Equal({cut, bevel}, TestDatabase.ReadColumn(reader.Open(area1), "QuoteID"))
+        reader.Close()
+    End Sub
+
 End Class
