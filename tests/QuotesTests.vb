@@ -749,4 +749,41 @@ Public Class QuoteQueryTests
         reader.Close()
     End Sub
 
+    <Fact>
+    Public Sub QuoteCategoriesFiltersByJobSectionGroupAndSectionPagesCountsAndOrders()
+        Dim sections As aQuoteSectionsDataSet = QuoteSectionsTests.Save("Piping", "Structural")
+        Dim piping As Long = sections.aQuoteSections(0).QuoteSectionID, structural As Long = sections.aQuoteSections(1).QuoteSectionID
+        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        QuotesTests.Save(structural, area1, "Beam", "Column")
+        Dim pipes As aQuotesDataSet = QuotesTests.Save(piping, area1, "Cut", "Bevel")
+        pipes.aQuotes(1).QuoteGroup = 2D
+        Call New aQuotesDataAdapter().Update(pipes)
+        QuotesTests.Save(piping, area2, "Weld")
+        Dim adapter As New avwQuoteCategoriesDataAdapter()
+
+        Dim bySectionThenOrder As New avwQuoteCategoriesDataSet()
+        adapter.Fill(bySectionThenOrder, area1, 0D, 0L)
+        Assert.Equal({"Cut", "Bevel", "Beam", "Column"}, TestDatabase.Column(bySectionThenOrder.aQuotes, "QuoteDescription"))
+        Dim byGroup As New avwQuoteCategoriesDataSet()
+        adapter.Fill(byGroup, 0L, 2D, 0L)
+        Assert.Equal({"Bevel"}, TestDatabase.Column(byGroup.aQuotes, "QuoteDescription"))
+        Dim bySection As New avwQuoteCategoriesDataSet()
+        adapter.Fill(bySection, area1, 1D, piping)
+        Assert.Equal({"Cut"}, TestDatabase.Column(bySection.aQuotes, "QuoteDescription"))
+        adapter.Order = New ArrayList From {New avwQuoteCategoriesDataAdapter.OrderAttribute(avwQuoteCategoriesDataAdapter.Attribute.QuoteDescription)}
+        Dim page As New avwQuoteCategoriesDataSet()
+        adapter.FillPage(page, 0L, 0D, 0L, 1, 2)
+        Assert.Equal({"Bevel", "Column"}, TestDatabase.Column(page.aQuotes, "QuoteDescription"))
+        Dim firstPage As New avwQuoteCategoriesDataSet()
+        adapter.FillPage(firstPage, 0L, 0D, piping, 0, 2)
+        Assert.Equal({"Bevel", "Cut"}, TestDatabase.Column(firstPage.aQuotes, "QuoteDescription"))
+        Assert.Equal(5, adapter.GetRecordCount(0L, 0D, 0L))
+        Assert.Equal(3, adapter.GetRecordCount(area1, 1D, 0L))
+        Assert.Equal(3, adapter.GetRecordCount(0L, 0D, piping))
+
+        Dim reader As New avwQuoteCategoriesDataReader()
+        Assert.Equal({"Cut", "Bevel"}, TestDatabase.ReadColumn(reader.Open(area1, 0D, piping), "QuoteDescription"))
+        reader.Close()
+    End Sub
+
 End Class
