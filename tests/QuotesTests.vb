@@ -647,6 +647,12 @@ Public Class QuoteQueryTests
         Dim everything As New avwQuoteSectionsDataSet()
         adapter.Fill(everything, "")
         Assert.Equal(4, everything.aQuoteSections.Count)
+        adapter.GetFillParameters()(0).Value = "Pipe"
+        Dim byParameter As New avwQuoteSectionsDataSet(), pageByParameter As New avwQuoteSectionsDataSet()
+        adapter.Fill(byParameter)
+        adapter.FillPage(pageByParameter, 0, 1)
+        Assert.Equal({"Pipe supports", "Pipe spools"}, TestDatabase.Column(byParameter.aQuoteSections, "QuoteSectionDescription"))
+        Assert.Equal({"Pipe supports"}, TestDatabase.Column(pageByParameter.aQuoteSections, "QuoteSectionDescription"))
 
         Dim reader As New avwQuoteSectionsDataReader()
         Assert.Equal({"Pipe spools", "Pipe supports"}, TestDatabase.ReadColumn(reader.Open("Pipe"), "QuoteSectionDescription"))
@@ -678,6 +684,12 @@ Public Class QuoteQueryTests
         Assert.Equal({"Flange A"}, TestDatabase.Column(sectionPage.aQuoteMaterials, "QuoteMaterialNotes"))
         Assert.Equal(2, adapter.GetRecordCount(area1))
         Assert.Equal(3, adapter.GetRecordCount(0L))
+        adapter.GetFillParameters()(0).Value = area2
+        Dim byParameter As New avwQuoteMaterialsDataSet(), pageByParameter As New avwQuoteMaterialsDataSet()
+        adapter.Fill(byParameter)
+        adapter.FillPage(pageByParameter, 1, 5)
+        Assert.Equal({"Pipe B"}, TestDatabase.Column(byParameter.aQuoteMaterials, "QuoteMaterialNotes"))
+        Assert.Equal(0, pageByParameter.aQuoteMaterials.Count)
 
         Dim reader As New avwQuoteMaterialsDataReader()
         Assert.Equal({"Flange A", "Pipe A"}, TestDatabase.ReadColumn(reader.Open(area1), "QuoteMaterialNotes"))
@@ -713,6 +725,14 @@ Public Class QuoteQueryTests
         Assert.Equal(2, adapter.GetRecordCount(area1, 0L))
         Assert.Equal(1, adapter.GetRecordCount(area2, pipe))
         Assert.Equal(3, adapter.GetRecordCount(0L, 0L))
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = area1
+        parameters(1).Value = flange
+        Dim byParameter As New avwQuoteMaterialCheckDataSet(), pageByParameter As New avwQuoteMaterialCheckDataSet()
+        adapter.Fill(byParameter)
+        adapter.FillPage(pageByParameter, 0, 5)
+        Assert.Equal({ids(1)}, TestDatabase.Column(byParameter.aQuoteMaterials, "QuoteMaterialID"))
+        Assert.Equal({ids(1)}, TestDatabase.Column(pageByParameter.aQuoteMaterials, "QuoteMaterialID"))
 
         Dim reader As New avwQuoteMaterialCheckDataReader()
         Assert.Equal({ids(0), ids(2)}, TestDatabase.ReadColumn(reader.Open(0L, pipe), "QuoteMaterialID"))
@@ -743,6 +763,12 @@ Public Class QuoteQueryTests
         Assert.Equal({weld}, TestDatabase.Column(sectionPage.aQuotes, "QuoteID"))
         Assert.Equal(2, adapter.GetRecordCount(area1))
         Assert.Equal(3, adapter.GetRecordCount(0L))
+        adapter.GetFillParameters()(0).Value = area1
+        Dim byParameter As New avwQuoteCheckDataSet(), pageByParameter As New avwQuoteCheckDataSet()
+        adapter.Fill(byParameter)
+        adapter.FillPage(pageByParameter, 1, 1)
+        Assert.Equal({bevel, cut}, TestDatabase.Column(byParameter.aQuotes, "QuoteID"))
+        Assert.Equal({cut}, TestDatabase.Column(pageByParameter.aQuotes, "QuoteID"))
 
         Dim reader As New avwQuoteCheckDataReader()
         Assert.Equal({cut, bevel}, TestDatabase.ReadColumn(reader.Open(area1), "QuoteID"))
@@ -780,9 +806,52 @@ Public Class QuoteQueryTests
         Assert.Equal(5, adapter.GetRecordCount(0L, 0D, 0L))
         Assert.Equal(3, adapter.GetRecordCount(area1, 1D, 0L))
         Assert.Equal(3, adapter.GetRecordCount(0L, 0D, piping))
+        Dim parameters As IDataParameter() = adapter.GetFillParameters()
+        parameters(0).Value = area1
+        parameters(1).Value = 2D
+        parameters(2).Value = piping
+        Dim byParameter As New avwQuoteCategoriesDataSet(), pageByParameter As New avwQuoteCategoriesDataSet()
+        adapter.Fill(byParameter)
+        adapter.FillPage(pageByParameter, 0, 1)
+        Assert.Equal({"Bevel"}, TestDatabase.Column(byParameter.aQuotes, "QuoteDescription"))
+        Assert.Equal({"Bevel"}, TestDatabase.Column(pageByParameter.aQuotes, "QuoteDescription"))
 
         Dim reader As New avwQuoteCategoriesDataReader()
         Assert.Equal({"Cut", "Bevel"}, TestDatabase.ReadColumn(reader.Open(area1, 0D, piping), "QuoteDescription"))
+        reader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub QuoteSummaryFiltersByJobSectionPagesCountsAndOrders()
+        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        QuoteSummaryTests.Save(area1, 10D, 30D)
+        QuoteSummaryTests.Save(area2, 20D)
+        Dim adapter As New avwQuoteSummaryDataAdapter()
+        adapter.Order.Add(New avwQuoteSummaryDataAdapter.OrderAttribute(avwQuoteSummaryDataAdapter.Attribute.QuoteSummaryProfit, False))
+
+        Dim found As New avwQuoteSummaryDataSet()
+        adapter.Fill(found, area1)
+        Assert.Equal({"30", "10"}, Amounts(TestDatabase.Column(found.aQuoteSummary, "QuoteSummaryProfit")))
+        Dim everything As New avwQuoteSummaryDataSet()
+        adapter.Fill(everything, 0L)
+        Assert.Equal({"30", "20", "10"}, Amounts(TestDatabase.Column(everything.aQuoteSummary, "QuoteSummaryProfit")))
+        Dim page As New avwQuoteSummaryDataSet()
+        adapter.FillPage(page, 0L, 1, 1)
+        Assert.Equal({"20"}, Amounts(TestDatabase.Column(page.aQuoteSummary, "QuoteSummaryProfit")))
+        Dim sectionPage As New avwQuoteSummaryDataSet()
+        adapter.FillPage(sectionPage, area1, 0, 1)
+        Assert.Equal({"30"}, Amounts(TestDatabase.Column(sectionPage.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal(2, adapter.GetRecordCount(area1))
+        Assert.Equal(3, adapter.GetRecordCount(0L))
+        adapter.GetFillParameters()(0).Value = area2
+        Dim byParameter As New avwQuoteSummaryDataSet(), pageByParameter As New avwQuoteSummaryDataSet()
+        adapter.Fill(byParameter)
+        adapter.FillPage(pageByParameter, 0, 1)
+        Assert.Equal({"20"}, Amounts(TestDatabase.Column(byParameter.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"20"}, Amounts(TestDatabase.Column(pageByParameter.aQuoteSummary, "QuoteSummaryProfit")))
+
+        Dim reader As New avwQuoteSummaryDataReader()
+        Assert.Equal({"10", "30"}, Amounts(TestDatabase.ReadColumn(reader.Open(area1), "QuoteSummaryProfit")))
         reader.Close()
     End Sub
 
