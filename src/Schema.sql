@@ -186,6 +186,122 @@ CREATE TABLE [aLocations] (
     [LocationDescription] VARCHAR(250)
 );
 
+-- Spools, welds and NDT
+CREATE TABLE [aSpools] (
+    [SpoolID] INTEGER PRIMARY KEY AUTOINCREMENT,
+    [SpoolNumber] VARCHAR(250),
+    [SpoolDate] DATETIME,
+    [SpoolNote] VARCHAR(250),
+    [SpoolStatusID] BIGINT,
+    [SpoolRevision] VARCHAR(250),
+    [SpoolDrawing] VARCHAR(250),
+    [SpoolIsHydroRequired] BIT,
+    [SpoolHydroType] VARCHAR(250),
+    [SpoolIsSurfaceRequired] BIT,
+    [SpoolSurfaceType] VARCHAR(250),
+    [SpoolIsPWHTRequired] BIT,
+    [SpoolPWHTType] VARCHAR(250),
+    [SpoolCompletedDate] DATETIME,
+    [SpoolHasHistory] BIT,
+    [SpoolIsVisualCheck] BIT,
+    [JobID] BIGINT,
+    FOREIGN KEY ([JobID]) REFERENCES [aJobs] ([JobID])
+);
+
+CREATE TABLE [aSpoolTests] (
+    [SpoolTestID] INTEGER PRIMARY KEY AUTOINCREMENT,
+    [TestID] BIGINT,
+    [SpoolID] BIGINT,
+    FOREIGN KEY ([SpoolID]) REFERENCES [aSpools] ([SpoolID]),
+    FOREIGN KEY ([TestID]) REFERENCES [aTests] ([TestID])
+);
+
+CREATE TABLE [aWeldTypes] (
+    [WeldTypeID] INTEGER PRIMARY KEY AUTOINCREMENT,
+    [WeldTypeDescription] VARCHAR(250)
+);
+
+CREATE TABLE [aWelds] (
+    [WeldID] INTEGER PRIMARY KEY AUTOINCREMENT,
+    [WeldNumber] VARCHAR(250),
+    [WeldDate] DATETIME,
+    [WeldNote] VARCHAR(250),
+    [WeldStatus] BIGINT,
+    [WeldHasHistory] BIT,
+    [WeldIsActive] BIT,
+    [WeldCompleteDate] DATETIME,
+    [WeldIsInspected] BIT,
+    [WeldInspectedDate] DATETIME,
+    [WeldIsNDTRequired] BIT,
+    [WeldNDTID] BIGINT,
+    [WeldNDTReportLocation] VARCHAR(250),
+    [WeldNDTReportName] VARCHAR(250),
+    [WeldNDTResultPass] BIT,
+    [WeldNDTResultDNC] BIT,
+    [WeldDrawing] VARCHAR(250),
+    [WeldProcessID] BIGINT,
+    [WeldProcedureID] BIGINT,
+    [WeldPart1ID] BIGINT,
+    [WeldPart1Description] VARCHAR(250),
+    [WeldPart1HeatNumber] VARCHAR(250),
+    [WeldPart1HeatCert] VARCHAR(250),
+    [WeldPart1Index] INT,
+    [WeldPart1BatchNumber] VARCHAR(250),
+    [WeldPart2ID] BIGINT,
+    [WeldPart2Description] VARCHAR(250),
+    [WeldPart2HeatNumber] VARCHAR(250),
+    [WeldPart2HeatCert] VARCHAR(250),
+    [WeldPart2Index] INT,
+    [WeldPart2BatchNumber] VARCHAR(250),
+    [WeldOrder] INT,
+    [SpoolID] BIGINT,
+    [WeldTypeID] BIGINT,
+    FOREIGN KEY ([SpoolID]) REFERENCES [aSpools] ([SpoolID]),
+    FOREIGN KEY ([WeldTypeID]) REFERENCES [aWeldTypes] ([WeldTypeID])
+);
+
+CREATE TABLE [aWeldTests] (
+    [WeldTestID] INTEGER PRIMARY KEY AUTOINCREMENT,
+    [WeldTestTestID] BIGINT,
+    [WeldID] BIGINT,
+    FOREIGN KEY ([WeldID]) REFERENCES [aWelds] ([WeldID])
+);
+
+CREATE TABLE [aWeldEmployeeLink] (
+    [WeldEmployeeLinkID] INTEGER PRIMARY KEY AUTOINCREMENT,
+    [WeldEmployeeLinkEmployeeID] BIGINT,
+    [WeldEmployeeLinkProcessID] BIGINT,
+    [WeldEmployeeLinkPassID] BIGINT,
+    [WeldID] BIGINT,
+    FOREIGN KEY ([WeldID]) REFERENCES [aWelds] ([WeldID])
+);
+
+CREATE TABLE [aNDTRequest] (
+    [NDTRequestID] INTEGER PRIMARY KEY AUTOINCREMENT,
+    [NDTRequestIsComplete] BIT,
+    [NDTRequestDate] DATETIME,
+    [NDTRequestIsCancelled] BIT,
+    [NDTRequestComment] VARCHAR(250),
+    [NDTRequestWeldNo] VARCHAR(250),
+    [NDTRequestSpoolNo] VARCHAR(250),
+    [NDTRequestDrawing] VARCHAR(250),
+    [NDTRequestOD] DECIMAL(18,4),
+    [NDTRequestWT] DECIMAL(18,4),
+    [NDTRequestMaterial] VARCHAR(250),
+    [NDTRequestWPS] VARCHAR(250),
+    [NDTRequestWelderCode] VARCHAR(250),
+    [NDTRequestWeldPass] VARCHAR(250),
+    [NDTRequestNDTType] VARCHAR(250),
+    [NDTRequestJobID] BIGINT,
+    [NDTRequestLocation] VARCHAR(250),
+    [NDTRequestVisual] DECIMAL(18,4),
+    [NDTRequestProductionTest] VARCHAR(250),
+    [NDTRequestCode] VARCHAR(250),
+    [NDTRequestType] VARCHAR(250),
+    [WeldID] BIGINT,
+    FOREIGN KEY ([WeldID]) REFERENCES [aWelds] ([WeldID])
+);
+
 -- Procedures, passes and tests
 CREATE TABLE [aPasses] (
     [PassID] INTEGER PRIMARY KEY AUTOINCREMENT,
