@@ -1,14 +1,14 @@
 Imports RalroLix
 
 ' Parent rows of other areas, saved through their own adapters, and a reading aid.
-Friend Module QuoteParents
+Friend NotInheritable Class QuoteParents
 
     ' Decimal column values as short invariant text: "5.0000" -> "5".
-    Friend Function Amounts(values As IEnumerable(Of String)) As String()
+    Friend Shared Function Amounts(values As IEnumerable(Of String)) As String()
         Return values.Select(Function(v) Decimal.Parse(v, Globalization.CultureInfo.InvariantCulture).ToString("0.##", Globalization.CultureInfo.InvariantCulture)).ToArray()
     End Function
 
-    Friend Function SaveJob(number As String) As Long
+    Friend Shared Function SaveJob(number As String) As Long
         Dim data As New aJobsDataSet()
         Dim row As aJobsDataSet.aJobsRow = data.aJobs.NewaJobsRow()
         row("JobNumber") = number
@@ -17,7 +17,7 @@ Friend Module QuoteParents
         Return row.JobID
     End Function
 
-    Friend Function SaveJobSection(jobID As Long, description As String) As Long
+    Friend Shared Function SaveJobSection(jobID As Long, description As String) As Long
         Dim data As New aJobSectionsDataSet()
         Dim row As aJobSectionsDataSet.aJobSectionsRow = data.aJobSections.NewaJobSectionsRow()
         row("JobSectionDescription") = description
@@ -27,7 +27,7 @@ Friend Module QuoteParents
         Return row.JobSectionID
     End Function
 
-    Friend Function SavePart(number As String) As Long
+    Friend Shared Function SavePart(number As String) As Long
         Dim data As New aPartsDataSet()
         Dim row As aPartsDataSet.aPartsRow = data.aParts.NewaPartsRow()
         row("PartNumber") = number
@@ -36,7 +36,7 @@ Friend Module QuoteParents
         Return row.PartID
     End Function
 
-End Module
+End Class
 
 Public Class QuoteSectionsTests
 
@@ -149,8 +149,8 @@ Public Class QuotesTests
     Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
         Dim sections As aQuoteSectionsDataSet = QuoteSectionsTests.Save("Piping", "Structural")
         Dim piping As Long = sections.aQuoteSections(0).QuoteSectionID, structural As Long = sections.aQuoteSections(1).QuoteSectionID
-        Dim jobSection As Long = SaveJobSection(SaveJob("J100"), "Area 1")
-        Dim otherJobSection As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim jobSection As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1")
+        Dim otherJobSection As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J200"), "Area 2")
         Save(piping, jobSection, "Cut", "Bevel")
         Dim saved As aQuotesDataSet = Save(structural, otherJobSection, "Weld")
         Dim id As Long = saved.aQuotes(0).QuoteID
@@ -225,7 +225,7 @@ Public Class QuotesTests
 
     <Fact>
     Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
-        Save(QuoteSectionsTests.Save("Piping").aQuoteSections(0).QuoteSectionID, SaveJobSection(SaveJob("J100"), "Area 1"), "Cut")
+        Save(QuoteSectionsTests.Save("Piping").aQuoteSections(0).QuoteSectionID, QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1"), "Cut")
         Dim mine As New aQuotesDataSet(), theirs As New aQuotesDataSet()
         Call New aQuotesDataAdapter().Fill(mine)
         Call New aQuotesDataAdapter().Fill(theirs)
@@ -256,8 +256,8 @@ Public Class QuoteMaterialsTests
 
     <Fact>
     Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
-        Dim pipe As Long = SavePart("P-100"), flange As Long = SavePart("F-200")
-        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim pipe As Long = QuoteParents.SavePart("P-100"), flange As Long = QuoteParents.SavePart("F-200")
+        Dim area1 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1"), area2 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J200"), "Area 2")
         Save(pipe, area1, "Pipe A", "Pipe B")
         Dim saved As aQuoteMaterialsDataSet = Save(flange, area2, "Flange")
         Dim id As Long = saved.aQuoteMaterials(0).QuoteMaterialID
@@ -326,13 +326,13 @@ Public Class QuoteMaterialsTests
 
     <Fact>
     Public Sub SaveWithMissingPartThrowsForeignKeyNotFound()
-        Dim area As Long = SaveJobSection(SaveJob("J100"), "Area 1")
+        Dim area As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1")
         Assert.Throws(Of aQuoteMaterialsDataAdapter.aPartsForeignKeyNotFoundException)(Sub() Save(99L, area, "Pipe"))
     End Sub
 
     <Fact>
     Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
-        Save(SavePart("P-100"), SaveJobSection(SaveJob("J100"), "Area 1"), "Pipe")
+        Save(QuoteParents.SavePart("P-100"), QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1"), "Pipe")
         Dim mine As New aQuoteMaterialsDataSet(), theirs As New aQuoteMaterialsDataSet()
         Call New aQuoteMaterialsDataAdapter().Fill(mine)
         Call New aQuoteMaterialsDataAdapter().Fill(theirs)
@@ -367,7 +367,7 @@ Public Class QuotePricesTests
 
     <Fact>
     Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
-        Dim job1 As Long = SaveJob("J100"), job2 As Long = SaveJob("J200")
+        Dim job1 As Long = QuoteParents.SaveJob("J100"), job2 As Long = QuoteParents.SaveJob("J200")
         Save(job1, 5D, 7D)
         Dim saved As aQuotePricesDataSet = Save(job2, 9D)
         Dim id As Long = saved.aQuotePrices(0).QuotePriceID
@@ -375,19 +375,19 @@ Public Class QuotePricesTests
 
         Dim all As New aQuotePricesDataSet()
         adapter.Fill(all)
-        Assert.Equal({"5", "7", "9"}, Amounts(TestDatabase.Column(all.aQuotePrices, "QuotePriceContingincy")))
+        Assert.Equal({"5", "7", "9"}, QuoteParents.Amounts(TestDatabase.Column(all.aQuotePrices, "QuotePriceContingincy")))
         Dim one As New aQuotePricesDataSet()
         adapter.Fill(one, id)
-        Assert.Equal({"9"}, Amounts(TestDatabase.Column(one.aQuotePrices, "QuotePriceContingincy")))
+        Assert.Equal({"9"}, QuoteParents.Amounts(TestDatabase.Column(one.aQuotePrices, "QuotePriceContingincy")))
         Dim byJob As New aQuotePricesDataSet()
         adapter.FillByJobID(byJob, job1)
-        Assert.Equal({"5", "7"}, Amounts(TestDatabase.Column(byJob.aQuotePrices, "QuotePriceContingincy")))
+        Assert.Equal({"5", "7"}, QuoteParents.Amounts(TestDatabase.Column(byJob.aQuotePrices, "QuotePriceContingincy")))
         Dim page As New aQuotePricesDataSet()
         adapter.FillPage(page, 1, 1)
-        Assert.Equal({"7"}, Amounts(TestDatabase.Column(page.aQuotePrices, "QuotePriceContingincy")))
+        Assert.Equal({"7"}, QuoteParents.Amounts(TestDatabase.Column(page.aQuotePrices, "QuotePriceContingincy")))
         Dim jobPage As New aQuotePricesDataSet()
         adapter.FillPageByJobID(jobPage, job1, 1, 5)
-        Assert.Equal({"7"}, Amounts(TestDatabase.Column(jobPage.aQuotePrices, "QuotePriceContingincy")))
+        Assert.Equal({"7"}, QuoteParents.Amounts(TestDatabase.Column(jobPage.aQuotePrices, "QuotePriceContingincy")))
         Assert.Equal(3, adapter.GetRecordCount())
         Assert.Equal(2, adapter.GetRecordCountByJobID(job1))
 
@@ -401,13 +401,13 @@ Public Class QuotePricesTests
         all.aQuotePrices(1).Delete()
         Call New aQuotePricesDataAdapter().Update(all)
         Dim reader As New aQuotePricesDataReader()
-        Assert.Equal({"6", "9"}, Amounts(TestDatabase.ReadColumn(reader.Open(), "QuotePriceContingincy")))
+        Assert.Equal({"6", "9"}, QuoteParents.Amounts(TestDatabase.ReadColumn(reader.Open(), "QuotePriceContingincy")))
         reader.Close()
         reader = New aQuotePricesDataReader()
-        Assert.Equal({"9"}, Amounts(TestDatabase.ReadColumn(reader.OpenByQuotePriceID(id), "QuotePriceContingincy")))
+        Assert.Equal({"9"}, QuoteParents.Amounts(TestDatabase.ReadColumn(reader.OpenByQuotePriceID(id), "QuotePriceContingincy")))
         reader.Close()
         reader = New aQuotePricesDataReader()
-        Assert.Equal({"6"}, Amounts(TestDatabase.ReadColumn(reader.OpenByJobID(job1), "QuotePriceContingincy")))
+        Assert.Equal({"6"}, QuoteParents.Amounts(TestDatabase.ReadColumn(reader.OpenByJobID(job1), "QuotePriceContingincy")))
         reader.Close()
 
         reader = New aQuotePricesDataReader()
@@ -428,7 +428,7 @@ Public Class QuotePricesTests
 
     <Fact>
     Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
-        Save(SaveJob("J100"), 5D)
+        Save(QuoteParents.SaveJob("J100"), 5D)
         Dim mine As New aQuotePricesDataSet(), theirs As New aQuotePricesDataSet()
         Call New aQuotePricesDataAdapter().Fill(mine)
         Call New aQuotePricesDataAdapter().Fill(theirs)
@@ -467,8 +467,8 @@ Public Class QuoteSummaryTests
 
     <Fact>
     Public Sub AdapterSavesLoadsPagesCountsChangesAndDeletes()
-        Dim job1 As Long = SaveJob("J100")
-        Dim area1 As Long = SaveJobSection(job1, "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim job1 As Long = QuoteParents.SaveJob("J100")
+        Dim area1 As Long = QuoteParents.SaveJobSection(job1, "Area 1"), area2 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J200"), "Area 2")
         Save(area1, 10D, 20D)
         Dim saved As aQuoteSummaryDataSet = Save(area2, 30D)
         Dim id As Long = saved.aQuoteSummary(0).QuoteSummaryID
@@ -476,20 +476,20 @@ Public Class QuoteSummaryTests
 
         Dim all As New aQuoteSummaryDataSet()
         adapter.Fill(all)
-        Assert.Equal({"10", "20", "30"}, Amounts(TestDatabase.Column(all.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"10", "20", "30"}, QuoteParents.Amounts(TestDatabase.Column(all.aQuoteSummary, "QuoteSummaryProfit")))
         Assert.Equal(job1.ToString(), Convert.ToString(all.aQuoteSummary(0)("JobID")))
         Dim one As New aQuoteSummaryDataSet()
         adapter.Fill(one, id)
-        Assert.Equal({"30"}, Amounts(TestDatabase.Column(one.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"30"}, QuoteParents.Amounts(TestDatabase.Column(one.aQuoteSummary, "QuoteSummaryProfit")))
         Dim byJobSection As New aQuoteSummaryDataSet()
         adapter.FillByJobSectionID(byJobSection, area1)
-        Assert.Equal({"10", "20"}, Amounts(TestDatabase.Column(byJobSection.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"10", "20"}, QuoteParents.Amounts(TestDatabase.Column(byJobSection.aQuoteSummary, "QuoteSummaryProfit")))
         Dim page As New aQuoteSummaryDataSet()
         adapter.FillPage(page, 1, 1)
-        Assert.Equal({"20"}, Amounts(TestDatabase.Column(page.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"20"}, QuoteParents.Amounts(TestDatabase.Column(page.aQuoteSummary, "QuoteSummaryProfit")))
         Dim jobSectionPage As New aQuoteSummaryDataSet()
         adapter.FillPageByJobSectionID(jobSectionPage, area1, 1, 5)
-        Assert.Equal({"20"}, Amounts(TestDatabase.Column(jobSectionPage.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"20"}, QuoteParents.Amounts(TestDatabase.Column(jobSectionPage.aQuoteSummary, "QuoteSummaryProfit")))
         Assert.Equal(3, adapter.GetRecordCount())
         Assert.Equal(2, adapter.GetRecordCountByJobSectionID(area1))
 
@@ -503,10 +503,10 @@ Public Class QuoteSummaryTests
         all.aQuoteSummary(1).Delete()
         Call New aQuoteSummaryDataAdapter().Update(all)
         Dim reader As New aQuoteSummaryDataReader()
-        Assert.Equal({"15", "30"}, Amounts(TestDatabase.ReadColumn(reader.Open(), "QuoteSummaryProfit")))
+        Assert.Equal({"15", "30"}, QuoteParents.Amounts(TestDatabase.ReadColumn(reader.Open(), "QuoteSummaryProfit")))
         reader.Close()
         reader = New aQuoteSummaryDataReader()
-        Assert.Equal({"30"}, Amounts(TestDatabase.ReadColumn(reader.OpenByQuoteSummaryID(id), "QuoteSummaryProfit")))
+        Assert.Equal({"30"}, QuoteParents.Amounts(TestDatabase.ReadColumn(reader.OpenByQuoteSummaryID(id), "QuoteSummaryProfit")))
         reader.Close()
         reader = New aQuoteSummaryDataReader()
         Assert.Equal({job1.ToString()}, TestDatabase.ReadColumn(reader.OpenByJobSectionID(area1), "JobID"))
@@ -530,7 +530,7 @@ Public Class QuoteSummaryTests
 
     <Fact>
     Public Sub UpdateOfRowChangedSinceReadThrowsDataChanged()
-        Save(SaveJobSection(SaveJob("J100"), "Area 1"), 10D)
+        Save(QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1"), 10D)
         Dim mine As New aQuoteSummaryDataSet(), theirs As New aQuoteSummaryDataSet()
         Call New aQuoteSummaryDataAdapter().Fill(mine)
         Call New aQuoteSummaryDataAdapter().Fill(theirs)
@@ -661,8 +661,8 @@ Public Class QuoteQueryTests
 
     <Fact>
     Public Sub QuoteMaterialsFiltersByJobSectionPagesCountsAndOrders()
-        Dim pipe As Long = SavePart("P-100"), flange As Long = SavePart("F-200")
-        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim pipe As Long = QuoteParents.SavePart("P-100"), flange As Long = QuoteParents.SavePart("F-200")
+        Dim area1 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1"), area2 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J200"), "Area 2")
         QuoteMaterialsTests.Save(pipe, area1, "Pipe A")
         QuoteMaterialsTests.Save(flange, area1, "Flange A")
         QuoteMaterialsTests.Save(pipe, area2, "Pipe B")
@@ -698,8 +698,8 @@ Public Class QuoteQueryTests
 
     <Fact>
     Public Sub QuoteMaterialCheckFiltersByJobSectionAndPartPagesCountsAndOrders()
-        Dim pipe As Long = SavePart("P-100"), flange As Long = SavePart("F-200")
-        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim pipe As Long = QuoteParents.SavePart("P-100"), flange As Long = QuoteParents.SavePart("F-200")
+        Dim area1 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1"), area2 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J200"), "Area 2")
         Dim ids As New List(Of String)
         For Each saved As aQuoteMaterialsDataSet In {QuoteMaterialsTests.Save(pipe, area1, "Pipe A"), QuoteMaterialsTests.Save(flange, area1, "Flange A"), QuoteMaterialsTests.Save(pipe, area2, "Pipe B")}
             ids.Add(saved.aQuoteMaterials(0).QuoteMaterialID.ToString())
@@ -742,7 +742,7 @@ Public Class QuoteQueryTests
     <Fact>
     Public Sub QuoteCheckFiltersByJobSectionPagesCountsAndOrders()
         Dim piping As Long = QuoteSectionsTests.Save("Piping").aQuoteSections(0).QuoteSectionID
-        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim area1 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1"), area2 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J200"), "Area 2")
         Dim first As aQuotesDataSet = QuotesTests.Save(piping, area1, "Cut", "Bevel")
         Dim other As aQuotesDataSet = QuotesTests.Save(piping, area2, "Weld")
         Dim cut As String = first.aQuotes(0).QuoteID.ToString(), bevel As String = first.aQuotes(1).QuoteID.ToString(), weld As String = other.aQuotes(0).QuoteID.ToString()
@@ -779,7 +779,7 @@ Public Class QuoteQueryTests
     Public Sub QuoteCategoriesFiltersByJobSectionGroupAndSectionPagesCountsAndOrders()
         Dim sections As aQuoteSectionsDataSet = QuoteSectionsTests.Save("Piping", "Structural")
         Dim piping As Long = sections.aQuoteSections(0).QuoteSectionID, structural As Long = sections.aQuoteSections(1).QuoteSectionID
-        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim area1 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1"), area2 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J200"), "Area 2")
         QuotesTests.Save(structural, area1, "Beam", "Column")
         Dim pipes As aQuotesDataSet = QuotesTests.Save(piping, area1, "Cut", "Bevel")
         pipes.aQuotes(1).QuoteGroup = 2D
@@ -823,7 +823,7 @@ Public Class QuoteQueryTests
 
     <Fact>
     Public Sub QuoteSummaryFiltersByJobSectionPagesCountsAndOrders()
-        Dim area1 As Long = SaveJobSection(SaveJob("J100"), "Area 1"), area2 As Long = SaveJobSection(SaveJob("J200"), "Area 2")
+        Dim area1 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J100"), "Area 1"), area2 As Long = QuoteParents.SaveJobSection(QuoteParents.SaveJob("J200"), "Area 2")
         QuoteSummaryTests.Save(area1, 10D, 30D)
         QuoteSummaryTests.Save(area2, 20D)
         Dim adapter As New avwQuoteSummaryDataAdapter()
@@ -831,27 +831,27 @@ Public Class QuoteQueryTests
 
         Dim found As New avwQuoteSummaryDataSet()
         adapter.Fill(found, area1)
-        Assert.Equal({"30", "10"}, Amounts(TestDatabase.Column(found.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"30", "10"}, QuoteParents.Amounts(TestDatabase.Column(found.aQuoteSummary, "QuoteSummaryProfit")))
         Dim everything As New avwQuoteSummaryDataSet()
         adapter.Fill(everything, 0L)
-        Assert.Equal({"30", "20", "10"}, Amounts(TestDatabase.Column(everything.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"30", "20", "10"}, QuoteParents.Amounts(TestDatabase.Column(everything.aQuoteSummary, "QuoteSummaryProfit")))
         Dim page As New avwQuoteSummaryDataSet()
         adapter.FillPage(page, 0L, 1, 1)
-        Assert.Equal({"20"}, Amounts(TestDatabase.Column(page.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"20"}, QuoteParents.Amounts(TestDatabase.Column(page.aQuoteSummary, "QuoteSummaryProfit")))
         Dim sectionPage As New avwQuoteSummaryDataSet()
         adapter.FillPage(sectionPage, area1, 0, 1)
-        Assert.Equal({"30"}, Amounts(TestDatabase.Column(sectionPage.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"30"}, QuoteParents.Amounts(TestDatabase.Column(sectionPage.aQuoteSummary, "QuoteSummaryProfit")))
         Assert.Equal(2, adapter.GetRecordCount(area1))
         Assert.Equal(3, adapter.GetRecordCount(0L))
         adapter.GetFillParameters()(0).Value = area2
         Dim byParameter As New avwQuoteSummaryDataSet(), pageByParameter As New avwQuoteSummaryDataSet()
         adapter.Fill(byParameter)
         adapter.FillPage(pageByParameter, 0, 1)
-        Assert.Equal({"20"}, Amounts(TestDatabase.Column(byParameter.aQuoteSummary, "QuoteSummaryProfit")))
-        Assert.Equal({"20"}, Amounts(TestDatabase.Column(pageByParameter.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"20"}, QuoteParents.Amounts(TestDatabase.Column(byParameter.aQuoteSummary, "QuoteSummaryProfit")))
+        Assert.Equal({"20"}, QuoteParents.Amounts(TestDatabase.Column(pageByParameter.aQuoteSummary, "QuoteSummaryProfit")))
 
         Dim reader As New avwQuoteSummaryDataReader()
-        Assert.Equal({"10", "30"}, Amounts(TestDatabase.ReadColumn(reader.Open(area1), "QuoteSummaryProfit")))
+        Assert.Equal({"10", "30"}, QuoteParents.Amounts(TestDatabase.ReadColumn(reader.Open(area1), "QuoteSummaryProfit")))
         reader.Close()
     End Sub
 
