@@ -1,17 +1,20 @@
 Imports RalroLix
 
 ' Rows that the purchasing tests save through the adapters (and, for jobs and companies, straight
-' into the database), each returning what the tests need of them.
-Friend Module PurchasingRows
+' into the database), each returning what the tests need of them. Orders alternate between
+' suppliers 7 and 8, are dated a day apart backwards from 10 March 2024, and only the second is
+' complete. The test classes inherit them, so other test files' helpers of the same names don't
+' clash with them.
+Public MustInherit Class PurchasingTestBase
 
-    Friend Function SaveOrders(ParamArray numbers As String()) As aOrdersDataSet
+    Protected Shared Function SaveOrders(ParamArray numbers As String()) As aOrdersDataSet
         Dim data As New aOrdersDataSet()
         For i As Integer = 0 To numbers.Length - 1
             Dim row As aOrdersDataSet.aOrdersRow = data.aOrders.NewaOrdersRow()
             row("OrderNumber") = numbers(i)
             row("OrderDescription") = "Order " & numbers(i)
             row("OrderDate") = New Date(2024, 3, 10 - i)
-            row("OrderSupplierID") = 7L
+            row("OrderSupplierID") = 7L + i Mod 2
             row("OrderComplete") = (i = 1)
             data.aOrders.AddaOrdersRow(row)
         Next
@@ -19,7 +22,7 @@ Friend Module PurchasingRows
         Return data
     End Function
 
-    Friend Function SaveCategories(ParamArray descriptions As String()) As aPartCategoriesDataSet
+    Protected Shared Function SaveCategories(ParamArray descriptions As String()) As aPartCategoriesDataSet
         Dim data As New aPartCategoriesDataSet()
         For Each description As String In descriptions
             Dim row As aPartCategoriesDataSet.aPartCategoriesRow = data.aPartCategories.NewaPartCategoriesRow()
@@ -30,7 +33,7 @@ Friend Module PurchasingRows
         Return data
     End Function
 
-    Friend Function SaveMeasureUnit() As Long
+    Protected Shared Function SaveMeasureUnit() As Long
         Dim data As New aMeasureUnitsDataSet()
         Dim row As aMeasureUnitsDataSet.aMeasureUnitsRow = data.aMeasureUnits.NewaMeasureUnitsRow()
         row("MeasureUnitDescription") = "metre"
@@ -39,7 +42,7 @@ Friend Module PurchasingRows
         Return row.MeasureUnitID
     End Function
 
-    Friend Function SaveLocation(description As String) As Long
+    Protected Shared Function SaveLocation(description As String) As Long
         Dim data As New aLocationsDataSet()
         Dim row As aLocationsDataSet.aLocationsRow = data.aLocations.AddaLocationsRow(description)
         Call New aLocationsDataAdapter().Update(data)
@@ -47,7 +50,7 @@ Friend Module PurchasingRows
     End Function
 
     ' Parts in the given category (a new one when 0), each with the same unit of measure.
-    Friend Function SaveParts(categoryID As Long, ParamArray numbers As String()) As aPartsDataSet
+    Protected Shared Function SaveParts(categoryID As Long, ParamArray numbers As String()) As aPartsDataSet
         If categoryID = 0 Then categoryID = SaveCategories("Pipe").aPartCategories(0).PartCategoryID
         Dim unitID As Long = SaveMeasureUnit()
         Dim data As New aPartsDataSet()
@@ -58,7 +61,7 @@ Friend Module PurchasingRows
         Return data
     End Function
 
-    Friend Function NewPart(data As aPartsDataSet, number As String, categoryID As Long, unitID As Long) As aPartsDataSet.aPartsRow
+    Protected Shared Function NewPart(data As aPartsDataSet, number As String, categoryID As Long, unitID As Long) As aPartsDataSet.aPartsRow
         Dim row As aPartsDataSet.aPartsRow = data.aParts.NewaPartsRow()
         row("PartNumber") = number
         row("PartName") = "Name " & number
@@ -78,13 +81,13 @@ Friend Module PurchasingRows
 
     ' A job of a new company, written straight into the database (its adapter needs status,
     ' construction code and material rows too).
-    Friend Function SaveJob(number As String) As Long
+    Protected Shared Function SaveJob(number As String) As Long
         Dim companyID As Long = CLng(TestDatabase.Execute("INSERT INTO [xCompanies] ([CompanyName]) VALUES ('Company " & number & "'); SELECT last_insert_rowid()"))
         Return CLng(TestDatabase.Execute("INSERT INTO [aJobs] ([JobNumber], [JobDescription], [JobDate], [CompanyID]) VALUES ('" & number & "', 'Job " & number & "', '2024-01-05', " & companyID & "); SELECT last_insert_rowid()"))
     End Function
 
     ' The values of one column from a component reader's Open..., closing the component after.
-    Friend Function Read(Of T As IDisposable)(component As T, open As Func(Of T, IDataReader), name As String) As List(Of String)
+    Protected Shared Function Read(Of T As IDisposable)(component As T, open As Func(Of T, IDataReader), name As String) As List(Of String)
         Try
             Return TestDatabase.ReadColumn(open(component), name)
         Finally
@@ -92,7 +95,7 @@ Friend Module PurchasingRows
         End Try
     End Function
 
-    Friend Function AddOrderPart(data As aOrderPartsDataSet, orderID As Long, partID As Long, quantity As Decimal) As aOrderPartsDataSet.aOrderPartsRow
+    Protected Shared Function AddOrderPart(data As aOrderPartsDataSet, orderID As Long, partID As Long, quantity As Decimal) As aOrderPartsDataSet.aOrderPartsRow
         Dim row As aOrderPartsDataSet.aOrderPartsRow = data.aOrderParts.NewaOrderPartsRow()
         row("OrderPartIsCommitted") = False
         row("OrderPartQuantity") = quantity
@@ -104,7 +107,7 @@ Friend Module PurchasingRows
         Return row
     End Function
 
-    Friend Function AddOrderJob(data As aOrderJobsDataSet, orderID As Long, jobID As Long, note As String) As aOrderJobsDataSet.aOrderJobsRow
+    Protected Shared Function AddOrderJob(data As aOrderJobsDataSet, orderID As Long, jobID As Long, note As String) As aOrderJobsDataSet.aOrderJobsRow
         Dim row As aOrderJobsDataSet.aOrderJobsRow = data.aOrderJobs.NewaOrderJobsRow()
         row("OrderJobsNote") = note
         row.OrderID = orderID
@@ -113,7 +116,7 @@ Friend Module PurchasingRows
         Return row
     End Function
 
-    Friend Function AddOrderSupplier(data As aOrderSuppliersDataSet, orderID As Long, supplierID As Long, note As String) As aOrderSuppliersDataSet.aOrderSuppliersRow
+    Protected Shared Function AddOrderSupplier(data As aOrderSuppliersDataSet, orderID As Long, supplierID As Long, note As String) As aOrderSuppliersDataSet.aOrderSuppliersRow
         Dim row As aOrderSuppliersDataSet.aOrderSuppliersRow = data.aOrderSuppliers.NewaOrderSuppliersRow()
         row("OrderSuppliersSupplierID") = supplierID
         row("OrderSuppliersPrimary") = True
@@ -126,7 +129,7 @@ Friend Module PurchasingRows
         Return row
     End Function
 
-    Friend Function AddReceivedOrder(data As aReceivedOrderDataSet, orderID As Long, quantity As Decimal) As aReceivedOrderDataSet.aReceivedOrderRow
+    Protected Shared Function AddReceivedOrder(data As aReceivedOrderDataSet, orderID As Long, quantity As Decimal) As aReceivedOrderDataSet.aReceivedOrderRow
         Dim row As aReceivedOrderDataSet.aReceivedOrderRow = data.aReceivedOrder.NewaReceivedOrderRow()
         row("ReceivedOrderQuantity") = quantity
         row("ReceiveOrderDate") = New Date(2024, 5, 2)
@@ -136,7 +139,7 @@ Friend Module PurchasingRows
         Return row
     End Function
 
-    Friend Function AddInventory(data As aInventoryDataSet, partID As Long, locationID As Long, heatNo As String) As aInventoryDataSet.aInventoryRow
+    Protected Shared Function AddInventory(data As aInventoryDataSet, partID As Long, locationID As Long, heatNo As String) As aInventoryDataSet.aInventoryRow
         Dim row As aInventoryDataSet.aInventoryRow = data.aInventory.NewaInventoryRow()
         row("InventoryQuantityOnHand") = 10D
         row("InventoryOnOrder") = 0D
@@ -151,9 +154,10 @@ Friend Module PurchasingRows
         Return row
     End Function
 
-End Module
+End Class
 
 Public Class OrdersTests
+    Inherits PurchasingTestBase
 
     Public Sub New()
         TestDatabase.Create()
@@ -586,6 +590,7 @@ Public Class OrdersTests
 End Class
 
 Public Class PartsTests
+    Inherits PurchasingTestBase
 
     Public Sub New()
         TestDatabase.Create()
@@ -819,6 +824,346 @@ Public Class PartsTests
 
         mine.aInventory(0)("InventoryHeatNo") = "Mine"
         Assert.Throws(Of aInventoryDataAdapter.aInventoryDataChangedException)(Sub() Call New aInventoryDataAdapter().Update(mine))
+    End Sub
+
+End Class
+
+Public Class OrderQueriesTests
+    Inherits PurchasingTestBase
+
+    Private ReadOnly order1, order2, order3, order4 As Long
+
+    Public Sub New()
+        TestDatabase.Create()
+        Dim orders As aOrdersDataSet = SaveOrders("PO1", "PO2", "PO3", "PO4")
+        order1 = orders.aOrders(0).OrderID : order2 = orders.aOrders(1).OrderID
+        order3 = orders.aOrders(2).OrderID : order4 = orders.aOrders(3).OrderID
+    End Sub
+
+    <Fact>
+    Public Sub OrdersFilterPageCountInDateOrderAndRead()
+        Dim adapter As New avwOrdersDataAdapter()
+        Dim open As New avwOrdersDataSet()
+        adapter.Fill(open, "PO", "", False)
+        Assert.Equal({"PO4", "PO3", "PO1"}, TestDatabase.Column(open.aOrders, "OrderNumber"))
+        Dim one As New avwOrdersDataSet()
+        adapter.Fill(one, "", "PO2", True)
+        Assert.Equal({order2.ToString()}, TestDatabase.Column(one.aOrders, "OrderID"))
+        Dim page As New avwOrdersDataSet()
+        adapter.FillPage(page, "PO", "Order", False, 1, 5)
+        Assert.Equal({"PO3", "PO1"}, TestDatabase.Column(page.aOrders, "OrderNumber"))
+        Assert.Equal(3, adapter.GetRecordCount("PO", "", False))
+        Assert.Equal(1, adapter.GetRecordCount("3", "", False))
+
+        Dim byParameters As New avwOrdersDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = "PO" : parameters(1).Value = "" : parameters(2).Value = True
+        Dim all As New avwOrdersDataSet()
+        byParameters.Fill(all)
+        Assert.Equal({"PO2"}, TestDatabase.Column(all.aOrders, "OrderNumber"))
+        Dim first As New avwOrdersDataSet()
+        byParameters.FillPage(first, 0, 1)
+        Assert.Equal({"PO2"}, TestDatabase.Column(first.aOrders, "OrderNumber"))
+
+        Assert.Equal({"PO4", "PO3", "PO1"}, Read(New avwOrdersDataReader(), Function(r) r.Open("PO", "", False), "OrderNumber"))
+    End Sub
+
+    <Fact>
+    Public Sub OrdersBySupplierFilterPageCountAndRead()
+        Dim adapter As New avwOrdersBySupplierDataAdapter()
+        Dim supplier7 As New avwOrdersBySupplierDataSet()
+        adapter.Fill(supplier7, 7L, False)
+        Assert.Equal({"PO1", "PO3"}, TestDatabase.Column(supplier7.aOrders, "OrderNumber"))
+        Dim open As New avwOrdersBySupplierDataSet()
+        adapter.Fill(open, 0L, False)
+        Assert.Equal(3, open.aOrders.Count)
+        Dim page As New avwOrdersBySupplierDataSet()
+        adapter.FillPage(page, 0L, False, 1, 5)
+        Assert.Equal(2, page.aOrders.Count)
+        Assert.Equal(1, adapter.GetRecordCount(8L, True))
+        Assert.Equal(3, adapter.GetRecordCount(0L, False))
+
+        Dim byParameters As New avwOrdersBySupplierDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = 8L : parameters(1).Value = False
+        Dim all As New avwOrdersBySupplierDataSet()
+        byParameters.Fill(all)
+        Assert.Equal({"PO4"}, TestDatabase.Column(all.aOrders, "OrderNumber"))
+
+        Assert.Equal({"PO1", "PO3"}, Read(New avwOrdersBySupplierDataReader(), Function(r) r.Open(7L, False), "OrderNumber"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderGetIDFilterPageCountAndRead()
+        Dim adapter As New avwOrderGetIDDataAdapter()
+        Dim one As New avwOrderGetIDDataSet()
+        adapter.Fill(one, "PO3", "")
+        Assert.Equal({order3.ToString()}, TestDatabase.Column(one.aOrders, "OrderID"))
+        Dim all As New avwOrderGetIDDataSet()
+        adapter.Fill(all, "PO", "Order")
+        Assert.Equal(4, all.aOrders.Count)
+        Dim page As New avwOrderGetIDDataSet()
+        adapter.FillPage(page, "PO", "", 1, 2)
+        Assert.Equal({order2.ToString(), order3.ToString()}, TestDatabase.Column(page.aOrders, "OrderID"))
+        Assert.Equal(4, adapter.GetRecordCount("PO", ""))
+        Assert.Equal(0, adapter.GetRecordCount("X", ""))
+
+        Dim byParameters As New avwOrderGetIDDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = "PO1" : parameters(1).Value = ""
+        Dim first As New avwOrderGetIDDataSet()
+        byParameters.Fill(first)
+        Assert.Equal({order1.ToString()}, TestDatabase.Column(first.aOrders, "OrderID"))
+
+        Assert.Equal({order4.ToString()}, Read(New avwOrderGetIDDataReader(), Function(r) r.Open("PO4", ""), "OrderID"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderPartsFilterPageCountInQuantityOrderAndRead()
+        Dim parts As aPartsDataSet = SaveParts(0, "P1", "P2")
+        Dim part1 As Long = parts.aParts(0).PartID, part2 As Long = parts.aParts(1).PartID
+        Dim data As New aOrderPartsDataSet()
+        AddOrderPart(data, order1, part1, 5D)
+        AddOrderPart(data, order1, part2, 6D)
+        AddOrderPart(data, order2, part1, 7D)
+        Call New aOrderPartsDataAdapter().Update(data)
+        Dim adapter As New avwOrderPartsDataAdapter()
+        adapter.Order.Add(New avwOrderPartsDataAdapter.OrderAttribute(avwOrderPartsDataAdapter.Attribute.OrderPartQuantity, False))
+
+        Dim byOrder As New avwOrderPartsDataSet()
+        adapter.Fill(byOrder, order1, 0L)
+        Assert.Equal({"P2", "P1"}, TestDatabase.Column(byOrder.aOrderParts, "PartNumber"))
+        Dim byPart As New avwOrderPartsDataSet()
+        adapter.Fill(byPart, 0L, part1)
+        Assert.Equal({"7", "5"}, TestDatabase.Column(byPart.aOrderParts, "OrderPartQuantity"))
+        Dim both As New avwOrderPartsDataSet()
+        adapter.Fill(both, order1, part1)
+        Assert.Equal({"5"}, TestDatabase.Column(both.aOrderParts, "OrderPartQuantity"))
+        Dim page As New avwOrderPartsDataSet()
+        adapter.FillPage(page, 0L, 0L, 1, 5)
+        Assert.Equal({"6", "5"}, TestDatabase.Column(page.aOrderParts, "OrderPartQuantity"))
+        Assert.Equal(2, adapter.GetRecordCount(order1, 0L))
+        Assert.Equal(3, adapter.GetRecordCount(0L, 0L))
+
+        Dim byParameters As New avwOrderPartsDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = order2 : parameters(1).Value = 0L
+        Dim second As New avwOrderPartsDataSet()
+        byParameters.Fill(second)
+        Assert.Equal({"7"}, TestDatabase.Column(second.aOrderParts, "OrderPartQuantity"))
+
+        Assert.Equal({"Part P1", "Part P2"}, Read(New avwOrderPartsDataReader(), Function(r) r.Open(order1, 0L), "PartDescription"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderJobsFilterPageCountAndRead()
+        Dim job1 As Long = SaveJob("J1"), job2 As Long = SaveJob("J2")
+        Dim data As New aOrderJobsDataSet()
+        AddOrderJob(data, order1, job1, "a")
+        AddOrderJob(data, order1, job2, "b")
+        AddOrderJob(data, order2, job1, "c")
+        Call New aOrderJobsDataAdapter().Update(data)
+        Dim adapter As New avwOrderJobsDataAdapter()
+
+        Dim byOrder As New avwOrderJobsDataSet()
+        adapter.Fill(byOrder, order1, 0L)
+        Assert.Equal({"J1", "J2"}, TestDatabase.Column(byOrder.aOrderJobs, "JobNumber"))
+        Assert.Equal("Company J2", CStr(byOrder.aOrderJobs(1)("CompanyName")))
+        Dim both As New avwOrderJobsDataSet()
+        adapter.Fill(both, order2, job1)
+        Assert.Equal({"J1"}, TestDatabase.Column(both.aOrderJobs, "JobNumber"))
+        Dim page As New avwOrderJobsDataSet()
+        adapter.FillPage(page, order1, 0L, 1, 5)
+        Assert.Equal({"J2"}, TestDatabase.Column(page.aOrderJobs, "JobNumber"))
+        Assert.Equal(2, adapter.GetRecordCount(order1, 0L))
+        Assert.Equal(0, adapter.GetRecordCount(order2, job2))
+
+        Dim byParameters As New avwOrderJobsDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = order1 : parameters(1).Value = job2
+        Dim second As New avwOrderJobsDataSet()
+        byParameters.Fill(second)
+        Assert.Equal({"J2"}, TestDatabase.Column(second.aOrderJobs, "JobNumber"))
+
+        Assert.Equal({"Job J1", "Job J2"}, Read(New avwOrderJobsDataReader(), Function(r) r.Open(order1, 0L), "JobDescription"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderSuppliersFilterPageCountAndRead()
+        Dim data As New aOrderSuppliersDataSet()
+        AddOrderSupplier(data, order1, 11L, "a")
+        AddOrderSupplier(data, order1, 12L, "b")
+        AddOrderSupplier(data, order2, 11L, "c")
+        AddOrderSupplier(data, order1, 11L, "d")
+        Call New aOrderSuppliersDataAdapter().Update(data)
+        Dim adapter As New avwOrderSuppliersDataAdapter()
+
+        Dim found As New avwOrderSuppliersDataSet()
+        adapter.Fill(found, order1, 11L)
+        Assert.Equal({data.aOrderSuppliers(0).OrderSuppliersID.ToString(), data.aOrderSuppliers(3).OrderSuppliersID.ToString()}, TestDatabase.Column(found.aOrderSuppliers, "OrderSuppliersID"))
+        Dim page As New avwOrderSuppliersDataSet()
+        adapter.FillPage(page, order1, 11L, 1, 5)
+        Assert.Equal({data.aOrderSuppliers(3).OrderSuppliersID.ToString()}, TestDatabase.Column(page.aOrderSuppliers, "OrderSuppliersID"))
+        Assert.Equal(2, adapter.GetRecordCount(order1, 11L))
+        Assert.Equal(1, adapter.GetRecordCount(order2, 11L))
+
+        Dim byParameters As New avwOrderSuppliersDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = order1 : parameters(1).Value = 12L
+        Dim second As New avwOrderSuppliersDataSet()
+        byParameters.Fill(second)
+        Assert.Equal({data.aOrderSuppliers(1).OrderSuppliersID.ToString()}, TestDatabase.Column(second.aOrderSuppliers, "OrderSuppliersID"))
+
+        Assert.Equal({"12"}, Read(New avwOrderSuppliersDataReader(), Function(r) r.Open(order1, 12L), "OrderSuppliersSupplierID"))
+    End Sub
+
+End Class
+
+Public Class PartQueriesTests
+    Inherits PurchasingTestBase
+
+    Private ReadOnly pipe, plate, part1, part2, part3 As Long
+
+    Public Sub New()
+        TestDatabase.Create()
+        Dim categories As aPartCategoriesDataSet = SaveCategories("Plate", "Pipe", "Flange")
+        plate = categories.aPartCategories(0).PartCategoryID : pipe = categories.aPartCategories(1).PartCategoryID
+        Dim unit As Long = SaveMeasureUnit()
+        Dim data As New aPartsDataSet()
+        data.aParts.AddaPartsRow(NewPart(data, "PL-10", plate, unit))
+        data.aParts.AddaPartsRow(NewPart(data, "PI-20", pipe, unit))
+        data.aParts.AddaPartsRow(NewPart(data, "PI-30", pipe, unit))
+        Call New aPartsDataAdapter().Update(data)
+        part1 = data.aParts(0).PartID : part2 = data.aParts(1).PartID : part3 = data.aParts(2).PartID
+    End Sub
+
+    <Fact>
+    Public Sub PartsFilterPageCountInCategoryOrderAndRead()
+        Dim adapter As New avwPartsDataAdapter()
+        Dim found As New avwPartsDataSet()
+        adapter.Fill(found, "0", 0L)
+        Assert.Equal({"PI-20", "PI-30", "PL-10"}, TestDatabase.Column(found.aParts, "PartNumber"))
+        Assert.Equal({"Pipe", "Pipe", "Plate"}, TestDatabase.Column(found.aParts, "PartCategoryDescription"))
+        Dim inPipe As New avwPartsDataSet()
+        adapter.Fill(inPipe, "", pipe)
+        Assert.Equal(2, inPipe.aParts.Count)
+        Dim page As New avwPartsDataSet()
+        adapter.FillPage(page, "P", 0L, 2, 5)
+        Assert.Equal({"PL-10"}, TestDatabase.Column(page.aParts, "PartNumber"))
+        Assert.Equal(1, adapter.GetRecordCount("L-", 0L))
+        Assert.Equal(2, adapter.GetRecordCount("", pipe))
+
+        Dim byParameters As New avwPartsDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = "3" : parameters(1).Value = pipe
+        Dim third As New avwPartsDataSet()
+        byParameters.Fill(third)
+        Assert.Equal({"PI-30"}, TestDatabase.Column(third.aParts, "PartNumber"))
+
+        Assert.Equal({"PI-20", "PI-30"}, Read(New avwPartsDataReader(), Function(r) r.Open("PI", 0L), "PartNumber"))
+    End Sub
+
+    <Fact>
+    Public Sub PartCheckNumberFilterPageCountAndRead()
+        Dim adapter As New avwPartCheckNumberDataAdapter()
+        Dim found As New avwPartCheckNumberDataSet()
+        adapter.Fill(found, "PI")
+        Assert.Equal({part2.ToString(), part3.ToString()}, TestDatabase.Column(found.aParts, "PartID"))
+        Dim page As New avwPartCheckNumberDataSet()
+        adapter.FillPage(page, "P", 1, 1)
+        Assert.Equal({part2.ToString()}, TestDatabase.Column(page.aParts, "PartID"))
+        Assert.Equal(3, adapter.GetRecordCount("P"))
+        Assert.Equal(0, adapter.GetRecordCount("20"))
+
+        Dim byParameters As New avwPartCheckNumberDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = "PL-10"
+        Dim one As New avwPartCheckNumberDataSet()
+        byParameters.Fill(one)
+        Assert.Equal({part1.ToString()}, TestDatabase.Column(one.aParts, "PartID"))
+
+        Assert.Equal({"PI-30"}, Read(New avwPartCheckNumberDataReader(), Function(r) r.Open("PI-3"), "PartNumber"))
+    End Sub
+
+    <Fact>
+    Public Sub PartCategoriesFilterPageCountAndRead()
+        Dim adapter As New avwPartCategoriesDataAdapter()
+        Dim found As New avwPartCategoriesDataSet()
+        adapter.Fill(found, "P")
+        Assert.Equal({"Plate", "Pipe"}, TestDatabase.Column(found.aPartCategories, "PartCategoryDescription"))
+        Dim page As New avwPartCategoriesDataSet()
+        adapter.FillPage(page, "", 1, 5)
+        Assert.Equal({"Pipe", "Flange"}, TestDatabase.Column(page.aPartCategories, "PartCategoryDescription"))
+        Assert.Equal(1, adapter.GetRecordCount("ang"))
+        Assert.Equal(3, adapter.GetRecordCount(""))
+
+        Dim byParameters As New avwPartCategoriesDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = "pe"
+        Dim one As New avwPartCategoriesDataSet()
+        byParameters.Fill(one)
+        Assert.Equal({"Pipe"}, TestDatabase.Column(one.aPartCategories, "PartCategoryDescription"))
+
+        Assert.Equal({"Plate"}, Read(New avwPartCategoriesDataReader(), Function(r) r.Open("late"), "PartCategoryDescription"))
+    End Sub
+
+    <Fact>
+    Public Sub PartCategoryCheckFilterPageCountAndRead()
+        Dim adapter As New avwPartCategoryCheckDataAdapter()
+        Dim found As New avwPartCategoryCheckDataSet()
+        adapter.Fill(found, "Pipe")
+        Assert.Equal({pipe.ToString()}, TestDatabase.Column(found.aPartCategories, "PartCategoryID"))
+        Dim page As New avwPartCategoryCheckDataSet()
+        adapter.FillPage(page, "P", 1, 5)
+        Assert.Equal({pipe.ToString()}, TestDatabase.Column(page.aPartCategories, "PartCategoryID"))
+        Assert.Equal(2, adapter.GetRecordCount("P"))
+        Assert.Equal(0, adapter.GetRecordCount("late"))
+
+        Dim byParameters As New avwPartCategoryCheckDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = "Plate"
+        Dim one As New avwPartCategoryCheckDataSet()
+        byParameters.Fill(one)
+        Assert.Equal({plate.ToString()}, TestDatabase.Column(one.aPartCategories, "PartCategoryID"))
+
+        Assert.Equal({"Flange"}, Read(New avwPartCategoryCheckDataReader(), Function(r) r.Open("F"), "PartCategoryDescription"))
+    End Sub
+
+    <Fact>
+    Public Sub InventoryFilterPageCountAndRead()
+        Dim yard As Long = SaveLocation("Yard")
+        Dim data As New aInventoryDataSet()
+        AddInventory(data, part1, yard, "H1")
+        AddInventory(data, part2, yard, "H2")
+        AddInventory(data, part3, yard, "H3")
+        AddInventory(data, part2, yard, "H4")
+        Call New aInventoryDataAdapter().Update(data)
+        Dim adapter As New avwInventoryDataAdapter()
+        adapter.Order.Add(New avwInventoryDataAdapter.OrderAttribute(avwInventoryDataAdapter.Attribute.InventoryHeatNo, True))
+
+        Dim byPart As New avwInventoryDataSet()
+        adapter.Fill(byPart, part2, 0L, "")
+        Assert.Equal({"H2", "H4"}, TestDatabase.Column(byPart.aInventory, "InventoryHeatNo"))
+        Dim byCategory As New avwInventoryDataSet()
+        adapter.Fill(byCategory, 0L, pipe, "")
+        Assert.Equal(3, byCategory.aInventory.Count)
+        Dim byNumber As New avwInventoryDataSet()
+        adapter.Fill(byNumber, 0L, 0L, "-30")
+        Assert.Equal({"PI-30"}, TestDatabase.Column(byNumber.aInventory, "PartNumber"))
+        Dim page As New avwInventoryDataSet()
+        adapter.FillPage(page, 0L, 0L, "", 1, 2)
+        Assert.Equal({"H2", "H4"}, TestDatabase.Column(page.aInventory, "InventoryHeatNo"))
+        Assert.Equal(4, adapter.GetRecordCount(0L, 0L, ""))
+        Assert.Equal(2, adapter.GetRecordCount(part2, pipe, ""))
+
+        Dim byParameters As New avwInventoryDataAdapter()
+        Dim parameters As IDataParameter() = byParameters.GetFillParameters()
+        parameters(0).Value = 0L : parameters(1).Value = plate : parameters(2).Value = "PL"
+        Dim one As New avwInventoryDataSet()
+        byParameters.Fill(one)
+        Assert.Equal({"H1"}, TestDatabase.Column(one.aInventory, "InventoryHeatNo"))
+
+        Assert.Equal({"H3"}, Read(New avwInventoryDataReader(), Function(r) r.Open(part3, pipe, "PI"), "InventoryHeatNo"))
     End Sub
 
 End Class
