@@ -22,8 +22,8 @@ Friend NotInheritable Class JobsSeed
     ' Saves one job per (number, description, status, company) through aJobsDataAdapter.
     Friend Shared Function Jobs(parents As (ConstructionCodeID As Long, MaterialID As Long), ParamArray specs As (Number As String, Description As String, StatusID As Long, CompanyID As Long)()) As aJobsDataSet
         Dim data As New aJobsDataSet()
-        For Each job In specs
-            data.aJobs.AddaJobsRow(NewJob(data, parents, job.Number, job.Description, job.StatusID, job.CompanyID))
+        For Each spec In specs
+            data.aJobs.AddaJobsRow(NewJob(data, parents, spec.Number, spec.Description, spec.StatusID, spec.CompanyID))
         Next
         Call New aJobsDataAdapter().Update(data)
         Return data
