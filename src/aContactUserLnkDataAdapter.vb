@@ -442,8 +442,7 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
     End Function
 
     Public Overloads Overridable Function Fill(dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IaContactUserLnkDataAdapter.Fill
-        ' DirectCast throws InvalidCastException for a DataSet of any other type.
-        Me.aContactUserLnkSet = DirectCast(dataSet, aContactUserLnkDataSet)
+        Me.aContactUserLnkSet = TryCast(dataSet, aContactUserLnkDataSet)
         If (Not Me.aContactUserLnkSet Is Nothing) Then
             Return Fill(Me.aContactUserLnkSet)
         Else

@@ -296,7 +296,7 @@ Public Class aJobSectionsDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IaJobSectionsDataAdapter.Fill
-        aJobSectionsSet = CType(dataSet, aJobSectionsDataSet)
+        aJobSectionsSet = TryCast(dataSet, aJobSectionsDataSet)
         If aJobSectionsSet IsNot Nothing Then
             Return Me.Fill(aJobSectionsSet)
         Else

@@ -552,7 +552,7 @@ Public Class aJobTestsDataAdapter
 	End Function
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IaJobTestsDataAdapter.Fill
-		aJobTestsSet = CType(dataSet, aJobTestsDataSet)
+		aJobTestsSet = TryCast(dataSet, aJobTestsDataSet)
 
 		If aJobTestsSet IsNot Nothing Then
 			Return Fill(aJobTestsSet)

@@ -371,7 +371,7 @@ Public Class aOrderJobsDataAdapter
 #Region " Fill DataSet "
 
   Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As Integer
-    Me.aOrderJobsSet = CType(dataSet, aOrderJobsDataSet)
+    Me.aOrderJobsSet = TryCast(dataSet, aOrderJobsDataSet)
     If Not Me.aOrderJobsSet Is Nothing Then
       Return Fill(Me.aOrderJobsSet)
     Else

@@ -261,8 +261,7 @@ Public Class aOrderSuppliersDataAdapter
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements IaOrderSuppliersDataAdapter.Fill, IDataAdapter.Fill
-        ' CType throws InvalidCastException for any other DataSet type.
-        aOrderSuppliersSet = CType(dataSet, aOrderSuppliersDataSet)
+        aOrderSuppliersSet = TryCast(dataSet, aOrderSuppliersDataSet)
         If Not aOrderSuppliersSet Is Nothing Then
             Return Fill(aOrderSuppliersSet)
         Else

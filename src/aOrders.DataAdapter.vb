@@ -227,7 +227,7 @@ Public Class aOrdersDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer _
     Implements System.Data.IDataAdapter.Fill, IaOrdersDataAdapter.Fill
-        aOrdersSet = CType(dataSet, aOrdersDataSet)
+        aOrdersSet = TryCast(dataSet, aOrdersDataSet)
         If Not aOrdersSet Is Nothing Then
             Return Fill(aOrdersSet)
         Else

@@ -530,8 +530,7 @@ Public Class aPartsDataAdapter
 
 #Region " Adapter - Fill DataSet Method Stubs "
   Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer
-    ' CType throws InvalidCastException when the set is not an aPartsDataSet.
-    aPartsSet = CType(dataSet, aPartsDataSet)
+    aPartsSet = TryCast(dataSet, aPartsDataSet)
 
     If aPartsSet Is Nothing = False Then
       ' The aPartsSet variable is typed, so this call binds to the aPartsDataSet overload and

@@ -306,7 +306,7 @@ Public Class aProcessesDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IaProcessesDataAdapter.Fill
 
-        aProcessesSet = CType(dataSet, aProcessesDataSet)
+        aProcessesSet = TryCast(dataSet, aProcessesDataSet)
 
         If Not (aProcessesSet Is Nothing) Then
             Return Fill(aProcessesSet)

@@ -430,7 +430,7 @@ Public Class aQuotePricesDataAdapter
 		End Function
 
 		Public Overridable Overloads Function Fill(dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IaQuotePricesDataAdapter.Fill
-			aQuotePricesSet = CType(dataSet, aQuotePricesDataSet)
+			aQuotePricesSet = TryCast(dataSet, aQuotePricesDataSet)
 			If (Not aQuotePricesSet Is Nothing) Then
 				Return Fill(aQuotePricesSet)
 			End If

@@ -504,7 +504,7 @@ Public Class aSpoolTestsDataAdapter
 
 
     Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IaSpoolTestsDataAdapter.Fill
-        aSpoolTestsSet = CType(dataSet, aSpoolTestsDataSet)
+        aSpoolTestsSet = TryCast(dataSet, aSpoolTestsDataSet)
         If (Not aSpoolTestsSet Is Nothing) Then
             Return Me.Fill(aSpoolTestsSet)
         Else

@@ -410,7 +410,7 @@ Public Class aTraceabilityDataAdapter
     ''' Fills a <see cref="System.Data.DataSet">ADO.NET Dataset</see>.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IaTraceabilityDataAdapter.Fill
-        aTraceabilitySet = CType(dataSet, aTraceabilityDataSet)
+        aTraceabilitySet = TryCast(dataSet, aTraceabilityDataSet)
         If Not aTraceabilitySet Is Nothing Then
             Return Fill(aTraceabilitySet)
         Else

@@ -225,8 +225,7 @@ Public Class aVariationMaterialsDataAdapter
 #End Region
 
     Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IaVariationMaterialsDataAdapter.Fill
-        ' CType throws for a DataSet of any other type.
-        Me.aVariationMaterialsSet = CType(dataSet, aVariationMaterialsDataSet)
+        Me.aVariationMaterialsSet = TryCast(dataSet, aVariationMaterialsDataSet)
 
         If Not Me.aVariationMaterialsSet Is Nothing Then
             Return Fill(Me.aVariationMaterialsSet)

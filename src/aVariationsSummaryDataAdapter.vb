@@ -298,7 +298,7 @@ Public Class aVariationsSummaryDataAdapter
         Return recordCount
     End Function
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IaVariationsSummaryDataAdapter.Fill
-        aVariationsSummarySet = CType(dataSet, aVariationsSummaryDataSet)
+        aVariationsSummarySet = TryCast(dataSet, aVariationsSummaryDataSet)
         If aVariationsSummarySet Is Nothing Then
             aVariationsSummarySet = New aVariationsSummaryDataSet
             Fill(aVariationsSummarySet)

@@ -219,7 +219,7 @@ Public Class aWeldEmployeeLinkDataAdapter
 
     'IDataAdapter.Fill method implemented.
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IaWeldEmployeeLinkDataAdapter.Fill
-        aWeldEmployeeLinkSet = dataSet
+        aWeldEmployeeLinkSet = TryCast(dataSet, aWeldEmployeeLinkDataSet)
         If Not aWeldEmployeeLinkSet Is Nothing Then
             Return Fill(aWeldEmployeeLinkSet)
         Else

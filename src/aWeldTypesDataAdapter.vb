@@ -232,9 +232,7 @@ Public Class aWeldTypesDataAdapter
                         Implements System.Data.IDataAdapter.Fill, _
                                    IaWeldTypesDataAdapter.Fill
         '* cast the dataSet to its real type
-        Me.aWeldTypesSet = dataSet
-        ' The assignment above casts at run time under Option Strict Off. A DataSet of any
-        ' other type throws InvalidCastException there.
+        Me.aWeldTypesSet = TryCast(dataSet, aWeldTypesDataSet)
         If Not (Me.aWeldTypesSet Is Nothing) Then
             Return Fill(aWeldTypesSet)
         Else

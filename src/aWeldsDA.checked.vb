@@ -420,11 +420,8 @@ Public Class aWeldsDataAdapter : Implements System.Data.IDataAdapter,IaWeldsData
   End Function
   #End Region
  
-''' <summary>
-''' The dataset must be an aWeldsDataSet. Any other type fails the cast with InvalidCastException.
-''' </summary>
 Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IaWeldsDataAdapter.Fill
-     Me.aWeldsSet = CType(dataSet, aWeldsDataSet)
+     Me.aWeldsSet = TryCast(dataSet, aWeldsDataSet)
 
     If Not Me.aWeldsSet Is Nothing Then
       Return Fill(Me.aWeldsSet)

@@ -377,7 +377,7 @@ Public Class aWorkSummaryDataAdapter
 	''' <returns>Int32 value: 0 = No error | Other = Sql Error code.</returns>
 	Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, RalroLix.IaWorkSummaryDataAdapter.Fill
 		' Cast our generic DataSet to aWorkSummaryDataSet
-		aWorkSummarySet = CType(dataSet, aWorkSummaryDataSet)
+		aWorkSummarySet = TryCast(dataSet, aWorkSummaryDataSet)
 		If (Not (aWorkSummarySet) Is Nothing) Then
 			' If the cast was OK, the use our typed DataSet
 			Return Me.Fill(aWorkSummarySet)

@@ -228,7 +228,7 @@ Public Class avwContactUserDataAdapter
     End Function
 
     Public Overloads Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwContactUserDataAdapter.Fill
-        avwContactUserSet = CType(dataSet, avwContactUserDataSet)
+        avwContactUserSet = TryCast(dataSet, avwContactUserDataSet)
         If Not avwContactUserSet Is Nothing Then  ' typed DataSet is used
             Return Fill(avwContactUserSet)
         Else
@@ -240,7 +240,7 @@ Public Class avwContactUserDataAdapter
     End Function
 
     Public Overloads Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwContactUserDataAdapter.FillPage
-        avwContactUserSet = CType(dataSet, avwContactUserDataSet)
+        avwContactUserSet = TryCast(dataSet, avwContactUserDataSet)
         If Not avwContactUserSet Is Nothing Then  ' typed DataSet is used
             Return FillPage(avwContactUserSet, startRow, maxRows)
         Else

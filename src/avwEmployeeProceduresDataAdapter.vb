@@ -333,7 +333,7 @@ Public Class avwEmployeeProceduresDataAdapter
     'Fill avwEmployeeProceduresDataSet
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwEmployeeProceduresDataAdapter.Fill
 
-        avwEmployeeProceduresSet = dataSet
+        avwEmployeeProceduresSet = TryCast(dataSet, avwEmployeeProceduresDataSet)
 
         If (Not avwEmployeeProceduresSet Is Nothing) Then
             Return Fill(avwEmployeeProceduresSet)
@@ -348,7 +348,7 @@ Public Class avwEmployeeProceduresDataAdapter
     ' This method is the old obsolete interface kept for upward compatibility only.
     'FillPage avwEmployeeProceduresDataSet
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwEmployeeProceduresDataAdapter.FillPage
-        avwEmployeeProceduresSet = dataSet
+        avwEmployeeProceduresSet = TryCast(dataSet, avwEmployeeProceduresDataSet)
 
         If (Not avwEmployeeProceduresSet Is Nothing) Then
             Return FillPage(avwEmployeeProceduresSet, startRow, maxRows)

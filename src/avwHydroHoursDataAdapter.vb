@@ -331,7 +331,7 @@ Public Class avwHydroHoursDataAdapter
 	''' Untyped IDataAdapter entry point; the job ID comes from the fill parameters.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwHydroHoursDataAdapter.Fill
-		avwHydroHoursSet = CType(dataSet, avwHydroHoursDataSet)
+		avwHydroHoursSet = TryCast(dataSet, avwHydroHoursDataSet)
 		If Not (avwHydroHoursSet Is Nothing) Then
 			Return Fill(avwHydroHoursSet)
 		Else
@@ -343,7 +343,7 @@ Public Class avwHydroHoursDataAdapter
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwHydroHoursDataAdapter.FillPage
-		avwHydroHoursSet = CType(dataSet, avwHydroHoursDataSet)
+		avwHydroHoursSet = TryCast(dataSet, avwHydroHoursDataSet)
 		If Not (avwHydroHoursSet Is Nothing) Then
 			Return FillPage(avwHydroHoursSet, startRow, maxRows)
 		Else

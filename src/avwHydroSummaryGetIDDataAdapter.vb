@@ -301,10 +301,10 @@ Public Class avwHydroSummaryGetIDDataAdapter
     End Function
 
     ''' <summary>
-    ''' Casts to the typed dataset and delegates; a DataSet of another type fails the cast.
+    ''' Fills a typed dataset directly; any other DataSet gets a new typed one merged into it.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwHydroSummaryGetIDDataAdapter.Fill
-        avwHydroSummaryGetIDSet = CType(dataSet, avwHydroSummaryGetIDDataSet)
+        avwHydroSummaryGetIDSet = TryCast(dataSet, avwHydroSummaryGetIDDataSet)
 
         If Not avwHydroSummaryGetIDSet Is Nothing Then
             Return Fill(avwHydroSummaryGetIDSet)
@@ -319,7 +319,7 @@ Public Class avwHydroSummaryGetIDDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwHydroSummaryGetIDDataAdapter.FillPage
-        avwHydroSummaryGetIDSet = CType(dataSet, avwHydroSummaryGetIDDataSet)
+        avwHydroSummaryGetIDSet = TryCast(dataSet, avwHydroSummaryGetIDDataSet)
 
         If Not avwHydroSummaryGetIDSet Is Nothing Then
             Return FillPage(avwHydroSummaryGetIDSet, startRow, maxRows)

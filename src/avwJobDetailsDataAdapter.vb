@@ -304,11 +304,8 @@ Public Class avwJobDetailsDataAdapter
 #Region " old Fill method "
 
 
-    ''' <summary>
-    ''' CType throws InvalidCastException unless dataSet is an avwJobDetailsDataSet.
-    ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwJobDetailsDataAdapter.Fill
-		avwJobDetailsSet = CType(dataSet, avwJobDetailsDataSet)
+		avwJobDetailsSet = TryCast(dataSet, avwJobDetailsDataSet)
 		If avwJobDetailsSet Is Nothing Then
 			avwJobDetailsSet = New avwJobDetailsDataSet
 			Fill(avwJobDetailsSet)
@@ -321,7 +318,7 @@ Public Class avwJobDetailsDataAdapter
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwJobDetailsDataAdapter.FillPage
 
-		avwJobDetailsSet = CType(dataSet, avwJobDetailsDataSet)
+		avwJobDetailsSet = TryCast(dataSet, avwJobDetailsDataSet)
 		If avwJobDetailsSet Is Nothing Then
 			avwJobDetailsSet = New avwJobDetailsDataSet
 			FillPage(avwJobDetailsSet, startRow, maxRows)

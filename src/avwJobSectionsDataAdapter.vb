@@ -285,7 +285,7 @@ End Enum
 	End Function
 
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IavwJobSectionsDataAdapter.Fill
-        avwJobSectionsSet = CType(dataSet, avwJobSectionsDataSet)
+        avwJobSectionsSet = TryCast(dataSet, avwJobSectionsDataSet)
 
         If avwJobSectionsSet IsNot Nothing Then
             Return Fill(avwJobSectionsSet)
@@ -299,7 +299,7 @@ End Enum
 
 	Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwJobSectionsDataAdapter.FillPage
 
-		avwJobSectionsSet = CType(dataSet, avwJobSectionsDataSet)
+		avwJobSectionsSet = TryCast(dataSet, avwJobSectionsDataSet)
 
 		If Not avwJobSectionsSet Is Nothing Then
 			Return FillPage(avwJobSectionsSet, startRow, maxRows)

@@ -331,7 +331,7 @@ Public Class avwJobTestsDataAdapter
 	''' A typed dataset is filled in place using the values stored in the fill parameters.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwJobTestsDataAdapter.Fill
-		avwJobTestsSet = CType(dataSet, avwJobTestsDataSet)
+		avwJobTestsSet = TryCast(dataSet, avwJobTestsDataSet)
 		If avwJobTestsSet  IsNot Nothing Then
 			Return Fill(avwJobTestsSet )
 		Else
@@ -344,7 +344,7 @@ Public Class avwJobTestsDataAdapter
 	
 	' FillPage to return only part of the result
 	Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As int32, ByVal maxRows As int32) As Integer Implements IavwJobTestsDataAdapter.FillPage
-		avwJobTestsSet = CType(dataSet, avwJobTestsDataSet)
+		avwJobTestsSet = TryCast(dataSet, avwJobTestsDataSet)
 		If avwJobTestsSet  IsNot Nothing Then
 			Return FillPage(avwJobTestsSet , startRow, maxRows)
 		Else

@@ -293,7 +293,7 @@ Public Class avwOrderJobsDataAdapter
 
 
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IavwOrderJobsDataAdapter.Fill
-        avwOrderJobsSet = CType(dataSet, avwOrderJobsDataSet)
+        avwOrderJobsSet = TryCast(dataSet, avwOrderJobsDataSet)
         If Not avwOrderJobsSet Is Nothing Then
             Return Fill(avwOrderJobsSet)
         Else
@@ -305,7 +305,7 @@ Public Class avwOrderJobsDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwOrderJobsDataAdapter.FillPage
-        avwOrderJobsSet = CType(dataSet, avwOrderJobsDataSet)
+        avwOrderJobsSet = TryCast(dataSet, avwOrderJobsDataSet)
         If Not avwOrderJobsSet Is Nothing Then
             Return FillPage(avwOrderJobsSet, startRow, maxRows)
         Else

@@ -301,7 +301,7 @@ Public Class avwPartCategoryCheckDataAdapter
   End Function
 
   Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwPartCategoryCheckDataAdapter.Fill
-    avwPartCategoryCheckSet = dataSet
+    avwPartCategoryCheckSet = TryCast(dataSet, avwPartCategoryCheckDataSet)
     If Not avwPartCategoryCheckSet Is Nothing Then
       Return Fill(avwPartCategoryCheckSet)
     Else
@@ -314,7 +314,7 @@ Public Class avwPartCategoryCheckDataAdapter
   End Function
 
   Public Overridable Overloads Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwPartCategoryCheckDataAdapter.FillPage
-    avwPartCategoryCheckSet = dataSet
+    avwPartCategoryCheckSet = TryCast(dataSet, avwPartCategoryCheckDataSet)
     If Not avwPartCategoryCheckSet Is Nothing Then
       Return FillPage(avwPartCategoryCheckSet, startRow, maxRows)
     Else

@@ -299,7 +299,7 @@ Public Class avwPartCheckNumberDataAdapter
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwPartCheckNumberDataAdapter.Fill
-        avwPartCheckNumberSet = CType(dataSet, avwPartCheckNumberDataSet)
+        avwPartCheckNumberSet = TryCast(dataSet, avwPartCheckNumberDataSet)
         If (avwPartCheckNumberSet IsNot Nothing) Then
             Return Fill(avwPartCheckNumberSet)
         Else
@@ -311,7 +311,7 @@ Public Class avwPartCheckNumberDataAdapter
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwPartCheckNumberDataAdapter.FillPage
-        avwPartCheckNumberSet = CType(dataSet, avwPartCheckNumberDataSet)
+        avwPartCheckNumberSet = TryCast(dataSet, avwPartCheckNumberDataSet)
         If (avwPartCheckNumberSet IsNot Nothing) Then
             Return FillPage(avwPartCheckNumberSet, startRow, maxRows)
         Else

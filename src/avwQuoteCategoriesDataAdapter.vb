@@ -400,7 +400,7 @@ End Sub
     ''' Loads with the stored fill parameters and returns 0.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwQuoteCategoriesDataAdapter.Fill
-        avwQuoteCategoriesSet = CType(dataSet, avwQuoteCategoriesDataSet)
+        avwQuoteCategoriesSet = TryCast(dataSet, avwQuoteCategoriesDataSet)
         If avwQuoteCategoriesSet IsNot Nothing Then
             Return Fill(avwQuoteCategoriesSet)
         Else
@@ -413,7 +413,7 @@ End Sub
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteCategoriesDataAdapter.FillPage
         ' Paging uses the stored fill parameters, the same as Fill.
-        avwQuoteCategoriesSet = CType(dataSet, avwQuoteCategoriesDataSet)
+        avwQuoteCategoriesSet = TryCast(dataSet, avwQuoteCategoriesDataSet)
         If avwQuoteCategoriesSet IsNot Nothing Then
             Return FillPage(avwQuoteCategoriesSet, startRow, maxRows)
         Else

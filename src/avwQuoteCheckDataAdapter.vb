@@ -305,7 +305,7 @@ Public Class avwQuoteCheckDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer
 
-        avwQuoteCheckSet = CType(dataSet, avwQuoteCheckDataSet)
+        avwQuoteCheckSet = TryCast(dataSet, avwQuoteCheckDataSet)
         If Not (avwQuoteCheckSet Is Nothing) Then
             Return Fill(avwQuoteCheckSet)
         Else
@@ -330,7 +330,7 @@ Public Class avwQuoteCheckDataAdapter
 
     Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteCheckDataAdapter.FillPage
 
-        avwQuoteCheckSet = CType(dataSet, avwQuoteCheckDataSet)
+        avwQuoteCheckSet = TryCast(dataSet, avwQuoteCheckDataSet)
         If Not (avwQuoteCheckSet Is Nothing) Then
             Return FillPage(avwQuoteCheckSet, startRow, maxRows)
         Else

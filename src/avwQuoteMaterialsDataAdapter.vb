@@ -118,8 +118,7 @@ Public Class avwQuoteMaterialsDataAdapter
 
     ' End of function GetRecordCount 
     Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IavwQuoteMaterialsDataAdapter.Fill
-        ' The implicit conversion needs the set to be an avwQuoteMaterialsDataSet.
-        avwQuoteMaterialsSet = dataSet
+        avwQuoteMaterialsSet = TryCast(dataSet, avwQuoteMaterialsDataSet)
         If Not (avwQuoteMaterialsSet Is Nothing) Then
             ' This goes to the typed overload, which takes the section id from the stored fill
             ' parameter.
@@ -131,7 +130,7 @@ Public Class avwQuoteMaterialsDataAdapter
         Return 0
     End Function
     Public Overridable Overloads Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteMaterialsDataAdapter.FillPage
-        avwQuoteMaterialsSet = dataSet
+        avwQuoteMaterialsSet = TryCast(dataSet, avwQuoteMaterialsDataSet)
         If Not (avwQuoteMaterialsSet Is Nothing) Then
             Return FillPage(avwQuoteMaterialsSet, startRow, maxRows)
         End If

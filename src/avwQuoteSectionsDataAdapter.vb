@@ -259,11 +259,10 @@ Public Class avwQuoteSectionsDataAdapter
     Dim aQuoteSectionsSelect2 As IDataReader
 
     ''' <summary>
-    ''' Only an avwQuoteSectionsDataSet or a derived type gets past this cast. The typed overload it
-    ''' calls needs a description already stored.
+    ''' The typed overload it calls needs a description already stored.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwQuoteSectionsDataAdapter.Fill
-        avwQuoteSectionsSet = CType(dataSet, avwQuoteSectionsDataSet)
+        avwQuoteSectionsSet = TryCast(dataSet, avwQuoteSectionsDataSet)
         If avwQuoteSectionsSet Is Nothing Then
             avwQuoteSectionsSet = New avwQuoteSectionsDataSet
             Fill(avwQuoteSectionsSet)
@@ -275,7 +274,7 @@ Public Class avwQuoteSectionsDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteSectionsDataAdapter.FillPage
-        avwQuoteSectionsSet = CType(dataSet, avwQuoteSectionsDataSet)
+        avwQuoteSectionsSet = TryCast(dataSet, avwQuoteSectionsDataSet)
         If avwQuoteSectionsSet Is Nothing Then
             avwQuoteSectionsSet = New avwQuoteSectionsDataSet
             FillPage(avwQuoteSectionsSet, startRow, maxRows)

@@ -247,7 +247,7 @@ Public Class avwQuoteSummaryDataAdapter
     ''' overloads.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwQuoteSummaryDataAdapter.Fill
-        Me.avwQuoteSummarySet = CType(dataSet, avwQuoteSummaryDataSet)
+        Me.avwQuoteSummarySet = TryCast(dataSet, avwQuoteSummaryDataSet)
         If (Not (Me.avwQuoteSummarySet) Is Nothing) Then
             Return Fill(Me.avwQuoteSummarySet)
         Else
@@ -259,7 +259,7 @@ Public Class avwQuoteSummaryDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteSummaryDataAdapter.FillPage
-        Me.avwQuoteSummarySet = CType(dataSet, avwQuoteSummaryDataSet)
+        Me.avwQuoteSummarySet = TryCast(dataSet, avwQuoteSummaryDataSet)
         If (Not (Me.avwQuoteSummarySet) Is Nothing) Then
             Return FillPage(Me.avwQuoteSummarySet, startRow, maxRows)
         Else

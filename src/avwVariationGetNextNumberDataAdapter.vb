@@ -341,7 +341,7 @@ Public Class avwVariationGetNextNumberDataAdapter
    End Function
 
    Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IavwVariationGetNextNumberDataAdapter.Fill
-       avwVariationGetNextNumberSet = CType(dataSet, avwVariationGetNextNumberDataSet)
+       avwVariationGetNextNumberSet = TryCast(dataSet, avwVariationGetNextNumberDataSet)
        If (avwVariationGetNextNumberSet Is Nothing) Then
            avwVariationGetNextNumberSet = New avwVariationGetNextNumberDataSet()
            Fill(avwVariationGetNextNumberSet)
@@ -352,7 +352,7 @@ Public Class avwVariationGetNextNumberDataAdapter
    End Function
 
    Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationGetNextNumberDataAdapter.FillPage
-       avwVariationGetNextNumberSet = CType(dataSet, avwVariationGetNextNumberDataSet)
+       avwVariationGetNextNumberSet = TryCast(dataSet, avwVariationGetNextNumberDataSet)
        If (avwVariationGetNextNumberSet Is Nothing) Then
            avwVariationGetNextNumberSet = New avwVariationGetNextNumberDataSet()
            FillPage(avwVariationGetNextNumberSet, startRow, maxRows)

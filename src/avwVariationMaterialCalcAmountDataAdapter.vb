@@ -315,7 +315,7 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwVariationMaterialCalcAmountDataAdapter.Fill
-        avwVariationMaterialCalcAmountSet = DirectCast(dataSet, avwVariationMaterialCalcAmountDataSet)
+        avwVariationMaterialCalcAmountSet = TryCast(dataSet, avwVariationMaterialCalcAmountDataSet)
         If Not avwVariationMaterialCalcAmountSet Is Nothing Then
             Return Fill(avwVariationMaterialCalcAmountSet)
         Else
@@ -327,7 +327,7 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationMaterialCalcAmountDataAdapter.FillPage
-        avwVariationMaterialCalcAmountSet = DirectCast(dataSet, avwVariationMaterialCalcAmountDataSet)
+        avwVariationMaterialCalcAmountSet = TryCast(dataSet, avwVariationMaterialCalcAmountDataSet)
         If Not avwVariationMaterialCalcAmountSet Is Nothing Then
             Return FillPage(avwVariationMaterialCalcAmountSet, startRow, maxRows)
         Else

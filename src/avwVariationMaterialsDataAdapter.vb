@@ -252,11 +252,11 @@ Public Class avwVariationMaterialsDataAdapter
 
 #Region "IDataAdapter Interface Implementation"
        ''' <summary>
-       ''' A plain DataSet must be an avwVariationMaterialsDataSet for the cast to succeed. Rows
-       ''' are then loaded directly into it.
+       ''' An avwVariationMaterialsDataSet is loaded directly; any other DataSet gets a new typed
+       ''' one merged into it.
        ''' </summary>
        Public Overridable Function Fill(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwVariationMaterialsDataAdapter.Fill
-           avwVariationMaterialsSet = CType(dataSet, avwVariationMaterialsDataSet)
+           avwVariationMaterialsSet = TryCast(dataSet, avwVariationMaterialsDataSet)
            If Not avwVariationMaterialsSet Is Nothing Then
                Return Fill(avwVariationMaterialsSet)
            Else
@@ -269,7 +269,7 @@ Public Class avwVariationMaterialsDataAdapter
        End Function
 
        Public Overridable Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationMaterialsDataAdapter.FillPage
-           avwVariationMaterialsSet = CType(dataSet, avwVariationMaterialsDataSet)
+           avwVariationMaterialsSet = TryCast(dataSet, avwVariationMaterialsDataSet)
            If Not avwVariationMaterialsSet Is Nothing Then
                Return FillPage(avwVariationMaterialsSet, startRow, maxRows)
            Else

@@ -384,12 +384,9 @@ Public Class avwVariationSummaryDataAdapter
 
     End Function
 
-    ''' <summary>
-    ''' CType throws InvalidCastException for a DataSet of any other type.
-    ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwVariationSummaryDataAdapter.Fill
 
-        Me.avwVariationSummarySet = CType(dataSet, avwVariationSummaryDataSet)
+        Me.avwVariationSummarySet = TryCast(dataSet, avwVariationSummaryDataSet)
 
         If Not (Me.avwVariationSummarySet Is Nothing) Then
             Return Me.Fill(Me.avwVariationSummarySet)
@@ -404,7 +401,7 @@ Public Class avwVariationSummaryDataAdapter
     End Function
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationSummaryDataAdapter.FillPage
 
-        Me.avwVariationSummarySet = CType(dataSet, avwVariationSummaryDataSet)
+        Me.avwVariationSummarySet = TryCast(dataSet, avwVariationSummaryDataSet)
 
         If Not (Me.avwVariationSummarySet Is Nothing) Then
             Return Me.FillPage(Me.avwVariationSummarySet, startRow, maxRows)

@@ -288,7 +288,7 @@ Public Class avwVariationSummaryGetIDDataAdapter
     Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, IavwVariationSummaryGetIDDataAdapter.Fill
         ' When dataSet is of the typed class, the call is handed to the typed overload, which uses
         ' the stored fill parameters.
-        avwVariationSummaryGetIDSet = CType(dataSet, avwVariationSummaryGetIDDataSet)
+        avwVariationSummaryGetIDSet = TryCast(dataSet, avwVariationSummaryGetIDDataSet)
         If avwVariationSummaryGetIDSet Is Nothing Then
             avwVariationSummaryGetIDSet = New avwVariationSummaryGetIDDataSet
             Fill(avwVariationSummaryGetIDSet)
@@ -299,7 +299,7 @@ Public Class avwVariationSummaryGetIDDataAdapter
         End If
     End Function
     Public Overridable Overloads Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationSummaryGetIDDataAdapter.FillPage
-        avwVariationSummaryGetIDSet = CType(dataSet, avwVariationSummaryGetIDDataSet)
+        avwVariationSummaryGetIDSet = TryCast(dataSet, avwVariationSummaryGetIDDataSet)
         If avwVariationSummaryGetIDSet Is Nothing Then
             avwVariationSummaryGetIDSet = New avwVariationSummaryGetIDDataSet
             FillPage(avwVariationSummaryGetIDSet, startRow, maxRows)

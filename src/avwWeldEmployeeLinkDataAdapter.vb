@@ -293,7 +293,7 @@ Public Class avwWeldEmployeeLinkDataAdapter
     ''' earlier weld-based fill or count, and throws ArgumentException otherwise.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer
-        avwWeldEmployeeLinkSet = CType(dataSet, avwWeldEmployeeLinkDataSet)
+        avwWeldEmployeeLinkSet = TryCast(dataSet, avwWeldEmployeeLinkDataSet)
         If Not avwWeldEmployeeLinkSet Is Nothing Then
             Return Fill(avwWeldEmployeeLinkSet)
         Else
@@ -320,7 +320,7 @@ Public Class avwWeldEmployeeLinkDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWeldEmployeeLinkDataAdapter.FillPage
-        avwWeldEmployeeLinkSet = CType(dataSet, avwWeldEmployeeLinkDataSet)
+        avwWeldEmployeeLinkSet = TryCast(dataSet, avwWeldEmployeeLinkDataSet)
         If Not avwWeldEmployeeLinkSet Is Nothing Then
             Return FillPage(avwWeldEmployeeLinkSet, startRow, maxRows)
         Else

@@ -269,7 +269,7 @@ Public Class avwWeldTypeDataAdapter
 	End Function
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IavwWeldTypeDataAdapter.Fill
-		Me.avwWeldTypeSet = dataSet
+		Me.avwWeldTypeSet = TryCast(dataSet, avwWeldTypeDataSet)
 
 		If Not Me.avwWeldTypeSet Is Nothing Then
 			Return Fill(Me.avwWeldTypeSet)
@@ -282,7 +282,7 @@ Public Class avwWeldTypeDataAdapter
 	End Function
 
 	Public Overridable Overloads Function FillPage(ByVal dataSet As DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWeldTypeDataAdapter.FillPage
-		Me.avwWeldTypeSet = dataSet
+		Me.avwWeldTypeSet = TryCast(dataSet, avwWeldTypeDataSet)
 		If Not Me.avwWeldTypeSet Is Nothing Then
 			Return FillPage(Me.avwWeldTypeSet, startRow, maxRows)
 		Else

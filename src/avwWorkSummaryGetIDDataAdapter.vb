@@ -403,7 +403,7 @@ Public Class avwWorkSummaryGetIDDataAdapter
 
 
     Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements IavwWorkSummaryGetIDDataAdapter.Fill, System.Data.IDataAdapter.Fill 
-        avwWorkSummaryGetIDSet = CType(dataSet, avwWorkSummaryGetIDDataSet)
+        avwWorkSummaryGetIDSet = TryCast(dataSet, avwWorkSummaryGetIDDataSet)
 
         If Not avwWorkSummaryGetIDSet Is Nothing Then
             Return Fill(avwWorkSummaryGetIDSet)
@@ -419,7 +419,7 @@ Public Class avwWorkSummaryGetIDDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, _
         ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWorkSummaryGetIDDataAdapter.FillPage
 
-        avwWorkSummaryGetIDSet = CType(dataSet, avwWorkSummaryGetIDDataSet)
+        avwWorkSummaryGetIDSet = TryCast(dataSet, avwWorkSummaryGetIDDataSet)
 
         If Not avwWorkSummaryGetIDSet Is Nothing Then
             Return FillPage(avwWorkSummaryGetIDSet, startRow, maxRows)

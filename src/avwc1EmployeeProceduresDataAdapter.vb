@@ -259,11 +259,10 @@ Public Class avwc1EmployeeProceduresDataAdapter
 	End Function
 
 	''' <summary>
-	''' The DataSet must be an avwc1EmployeeProceduresDataSet. The key comes from the stored
-	''' fill parameter.
+	''' The key comes from the stored fill parameter.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, Iavwc1EmployeeProceduresDataAdapter.Fill
-		avwc1EmployeeProceduresSet = CType(dataSet, avwc1EmployeeProceduresDataSet)
+		avwc1EmployeeProceduresSet = TryCast(dataSet, avwc1EmployeeProceduresDataSet)
 		If Not avwc1EmployeeProceduresSet Is Nothing Then
 			Fill = Fill(CType(avwc1EmployeeProceduresSet, avwc1EmployeeProceduresDataSet))
 		Else
@@ -275,7 +274,7 @@ Public Class avwc1EmployeeProceduresDataAdapter
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements Iavwc1EmployeeProceduresDataAdapter.FillPage
-		avwc1EmployeeProceduresSet = CType(dataSet, avwc1EmployeeProceduresDataSet)
+		avwc1EmployeeProceduresSet = TryCast(dataSet, avwc1EmployeeProceduresDataSet)
 		If Not avwc1EmployeeProceduresSet Is Nothing Then
 			FillPage = FillPage(CType(avwc1EmployeeProceduresSet, avwc1EmployeeProceduresDataSet), startRow, maxRows)
 		Else

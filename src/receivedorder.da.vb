@@ -226,8 +226,7 @@ Public Class aReceivedOrderDataAdapter
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet) As System.Int32 Implements System.Data.IDataAdapter.Fill, IaReceivedOrderDataAdapter.Fill
-        ' CType fails with an InvalidCastException for a data set of any other type.
-        aReceivedOrderSet = CType(dataSet, aReceivedOrderDataSet)
+        aReceivedOrderSet = TryCast(dataSet, aReceivedOrderDataSet)
         If Not (aReceivedOrderSet Is Nothing) Then
             Return Fill(aReceivedOrderSet)
         Else

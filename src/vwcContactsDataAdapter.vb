@@ -297,7 +297,7 @@ Public Class vwcContactsDataAdapter
 	End Function
 
 	Public Overridable Function Fill(dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IvwcContactsDataAdapter.Fill
-		Me.vwcContactsSet = CType(dataSet, vwcContactsDataSet)
+		Me.vwcContactsSet = TryCast(dataSet, vwcContactsDataSet)
 		If Not Me.vwcContactsSet Is Nothing Then
 			Return Fill(Me.vwcContactsSet)
 		Else 
@@ -310,7 +310,7 @@ Public Class vwcContactsDataAdapter
 
 	Public Overridable Function FillPage(dataSet As DataSet, startRow As Integer,
 	maxRows As Integer) As Integer 
-		Me.vwcContactsSet = CType(dataSet, vwcContactsDataSet)
+		Me.vwcContactsSet = TryCast(dataSet, vwcContactsDataSet)
 		If Not Me.vwcContactsSet Is Nothing Then
 			Return FillPage(Me.vwcContactsSet, startRow, maxRows)
 		Else 

@@ -31,6 +31,9 @@ Public Class ProcessesTests
         adapter.FillPage(page, 1, 1)
         Assert.Equal("Welding", page.aProcesses(0).ProcessDescription)
         Assert.Equal(3, adapter.GetRecordCount())
+        Dim plain As New DataSet()
+        adapter.Fill(plain)
+        Assert.Equal(3, plain.Tables("aProcesses").Rows.Count)
 
         Dim parameters As IDataParameter() = adapter.GetFillParameters()
         parameters(0).Value = id
