@@ -1,4 +1,4 @@
-' Stand-in for the data-access runtime's data layer (namespace Deklarit.Data). It runs the
+' Stand-in for the data-access runtime's data layer. It runs the
 ' adapters' SQL Server statements on SQLite through Microsoft.Data.Sqlite: the database is the
 ' one the connection string names, and SqlServer2005Handler rewrites what SQLite doesn't take.
 Imports System.Data.Common

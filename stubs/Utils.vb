@@ -1,4 +1,4 @@
-' Stand-in for the data-access runtime's helper classes (namespace Deklarit.Utils): string,
+' Stand-in for the data-access runtime's helper classes: string,
 ' date and row helpers, statement modes and the runtime's message texts.
 Imports System.Globalization
 
