@@ -225,7 +225,7 @@ Namespace Deklarit.Data
 
         ' A date keeps its date part; an empty date (Date.MinValue) is stored as NULL.
         Public Sub SetParameterDateObject(index As Integer, value As Object)
-            SetParameterDateTimeObject(index, DateTimeUtilDate(value))
+            SetParameterDateTimeObject(index, Deklarit.Utils.DateTimeUtil.ResetTimeObject(value))
         End Sub
 
         Public Sub SetParameterDateTimeObject(index As Integer, value As Object)
@@ -285,11 +285,6 @@ Namespace Deklarit.Data
                     Return False
             End Select
             Return ErrorMask <> 0
-        End Function
-
-        Private Shared Function DateTimeUtilDate(value As Object) As Object
-            If TypeOf value Is Date Then Return CDate(value).Date
-            Return value
         End Function
 
     End Class
