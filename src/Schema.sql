@@ -542,7 +542,6 @@ CREATE TABLE [aQuoteSummary] (
     [QuoteSummaryInsurance] DECIMAL(18,4),
     [JobSectionID] BIGINT,
     [JobID] BIGINT,
-    FOREIGN KEY ([JobSectionID]) REFERENCES [aJobSections] ([JobSectionID]),
     FOREIGN KEY ([JobID]) REFERENCES [aJobs] ([JobID])
 );
 

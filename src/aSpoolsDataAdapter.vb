@@ -302,7 +302,7 @@ Public Class aSpoolsDataAdapter
     End Function
 
     Public Overridable Function [Fill](ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Fill, IaSpoolsDataAdapter.Fill
-        Me.aSpoolsSet = dataSet
+        Me.aSpoolsSet = TryCast(dataSet, aSpoolsDataSet)
         If Not Me.aSpoolsSet Is Nothing Then
             Return [Fill](Me.aSpoolsSet)
         End If

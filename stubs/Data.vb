@@ -120,6 +120,9 @@ Namespace Deklarit.Data
         Private ReadOnly m_Connection As SqliteConnection
         Private ReadOnly m_Owned As Boolean
         Private m_Transaction As SqliteTransaction
+        Private m_Busy As Boolean
+
+        Private Shared ReadOnly UpdLock As New Regex("WITH\s*\(\s*UPDLOCK\s*\)", RegexOptions.IgnoreCase)
 
         Friend Sub New(handler As SqlServer2005Handler, connectionString As String, transaction As IDbTransaction)
             m_Handler = handler
@@ -141,11 +144,22 @@ Namespace Deklarit.Data
             Dim command As SqliteCommand = m_Connection.CreateCommand()
             command.CommandText = m_Handler.Rewrite(sql)
             command.Transaction = m_Transaction
-            Return New ReadWriteCommand(command)
+            Return New ReadWriteCommand(command, m_Busy AndAlso UpdLock.IsMatch(sql))
         End Function
 
+        ' While another connection writes the database, SQLite's immediate transaction can't start.
+        ' The transaction then starts deferred: reads run, the UPDLOCK reads report Locked, and a
+        ' write fails unless the other connection has ended by then.
         Public Sub BeginTransaction()
-            If m_Owned AndAlso m_Transaction Is Nothing Then m_Transaction = m_Connection.BeginTransaction()
+            Const SQLITE_BUSY As Integer = 5
+            If m_Owned AndAlso m_Transaction Is Nothing Then
+                Try
+                    m_Transaction = m_Connection.BeginTransaction()
+                Catch ex As SqliteException When ex.SqliteErrorCode = SQLITE_BUSY
+                    m_Transaction = m_Connection.BeginTransaction(deferred:=True)
+                    m_Busy = True
+                End Try
+            End If
         End Sub
 
         Public Sub Commit()
@@ -173,22 +187,25 @@ Namespace Deklarit.Data
         Private Sub EndTransaction()
             If m_Transaction IsNot Nothing Then m_Transaction.Dispose()
             m_Transaction = Nothing
+            m_Busy = False
         End Sub
 
     End Class
 
     ' A command on a ReadWriteConnection. With an ErrorMask set, a foreign-key or duplicate-key
-    ' failure is reported through ForeignKeyError or DupKey instead of an exception; a locked
-    ' database is always reported through Locked.
+    ' failure is reported through ForeignKeyError or DupKey instead of an exception. An UPDLOCK
+    ' read on a connection that found the database busy reports Locked instead of running.
     Public Class Command
 
         Private ReadOnly m_Command As SqliteCommand
+        Private ReadOnly m_LockRefused As Boolean
         Private m_ForeignKeyError As Boolean
         Private m_DupKey As Boolean
         Private m_Locked As Boolean
 
-        Friend Sub New(command As SqliteCommand)
+        Friend Sub New(command As SqliteCommand, lockRefused As Boolean)
             m_Command = command
+            m_LockRefused = lockRefused
         End Sub
 
         Public Property ErrorMask As ErrorMask
@@ -237,6 +254,11 @@ Namespace Deklarit.Data
         ' there is one.
         Public Function FetchData() As IDataReader
             ClearFlags()
+            If m_LockRefused Then
+                m_Locked = True
+                HasMoreRows = False
+                Return New DataTable().CreateDataReader()
+            End If
             Try
                 Dim reader As SqliteDataReader = m_Command.ExecuteReader()
                 HasMoreRows = reader.Read()
@@ -270,7 +292,6 @@ Namespace Deklarit.Data
         End Sub
 
         Private Function Masked(ex As SqliteException) As Boolean
-            Const SQLITE_BUSY As Integer = 5, SQLITE_LOCKED As Integer = 6
             Const SQLITE_CONSTRAINT_FOREIGNKEY As Integer = 787, SQLITE_CONSTRAINT_PRIMARYKEY As Integer = 1555, SQLITE_CONSTRAINT_UNIQUE As Integer = 2067
             Select Case ex.SqliteExtendedErrorCode
                 Case SQLITE_CONSTRAINT_FOREIGNKEY
@@ -278,10 +299,6 @@ Namespace Deklarit.Data
                 Case SQLITE_CONSTRAINT_PRIMARYKEY, SQLITE_CONSTRAINT_UNIQUE
                     m_DupKey = True
                 Case Else
-                    If ex.SqliteErrorCode = SQLITE_BUSY OrElse ex.SqliteErrorCode = SQLITE_LOCKED Then
-                        m_Locked = True
-                        Return True
-                    End If
                     Return False
             End Select
             Return ErrorMask <> 0
@@ -292,8 +309,8 @@ Namespace Deklarit.Data
     Public Class ReadWriteCommand
         Inherits Command
 
-        Friend Sub New(command As SqliteCommand)
-            MyBase.New(command)
+        Friend Sub New(command As SqliteCommand, lockRefused As Boolean)
+            MyBase.New(command, lockRefused)
         End Sub
 
     End Class

@@ -215,6 +215,7 @@ Public Class JobSectionsTableTests
         Assert.Equal({"Supports"}, TestDatabase.Column(byParameter.aJobSections, "JobSectionDescription"))
 
         all.aJobSections(0)("JobSectionDescription") = "Shell course"
+        TestDatabase.Execute("INSERT INTO [aQuoteSummary] ([JobSectionID]) VALUES (" & id & ")")
         all.aJobSections(2).Delete()
         Call New aJobSectionsDataAdapter().Update(all)
         Dim reader As New aJobSectionsDataReader()

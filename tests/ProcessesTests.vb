@@ -71,6 +71,34 @@ Public Class ProcessesTests
     End Sub
 
     <Fact>
+    Public Sub UpdateWhileAnotherConnectionWritesThrowsDataLockedAndWritesNothing()
+        Save("Cutting", "Welding")
+        RalroLix.Configuration.ConnectionString &= ";Default Timeout=1"
+        Dim data As New aProcessesDataSet(), added As New aProcessesDataSet()
+        Call New aProcessesDataAdapter().Fill(data)
+        data.aProcesses(0).ProcessDescription = "Sawing"
+        data.aProcesses(1).Delete()
+        added.aProcesses.AddaProcessesRow("Painting", True)
+
+        Using other As New Microsoft.Data.Sqlite.SqliteConnection(RalroLix.Configuration.ConnectionString)
+            other.Open()
+            Using other.BeginTransaction()
+                Assert.Throws(Of aProcessesDataAdapter.aProcessesDataLockedException)(Sub() Call New aProcessesDataAdapter().Update(data))
+                Assert.ThrowsAny(Of Exception)(Sub() Call New aProcessesDataAdapter().Update(added))
+            End Using
+        End Using
+        Assert.True(data.HasChanges())
+        Dim reader As New aProcessesDataReader()
+        Assert.Equal({"Cutting", "Welding"}, TestDatabase.ReadColumn(reader.Open(), "ProcessDescription"))
+        reader.Close()
+
+        Call New aProcessesDataAdapter().Update(data)
+        reader = New aProcessesDataReader()
+        Assert.Equal({"Sawing"}, TestDatabase.ReadColumn(reader.Open(), "ProcessDescription"))
+        reader.Close()
+    End Sub
+
+    <Fact>
     Public Sub QueryFiltersPagesCountsAndOrders()
         Save("Pipe cutting", "Welding", "Plate cutting", "Cutting edges")
         Dim adapter As New avwProcessesDataAdapter()

@@ -106,6 +106,10 @@ Public Class SpoolTableTests
         Assert.Equal({"S3"}, TestDatabase.Column(jobPage.aSpools, "SpoolNumber"))
         Assert.Equal(4, adapter.GetRecordCount())
         Assert.Equal(3, adapter.GetRecordCountByJobID(jobID))
+        Dim plain As New DataSet()
+        adapter.Fill(plain)
+        Assert.Equal(1, plain.Tables.Count)
+        Assert.Equal({"S1", "S2", "S3", "S4"}, TestDatabase.Column(plain.Tables("aSpools"), "SpoolNumber"))
 
         Dim parameters As IDataParameter() = adapter.GetFillParameters()
         parameters(0).Value = id
