@@ -7,8 +7,8 @@ Imports System.Data
 Imports System.Data.SqlTypes
 
 ''' <summary>
-''' Each open or delete call builds a new data store and connection and overwrites the fields, so
-''' one instance serves one reader or delete at a time.
+''' Each open or delete call first closes what the previous call opened, then builds a new data
+''' store and connection, so one instance serves one reader or delete at a time.
 ''' </summary>
 Public Class xCompaniesDataReader
     Implements IDisposable
@@ -18,11 +18,13 @@ Public Class xCompaniesDataReader
             Return daCurrentTransaction
         End Get
         Set(ByVal value As IDbTransaction)
+            m_UserTransaction = value
             daCurrentTransaction = value
         End Set
     End Property
     
     Private daCurrentTransaction As IDbTransaction
+    Private m_UserTransaction As IDbTransaction
     Private scmdbuf As String
     
     Private m_Disposed As Boolean
@@ -37,6 +39,7 @@ Public Class xCompaniesDataReader
     End Sub
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
 	Initialize()
         ' The following sequence of code statements initializes the datastore object
         ' according to your Persistence Layer configuration settings.
@@ -118,7 +121,7 @@ Public Class xCompaniesDataReader
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -135,7 +138,7 @@ Public Class xCompaniesDataReader
     End Sub
 
     Protected Sub Cleanup() 
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -144,8 +147,9 @@ Public Class xCompaniesDataReader
         scmdbuf = ""
         ' A transaction set through the Transaction property wins. Only when none is set is the
         ' one stored in the thread's named data slot used, which may still be Nothing.
-        If Transaction Is Nothing Then
-            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        daCurrentTransaction = m_UserTransaction
+        If daCurrentTransaction Is Nothing Then
+            daCurrentTransaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
         End If
     End Sub
 End Class
