@@ -19,6 +19,7 @@ Public Class aVariationsDataAdapter
 
     Private aVariationsSet As aVariationsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaVariations As aVariationsDataSet.aVariationsRow
     Private fillDataParameters() As DbParameter
     Private ReadOnly m_SelectString44 As String = "TM1.[VariationID], TM1.[VariationNumber], TM1.[VariationDate], TM1.[VariationDescription], TM1.[VariationQuantity], TM1.[VariationName], TM1.[ChargeTypeID], TM1.[JobID]"
@@ -83,6 +84,7 @@ Public Class aVariationsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -151,9 +153,9 @@ Public Class aVariationsDataAdapter
 
 
     Public Overridable Function Fill(ByVal dataSet As aVariationsDataSet) As Integer Implements IaVariationsDataAdapter.Fill
-        ' After GetFillParameters has been called, Fill loads only the VariationID held in
-        ' that parameter's Value. Otherwise it loads every row.
-        If Not fillDataParameters Is Nothing Then
+        ' After GetFillParameters has been called and its Value set, Fill loads only the
+        ' VariationID held in that parameter's Value. Otherwise it loads every row.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -530,9 +532,9 @@ Public Class aVariationsDataAdapter
                         End If
                     End If
                 Next
-                dataSet.AcceptChanges()
-
                 connDefault.Commit()
+
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 'Cleanup Transaction
                 connDefault.Rollback()
@@ -541,6 +543,7 @@ Public Class aVariationsDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -758,6 +761,10 @@ Public Class aVariationsDataAdapter
         scmd.SetParameter(6, rowaVariations.Item("JobID"))
 
         Dim aVariations As IDataReader = scmd.FetchData()
+        If scmd.DupKey Then
+            aVariations.Close()
+            Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aVariations")))
+        End If
         ' When the insert hits a foreign-key or duplicate-key error, no identity is read and
         ' the row keeps the VariationID it had in the DataSet.
         If Not (scmd.ForeignKeyError OrElse scmd.DupKey) Then
@@ -1140,8 +1147,9 @@ Public Class aVariationsDataAdapter
         ' When no transaction was set, the one stored in the thread's named
         ' DeklaritTransaction slot is used. GetReadWriteConnection is then given that
         ' transaction, so the adapter joins it.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
