@@ -9,6 +9,7 @@ Public Class aChargeTypeDataReader
     Implements System.IDisposable
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
 
 #Region " Automatic handling of transaction by the Data Store Manager (begin) "
@@ -25,6 +26,7 @@ Public Class aChargeTypeDataReader
     Dim aChargeTypeSelect5 As System.Data.IDataReader
 #End Region
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = False
@@ -37,6 +39,7 @@ Public Class aChargeTypeDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 #Region " Open() "
@@ -83,7 +86,11 @@ Public Class aChargeTypeDataReader
             Finally
                 ' The connection is closed even if closing the reader throws, and the data store
                 ' is disposed even if closing the connection throws.
-                Try : connDefault.Close() : Finally : Cleanup() : End Try
+                Try
+                    If Not connDefault Is Nothing Then connDefault.Close()
+                Finally
+                    Cleanup()
+                End Try
             End Try
         End If
     End Sub
@@ -93,7 +100,7 @@ Public Class aChargeTypeDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 #End Region
 #Region " Private Functions (begin) "
@@ -101,9 +108,12 @@ Public Class aChargeTypeDataReader
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        ' Only fills the transaction from the thread's named data slot when none was set, so a
-        ' transaction assigned before Open takes precedence.
-        If Me.Transaction Is Nothing Then Me.Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+        ' Fills the transaction from the thread's named data slot on each call unless one was
+        ' set, so a transaction assigned before Open takes precedence.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Me.Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
+        End If
     End Sub
 #End Region
 #End Region
