@@ -76,6 +76,7 @@ Public Class aClientSupplyDataAdapter
 
     Private aClientSupplySet As aClientSupplyDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaClientSupply As aClientSupplyDataSet.aClientSupplyRow
     Private fillDataParameters As DbParameter()
 
@@ -172,8 +173,9 @@ Public Class aClientSupplyDataAdapter
         Me.m_WhereString = ""
         ' When no transaction is set, the one kept in the thread's named data slot is used, so
         ' calls on the same thread can share an outer transaction.
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
@@ -187,6 +189,7 @@ Public Class aClientSupplyDataAdapter
         End Get
         Set(value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -221,8 +224,8 @@ Public Class aClientSupplyDataAdapter
 #Region " DataAdapter Methods "
 
     Public Overridable Function FillSchema(dataSet As DataSet, schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim dataTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
     End Function
 
@@ -251,10 +254,10 @@ Public Class aClientSupplyDataAdapter
     End Function
 
     Public Overridable Function Fill(dataSet As aClientSupplyDataSet) As Int32 Implements IaClientSupplyDataAdapter.Fill
-        ' This is set once a caller has used GetFillParameters. Its first value must be an
-        ' Int64 in text form, and then only that one row is loaded. Otherwise the whole table
-        ' is loaded.
-        If Not fillDataParameters Is Nothing Then
+        ' This is set once a caller has used GetFillParameters. When its first value is set, it
+        ' must be an Int64 in text form, and then only that one row is loaded. Otherwise the
+        ' whole table is loaded.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Me.Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -494,8 +497,8 @@ Public Class aClientSupplyDataAdapter
 
                 ' Changes are accepted only after every row succeeded. On failure the data set
                 ' keeps its pending changes, so the same save can be tried again.
-                dataSet.AcceptChanges()
                 Me.connDefault.Commit()
+                dataSet.AcceptChanges()
 
             Catch ex As Exception
                 ' Anything thrown inside the loop ends here, including exceptions from
@@ -507,6 +510,7 @@ Public Class aClientSupplyDataAdapter
             End Try
 
         Else
+            Me.Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -784,6 +788,9 @@ Public Class aClientSupplyDataAdapter
         If scm_insert36.ForeignKeyError Then
             Me.CheckIntegrityErrorsAclientsupply()
         End If
+        If scm_insert36.DupKey Then
+            Throw New ConstraintException()
+        End If
 
         ' This is raised after the INSERT, with the new ClientSupplyID already in the row.
         Me.OnaClientSupplyUpdated(New aClientSupplyEventArgs(Me.rowaClientSupply, StatementType.Insert))
@@ -856,6 +863,7 @@ Public Class aClientSupplyDataAdapter
 
         scm_delete36.SetParameter(0, Me.rowaClientSupply("ClientSupplyID"))
         scm_delete36.ExecuteStmt()
+        If scm_delete36.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
 
         ' Updated is raised while the row still carries its values, before it is marked
         ' deleted.
