@@ -8,6 +8,7 @@ Imports Deklarit.Data
 Public Class aClientSupplyDataReader
     Implements IDisposable
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Private m_Disposed As Boolean
     Private m_Closed As Boolean
@@ -21,6 +22,7 @@ Public Class aClientSupplyDataReader
     End Sub
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = False
@@ -35,6 +37,7 @@ Public Class aClientSupplyDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -125,7 +128,7 @@ Public Class aClientSupplyDataReader
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -138,17 +141,18 @@ Public Class aClientSupplyDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' With no transaction set, the reader joins the transaction stored in this thread's
             ' named data slot, so work on the same thread shares one transaction.
             Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
