@@ -15,6 +15,7 @@ Public Class aConstructionCodesDataAdapter
 #Region "Declarations"
     Private aConstructionCodesSet As aConstructionCodesDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
 #Region "DataRow"
     Private rowaConstructionCodes As aConstructionCodesDataSet.aConstructionCodesRow
@@ -82,6 +83,7 @@ Public Class aConstructionCodesDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 #End Region
@@ -111,9 +113,9 @@ Public Class aConstructionCodesDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim schemaTables(dataSet.Tables.Count) As DataTable
+        Dim schemaTables(dataSet.Tables.Count - 1) As DataTable
 
-        dataSet.Tables.CopyTo(schemaTables, dataSet.Tables.Count)
+        dataSet.Tables.CopyTo(schemaTables, 0)
         Return schemaTables
     End Function
 #End Region
@@ -146,10 +148,10 @@ Public Class aConstructionCodesDataAdapter
 #Region "Fill multiple"
     Public Overridable Function Fill(ByVal dataSet As aConstructionCodesDataSet) As Integer Implements IaConstructionCodesDataAdapter.Fill
 
-        If Not fillDataParameters Is Nothing Then
-            ' Once GetFillParameters has been called, this overload loads the single record
-            ' given by the parameter's value. An unset value throws here, and a non-numeric
-            ' one fails in Long.Parse.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+            ' Once GetFillParameters has been called and its value set, this overload loads the
+            ' single record given by the parameter's value. A non-numeric value fails in
+            ' Long.Parse.
             Me.Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -335,9 +337,9 @@ Public Class aConstructionCodesDataAdapter
 
                 ' Accepting changes clears the row states, so submitting the same DataSet
                 ' again does not repeat the writes.
-                dataSet.AcceptChanges()
-
                 connDefault.Commit()
+
+                dataSet.AcceptChanges()
             Catch exception As Exception
                 connDefault.Rollback()
                 Throw exception
@@ -345,6 +347,7 @@ Public Class aConstructionCodesDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -852,12 +855,13 @@ Public Class aConstructionCodesDataAdapter
         IsModified = 0
         m_WhereString = ""
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' An explicitly set Transaction takes precedence. Otherwise the adapter joins any
             ' transaction stored in the named slot of the current thread, so all its commands
             ' run inside it.
             Me.Transaction = CType(Thread.GetData( _
                 Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
