@@ -2,6 +2,7 @@ Public Class aConstructionCodesDataReader
 Implements System.IDisposable
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Private Dispose_Or_Close_Disposed As Boolean
     Private Dispose_Or_Close_Closed As Boolean
@@ -13,6 +14,7 @@ Implements System.IDisposable
     Private aConstructionCodesSelect5 As System.Data.IDataReader
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 
@@ -26,6 +28,7 @@ Implements System.IDisposable
         End Get
         Set(ByVal daIncomingTransaction As System.Data.IDbTransaction)
             daCurrentTransaction = daIncomingTransaction
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -70,7 +73,7 @@ Implements System.IDisposable
             End If
         Finally
             Try
-                connDefault.Close()
+                If Not connDefault Is Nothing Then connDefault.Close()
             Finally
                 Cleanup()
             End Try
@@ -82,17 +85,18 @@ Implements System.IDisposable
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
         Dispose_Or_Close_Disposed = False
         Dispose_Or_Close_Closed = False
         scmdbuf = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' With no transaction set, the one stored in the thread's named data slot is joined,
             ' if any.
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
