@@ -14,6 +14,7 @@ Public Class aContactUserLnkDataAdapter
 #Region "Declaration Code"
     Private aContactUserLnkSet As aContactUserLnkDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaContactUserLnk As aContactUserLnkDataSet.aContactUserLnkRow
     Private fillDataParameters As DbParameter()
     Private RcdFound73 As Short
@@ -210,6 +211,7 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
         End Get
         Set(value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 #End Region
@@ -265,10 +267,10 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
     End Function
 
     Public Overloads Overridable Function Fill(dataSet As aContactUserLnkDataSet) As Integer Implements IaContactUserLnkDataAdapter.Fill
-        ' Once GetFillParameters has been called, this overload loads only the record whose
-        ' ContactUserID is in parameter(0), and throws NotFound if that record is absent. A Value
-        ' that does not parse as Int64 throws.
-        If (Not fillDataParameters Is Nothing) Then
+        ' Once GetFillParameters has been called and parameter(0) given a Value, this overload
+        ' loads only the record whose ContactUserID is in it, and throws NotFound if that record
+        ' is absent. A Value that does not parse as Int64 throws.
+        If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
             Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -540,8 +542,8 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
                 Next
                 ' AcceptChanges runs only after every row has been saved. Any exception rolls back
                 ' the whole batch and rethrows, leaving the row states pending.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -550,6 +552,7 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
             End Try
         Else
             ' A Nothing DataSet is rejected with this exception.
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -689,6 +692,10 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
             rowaContactUserLnk.ContactUserID = Convert.ToInt64(dataReader.GetDecimal(0))
             dataReader.Close()
         End If
+        If (cmdaContactUserLnk.DupKey) Then
+            dataReader.Close()
+            Throw New System.Data.ConstraintException()
+        End If
         If (cmdaContactUserLnk.ForeignKeyError) Then
             ' A foreign key error is turned into one of the specific exceptions, which aborts the
             ' batch.
@@ -734,6 +741,7 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
         cmdaContactUserLnk.ErrorMask = cmdaContactUserLnk.ErrorMask Or Deklarit.Data.ErrorMask.ForeignKeyError
         cmdaContactUserLnk.SetParameter(0, rowaContactUserLnk.Item("ContactUserID"))
         cmdaContactUserLnk.ExecuteStmt()
+        If (cmdaContactUserLnk.ForeignKeyError) Then Throw New Deklarit.InvalidDeleteException()
         OnaContactUserLnkUpdated(New aContactUserLnkEventArgs(Me.rowaContactUserLnk, System.Data.StatementType.Delete))
         ' This row is the copy made from the original values; the row in the DataSet is removed by
         ' AcceptChanges in Update.
@@ -996,9 +1004,10 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
         IsModified = 0
         m_WhereString = ""
         ' When no transaction was set on this instance, it takes the one stored in the thread's
-        ' named data slot. Once set, it is kept for later calls on this instance.
-        If Me.Transaction Is Nothing Then
+        ' named data slot, read again on each call.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
