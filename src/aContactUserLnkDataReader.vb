@@ -10,6 +10,7 @@ Public Class aContactUserLnkDataReader
 	Private scmdbuf As String
 	Private m_Disposed As Boolean
 	Private m_Closed As Boolean
+	Private m_TransactionFromSlot As Boolean
 	Private dsDefault As Deklarit.Data.DataStore
 	Private connDefault As Deklarit.Data.ReadWriteConnection
 	' # possible ReadwriteCommands 
@@ -24,6 +25,7 @@ Public Class aContactUserLnkDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 		' Each call builds a new DataStore, so every Open or Delete starts from fresh state.
 		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -38,6 +40,7 @@ Public Class aContactUserLnkDataReader
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -130,7 +133,7 @@ Public Class aContactUserLnkDataReader
 				' The reader is closed before its connection, and Cleanup runs even if either
 				' close throws.
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -143,7 +146,7 @@ Public Class aContactUserLnkDataReader
 	End Sub
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -152,11 +155,12 @@ Public Class aContactUserLnkDataReader
 		scmdbuf = ""
 
 		' look if we must get the current transaction instance 
-		If Transaction Is Nothing Then
-			' An explicitly set Transaction wins; the thread's slot is read only when none is set.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+			' An explicitly set Transaction wins; otherwise the thread's slot is read on each call.
 			' This must run before GetReadWriteConnection so the connection joins that
 			' transaction.
 			Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+			m_TransactionFromSlot = True
 		End If
 
 	End Sub
