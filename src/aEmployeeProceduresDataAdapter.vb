@@ -19,6 +19,7 @@ Public Class aEmployeeProceduresDataAdapter
 #Region "Fields"
        Private aEmployeeProceduresSet As aEmployeeProceduresDataSet
        Private daCurrentTransaction As IDbTransaction
+       Private m_TransactionFromSlot As Boolean
        Private rowaEmployeeProcedures As aEmployeeProceduresDataSet.aEmployeeProceduresRow
        Private fillDataParameters() As DbParameter
        ''' <summary>
@@ -34,6 +35,7 @@ Public Class aEmployeeProceduresDataAdapter
            End Get
            Set(ByVal Value As IDbTransaction)
                daCurrentTransaction = Value
+               m_TransactionFromSlot = False
            End Set
        End Property
        ''' <summary>
@@ -74,8 +76,8 @@ Public Class aEmployeeProceduresDataAdapter
 	''' </summary>
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
 		' Add an empty table as now adapter schema management
-           Dim tables(dataSet.Tables.Count) As DataTable
-	    dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+           Dim tables(dataSet.Tables.Count - 1) As DataTable
+	    dataSet.Tables.CopyTo(tables, 0)
 		Return tables
        End Function
 #End Region
@@ -93,9 +95,9 @@ Public Class aEmployeeProceduresDataAdapter
            Return 0
        End Function
        Public Overridable Function Fill(ByVal dataSet As aEmployeeProceduresDataSet) As Integer Implements IaEmployeeProceduresDataAdapter.Fill
-        ' Once GetFillParameters has created the parameter, this overload loads only the
-        ' record whose key is in parameter 0.
-        If Not fillDataParameters Is Nothing Then
+        ' Once GetFillParameters has created the parameter and its value is set, this overload
+        ' loads only the record whose key is in parameter 0.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
                Call Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -349,8 +351,8 @@ Public Class aEmployeeProceduresDataAdapter
                    End Try
                    ' Changes are accepted in the data set only after every row has been written
                    ' without an exception.
-                   dataSet.AcceptChanges()
                    connDefault.Commit()
+                   dataSet.AcceptChanges()
                Catch ex as Exception
                    connDefault.Rollback()
                    Throw ex
@@ -358,6 +360,7 @@ Public Class aEmployeeProceduresDataAdapter
                    Cleanup()
                End Try
            Else
+               Cleanup()
                Throw New ArgumentException(resourceManager.GetString("nulldset"))
            End If
            Return 0
@@ -522,6 +525,7 @@ Public Class aEmployeeProceduresDataAdapter
            If tmp23.ForeignKeyError Then
                CheckIntegrityErrorsAemployeeprocedures()
            End If
+           If tmp23.DupKey Then Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aEmployeeProcedures")))
            OnaEmployeeProceduresUpdated(New aEmployeeProceduresEventArgs(rowaEmployeeProcedures, System.Data.StatementType.Insert))
            ' Resets IsModified once the row has been written.
            EndLevelAemployeeprocedures()
@@ -1032,8 +1036,9 @@ Public Class aEmployeeProceduresDataAdapter
            m_WhereString = ""
            ' When no transaction was set on the adapter, the one stored in the thread's named
            ' data slot is used, if any. GetReadWriteConnection then receives it.
-           If Transaction Is Nothing Then
+           If Transaction Is Nothing OrElse m_TransactionFromSlot Then
                Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+               m_TransactionFromSlot = True
            End If
        End Sub
        ''' <summary>
