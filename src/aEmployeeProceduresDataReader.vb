@@ -2,6 +2,7 @@ Public Class aEmployeeProceduresDataReader
 	Implements IDisposable
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private scmdbuf As String
 
 	Private m_Disposed As Boolean
@@ -20,6 +21,7 @@ Public Class aEmployeeProceduresDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 		' Every Open or Delete call builds a fresh DataStore, and Dispose releases it, so each
 		' call should be paired with Dispose or Close.
@@ -39,6 +41,7 @@ Public Class aEmployeeProceduresDataReader
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -240,7 +243,7 @@ Public Class aEmployeeProceduresDataReader
 				' The nested Finally blocks still close the connection and dispose the DataStore
 				' when closing the reader throws.
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -253,7 +256,7 @@ Public Class aEmployeeProceduresDataReader
 	End Sub
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -261,10 +264,11 @@ Public Class aEmployeeProceduresDataReader
 		m_Closed = False
 		scmdbuf = ""
 
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			' When no transaction was set, the one stored in this thread's named data slot is
 			' taken up, so calls inside a shared transaction join it without passing it in.
 			Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+			m_TransactionFromSlot = True
 		End If
 
 	End Sub
