@@ -22,6 +22,7 @@ Public Class aEquipmentDataReader
 #Region "Private declarations"
     'used by custom queries to specify the transaction that the DB commands should run under.
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     'used to buffer a command text.
     Private scmdbuf As String
     'standard variable to check for multiple disposal requests.
@@ -51,6 +52,7 @@ Public Class aEquipmentDataReader
 #Region "Initialization"
     'creates the datastore to use.
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         ' Initialize runs first so a transaction left on the current thread's named slot is
         ' picked up before the connection is requested.
         Initialize()
@@ -78,6 +80,7 @@ Public Class aEquipmentDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -92,8 +95,7 @@ Public Class aEquipmentDataReader
     ''' The returned data reader's connection is mantained open to allow subsequent updates.
     ''' </remarks>
     Public Function Open() As IDataReader
-        ' Each Open builds a fresh DataStore and overwrites the connection and reader fields,
-        ' so Dispose only releases the most recently opened reader and connection.
+        ' Each Open releases any earlier reader and connection, then builds a fresh DataStore.
         Call init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -156,7 +158,7 @@ Public Class aEquipmentDataReader
                 ' The nested Finally blocks still close the connection and dispose the
                 ' DataStore if closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -177,7 +179,7 @@ Public Class aEquipmentDataReader
     ''' </summary>
     ''' <remarks></remarks>
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     ''' <summary>
@@ -188,10 +190,11 @@ Public Class aEquipmentDataReader
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        If Transaction Is Nothing Then
-            ' The thread's transaction is copied only when none was set explicitly. Once
-            ' copied, later Open calls keep using it.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            ' The thread's transaction is copied only when none was set explicitly, and read
+            ' again on each later Open.
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 #End Region
