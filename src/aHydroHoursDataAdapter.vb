@@ -30,6 +30,7 @@ Public Class aHydroHoursDataAdapter
   Private aHydroHoursSet As aHydroHoursDataSet
 
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
 
   Private rowaHydroHours As aHydroHoursDataSet.aHydroHoursRow
 
@@ -90,6 +91,7 @@ Public Class aHydroHoursDataAdapter
     End Get
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -125,8 +127,8 @@ Public Class aHydroHoursDataAdapter
   End Property
 
   Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    Dim dataTable(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(dataTable, dataSet.Tables.Count)
+    Dim dataTable(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(dataTable, 0)
     Return dataTable
   End Function
 
@@ -146,10 +148,10 @@ Public Class aHydroHoursDataAdapter
   End Function
 
   Public Overridable Overloads Function Fill(ByVal dataSet As aHydroHoursDataSet) As Integer Implements IaHydroHoursDataAdapter.Fill
-    If (fillDataParameters IsNot Nothing) Then
-      ' Once GetFillParameters has been called, Fill loads only the record whose HydroHourID is
-      ' in the first parameter's Value. That Value must hold a text-parsable Int64, or
-      ' Int64.Parse throws.
+    If (fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing) Then
+      ' Once GetFillParameters has been called and its Value set, Fill loads only the record
+      ' whose HydroHourID is in the first parameter's Value. That Value must hold a
+      ' text-parsable Int64, or Int64.Parse throws.
       Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()))
     Else
       Try
@@ -422,8 +424,8 @@ Public Class aHydroHoursDataAdapter
           End If
         Next
 
-        dataSet.AcceptChanges()
         connDefault.Commit()
+        dataSet.AcceptChanges()
       Catch ex As Exception
         connDefault.Rollback()
         Throw ex
@@ -434,6 +436,7 @@ Public Class aHydroHoursDataAdapter
     Else
       ' Update accepts only an aHydroHoursDataSet. Fill, by contrast, also takes untyped
       ' datasets.
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
     Return 0
@@ -618,6 +621,7 @@ Public Class aHydroHoursDataAdapter
     If (cmaHydroHours.ForeignKeyError) Then
       CheckIntegrityErrorsAhydrohours()
     End If
+    If (cmaHydroHours.DupKey) Then Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aHydroHours")))
 
     ' The Updated event fires inside the batch transaction, so an exception from a handler rolls
     ' back every row in the batch.
@@ -674,6 +678,7 @@ Public Class aHydroHoursDataAdapter
     cmaHydroHours.SetParameter(0, rowaHydroHours("HydroHourID"))
 
     cmaHydroHours.ExecuteStmt()
+    If (cmaHydroHours.ForeignKeyError) Then Throw New Deklarit.InvalidDeleteException()
     OnaHydroHoursUpdated(New aHydroHoursEventArgs(rowaHydroHours, System.Data.StatementType.Delete))
     rowaHydroHours.Delete()
     sMode38 = Gx_mode
@@ -1125,8 +1130,9 @@ Public Class aHydroHoursDataAdapter
     m_WhereString = ""
     ' Without an explicit Transaction, the transaction stored in the thread's named data slot is
     ' used, so work joins whatever transaction this thread registered there.
-    If Transaction Is Nothing Then
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
       Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
   End Sub
 
