@@ -9,6 +9,7 @@ Imports System.Configuration
 Public Class aHydroHoursDataReader 
     Implements IDisposable  
     Dim daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Dim m_Disposed As Boolean
     Dim m_Closed As Boolean
@@ -24,6 +25,7 @@ Public Class aHydroHoursDataReader
     End Sub
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = False
@@ -38,6 +40,7 @@ Public Class aHydroHoursDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -137,7 +140,7 @@ Public Class aHydroHoursDataReader
                 ' The nested Finally blocks close the connection and dispose the store even if
                 ' closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -150,7 +153,7 @@ Public Class aHydroHoursDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -160,7 +163,10 @@ Public Class aHydroHoursDataReader
         ' When no transaction was set, this takes the one stored in the thread's named data slot,
         ' so calls on the same thread join that ambient transaction. It runs before the connection
         ' is fetched, which is what makes the connection enlist.
-        If Transaction Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
 
     End Sub
 End Class
