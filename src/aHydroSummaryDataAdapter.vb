@@ -19,6 +19,7 @@ Public Class aHydroSummaryDataAdapter
     Private aHydroSummarySet As aHydroSummaryDataSet
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private rowaHydroSummary As aHydroSummaryDataSet.aHydroSummaryRow
 
@@ -122,6 +123,7 @@ Public Class aHydroSummaryDataAdapter
         End Get
         Set(ByVal value As System.Data.IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -158,9 +160,9 @@ Public Class aHydroSummaryDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() _
      Implements IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
 
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        dataSet.Tables.CopyTo(tables, 0)
 
         Return tables
     End Function
@@ -188,9 +190,9 @@ Public Class aHydroSummaryDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As aHydroSummaryDataSet) As Integer _
      Implements IaHydroSummaryDataAdapter.Fill
-        ' After GetFillParameters has been called, Fill loads a single record by the first
-        ' parameter. Its Value must by then hold an integer, or parsing throws.
-        If Not fillDataParameters Is Nothing Then
+        ' After GetFillParameters has been called and the first parameter's Value set, Fill
+        ' loads a single record by it. The Value must hold an integer, or parsing throws.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -522,11 +524,11 @@ Public Class aHydroSummaryDataAdapter
                     End If
                 Next
 
-                ' Row states are accepted before Commit. If Commit throws, the transaction is
-                ' rolled back, but the rows are no longer marked as changed.
-                dataSet.AcceptChanges()
-
+                ' Row states are accepted only after Commit succeeds. If Commit throws, the
+                ' transaction is rolled back and the rows stay marked as changed.
                 connDefault.Commit()
+
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -534,6 +536,7 @@ Public Class aHydroSummaryDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -779,6 +782,10 @@ Public Class aHydroSummaryDataAdapter
             CheckIntegrityErrorsAhydrosummary()
         End If
 
+        If cmaDBC.DupKey Then
+            Throw New ConstraintException()
+        End If
+
         OnaHydroSummaryUpdated(New aHydroSummaryEventArgs(rowaHydroSummary, StatementType.Insert))
 
         EndLevelAhydrosummary()
@@ -847,6 +854,7 @@ Public Class aHydroSummaryDataAdapter
         cmaDBC.ErrorMask = cmaDBC.ErrorMask Or ErrorMask.MaskForeignKey
         cmaDBC.SetParameter(0, rowaHydroSummary("HydroSummaryID"))
         cmaDBC.ExecuteStmt()
+        If cmaDBC.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
 
         OnaHydroSummaryUpdated(New aHydroSummaryEventArgs(rowaHydroSummary, StatementType.Delete))
 
@@ -1151,8 +1159,9 @@ Public Class aHydroSummaryDataAdapter
 
         ' An explicitly assigned Transaction wins. Otherwise the one stored in the thread's
         ' named data slot is used, which may be Nothing.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
