@@ -13,6 +13,7 @@ Public Class aHydroSummaryDataReader
 
 	'System.Data.IDbTransaction - This database transaction object is used for all data store access operations
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	Private scmdbuf As String
 
@@ -30,6 +31,9 @@ Public Class aHydroSummaryDataReader
 	Private cmaHydroSummaryDelete3 As Deklarit.Data.ReadWriteCommand
 
 	Private Sub init_reader()
+		If Not m_Disposed AndAlso dsDefault IsNot Nothing Then
+			Me.Dispose()
+		End If
 		Me.Initialize()
 		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", RalroLix.Configuration.ConnectionString, RalroLix.DeklaritTransaction.TransactionSlotName)
 
@@ -40,6 +44,7 @@ Public Class aHydroSummaryDataReader
 	Public Property Transaction() As System.Data.IDbTransaction
 		Set(ByVal value As System.Data.IDbTransaction)
 			daCurrentTransaction = value
+			m_TransactionFromSlot = False
 		End Set
 		Get
 			Return daCurrentTransaction
@@ -173,7 +178,9 @@ Public Class aHydroSummaryDataReader
 				' reader throws, and that the data store is disposed even if closing the
 				' connection throws.
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then
+						connDefault.Close()
+					End If
 				Finally
 					Me.Cleanup()
 				End Try
@@ -186,18 +193,21 @@ Public Class aHydroSummaryDataReader
 	End Sub
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then
+			dsDefault.Dispose()
+		End If
 	End Sub
 
 	Private Sub Initialize()
 		m_Disposed = False
 		m_Closed = False
 		scmdbuf = ""
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			' When no transaction was set, the one stored on the calling thread under
 			' TransactionSlotName is used, so every open and delete joins that ambient transaction
 			' if there is one.
 			Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(RalroLix.DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
