@@ -18,6 +18,7 @@ Public Class aInventoryDataAdapter
 
     Private aInventorySet As aInventoryDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
     Private rowaInventory As aInventoryDataSet.aInventoryRow
     Private fillDataParameters As System.Data.Common.DbParameter()
@@ -52,6 +53,7 @@ Public Class aInventoryDataAdapter
         End Get
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -88,8 +90,8 @@ Public Class aInventoryDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim l_Results As DataTable() = New DataTable(dataSet.Tables.Count) {}
-        dataSet.Tables.CopyTo(l_Results, dataSet.Tables.Count)
+        Dim l_Results As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(l_Results, 0)
         Return l_Results
     End Function
 
@@ -117,9 +119,9 @@ Public Class aInventoryDataAdapter
 
     Public Overloads Overridable Function Fill(ByVal dataSet As aInventoryDataSet) As Integer Implements IaInventoryDataAdapter.Fill
         ' Once GetFillParameters has been called and the parameter's Value set, this loads only
-        ' that record and raises aInventoryNotFoundException if it is absent. The Value must be
-        ' set, because its text is parsed with Long.Parse.
-        If Not fillDataParameters Is Nothing Then
+        ' that record and raises aInventoryNotFoundException if it is absent. The Value's text
+        ' is parsed with Long.Parse.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -404,8 +406,8 @@ Public Class aInventoryDataAdapter
                 Next
                 ' AcceptChanges marks surviving rows Unchanged and drops deleted ones, so saving
                 ' the same set again writes nothing.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch Ex As Exception
                 connDefault.Rollback()
                 Throw Ex
@@ -415,6 +417,7 @@ Public Class aInventoryDataAdapter
         Else
             ' Reached only when dataSet is Nothing. A DataSet of another type already fails the
             ' CType above with InvalidCastException.
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -634,14 +637,15 @@ Public Class aInventoryDataAdapter
             ' narrowed to Int64 and written back, so the caller's row carries the key the database
             ' assigned.
             rowaInventory.InventoryID = Convert.ToInt64(Reader.GetDecimal(0))
-            Reader.Close()
         End If
+        Reader.Close()
         l_gxErr11 = cmdUpdateTransactional.ForeignKeyError
         ' A foreign key error is resolved into a specific exception below, which aborts Update and
         ' rolls the transaction back.
         If l_gxErr11 Then
             CheckIntegrityErrorsAinventory()
         End If
+        If cmdUpdateTransactional.DupKey Then Throw New ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aInventory")))
         OnaInventoryUpdated(New aInventoryEventArgs(rowaInventory, StatementType.Insert))
         EndLevelAinventory()
     End Sub
@@ -702,6 +706,7 @@ Public Class aInventoryDataAdapter
         cmdUpdateTransactional.ErrorMask = cmdUpdateTransactional.ErrorMask Or (ErrorMask.ForeignKeyNotFatal)
         cmdUpdateTransactional.SetParameter(0, rowaInventory.Item("InventoryID"))
         cmdUpdateTransactional.ExecuteStmt()
+        If cmdUpdateTransactional.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
         OnaInventoryUpdated(New aInventoryEventArgs(rowaInventory, StatementType.Delete))
         ' The working row is deleted only after the Updated handlers have seen its values.
         rowaInventory.Delete()
@@ -1032,10 +1037,10 @@ Public Class aInventoryDataAdapter
         IsModified = CType(0, Short)
         m_WhereString = ""
         ' An adapter without its own transaction picks up the one stored in the thread's named
-        ' data slot, so calls on that thread join it. The value is then kept on the adapter, and
-        ' later calls reuse it even if the slot changes.
-        If Transaction Is Nothing Then
+        ' data slot, so calls on that thread join it. The slot is read again on each call.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
