@@ -18,6 +18,7 @@ Public Class aInventoryDataReader
 
 #Region " Variable Declaration & Definitions "    
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Private m_Disposed As Boolean
     Private m_Closed As Boolean
@@ -49,6 +50,7 @@ Public Class aInventoryDataReader
     ''' DataStore.
     ''' </summary>
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, _
             "System.Data.SqlClient", _
@@ -66,6 +68,7 @@ Public Class aInventoryDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -191,7 +194,7 @@ Public Class aInventoryDataReader
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -204,7 +207,7 @@ Public Class aInventoryDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 #End Region
 
@@ -212,11 +215,12 @@ Public Class aInventoryDataReader
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' With no explicit transaction, the one stored in the thread's named data slot is
             ' used. This must run before GetReadWriteConnection so the connection joins that
             ' transaction.
-            Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            daCurrentTransaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
