@@ -27,6 +27,7 @@ Public Class aInvoicesDataAdapter
 #Region "Declarations"
     Private aInvoicesSet As aInvoicesDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaInvoices As aInvoicesDataSet.aInvoicesRow
 
     Private fillDataParameters As DbParameter()
@@ -69,6 +70,7 @@ Public Class aInvoicesDataAdapter
         End Get
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -125,7 +127,7 @@ Public Class aInvoicesDataAdapter
         Return 0
     End Function
     Public Overridable Overloads Function Fill(ByVal dataSet As aInvoicesDataSet) As Integer Implements IaInvoicesDataAdapter.Fill
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
             ' Fill parameter 0 must hold a value that parses as a Long; a key with no record
             ' raises aInvoicesNotFoundException.
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
@@ -257,8 +259,8 @@ Public Class aInvoicesDataAdapter
                 Next
                 ' AcceptChanges clears the row states here, so the same data set saved again
                 ' writes nothing.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As Exception
                 connDefault.Rollback()
                 Throw e
@@ -266,6 +268,7 @@ Public Class aInvoicesDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New System.ArgumentException((Me.resourceManager.GetString("nulldset")))
         End If
 
@@ -583,10 +586,11 @@ Public Class aInvoicesDataAdapter
         Me.IsModified = 0
         m_WhereString = ""
 
-        If Me.Transaction Is Nothing Then 'Use transaction set by automatically enlisted Deklarit Component Services
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then 'Use transaction set by automatically enlisted Deklarit Component Services
             ' When no transaction was set, one placed on the thread's named data slot is used,
             ' so this adapter joins work already under way on that thread.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
