@@ -5,6 +5,7 @@ Public Class aInvoicesDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
 
     Private m_Disposed As Boolean
@@ -20,6 +21,9 @@ Public Class aInvoicesDataReader
     End Sub
     
     Private Sub init_reader()
+        If Not m_Disposed AndAlso Not dsDefault Is Nothing Then
+            Dispose()
+        End If
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, _
             "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -34,6 +38,7 @@ Public Class aInvoicesDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -90,7 +95,7 @@ Public Class aInvoicesDataReader
                 End If
             Finally
                 Try
-                   connDefault.Close() 
+                   If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -103,7 +108,7 @@ Public Class aInvoicesDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -113,9 +118,10 @@ Public Class aInvoicesDataReader
         
         ' When no transaction was assigned, pick up the one stored in the thread's named slot, so
         ' a reader opened inside a running transaction joins it.
-        If Nothing Is Transaction Then
+        If Nothing Is Transaction OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData( _
                 System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 End Class
