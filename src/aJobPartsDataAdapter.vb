@@ -75,6 +75,7 @@ Public Class aJobPartsDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -110,8 +111,8 @@ Public Class aJobPartsDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -150,10 +151,10 @@ Public Class aJobPartsDataAdapter
 
     Public Overridable Overloads Function Fill( _
                         ByVal dataSet As aJobPartsDataSet) As Integer Implements IaJobPartsDataAdapter.Fill
-        ' Once GetFillParameters has been called, this overload loads the single record whose key
-        ' is in the first parameter's Value. That Value must hold text that parses as a Long. When
-        ' no fill parameters were requested, the whole table is loaded.
-        If Not fillDataParameters Is Nothing Then
+        ' Once GetFillParameters has been called and its Value set, this overload loads the single
+        ' record whose key is in the first parameter's Value. That Value must hold text that
+        ' parses as a Long. Otherwise the whole table is loaded.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -489,10 +490,10 @@ Public Class aJobPartsDataAdapter
                         End If
                     End If
                 Next
-                ' Changes are accepted before the commit. If the commit itself throws, the rows
-                ' already read as Unchanged even though the rollback undoes the database writes.
-                dataSet.AcceptChanges()
+                ' Changes are accepted after the commit. If the commit itself throws, the rows
+                ' stay pending while the rollback undoes the database writes.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -500,6 +501,7 @@ Public Class aJobPartsDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -826,8 +828,13 @@ Public Class aJobPartsDataAdapter
             dr.Close()
         End If
         If cm.ForeignKeyError Then CheckIntegrityErrorsAjobparts()
-        ' The aJobPartsUpdated event fires only after the write, and after any foreign key failure
-        ' has already thrown.
+        If cm.DupKey Then
+            If Not dr Is Nothing Then dr.Close()
+            Throw New System.Data.ConstraintException( _
+                String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aJobParts")))
+        End If
+        ' The aJobPartsUpdated event fires only after the write, and after any foreign key or
+        ' duplicate key failure has already thrown.
         OnaJobPartsUpdated(New aJobPartsEventArgs(rowaJobParts, StatementType.Insert))
 
         EndLevelAjobparts()
@@ -1291,10 +1298,11 @@ Public Class aJobPartsDataAdapter
         Me._Condition = False
         IsModified = 0
         m_WhereString = ""
-        ' This runs on every call, so once a thread transaction has been picked up it stays on
-        ' this adapter for later calls too.
-        If Transaction Is Nothing Then
+        ' This runs on every call, so a thread transaction picked up earlier is replaced by the
+        ' slot's current one.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
@@ -1435,6 +1443,7 @@ Public Class aJobPartsDataAdapter
     Public Delegate Sub aJobPartsUpdateEventHandler(ByVal sender As Object, ByVal e As aJobPartsEventArgs)
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private aJobPartsSet As aJobPartsDataSet
     Private rowaJobParts As RalroLix.aJobPartsDataSet.aJobPartsRow
 
