@@ -17,6 +17,7 @@ Public Class aJobPartsDataReader
 
   'Define local variables
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private scmdbuf As String
   Private m_Disposed As Boolean
   Private m_Closed As Boolean
@@ -29,6 +30,7 @@ Public Class aJobPartsDataReader
 
   Private Sub init_reader()
 
+    If Not dsDefault Is Nothing Then Dispose()
     ' Initialize must run before the data store is built, so the transaction is known before
     ' GetReadWriteConnection runs.
     Initialize()
@@ -46,6 +48,7 @@ Public Class aJobPartsDataReader
     End Get
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -168,7 +171,7 @@ Public Class aJobPartsDataReader
         End If
       Finally
         Try
-          connDefault.Close()
+          If Not connDefault Is Nothing Then connDefault.Close()
         Finally
           Cleanup()
         End Try
@@ -187,7 +190,7 @@ Public Class aJobPartsDataReader
   Protected Sub Cleanup()
     'Free the resources associated with this object
 
-    dsDefault.Dispose()
+    If Not dsDefault Is Nothing Then dsDefault.Dispose()
 
   End Sub
 
@@ -199,10 +202,11 @@ Public Class aJobPartsDataReader
     scmdbuf = ""
 
     ' A transaction set through the property takes priority over the thread slot.
-    If Transaction Is Nothing Then
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
       ' With no transaction set, this picks up the one stored in the thread's named DeKlarit slot,
       ' so reads and deletes join the caller's ambient transaction.
       Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
 
   End Sub
