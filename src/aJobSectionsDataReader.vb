@@ -10,6 +10,7 @@ Public Class aJobSectionsDataReader
     Implements IDisposable
 
     Dim daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Dim scmdbuf As String
 
     Private m_Disposed As Boolean
@@ -23,6 +24,10 @@ Public Class aJobSectionsDataReader
     Private cmaJobSectionsDelete2 As ReadWriteCommand
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then
+            Dispose()
+            connDefault = Nothing
+        End If
         Initialize()
         Dim strConnectionString As String = Configuration.ConnectionString
         dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", strConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -38,6 +43,7 @@ Public Class aJobSectionsDataReader
         End Get
         Set(ByVal Transaction As IDbTransaction)
             daCurrentTransaction = Transaction
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -123,7 +129,9 @@ Public Class aJobSectionsDataReader
                 ' The connection is closed even if closing the reader throws, and the data store
                 ' is disposed even if closing the connection throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then
+                        connDefault.Close()
+                    End If
                 Finally
                     Cleanup()
                 End Try
@@ -136,7 +144,9 @@ Public Class aJobSectionsDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then
+            dsDefault.Dispose()
+        End If
     End Sub
 
     ' Initialization processing for a DataReader Object
@@ -146,8 +156,9 @@ Public Class aJobSectionsDataReader
         scmdbuf = ""
         ' With no transaction set, take the one stored in this thread's named slot, so reads and
         ' deletes join the transaction already running on the thread.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = DirectCast(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
