@@ -8,6 +8,7 @@ Imports System.Threading
 Public Class aJobTestsDataReader
 	Implements IDisposable
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private scmdbuf As String
 	Dim m_Disposed As Boolean
 	Dim m_Closed As Boolean
@@ -20,6 +21,7 @@ Public Class aJobTestsDataReader
 
 #Region "Custom Find Methods"
 	Private Sub init_reader()
+		If Not (dsDefault Is Nothing) Then Dispose()
 		Initialize()
 
 		dsDefault = New DataStore(New Deklarit.Data.SqlServer2005Handler, _
@@ -39,6 +41,7 @@ Public Class aJobTestsDataReader
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -208,7 +211,7 @@ Public Class aJobTestsDataReader
 				End If
 			Finally
 				Try
-					connDefault.Close()
+					If Not (connDefault Is Nothing) Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -224,7 +227,7 @@ Public Class aJobTestsDataReader
 	End Sub
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not (dsDefault Is Nothing) Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -233,10 +236,11 @@ Public Class aJobTestsDataReader
 
 		scmdbuf = ""
 
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			' Join any transaction the current thread holds in the named slot, so reads and
 			' deletes take part in it. A transaction set through the property takes precedence.
-			Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			daCurrentTransaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = Not (daCurrentTransaction Is Nothing)
 		End If
 
 	End Sub
