@@ -18,6 +18,7 @@ Public Class aJobsDataAdapter
     Private aJobsSet As aJobsDataSet
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaJobs As aJobsDataSet.aJobsRow
 
     ''' <summary>
@@ -101,6 +102,7 @@ Public Class aJobsDataAdapter
     Public Property Transaction() As IDbTransaction
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
         Get
             Return daCurrentTransaction
@@ -143,8 +145,8 @@ Public Class aJobsDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim datatables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(datatables, dataSet.Tables.Count)
+        Dim datatables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(datatables, 0)
         Return datatables
     End Function
 
@@ -169,10 +171,10 @@ Public Class aJobsDataAdapter
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As aJobsDataSet) As Integer Implements IaJobsDataAdapter.Fill
-        ' Once GetFillParameters has created the JobID parameter, this overload loads only that
-        ' job. The parameter's Value must then convert to text that Int64.Parse accepts, and a key
+        ' Once the JobID parameter from GetFillParameters has a Value, this overload loads only
+        ' that job. The parameter's Value must then convert to text that Int64.Parse accepts, and a key
         ' with no job throws aJobsNotFoundException.
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -569,11 +571,11 @@ Public Class aJobsDataAdapter
                         End If
                     End If
                 Next
-                ' Reached only after every changed row was written, so a failure in the loop
-                ' leaves the DataSet row states as they were. This call accepts the whole DataSet,
-                ' not only the aJobs table.
-                dataSet.AcceptChanges()
+                ' Reached only after every changed row was written and committed, so a failure in
+                ' the loop or the commit leaves the DataSet row states as they were. This call
+                ' accepts the whole DataSet, not only the aJobs table.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As Exception
                 connDefault.Rollback()
                 Throw e
@@ -583,6 +585,7 @@ Public Class aJobsDataAdapter
         Else
             ' Reached only for Nothing. A DataSet of another type already failed at the CType
             ' above with InvalidCastException.
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -898,6 +901,9 @@ Public Class aJobsDataAdapter
         ' raises aJobsUpdated.
         If (cmd.ForeignKeyError) Then
             CheckIntegrityErrorsAjobs()
+        End If
+        If (cmd.DupKey) Then
+            Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "{0}: duplicate key.", resourceManagerTables.GetString("aJobs")))
         End If
 
         ' Raised after the row is written but before Commit. An exception from a handler still
@@ -1681,10 +1687,11 @@ Public Class aJobsDataAdapter
         m_WhereString = ""
         ' When no transaction was set, the adapter takes the one stored in the thread's named
         ' DeklaritTransaction slot. Slots are per thread, so a transaction begun on another thread
-        ' is not seen. The value is kept in Transaction and reused by later calls on this
-        ' instance.
-        If Transaction Is Nothing Then
+        ' is not seen. A transaction taken from the slot is read again on every call, so an ended
+        ' one is not reused.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
