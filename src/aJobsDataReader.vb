@@ -19,6 +19,7 @@ Public Class aJobsDataReader
     '   Public Properties 
     ' **************************************************************************
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     ''' <summary>
     ''' Set this before calling Open or a Delete method to run inside a given transaction. If it is
     ''' left as Nothing, Initialize takes the transaction stored in the current thread's DeKlarit
@@ -30,6 +31,7 @@ Public Class aJobsDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -56,6 +58,7 @@ Public Class aJobsDataReader
     ''' in the thread slot is used for the connection.
     ''' </summary>
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Me.Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = False
@@ -356,7 +359,7 @@ Public Class aJobsDataReader
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -372,7 +375,7 @@ Public Class aJobsDataReader
     End Sub
 
     Protected Sub Cleanup()
-        Me.dsDefault.Dispose()
+        If Not Me.dsDefault Is Nothing Then Me.dsDefault.Dispose()
     End Sub
 
 
@@ -385,10 +388,11 @@ Public Class aJobsDataReader
         m_Closed = False
         Me.scmdbuf = ""
         ' An explicitly assigned transaction takes priority over the one in the thread slot.
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' If the slot is empty, this returns Nothing and the connection is opened without a
             ' transaction.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 End Class
