@@ -18,6 +18,7 @@ Public Class aLocationsDataAdapter
     Private aLocationsSet As aLocationsDataSet
     ' track transactions to avoid abandoned transactions when using connection pooling. Used for explicit transaction
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaLocations As aLocationsDataSet.aLocationsRow
     Private fillDataParameters As DbParameter()
 #Region "Build variables"
@@ -67,6 +68,7 @@ Public Class aLocationsDataAdapter
     Public Property Transaction() As IDbTransaction
         Set(ByVal value As IDbTransaction)
             Me.daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
         Get
             Return Me.daCurrentTransaction
@@ -101,8 +103,8 @@ Public Class aLocationsDataAdapter
     End Property
 
     Public Overridable Overloads Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim dataTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
     End Function
 
@@ -150,10 +152,10 @@ Public Class aLocationsDataAdapter
     ''' <param name="dataSet"><see cref="aLocationsDataSet">aLocationsDataSet</see> to be filled.</param>
     ''' <returns>The number of rows successfully added or refreshed.</returns>
     Public Overridable Overloads Function Fill(ByVal dataSet As aLocationsDataSet) As Integer Implements IaLocationsDataAdapter.Fill
-        ' After GetFillParameters has been called, this overload loads only the record whose key
-        ' is in the first parameter. The value must parse as a Long, and a missing record throws
+        ' Once the first parameter from GetFillParameters has a value, this overload loads only
+        ' the record whose key it holds. The value must parse as a Long, and a missing record throws
         ' aLocationsNotFoundException.
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
             Me.Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
             Return 0
         End If
@@ -309,10 +311,11 @@ Public Class aLocationsDataAdapter
                         End If
                     End If
                 Next
-                ' Row states are accepted only once every row has been written. A failure in the
-                ' loop leaves them pending, so the same dataset can be sent again.
-                dataSet.AcceptChanges()
+                ' Row states are accepted only once every row has been written and committed. A
+                ' failure in the loop or the commit leaves them pending, so the same dataset can be
+                ' sent again.
                 Me.connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 Me.connDefault.Rollback()
                 Throw ex
@@ -320,6 +323,7 @@ Public Class aLocationsDataAdapter
                 Me.Cleanup()
             End Try
         Else
+            Me.Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return Nothing
@@ -426,6 +430,7 @@ Public Class aLocationsDataAdapter
         cmdBuffer3.ErrorMask = (cmdBuffer3.ErrorMask Or ErrorMask.SqlUniqueConstraintViolationError)
         cmdBuffer3.SetParameter(0, Me.rowaLocations("LocationDescription"))
         aLocationsSelect3 = cmdBuffer3.FetchData()
+        If cmdBuffer3.DupKey Then Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aLocations")))
         ' SCOPE_IDENTITY comes back as a decimal, hence GetDecimal and the conversion. This
         ' replaces the key the row had in the dataset with the one the database assigned.
         Me.rowaLocations.LocationID = System.Convert.ToInt64(aLocationsSelect3.GetDecimal(0))
@@ -683,10 +688,11 @@ Public Class aLocationsDataAdapter
         ' With no explicit transaction, the adapter joins one that other code on this thread
         ' stored in the named data slot. Otherwise it stays Nothing and each operation runs on its
         ' own.
-        If (Me.Transaction Is Nothing) Then
+        If (Me.Transaction Is Nothing) OrElse m_TransactionFromSlot Then
             ' The slot name is the same one passed to the DataStore, so the two look up the same
             ' transaction.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
