@@ -129,10 +129,16 @@ Public Class aLocationsDataSet
             Me.Merge(ds, False, System.Data.MissingSchemaAction.Add)
             Me.InitVars()
         Else
-            ' Extended properties are emptied before reading, so the ones set by InitClass are not
-            ' kept alongside those read from the XML.
+            ' Extended properties are emptied before reading, and the earlier entries are put back
+            ' afterwards for any key the XML does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -345,7 +351,7 @@ Public Class aLocationsDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As New XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aLocationsDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
