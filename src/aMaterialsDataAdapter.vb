@@ -15,6 +15,7 @@ Public Class aMaterialsDataAdapter
 #Region "Declarations"
     Private aMaterialsSet As aMaterialsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaMaterials As aMaterialsDataSet.aMaterialsRow
     Private fillDataParameters As DbParameter()
     Private ReadOnly m_SelectString25 As String = "TM1.[MaterialID], TM1.[MaterialDescription]"
@@ -64,6 +65,7 @@ Public Class aMaterialsDataAdapter
         End Get
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
     Public Property MissingMappingAction() As System.Data.MissingMappingAction Implements System.Data.IDataAdapter.MissingMappingAction
@@ -129,9 +131,9 @@ Public Class aMaterialsDataAdapter
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As aMaterialsDataSet) As Integer Implements IaMaterialsDataAdapter.Fill
-        ' Once GetFillParameters has been called, this overload loads only the material whose ID
-        ' is in the first parameter's Value. Otherwise it loads every row.
-        If Not fillDataParameters Is Nothing Then
+        ' Once the first parameter from GetFillParameters has a Value, this overload loads only the
+        ' material whose ID it holds. Otherwise it loads every row.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -281,8 +283,8 @@ Public Class aMaterialsDataAdapter
                     End If
 
                 Next
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -290,6 +292,7 @@ Public Class aMaterialsDataAdapter
                 Me.Cleanup()
             End Try
         Else
+            Me.Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -397,6 +400,7 @@ Public Class aMaterialsDataAdapter
 
         l_Cmd.SetParameter(0, rowaMaterials("MaterialDescription"))
         l_reader = l_Cmd.FetchData()
+        If l_Cmd.DupKey Then Throw New ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aMaterials")))
 
         rowaMaterials.MaterialID = Convert.ToInt64(l_reader.GetDecimal(0))
 
@@ -692,8 +696,9 @@ Public Class aMaterialsDataAdapter
         ' When no transaction was assigned, the adapter joins the one stored in this thread's
         ' named data slot, if there is one. A transaction set through the Transaction property
         ' takes precedence.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
