@@ -13,6 +13,7 @@ Public Class aMaterialsDataReader
 
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Private m_Disposed As Boolean
     Private m_Closed As Boolean
@@ -25,6 +26,7 @@ Public Class aMaterialsDataReader
 
 
     Private Sub init_reader()
+        If Not IsNothing(Me.dsDefault) Then Me.Dispose()
         Me.Initialize()
 
         Me.dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -39,6 +41,7 @@ Public Class aMaterialsDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -107,7 +110,9 @@ Public Class aMaterialsDataReader
                 End If
             Finally
                 Try
-                    Me.connDefault.Close()
+                    If Not IsNothing(Me.connDefault) Then
+                        Me.connDefault.Close()
+                    End If
                 Finally
                     Me.Cleanup()
                 End Try
@@ -122,7 +127,9 @@ Public Class aMaterialsDataReader
 
 #Region " Private and Protected methods "
     Protected Sub Cleanup()
-        Me.dsDefault.Dispose()
+        If Not IsNothing(Me.dsDefault) Then
+            Me.dsDefault.Dispose()
+        End If
     End Sub
 
     Private Sub Initialize()
@@ -130,10 +137,11 @@ Public Class aMaterialsDataReader
         Me.m_Closed = False
         Me.scmdbuf = ""
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' With no transaction set, join the one stored in this thread's named data slot, so
             ' the reader runs inside a transaction already open on this thread.
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
 
         End If
 
