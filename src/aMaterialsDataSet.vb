@@ -112,8 +112,14 @@ Public Class aMaterialsDataSet
       ' Nothing until InitVars binds them by name.
       Me.InitVars()
     Else
+      Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
       Me.ExtendedProperties.Clear()
       Me.ReadXml(reader)
+      For Each entry As System.Collections.DictionaryEntry In savedProperties
+        If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+          Me.ExtendedProperties.Add(entry.Key, entry.Value)
+        End If
+      Next
       Me.InitVars()
     End If
   End Sub
@@ -354,7 +360,7 @@ Public Class aMaterialsDataSet
       type.Attributes.Add(attribute1)
       Dim attribute2 As New System.Xml.Schema.XmlSchemaAttribute()
       attribute2.Name = "tableTypeName"
-      attribute2.FixedValue = "InvoiceDataTable"
+      attribute2.FixedValue = "aMaterialsDataTable"
       type.Attributes.Add(attribute2)
       type.Particle = sequence
       Return type
