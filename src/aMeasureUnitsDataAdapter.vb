@@ -20,6 +20,7 @@ Public Class aMeasureUnitsDataAdapter
 
     Private aMeasureUnitsSet As aMeasureUnitsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
 
     Private rowaMeasureUnits As aMeasureUnitsDataSet.aMeasureUnitsRow
@@ -66,6 +67,7 @@ Public Class aMeasureUnitsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -92,9 +94,9 @@ Public Class aMeasureUnitsDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
 
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -118,10 +120,10 @@ Public Class aMeasureUnitsDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As aMeasureUnitsDataSet) As Integer Implements IaMeasureUnitsDataAdapter.Fill
-        ' Once GetFillParameters has been called, this overload loads only the row whose ID is
-        ' in that parameter's Value. The Value must then parse as a Long, and a missing row
+        ' Once the parameter from GetFillParameters has a Value, this overload loads only the row
+        ' whose ID it holds. The Value must then parse as a Long, and a missing row
         ' throws aMeasureUnitsNotFoundException.
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
             Return 0
         End If
@@ -241,7 +243,7 @@ Public Class aMeasureUnitsDataAdapter
     ''' <summary>
     ''' All changed rows are saved in one transaction. Any exception, including one thrown by an
     ''' event handler, rolls back every row and is rethrown. AcceptChanges runs only after every
-    ''' row succeeded, just before Commit.
+    ''' row succeeded, just after Commit.
     ''' </summary>
     Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Update, IaMeasureUnitsDataAdapter.Update
         Dim aMeasureUnits As aMeasureUnitsDataSet.aMeasureUnitsRow
@@ -273,8 +275,8 @@ Public Class aMeasureUnitsDataAdapter
                 Next
                 ' Deleted rows are removed and the others are marked Unchanged, so calling
                 ' Update again does not save them twice.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex
                 connDefault.Rollback()
                 Throw ex
@@ -282,6 +284,7 @@ Public Class aMeasureUnitsDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -381,6 +384,7 @@ Public Class aMeasureUnitsDataAdapter
         cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.UniqueKey
         cmd.SetParameter(0, rowaMeasureUnits("MeasureUnitDescription"))
         dataReader = cmd.FetchData()
+        If cmd.DupKey Then Throw New ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aMeasureUnits")))
         rowaMeasureUnits.MeasureUnitID = Convert.ToInt64(dataReader.GetDecimal(0))
         dataReader.Close()
         ' Handlers receive the row with the new database ID already set.
@@ -649,8 +653,9 @@ Public Class aMeasureUnitsDataAdapter
         m_WhereString = ""
         ' When no transaction was set, one stored in the thread's named data slot is used, so
         ' this adapter joins a transaction that other code on the same thread placed there.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
