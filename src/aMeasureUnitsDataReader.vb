@@ -15,6 +15,7 @@ Imports Microsoft.Practices.EnterpriseLibrary.Common.Configuration
 Public Class aMeasureUnitsDataReader
     Implements IDisposable
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Private m_Disposed, m_Closed As Boolean
     Private dsDefault As DataStore
@@ -23,6 +24,10 @@ Public Class aMeasureUnitsDataReader
     Private aMeasureUnitsSelect5 As IDataReader
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then
+            Dispose()
+            connDefault = Nothing
+        End If
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 
@@ -37,6 +42,7 @@ Public Class aMeasureUnitsDataReader
         End Get
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -88,7 +94,9 @@ Public Class aMeasureUnitsDataReader
                 ' Nested Finally blocks close the connection and dispose the data store even when
                 ' closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then
+                        connDefault.Close()
+                    End If
                 Finally
                     Cleanup()
                 End Try
@@ -101,16 +109,19 @@ Public Class aMeasureUnitsDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then
+            dsDefault.Dispose()
+        End If
     End Sub
     Private Sub Initialize()
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' The transaction stored in the thread's named slot is used only when none was set
             ' through Transaction, so an explicit transaction always wins.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
