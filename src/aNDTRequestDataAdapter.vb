@@ -18,6 +18,7 @@ Public Class aNDTRequestDataAdapter
 	Private aNDTRequestSet As aNDTRequestDataSet
 	
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	
 	Private rowaNDTRequest As aNDTRequestDataSet.aNDTRequestRow
 	
@@ -66,12 +67,12 @@ Public Class aNDTRequestDataAdapter
 	
 	
 	''' <summary>
-	''' Once GetFillParameters has created the parameter, this overload loads only the request whose
-	''' ID is in that parameter's Value. The Value must hold something Int64.Parse accepts.
+	''' Once the parameter from GetFillParameters has a Value, this overload loads only the request
+	''' whose ID it holds. The Value must hold something Int64.Parse accepts.
 	''' Otherwise every request is loaded.
 	''' </summary>
 	Public Overridable Overloads Function Fill(ByVal dataSet As aNDTRequestDataSet) As Integer Implements IaNDTRequestDataAdapter.Fill
-		If (fillDataParameters IsNot nothing) Then
+		If (fillDataParameters IsNot nothing) AndAlso (fillDataParameters(0).Value IsNot Nothing) Then
             Call Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()))
             Return 0
 		End if
@@ -371,9 +372,10 @@ Public Class aNDTRequestDataAdapter
 						End If
 					End If
 				Next
-				' Row states are reset only after every row has been written without an exception.
-				dataSet.AcceptChanges
+				' Row states are reset only after every row has been written and committed without
+				' an exception.
 				connDefault.Commit()
+				dataSet.AcceptChanges
 			
 			Catch excep As Exception
 				connDefault.Rollback()
@@ -383,6 +385,7 @@ Public Class aNDTRequestDataAdapter
 			End Try
 
 		Else
+			Cleanup()
 			Throw New ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 
@@ -422,6 +425,7 @@ Public Class aNDTRequestDataAdapter
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 	
@@ -521,8 +525,9 @@ Public Class aNDTRequestDataAdapter
 
 		' When no transaction was assigned, the one stored in the thread's named data slot is
 		' used, so work on this thread can share a transaction.
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction) 
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 	
@@ -867,11 +872,14 @@ Public Class aNDTRequestDataAdapter
 		' The identity is read only when the insert raised no foreign key or duplicate key error.
 		If Not (ocmdinsert.ForeignKeyError OrElse ocmdinsert.DupKey) Then
             rowaNDTRequest.NDTRequestID = Convert.ToInt64(_Reader.GetDecimal(0))
-			_Reader.Close()
 		End If
+		_Reader.Close()
 		If ocmdinsert.ForeignKeyError Then
 			CheckIntegrityErrorsAndtrequest()
 		End if
+		If ocmdinsert.DupKey Then
+			Throw New System.Data.ConstraintException(resourceManagerTables.GetString("aNDTRequest"))
+		End If
 		' The Updated event fires after the statement has run and after any integrity check has
 		' passed. For inserts it already carries the new NDTRequestID.
 		OnaNDTRequestUpdated(New aNDTRequestEventArgs(Me.rowaNDTRequest, StatementType.Insert))
@@ -961,6 +969,9 @@ Public Class aNDTRequestDataAdapter
 		ocmddelete.ErrorMask = ocmddelete.ErrorMask Or Deklarit.Data.ErrorMask.ForeignKeyError
 		ocmddelete.SetParameter(0, rowaNDTRequest("NDTRequestID"))
 		ocmddelete.ExecuteStmt()
+		If ocmddelete.ForeignKeyError Then
+			Throw New Deklarit.InvalidDeleteException()
+		End If
 		' The event receives the row before it is marked deleted, so handlers can still read its
 		' values.
 		OnaNDTRequestUpdated(New aNDTRequestEventArgs(Me.rowaNDTRequest, StatementType.Delete))
