@@ -19,6 +19,7 @@ Public Class aNDTRequestDataReader
     Implements IDisposable
 
     Dim daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Dim scmdbuf As String
     Dim m_Disposed As Boolean
@@ -31,6 +32,9 @@ Public Class aNDTRequestDataReader
 
 #Region "Transaction Support & Connection declaration"
     Private Sub init_reader()
+        If Not m_Disposed AndAlso Not (dsDefault Is Nothing) AndAlso Not (connDefault Is Nothing) Then
+            Dispose()
+        End If
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = False
@@ -45,6 +49,7 @@ Public Class aNDTRequestDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 #End Region
@@ -52,8 +57,8 @@ Public Class aNDTRequestDataReader
 
     '<Begin Code Section ("agClass")>
     Public Function Open() As System.Data.IDataReader
-        ' Each call builds a new DataStore and replaces the connection and command fields. Dispose
-        ' only closes the latest ones.
+        ' Each call releases the previous DataStore, connection and reader, then builds new ones
+        ' and replaces the connection and command fields.
         init_reader()
 
         m_Closed = False
@@ -135,7 +140,7 @@ Public Class aNDTRequestDataReader
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If Not (connDefault Is Nothing) Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -156,7 +161,7 @@ Public Class aNDTRequestDataReader
 #Region "Cleanup"
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not (dsDefault Is Nothing) Then dsDefault.Dispose()
     End Sub
 #End Region
 
@@ -167,10 +172,11 @@ Public Class aNDTRequestDataReader
         m_Closed = False
         scmdbuf = ""
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' The transaction comes from the thread's named slot only when none was set. A
             ' transaction assigned through Transaction before the call wins.
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 #End Region '<End Code Section ("Module")>
