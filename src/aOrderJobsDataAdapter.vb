@@ -16,6 +16,7 @@ Public Class aOrderJobsDataAdapter
 
   ' Almacena el objeto asociado a transacción correspondiente a esta instancia del DataAdapter.
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
 
   ' Almacena una única instancia del registro que el DataAdapter carga en memoria.
   Private rowaOrderJobs As aOrderJobsDataSet.aOrderJobsRow
@@ -87,8 +88,9 @@ Public Class aOrderJobsDataAdapter
 
     ' An adapter with no transaction joins the one stored in the thread's named data slot; if
     ' that slot is empty, Transaction stays Nothing.
-    If (Me.Transaction Is Nothing) Then
+    If (Me.Transaction Is Nothing) OrElse m_TransactionFromSlot Then
       Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
   End Sub
 
@@ -101,6 +103,7 @@ Public Class aOrderJobsDataAdapter
     End Get
     Set(ByVal Value As System.Data.IDbTransaction)
       Me.daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -135,8 +138,8 @@ Public Class aOrderJobsDataAdapter
 
   Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-    Dim results As DataTable() = New DataTable(dataSet.Tables.Count) {}
-    dataSet.Tables.CopyTo(results, dataSet.Tables.Count)
+    Dim results As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+    dataSet.Tables.CopyTo(results, 0)
     Return results
   End Function
 
@@ -166,9 +169,9 @@ Public Class aOrderJobsDataAdapter
   End Function
 
   Public Overridable Overloads Function Fill(ByVal dataSet As aOrderJobsDataSet) As Integer Implements IaOrderJobsDataAdapter.Fill
-    ' Set once the caller has used GetFillParameters: the Value of that parameter, parsed as a
-    ' Long, picks the single row to load. Otherwise the whole table is loaded.
-    If Not Me.fillDataParameters Is Nothing Then
+    ' Once the caller has set the Value of the parameter from GetFillParameters, that Value,
+    ' parsed as a Long, picks the single row to load. Otherwise the whole table is loaded.
+    If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
       Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
     Else
       Try
@@ -501,8 +504,8 @@ Public Class aOrderJobsDataAdapter
 
         Next daPrivRow
         ' All transactions have been executed.
-        dataSet.AcceptChanges()
         Me.connDefault.Commit()
+        dataSet.AcceptChanges()
       Catch e As Exception
         Me.connDefault.Rollback()
         Throw e
@@ -511,6 +514,7 @@ Public Class aOrderJobsDataAdapter
       End Try
     Else
       ' Reached only when the dataset argument is Nothing.
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
     Return 0
@@ -754,6 +758,12 @@ Public Class aOrderJobsDataAdapter
 
       aOrderJobsInsert.Close()
 
+    Else
+      aOrderJobsInsert.Close()
+    End If
+
+    If cmaOrderJobsInsert.DupKey Then
+      Throw New System.Data.ConstraintException("Duplicate key in aOrderJobs.")
     End If
 
     ' CheckIntegrityErrorsAorderjobs looks up the order first, then the job, and always ends in
@@ -831,7 +841,9 @@ Public Class aOrderJobsDataAdapter
     cmaOrderJobsDelete.SetParameter(0, Me.rowaOrderJobs("OrderJobsID"))
 
     cmaOrderJobsDelete.ExecuteStmt()
-
+    If cmaOrderJobsDelete.ForeignKeyError Then
+      Throw New Deklarit.InvalidDeleteException()
+    End If
 
     OnaOrderJobsUpdated(New aOrderJobsEventArgs(Me.rowaOrderJobs, StatementType.Delete))
 
