@@ -10,6 +10,7 @@ Public Class aOrderJobsDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As System.Data.IDbTransaction = Nothing
+    Private m_TransactionFromSlot As Boolean
 
     Private scmdbuf As String
     Private m_Disposed As Boolean
@@ -26,6 +27,11 @@ Public Class aOrderJobsDataReader
 
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then
+            Dispose()
+            connDefault = Nothing
+            aOrderJobsSelect7 = Nothing
+        End If
         ' Runs before the data store is built so the thread-slot transaction is resolved
         ' first.
         Initialize()
@@ -43,6 +49,7 @@ Public Class aOrderJobsDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -199,7 +206,7 @@ Public Class aOrderJobsDataReader
                 ' The connection is closed even if closing the reader throws, and the data
                 ' store is disposed even if closing the connection throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -213,17 +220,18 @@ Public Class aOrderJobsDataReader
 
     Protected Sub Cleanup()
 
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        If Me.Transaction Is Nothing Then 
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then 
             ' An explicitly set Transaction takes precedence. Otherwise the transaction is
-            ' taken from the thread's named slot and kept for later calls on this instance.
+            ' taken from the thread's named slot again on every call on this instance.
             Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)         
+            m_TransactionFromSlot = True
         End If
     End Sub
 
