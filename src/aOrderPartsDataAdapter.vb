@@ -28,6 +28,7 @@ Public Class aOrderPartsDataAdapter
 
     Private aOrderPartsSet As aOrderPartsDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     'row variable for the dataset 
     Private rowaOrderParts As aOrderPartsDataSet.aOrderPartsRow
     'FillDataParameters variable
@@ -111,6 +112,7 @@ Public Class aOrderPartsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -184,10 +186,10 @@ Public Class aOrderPartsDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As aOrderPartsDataSet) As Integer Implements IaOrderPartsDataAdapter.Fill
-        ' Once GetFillParameters has been called, only the row whose OrderPartID is the text
-        ' of that parameter's Value is loaded, and that text must parse as Int64. Otherwise
+        ' Once the parameter from GetFillParameters has a Value, only the row whose OrderPartID
+        ' is the text of that Value is loaded, and that text must parse as Int64. Otherwise
         ' the whole table is loaded.
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not (fillDataParameters(0).Value Is Nothing) Then
             Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()))
         Else
 
@@ -211,6 +213,7 @@ Public Class aOrderPartsDataAdapter
 
     Public Overridable Function FillByOrderPartID(ByVal dataSet As aOrderPartsDataSet, ByVal orderPartID As System.Int64) As Boolean Implements IaOrderPartsDataAdapter.FillByOrderPartID
         InitializeMembers()
+        Try
 
         'initializes transaction level variable
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -221,7 +224,6 @@ Public Class aOrderPartsDataAdapter
         rowaOrderParts = aOrderPartsSet.aOrderParts.NewaOrderPartsRow
         'initializes the primary key with the received value
         rowaOrderParts.OrderPartID = orderPartID
-        Try
             'loads rows inside data reader
             LoadByOrderPartID(0, -1)
             dataSet.AcceptChanges()
@@ -237,6 +239,7 @@ Public Class aOrderPartsDataAdapter
 
     Public Overridable Function FillByPartID(ByVal dataSet As aOrderPartsDataSet, ByVal partID As System.Int64) As Integer Implements IaOrderPartsDataAdapter.FillByPartID
         InitializeMembers()
+        Try
 
         'initializes transaction level variable
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -244,7 +247,6 @@ Public Class aOrderPartsDataAdapter
         rowaOrderParts = aOrderPartsSet.aOrderParts.NewaOrderPartsRow
         'initializes the external key with the received value
         rowaOrderParts.PartID = partID
-        Try
             'loads rows inside data reader
             LoadByPartID(0, -1)
             dataSet.AcceptChanges()
@@ -261,6 +263,7 @@ Public Class aOrderPartsDataAdapter
     ''' </summary>
     Public Overridable Function FillPageByPartID(ByVal dataSet As aOrderPartsDataSet, ByVal partID As System.Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IaOrderPartsDataAdapter.FillPageByPartID
         InitializeMembers()
+        Try
 
         'initializes transaction level variable
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -268,7 +271,6 @@ Public Class aOrderPartsDataAdapter
         rowaOrderParts = aOrderPartsSet.aOrderParts.NewaOrderPartsRow
         'initializes the external key with the received value
         rowaOrderParts.PartID = partID
-        Try
             'loads rows inside data reader
             LoadByPartID(startRow, maxRows)
             dataSet.AcceptChanges()
@@ -326,6 +328,7 @@ Public Class aOrderPartsDataAdapter
 
     Public Overridable Function FillByOrderID(ByVal dataSet As aOrderPartsDataSet, ByVal orderID As System.Int64) As Integer Implements IaOrderPartsDataAdapter.FillByOrderID
         InitializeMembers()
+        Try
 
         'initializes transaction level variable
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -333,7 +336,6 @@ Public Class aOrderPartsDataAdapter
         rowaOrderParts = aOrderPartsSet.aOrderParts.NewaOrderPartsRow
         'initializes the external key with the received value
         rowaOrderParts.OrderID = orderID
-        Try
             'loads rows inside data reader
             LoadByOrderID(0, -1)
             dataSet.AcceptChanges()
@@ -349,6 +351,7 @@ Public Class aOrderPartsDataAdapter
     ''' </summary>
     Public Overridable Function FillPageByOrderID(ByVal dataSet As aOrderPartsDataSet, ByVal orderID As System.Int64, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IaOrderPartsDataAdapter.FillPageByOrderID
         InitializeMembers()
+        Try
 
         'initializes transaction level variable
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -356,7 +359,6 @@ Public Class aOrderPartsDataAdapter
         rowaOrderParts = aOrderPartsSet.aOrderParts.NewaOrderPartsRow
         'initializes the external key with the received value
         rowaOrderParts.OrderID = orderID
-        Try
             'loads rows inside data reader
             LoadByOrderID(startRow, maxRows)
             dataSet.AcceptChanges()
@@ -428,13 +430,13 @@ Public Class aOrderPartsDataAdapter
     ''' </summary>
     Public Overridable Function FillPage(ByVal dataSet As aOrderPartsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IaOrderPartsDataAdapter.FillPage
         InitializeMembers()
+        Try
 
         'initializes transaction level variable
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         aOrderPartsSet = dataSet
 
         'loads rows inside data reader
-        Try
             LoadChildAorderparts(startRow, maxRows)
             dataSet.AcceptChanges()
         Finally
@@ -538,11 +540,11 @@ Public Class aOrderPartsDataAdapter
                         End If
                     End If
                 Next
-                ' AcceptChanges runs only after every changed row has been written. If any row
-                ' throws, the transaction is rolled back and the row states are left as they
-                ' were, so the pending changes remain in the set.
-                dataSet.AcceptChanges()
+                ' AcceptChanges runs only after every changed row has been written and committed.
+                ' If any row or the commit throws, the transaction is rolled back and the row
+                ' states are left as they were, so the pending changes remain in the set.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As System.Exception
                 connDefault.Rollback()
                 Throw ex
@@ -551,6 +553,7 @@ Public Class aOrderPartsDataAdapter
             End Try
 
         Else
+            Cleanup()
             Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -836,6 +839,10 @@ Public Class aOrderPartsDataAdapter
         ' the Updated event below is not raised.
         If cmaOrderPartsSelect1.ForeignKeyError Then
             CheckIntegrityErrorsAorderparts()
+        End If
+        If cmaOrderPartsSelect1.DupKey Then
+            aOrderPartsAutoKeyId.Close()
+            Throw New System.Data.ConstraintException(resourceManagerTables.GetString("aOrderParts"))
         End If
 
         OnaOrderPartsUpdated(New aOrderPartsEventArgs(rowaOrderParts, System.Data.StatementType.Insert))
@@ -1507,11 +1514,12 @@ Public Class aOrderPartsDataAdapter
         m_WhereString = ""
 
         'takes the transaction stored in the thread's Deklarit transaction slot
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' When no transaction was set on the adapter, the one stored in the thread's named
             ' slot for DeklaritTransaction is used. Other code on this thread can place a
             ' transaction there without passing it in.
             Transaction = DirectCast(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
