@@ -12,6 +12,7 @@ Imports System.Data.SqlClient
 Public Class aOrderPartsDataReader
 Implements IDisposable
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Private m_Disposed As Boolean
     Private m_Closed As Boolean
@@ -25,6 +26,7 @@ Implements IDisposable
 
 
     Private Sub init_reader()
+        If Not (dsDefault Is Nothing) Then Dispose()
         Initialize()
         dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 
@@ -41,6 +43,7 @@ Implements IDisposable
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -177,7 +180,7 @@ Implements IDisposable
             ' The nested Finally blocks make sure the data store is disposed even if closing the
             ' reader or the connection throws.
             Try
-                connDefault.Close()
+                If Not (connDefault Is Nothing) Then connDefault.Close()
             Finally
 
                 Cleanup()
@@ -191,7 +194,7 @@ Implements IDisposable
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not (dsDefault Is Nothing) Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -201,6 +204,9 @@ Implements IDisposable
         ' An explicitly assigned Transaction wins. Only when none is set is the transaction from
         ' the thread slot joined, so the work enlists in a transaction already running on this
         ' thread.
-        If Transaction Is Nothing Then Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
+        End If
     End Sub
 End Class
