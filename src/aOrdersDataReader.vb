@@ -12,6 +12,7 @@ Imports System.Threading
 Public Class aOrdersDataReader
    Implements IDisposable
    Private daCurrentTransaction As IDbTransaction
+   Private m_TransactionFromSlot As Boolean
    Private scmdbuf As String
 
    '=======================================================================
@@ -42,6 +43,7 @@ Public Class aOrdersDataReader
    Private Sub init_reader()
       ' BEGIN GENERATED CODE. DO NOT DELETE.
       ' ##SECTION## Reader Constructor [SelsaRio.Budgeting.BusinessLayer.ReaderBase.CSharp.Class]
+      If Not dsDefault Is Nothing Then Dispose()
       Initialize()
       dsDefault = New DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
       m_Disposed = False
@@ -61,6 +63,7 @@ Public Class aOrdersDataReader
 
       Set(ByVal Value As System.Data.IDbTransaction)
          daCurrentTransaction = Value
+         m_TransactionFromSlot = False
       End Set
    End Property
 
@@ -120,7 +123,7 @@ Public Class aOrdersDataReader
          Finally
             ' Close the connection.
             Try
-               connDefault.Close()
+               If Not connDefault Is Nothing Then connDefault.Close()
             Finally
                ' Cleanup.
                Cleanup()
@@ -137,17 +140,18 @@ Public Class aOrdersDataReader
    End Sub
 
    Protected Sub Cleanup()
-      dsDefault.Dispose()
+      If Not dsDefault Is Nothing Then dsDefault.Dispose()
    End Sub
 
    Private Sub Initialize()
       Me.m_Disposed = False
       Me.m_Closed = False
       scmdbuf = ""
-      If Transaction Is Nothing Then
+      If Transaction Is Nothing OrElse m_TransactionFromSlot Then
          ' Falls back to the transaction stored in the thread's named slot only when none was
          ' assigned, so a Transaction set before Open takes priority.
          Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+         m_TransactionFromSlot = True
       End If
    End Sub
    ' END GENERATED CODE
