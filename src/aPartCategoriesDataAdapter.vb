@@ -15,6 +15,7 @@ Public Class aPartCategoriesDataAdapter
 
   Private aPartCategoriesSet As aPartCategoriesDataSet
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
 
   Private rowaPartCategories As aPartCategoriesDataSet.aPartCategoriesRow
 
@@ -46,6 +47,7 @@ Public Class aPartCategoriesDataAdapter
     End Get
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -86,8 +88,8 @@ Public Class aPartCategoriesDataAdapter
 
 
   Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    Dim dataTables(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+    Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(dataTables, 0)
 
     Return dataTables
   End Function
@@ -111,9 +113,9 @@ Public Class aPartCategoriesDataAdapter
 
   Public Overridable Overloads Function Fill(ByVal dataSet As aPartCategoriesDataSet) As Integer Implements IaPartCategoriesDataAdapter.Fill
 
-    If fillDataParameters Is Nothing = False Then
-      ' After GetFillParameters has been called, Fill loads only the row whose key is in that
-      ' parameter. Its Value must therefore hold a whole number, which is converted through its
+    If fillDataParameters Is Nothing = False AndAlso Not fillDataParameters(0).Value Is Nothing Then
+      ' Once the parameter from GetFillParameters has a Value, Fill loads only the row whose key
+      ' it holds. That Value must therefore be a whole number, which is converted through its
       ' string form.
       Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString))
     Else
@@ -266,9 +268,9 @@ Public Class aPartCategoriesDataAdapter
         Next
 
         ' This is reached only when every row has been written.
-        dataSet.AcceptChanges()
-
         connDefault.Commit()
+
+        dataSet.AcceptChanges()
       Catch ex As Exception
         connDefault.Rollback()
         Throw ex
@@ -276,6 +278,7 @@ Public Class aPartCategoriesDataAdapter
         Cleanup()
       End Try
     Else
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
     Return 0
@@ -370,6 +373,7 @@ Public Class aPartCategoriesDataAdapter
     c.ErrorMask = c.ErrorMask Or Deklarit.Data.ErrorMask.ExistsError
     c.SetParameter(0, rowaPartCategories("PartCategoryDescription"))
     r = c.FetchData
+    If c.DupKey Then Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aPartCategories")))
     ' SCOPE_IDENTITY comes back as a decimal, so it is read as one and narrowed to the Int64 key.
     rowaPartCategories.PartCategoryID = System.Convert.ToInt64(r.GetDecimal(0))
     r.Close()
@@ -645,8 +649,9 @@ Public Class aPartCategoriesDataAdapter
     Me.m_WhereString = ""
     ' When no transaction was assigned, the one stored in the thread's named data slot is used.
     ' This lets calls on the same thread share it.
-    If (Me.Transaction Is Nothing) Then
+    If (Me.Transaction Is Nothing) OrElse m_TransactionFromSlot Then
       Me.Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+      m_TransactionFromSlot = True
     End If
 
   End Sub
