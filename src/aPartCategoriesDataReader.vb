@@ -14,6 +14,7 @@ Public Class aPartCategoriesDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private scmdbuf As String
 
@@ -35,6 +36,10 @@ Public Class aPartCategoriesDataReader
     End Sub
 
     Private Sub init_reader()
+        If (Not m_Disposed) And (Not dsDefault Is Nothing) Then
+            Dispose()
+            connDefault = Nothing
+        End If
         Initialize()
 
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -51,6 +56,7 @@ Public Class aPartCategoriesDataReader
 
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -99,7 +105,9 @@ Public Class aPartCategoriesDataReader
                 ' even when closing the reader throws.
                 Try
                     'Close Connections 
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then
+                        connDefault.Close()
+                    End If
                 Finally
                     Cleanup()
                 End Try
@@ -113,7 +121,9 @@ Public Class aPartCategoriesDataReader
 
     Protected Sub Cleanup()
         'Dispose Datastores 
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then
+            dsDefault.Dispose()
+        End If
 
     End Sub
 
@@ -123,10 +133,11 @@ Public Class aPartCategoriesDataReader
 
         scmdbuf = ""
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' Only when no transaction was set does it join the one stored in the thread's
             ' named slot; a Transaction set before opening takes precedence.
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
