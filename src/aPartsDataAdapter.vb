@@ -19,6 +19,7 @@ Public Class aPartsDataAdapter
 
   'Represents the current transaction
   Private daCurrentTransaction As System.Data.IDbTransaction
+  Private m_TransactionFromSlot As Boolean
 
   'Represents the local instance of the aPartsRow object.
   Private rowaParts As aPartsDataSet.aPartsRow
@@ -216,6 +217,7 @@ Public Class aPartsDataAdapter
     End Get
     Set(ByVal Value As System.Data.IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -262,8 +264,8 @@ Public Class aPartsDataAdapter
   End Property
 
   Public Overridable Overloads Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    Dim dataTables(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+    Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(dataTables, 0)
     Return dataTables
   End Function
 
@@ -294,9 +296,9 @@ Public Class aPartsDataAdapter
   End Function
 
   Public Overridable Overloads Function Fill(ByVal dataSet As aPartsDataSet) As Integer Implements IaPartsDataAdapter.Fill
-    ' Set once GetFillParameters has been called. Only the part whose PartID the caller stored
-    ' in the parameter is loaded, and its value must parse as a Long.
-    If fillDataParameters Is Nothing = False Then
+    ' Set once GetFillParameters has been called and the parameter's value stored. Only the part
+    ' whose PartID the caller stored in the parameter is loaded, and its value must parse as a Long.
+    If fillDataParameters Is Nothing = False AndAlso fillDataParameters(0).Value Is Nothing = False Then
       [Fill](dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
     Else
       Try
@@ -329,6 +331,7 @@ Public Class aPartsDataAdapter
     ByVal partID As Int64) As Boolean Implements IaPartsDataAdapter.FillByPartID
 
     InitializeMembers()
+    Try
 
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
@@ -338,7 +341,6 @@ Public Class aPartsDataAdapter
     ' added. When nothing matches, it is discarded.
     rowaParts = aPartsSet.aParts.NewaPartsRow
     rowaParts.PartID = partID
-    Try
       LoadByPartID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -358,13 +360,13 @@ Public Class aPartsDataAdapter
       ByVal partCategoryID As Int64) As Integer Implements IaPartsDataAdapter.FillByPartCategoryID
 
     InitializeMembers()
+    Try
 
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
     aPartsSet = dataSet
     rowaParts = aPartsSet.aParts.NewaPartsRow
     rowaParts.PartCategoryID = partCategoryID
-    Try
       LoadByPartCategoryID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -386,13 +388,13 @@ Public Class aPartsDataAdapter
       ByVal maxRows As Integer) As Integer Implements IaPartsDataAdapter.FillPageByPartCategoryID
 
     InitializeMembers()
+    Try
 
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
     aPartsSet = dataSet
     rowaParts = aPartsSet.aParts.NewaPartsRow
     rowaParts.PartCategoryID = partCategoryID
-    Try
       ' startRow counts from 0, and maxRows -1 means no limit; the rules are those of
       ' ScanByPartCategoryID.
       LoadByPartCategoryID(startRow, maxRows)
@@ -450,13 +452,13 @@ Public Class aPartsDataAdapter
     ByVal measureUnitID As Int64) As Integer Implements IaPartsDataAdapter.FillByMeasureUnitID
 
     InitializeMembers()
+    Try
 
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
     aPartsSet = dataSet
     rowaParts = aPartsSet.aParts.NewaPartsRow
     rowaParts.MeasureUnitID = measureUnitID
-    Try
       LoadByMeasureUnitID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -478,13 +480,13 @@ Public Class aPartsDataAdapter
     ByVal maxRows As Integer) As Integer Implements IaPartsDataAdapter.FillPageByMeasureUnitID
 
     InitializeMembers()
+    Try
 
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
     aPartsSet = dataSet
     rowaParts = aPartsSet.aParts.NewaPartsRow
     rowaParts.MeasureUnitID = measureUnitID
-    Try
       LoadByMeasureUnitID(startRow, maxRows)
       dataSet.AcceptChanges()
     Finally
@@ -571,11 +573,11 @@ Public Class aPartsDataAdapter
     ByVal maxRows As Integer) As Integer Implements IaPartsDataAdapter.FillPage
 
     InitializeMembers()
+    Try
 
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
     aPartsSet = dataSet
-    Try
       LoadChildAparts(startRow, maxRows)
       dataSet.AcceptChanges()
     Finally
@@ -678,8 +680,8 @@ Public Class aPartsDataAdapter
         Next
         ' Runs only when every changed row was written. If any row throws, this is skipped and
         ' the rows keep their Added, Modified or Deleted state.
-        dataSet.AcceptChanges()
         connDefault.Commit()
+        dataSet.AcceptChanges()
       Catch ex As Exception
         ' Undoes every statement of this call, including rows written before the one that
         ' failed.
@@ -691,6 +693,7 @@ Public Class aPartsDataAdapter
     Else
       ' Because CType above throws for any other DataSet type, only a Nothing dataset reaches
       ' this point.
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
 
@@ -982,6 +985,11 @@ Public Class aPartsDataAdapter
       ' Updated event the new key.
       rowaParts.PartID = Convert.ToInt64(aParts.GetDecimal(0))
       aParts.Close()
+    End If
+
+    If cmaParts.DupKey Then
+      If Not aParts Is Nothing Then aParts.Close()
+      Throw New ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "A row with the same key already exists in {0}.", resourceManagerTables.GetString("aParts")))
     End If
 
     ' CheckIntegrityErrorsAparts always throws, so after a foreign key error the Updated event
@@ -1814,11 +1822,12 @@ Public Class aPartsDataAdapter
 
     ' When no transaction was assigned, this picks up one left on the current thread under
     ' TransactionSlotName. The slot is per thread, so another thread's transaction is never
-    ' used. Once set, the transaction stays on this adapter for later calls.
-    If Me.Transaction Is Nothing = True Then
+    ' used. It is read again on every call, so a transaction that has ended is not kept.
+    If Me.Transaction Is Nothing = True OrElse m_TransactionFromSlot Then
       Me.Transaction = CType(System.Threading.Thread.GetData( _
            System.Threading.Thread.GetNamedDataSlot( _
            RalroLix.DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+      m_TransactionFromSlot = True
     End If
 
 
