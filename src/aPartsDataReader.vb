@@ -7,8 +7,8 @@ Imports System.Threading
 
 ''' <summary>
 ''' Returns raw readers over the aParts table. The caller owns each returned reader and must call
-''' Close or Dispose to release the connection and the DataStore. Every call overwrites the shared
-''' fields, so only one reader per instance is tracked at a time.
+''' Close or Dispose to release the connection and the DataStore. Every call first closes those of
+''' the previous call, so only one reader per instance is open at a time.
 ''' </summary>
 Public Class aPartsDataReader
      Implements IDisposable
@@ -18,6 +18,9 @@ Public Class aPartsDataReader
 
      'Local storage for close flag
     Private m_Closed As Boolean
+
+    ' True when daCurrentTransaction was taken from the thread slot rather than assigned
+    Private m_AmbientTransaction As Boolean
 
 	Private dsDefault As DataStore
     Private connDefault As ReadWriteConnection
@@ -32,6 +35,7 @@ Public Class aPartsDataReader
      End Sub
 
 	Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
          ' Each Open or Delete call builds a new DataStore bound to the same thread transaction
          ' slot that Initialize reads.
@@ -44,11 +48,12 @@ Public Class aPartsDataReader
 
     ''' <summary>
     ''' Set this before calling Open or Delete to use an explicit transaction. When it is left
-    ''' Nothing, Initialize adopts the thread's ambient transaction and keeps it for later calls.
+    ''' Nothing, Initialize adopts the thread's current ambient transaction on each call.
     ''' </summary>
     Public Property Transaction() As System.Data.IDbTransaction
         Set(ByVal Value As System.Data.IDbTransaction)
             Me.daCurrentTransaction = Value
+            Me.m_AmbientTransaction = False
         End Set
 
         Get
@@ -143,7 +148,7 @@ Public Class aPartsDataReader
                 ' The nested Finally blocks ensure the connection is closed and the DataStore
                 ' disposed even if closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Me.Cleanup()
                 End Try
@@ -159,7 +164,7 @@ Public Class aPartsDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -170,8 +175,9 @@ Public Class aPartsDataReader
         Me.scmdbuf = ""
 
         ' An explicitly assigned transaction always wins over the thread-slot one.
-        If (Me.Transaction Is Nothing) Then
+        If (Me.Transaction Is Nothing OrElse Me.m_AmbientTransaction) Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            Me.m_AmbientTransaction = True
         End If
     End Sub
 
