@@ -22,6 +22,7 @@ Public Class aPassesDataAdapter
     Dim aPassesSet As aPassesDataSet
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private rowaPasses As aPassesDataSet.aPassesRow
 
@@ -81,6 +82,7 @@ Public Class aPassesDataAdapter
         End Get
         Set(ByVal value As System.Data.IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -154,9 +156,9 @@ Public Class aPassesDataAdapter
     End Function
 
 	Public Overridable Function Fill(ByVal dataSet As aPassesDataSet) As Integer Implements IaPassesDataAdapter.Fill
-        ' Once GetFillParameters has been called, this overload fills by the first parameter's
-        ' value, which must be set and must parse as a Long.
-        If fillDataParameters IsNot Nothing Then
+        ' Once GetFillParameters has been called and the first parameter's value set, this
+        ' overload fills by that value, which must parse as a Long.
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 			Return 0
         End If
@@ -329,8 +331,8 @@ Public Class aPassesDataAdapter
                 Next
                 ' Changes are accepted only after every row has been written. Any exception in the
                 ' loop, including one from an event handler, rolls back all rows written so far.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
 			Catch e As Exception
                 connDefault.Rollback()
                 Throw e
@@ -338,6 +340,7 @@ Public Class aPassesDataAdapter
                 Cleanup()
             End Try
         Else
+			Cleanup()
 			Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
         End If
 		Return 0
@@ -463,6 +466,10 @@ Public Class aPassesDataAdapter
         cmd.SetParameter(0, rowaPasses("PassDescription"))
 
         reader = cmd.FetchData()
+        If cmd.DupKey Then
+            reader.Close()
+            Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aPasses")))
+        End If
 		' SCOPE_IDENTITY comes back as a decimal. It is converted to Long and written into the
 		' row, replacing whatever PassID the caller set.
 		rowaPasses.PassID = CType(reader.GetDecimal(0), Long)
@@ -520,6 +527,7 @@ Public Class aPassesDataAdapter
         cmd.SetParameter(0, rowaPasses("PassID"))
 
         cmd.ExecuteStmt()
+        If cmd.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
 
         ' aPassesUpdated fires before the row is marked deleted.
         Me.OnaPassesUpdated(New aPassesEventArgs(rowaPasses, Data.StatementType.Delete))
@@ -785,8 +793,9 @@ Public Class aPassesDataAdapter
 
 		' If no transaction was set, the one stored in the thread's named data slot is used, so
 		' the adapter joins that transaction.
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 
 
