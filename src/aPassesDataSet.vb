@@ -128,8 +128,14 @@ Public Class aPassesDataSet
             Me.Merge(ds, False, System.Data.MissingSchemaAction.Add)
             Me.InitVars()
         Else
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -549,7 +555,7 @@ Public Class aPassesDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aPassesDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
