@@ -22,6 +22,7 @@ Public Class aProceduresDataAdapter
 
   Private aProceduresSet As aProceduresDataSet
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private rowaProcedures As aProceduresDataSet.aProceduresRow
   Private fillDataParameters As DbParameter()
 
@@ -74,6 +75,7 @@ Public Class aProceduresDataAdapter
     End Get
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -113,8 +115,8 @@ Public Class aProceduresDataAdapter
 
   Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-    Dim a(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(a, dataSet.Tables.Count)
+    Dim a(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(a, 0)
 
     Return a
   End Function
@@ -150,9 +152,9 @@ Public Class aProceduresDataAdapter
 
   Public Overridable Overloads Function Fill(ByVal dataSet As aProceduresDataSet) As Integer Implements IaProceduresDataAdapter.Fill
 
-    ' Once GetFillParameters has been called, Fill loads only the record whose ProcedureID is in
-    ' the parameter value. That value must then be set to text that parses as a Long.
-    If fillDataParameters IsNot Nothing Then
+    ' Once GetFillParameters has been called and the parameter value set, Fill loads only the
+    ' record whose ProcedureID is in that value, which must parse as a Long.
+    If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
       Me.Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
       Return 0
     End If
@@ -188,17 +190,16 @@ Public Class aProceduresDataAdapter
 
     InitializeMembers()
 
-    connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
-
-    aProceduresSet = dataSet
-
-    rowaProcedures = aProceduresSet.aProcedures.NewaProceduresRow
-
-    ' The row only carries the key for ScanByProcedureID. It is not added to the table.
-    rowaProcedures.ProcedureID = procedureID
-
-
     Try
+
+      connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
+
+      aProceduresSet = dataSet
+
+      rowaProcedures = aProceduresSet.aProcedures.NewaProceduresRow
+
+      ' The row only carries the key for ScanByProcedureID. It is not added to the table.
+      rowaProcedures.ProcedureID = procedureID
 
       LoadByProcedureID(0, -1)
 
@@ -259,12 +260,11 @@ Public Class aProceduresDataAdapter
 
     InitializeMembers()
 
-    connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
-
-    aProceduresSet = dataSet
-
-
     Try
+
+      connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
+
+      aProceduresSet = dataSet
 
       LoadChildAprocedures(startRow, maxRows)
 
@@ -368,9 +368,14 @@ Public Class aProceduresDataAdapter
     InitializeMembers()
 
 
-    aProceduresSet = dataSet
+    Try
+      aProceduresSet = dataSet
 
-    connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
+      connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
+    Catch
+      Me.Cleanup()
+      Throw
+    End Try
 
     If Not aProceduresSet Is Nothing Then
       Try
@@ -397,8 +402,8 @@ Public Class aProceduresDataAdapter
         Next
         ' Changes are accepted only after every row has been saved. If the loop fails, the
         ' DataSet keeps its pending changes, so the save can be retried.
-        dataSet.AcceptChanges()
         connDefault.Commit()
+        dataSet.AcceptChanges()
         Exit Try
       Catch ex As Exception
         e = ex
@@ -408,6 +413,7 @@ Public Class aProceduresDataAdapter
         Me.Cleanup()
       End Try
     Else
+      Me.Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
 
@@ -540,6 +546,10 @@ Public Class aProceduresDataAdapter
     cmd.SetParameter(0, rowaProcedures("ProcedureDescription"))
     cmd.SetParameter(1, rowaProcedures("ProcedureIsActive"))
     rdr = cmd.FetchData()
+    If cmd.DupKey Then
+      rdr.Close()
+      Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aProcedures")))
+    End If
 
     ' The generated key is written back into the row so that event handlers and the DataSet see
     ' the new ProcedureID.
@@ -1032,8 +1042,9 @@ Public Class aProceduresDataAdapter
 
     ' With no explicit transaction, this uses the one stored in the thread's named DeKlarit
     ' slot, so the adapter can join an outer transaction.
-    If Me.Transaction Is Nothing Then
+    If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
       Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
 
   End Sub
