@@ -15,6 +15,7 @@ Public Class aProceduresDataReader : Implements IDisposable
 #Region "Private Members Variables"
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
 
     Private m_Disposed As Boolean
@@ -42,6 +43,7 @@ Public Class aProceduresDataReader : Implements IDisposable
     End Sub
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         dsDefault = new DataStore(new SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = false
@@ -57,6 +59,7 @@ Public Class aProceduresDataReader : Implements IDisposable
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 #End Region
@@ -107,9 +110,9 @@ Public Sub Dispose() Implements IDisposable.Dispose
             ' Runs even if closing the reader throws, so the connection and DataStore are still
             ' released.
             Try
-                connDefault.Close()
+                If Not connDefault Is Nothing Then connDefault.Close()
             Finally
-                Cleanup()
+                If Not dsDefault Is Nothing Then Cleanup()
             End Try
         End Try
     End If
@@ -135,8 +138,9 @@ End Sub
 
         ' A transaction set explicitly takes precedence; otherwise the ambient transaction stored
         ' in the thread's named slot is joined.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
