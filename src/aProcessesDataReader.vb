@@ -13,6 +13,7 @@ Public Class aProcessesDataReader
 #Region " DataReader Initialization "
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Private m_Disposed As Boolean
     Private m_Closed As Boolean
@@ -25,6 +26,7 @@ Public Class aProcessesDataReader
 
     Private Sub init_reader()
 
+        If Not (dsDefault Is Nothing) Then Dispose()
         Initialize()
 
         dsDefault = New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -54,6 +56,7 @@ Public Class aProcessesDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -176,7 +179,7 @@ Public Class aProcessesDataReader
                 ' Nested Finally blocks: the connection is closed even if closing the reader
                 ' fails, and the data store is disposed even if closing the connection fails.
                 Try
-                    connDefault.Close()
+                    If Not (connDefault Is Nothing) Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -195,7 +198,7 @@ Public Class aProcessesDataReader
 #Region "Cleanup"
     Protected Sub Cleanup()
         'Generated from OO_Namespace template - DataStore$Class$_cleanupBody
-        dsDefault.Dispose()
+        If Not (dsDefault Is Nothing) Then dsDefault.Dispose()
 
     End Sub
 #End Region
@@ -209,11 +212,12 @@ Public Class aProcessesDataReader
         m_Closed = False
         scmdbuf = ""
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' With no explicit transaction, this joins one stored in the current thread's named
             ' data slot, so selects run inside a transaction opened earlier on the same thread.
             Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot( _
                 DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
