@@ -128,8 +128,14 @@ Option Explicit On
         Else
             ' With no schema in the stream, the typed table built by the constructor stays in
             ' place and ReadXml loads the rows into it.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
 
@@ -373,7 +379,7 @@ Option Explicit On
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aProcessesDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
