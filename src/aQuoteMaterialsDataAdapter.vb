@@ -10,6 +10,7 @@ Public Class aQuoteMaterialsDataAdapter
 
 	Private aQuoteMaterialsSet As aQuoteMaterialsDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private rowaQuoteMaterials As aQuoteMaterialsDataSet.aQuoteMaterialsRow
 	Private fillDataParameters() As System.Data.Common.DbParameter
 	Private ReadOnly m_SelectString51 As String = "TM1.[QuoteMaterialID], TM1.[QuoteMaterialUnit], TM1.[QuoteMaterialUnitCost], TM1.[QuoteMaterialTotalCost], TM1.[QuoteMaterialSqm], TM1.[QuoteMaterialTotalSqm], TM1.[QuoteMaterialIsSelected], TM1.[QuoteMaterialNotes], TM1.[QuoteMaterialMarkup], TM1.[PartID], TM1.[JobSectionID]"
@@ -69,6 +70,7 @@ Public Class aQuoteMaterialsDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			Me.daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -113,8 +115,8 @@ Public Class aQuoteMaterialsDataAdapter
 	''' IDataAdapter implementation.
 	''' </summary>
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim returnTables(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(returnTables, dataSet.Tables.Count)
+		Dim returnTables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(returnTables, 0)
 		Return returnTables
 	End Function
 
@@ -161,7 +163,7 @@ Public Class aQuoteMaterialsDataAdapter
 	''' <returns>The number of rows successfully added to or refreshed in the DataSet.</returns>
 	Public Overridable Overloads Function Fill(ByVal dataSet As aQuoteMaterialsDataSet) As Integer Implements IaQuoteMaterialsDataAdapter.Fill
 		' Skip this method if the Parent table is being filled from a foreign link
-		If Me.fillDataParameters IsNot Nothing Then
+		If Me.fillDataParameters IsNot Nothing AndAlso Me.fillDataParameters(0).Value IsNot Nothing Then
 			'
 			' There is a foreign link to the master table, so fill by that foreign key
 			'
@@ -587,8 +589,8 @@ Public Class aQuoteMaterialsDataAdapter
 					End If
 
 				Next rowaQuoteMaterials
-				dataSet.AcceptChanges()
 				connDefault.Commit()
+				dataSet.AcceptChanges()
 			Catch e As Exception
 				connDefault.Rollback()
 				Throw e
@@ -596,6 +598,7 @@ Public Class aQuoteMaterialsDataAdapter
 				Me.Cleanup()
 			End Try
 		Else
+			Me.Cleanup()
 			Throw New ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 
@@ -819,6 +822,12 @@ Public Class aQuoteMaterialsDataAdapter
 			rowaQuoteMaterials.QuoteMaterialID = Convert.ToInt64(reader.GetDecimal(0))
 			reader.Close()
 		End If
+		If (cmoQuoteMaterialsTable.DupKey) Then
+			If reader IsNot Nothing Then
+				reader.Close()
+			End If
+			Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aQuoteMaterials")))
+		End If
 		' CheckIntegrityErrorsAquotematerials never returns normally. It throws for the
 		' missing parent, or throws the generic ForeignKeyNotFoundException if both parents
 		' exist.
@@ -870,6 +879,9 @@ Public Class aQuoteMaterialsDataAdapter
 		cmo.ExecuteStmt()
 		If (cmo.ForeignKeyError) Then
 			Me.CheckIntegrityErrorsAquotematerials()
+		End If
+		If (cmo.DupKey) Then
+			Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aQuoteMaterials")))
 		End If
 		OnaQuoteMaterialsUpdated(New aQuoteMaterialsEventArgs(rowaQuoteMaterials, StatementType.Update))
 		Me.EndLevelAquotematerials()
@@ -1202,8 +1214,9 @@ Public Class aQuoteMaterialsDataAdapter
 		Me.m_WhereString = ""
 		' With no transaction set, the one stored in the thread's named data slot is used. An
 		' adapter called inside an ambient DeklaritTransaction on the same thread joins it.
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
