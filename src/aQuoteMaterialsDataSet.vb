@@ -156,10 +156,16 @@ Public Class aQuoteMaterialsDataSet
             ' this, the typed properties would refer to columns that are not in the table.
             Me.InitVars()
         Else
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             ' Without an embedded schema, the rows are read into the typed table that already
             ' exists, so its columns must match the XML.
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -464,7 +470,7 @@ Public Class aQuoteMaterialsDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aQuoteMaterialsDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
