@@ -14,12 +14,14 @@ Imports Deklarit.Data.Manager
 Public Class aQuotePricesDataReader
 	Implements IDisposable
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Public Property Transaction() As IDbTransaction
 		Get
 			Return daCurrentTransaction
 		End Get
 		Set(ByVal value As IDbTransaction)
 			daCurrentTransaction = value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -37,6 +39,7 @@ Public Class aQuotePricesDataReader
 
 #Region " Methods "
 	Private Sub init_reader()
+		If Not (dsDefault Is Nothing) Then Dispose()
 		Initialize()
            dsDefault = New DataStore(New SqlServer2005Handler, GetType(System.Data.SqlClient.SqlClientFactory).Namespace, Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 		m_Disposed = False
@@ -113,7 +116,7 @@ Public Class aQuotePricesDataReader
 				Try
 					' The connection closes even if closing the reader throws, and Cleanup
 					' still runs if this throws.
-					connDefault.Close()
+					If Not (connDefault Is Nothing) Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -126,17 +129,18 @@ Public Class aQuotePricesDataReader
 	End Sub
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not (dsDefault Is Nothing) Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
 		m_Disposed = False
 		m_Closed = False
 		scmdbuf = ""
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
                ' A transaction set by the caller wins. Otherwise the one stored in the thread's
                ' named slot is used, which may be Nothing.
                Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+               m_TransactionFromSlot = True
 		End If
 	End Sub
 #End Region
