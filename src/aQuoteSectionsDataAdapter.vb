@@ -27,6 +27,7 @@ Public Class aQuoteSectionsDataAdapter
 	''' The active DbTransaction if any.
 	''' </summary>
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	
 	''' <summary>
 	''' This datarow is used to store the key value, in particular in the fill methods
@@ -216,6 +217,7 @@ Public Class aQuoteSectionsDataAdapter
 		end Get
 		Set 
 			daCurrentTransaction = value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -306,9 +308,9 @@ Public Class aQuoteSectionsDataAdapter
 	Public Overridable Overloads Function Fill( _
 		ByVal dataSet As aQuoteSectionsDataSet) As Integer Implements IaQuoteSectionsDataAdapter.Fill
 		
-		' Once GetFillParameters has created the parameters, this overload loads a single key, so
-		' parameter 0 must hold a value that parses as Long.
-		If Not fillDataParameters Is Nothing Then
+		' Once GetFillParameters has created the parameters and parameter 0 holds a value, this
+		' overload loads that single key, so the value must parse as Long.
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill( dataSet, long.Parse(fillDataParameters(0).Value.ToString()) )
 		Else
 			Try
@@ -470,9 +472,9 @@ Public Class aQuoteSectionsDataAdapter
 						End If
 					End If
 				Next
+				connDefault.Commit()
 				' Clears the row states so a later Update call does not send these rows again.
 				dataSet.AcceptChanges()
-				connDefault.Commit()
 			Catch _e As Exception
 				connDefault.Rollback()
 				Throw _e
@@ -480,6 +482,7 @@ Public Class aQuoteSectionsDataAdapter
 				Cleanup()
 			End Try
 		Else
+			Cleanup()
 			Throw New ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 		Return 0
@@ -574,6 +577,10 @@ Public Class aQuoteSectionsDataAdapter
 		cmdBuffer.SetParameter(0, rowaQuoteSections("QuoteSectionDescription"))
 		cmdBuffer.SetParameter(1, rowaQuoteSections("QuoteSectionCode"))
 		tDataReader = cmdBuffer.FetchData()
+		If cmdBuffer.DupKey Then
+			tDataReader.Close()
+			Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aQuoteSections")))
+		End If
 		' SCOPE_IDENTITY() returns a decimal, so it is read as Decimal and converted. The
 		' generated key is written back before the Updated event fires, so handlers see it.
 		rowaQuoteSections.QuoteSectionID = convert.ToInt64(tDataReader.GetDecimal(0))
@@ -854,8 +861,9 @@ Public Class aQuoteSectionsDataAdapter
 		m_WhereString = ""
 		' When no transaction was given, the one stored in the thread's named data slot is used,
 		' if any.
-		If Transaction is Nothing then
+		If Transaction is Nothing OrElse m_TransactionFromSlot then
 			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 End Class
