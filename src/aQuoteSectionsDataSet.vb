@@ -136,8 +136,14 @@ Public Class aQuoteSectionsDataSet
             ' The column fields stay Nothing until they are read back from the merged table.
             Me.InitVars()
         Else
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
 
@@ -400,7 +406,7 @@ Public Class aQuoteSectionsDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As XmlSchemaAttribute = New XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aQuoteSectionsDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
