@@ -20,6 +20,7 @@ Public Class aQuoteSummaryDataAdapter
     ' The dataSet
   Private aQuoteSummarySet As aQuoteSummaryDataSet
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
 
   'Contains the current row
   Private rowaQuoteSummary As aQuoteSummaryDataSet.aQuoteSummaryRow
@@ -66,6 +67,7 @@ Public Class aQuoteSummaryDataAdapter
     End Get
     Set(ByVal value As IDbTransaction)
       daCurrentTransaction = value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -102,8 +104,8 @@ Public Class aQuoteSummaryDataAdapter
   End Property
 
   Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-    Dim tables(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+    Dim tables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(tables, 0)
     Return tables
   End Function
 
@@ -139,11 +141,11 @@ Public Class aQuoteSummaryDataAdapter
     End Function
 
   ''' <summary>
-  ''' After GetFillParameters, the first parameter's Value selects a single quote summary. It must
-  ''' be set to a value that Long.Parse accepts.
+  ''' After GetFillParameters, the first parameter's Value, once set, selects a single quote summary.
+  ''' It must be a value that Long.Parse accepts.
   ''' </summary>
   Public Overridable Function Fill(ByVal dataSet As aQuoteSummaryDataSet) As Integer Implements IaQuoteSummaryDataAdapter.Fill
-    If Not fillDataParameters Is Nothing Then
+    If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
       Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
       Return 0
     End If
@@ -390,8 +392,8 @@ Public Class aQuoteSummaryDataAdapter
             Next
             ' Accepting changes clears the Added, Modified and Deleted states, so the same rows
             ' are not written again by a later Update.
-            dataSet.AcceptChanges()
             connDefault.Commit()
+            dataSet.AcceptChanges()
           Catch ex As Exception
             exceptions = ex
             connDefault.Rollback()
@@ -401,6 +403,7 @@ Public Class aQuoteSummaryDataAdapter
           End Try
 
       Else
+          Cleanup()
           Throw New ArgumentException(resourceManager.GetString("nulldset"))
       End If
 
@@ -759,6 +762,10 @@ Public Class aQuoteSummaryDataAdapter
     cmdAquotesummary.SetParameter(11, rowaQuoteSummary.Item("QuoteSummaryInsurance"))
     cmdAquotesummary.SetParameter(12, rowaQuoteSummary.Item("JobSectionID"))
     Dim reader As IDataReader = cmdAquotesummary.FetchData
+    If cmdAquotesummary.DupKey Then
+      reader.Close()
+      Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aQuoteSummary")))
+    End If
   ' The generated key is written back into the row, so the dataset holds the database key once
   ' Update accepts changes.
   rowaQuoteSummary.QuoteSummaryID = Convert.ToInt64(reader.GetDecimal(0))
@@ -1208,9 +1215,11 @@ Public Class aQuoteSummaryDataAdapter
     m_WhereString = ""
 
     ' With no transaction set, the one stored in the thread's named data slot is used, or Nothing
-    ' if the slot is empty. Once picked up it stays on the adapter for later calls.
-    If Transaction Is Nothing Then
+    ' if the slot is empty. The slot is read again on every call, so an ended transaction is
+    ' not kept.
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
       Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
   End Sub
 
