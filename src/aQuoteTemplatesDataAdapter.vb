@@ -17,6 +17,7 @@ Public Class aQuoteTemplatesDataAdapter
 #Region "Class Member Declarations"
 Private aQuoteTemplatesSet As aQuoteTemplatesDataSet
 Private daCurrentTransaction As IDbTransaction
+Private m_TransactionFromSlot As Boolean
 
 Private rowaQuoteTemplates As aQuoteTemplatesDataSet.aQuoteTemplatesRow
 
@@ -80,6 +81,7 @@ Public Property Transaction() As IDbTransaction
     End Get
     Set(ByVal Value As IDbTransaction)
         daCurrentTransaction = Value
+        m_TransactionFromSlot = False
     End Set
 End Property
 #End Region
@@ -116,8 +118,8 @@ End Property
 #End Region
 #Region "Schema Operations [GET SCHEMA]"
 Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    Dim dataTables(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+    Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(dataTables, 0)
     Return dataTables
 End Function
 #End Region
@@ -149,10 +151,9 @@ End Function
 'Select All Method
 '**************************************************************************************************
 Overridable Function Fill(ByVal dataSet As aQuoteTemplatesDataSet) As Integer Implements IaQuoteTemplatesDataAdapter.Fill
-    ' Once GetFillParameters has been called, Fill loads only the record whose id is in the
-    ' first parameter's Value. A Nothing Value throws NullReferenceException, and a
-    ' non-numeric one throws FormatException.
-    If Not (Me.fillDataParameters Is Nothing) Then
+    ' Once GetFillParameters has been called and the first parameter's Value set, Fill loads only
+    ' the record whose id is in that Value. A non-numeric one throws FormatException.
+    If Not (Me.fillDataParameters Is Nothing) AndAlso Not (Me.fillDataParameters(0).Value Is Nothing) Then
         ' The count that Fill returns is ignored, and this branch also returns 0.
         Fill(dataSet, Int64.Parse(Me.fillDataParameters(0).Value.ToString()))
     Else
@@ -326,8 +327,8 @@ Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements IDat
             Next
             ' This marks every row Unchanged so that a second Update call does not write the
             ' same changes again.
-            dataSet.AcceptChanges()
             connDefault.Commit()
+            dataSet.AcceptChanges()
         Catch ex As Exception
             connDefault.Rollback()
             Throw ex
@@ -336,6 +337,7 @@ Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements IDat
         End Try
 
     Else
+        Cleanup()
         Throw New ArgumentException(messagesResourceManager.GetString("nulldset"))
     End If
     Return Nothing
@@ -553,6 +555,10 @@ Private Sub InsertAquotetemplates()
     cmaQuoteTemplatesInsert.SetParameter(10, Me.rowaQuoteTemplates.Item("QuoteTemplateOrder"))
     cmaQuoteTemplatesInsert.SetParameter(11, Me.rowaQuoteTemplates.Item("QuoteTemplateSectionID"))
     aQuoteTemplatesSelect5 = cmaQuoteTemplatesInsert.FetchData
+    If cmaQuoteTemplatesInsert.DupKey Then
+        aQuoteTemplatesSelect5.Close()
+        Throw New System.Data.ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aQuoteTemplates")))
+    End If
     ' The generated id is written back before the Updated event, so handlers see the real key
     ' rather than the placeholder id.
     Me.rowaQuoteTemplates.QuoteTemplateID = CLng(aQuoteTemplatesSelect5.GetDecimal(0))
@@ -791,7 +797,7 @@ Private Sub AddRowAquotetemplates()
 End Sub
 
 Protected Sub Cleanup()
-    ' Every public Fill, FillPage, GetRecordCount and Update path calls this in Finally,
+    ' Every public Fill, FillPage, GetRecordCount and Update path calls this when it finishes,
     ' including when an exception is thrown.
     dsDefault.Dispose()
 End Sub
@@ -824,8 +830,9 @@ Private Sub Initialize()
 
     ' If no transaction was assigned, the adapter joins the one stored in the thread's named
     ' slot, so adapters on the same thread share it.
-    If Transaction Is Nothing Then
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
         Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        m_TransactionFromSlot = True
     End If
 
 End Sub
