@@ -2,6 +2,7 @@ Public Class aQuoteTemplatesDataReader
 	Implements IDisposable
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private scmdbuf As String
 	Private m_Disposed, m_Closed As Boolean
 	Private dsDefault As Deklarit.Data.DataStore
@@ -13,6 +14,7 @@ Public Class aQuoteTemplatesDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If Not (dsDefault Is Nothing) Then Dispose()
 		Initialize()
 
 		dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -27,6 +29,7 @@ Public Class aQuoteTemplatesDataReader
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -76,7 +79,7 @@ Public Class aQuoteTemplatesDataReader
 				End If
 			Finally
 				Try
-					connDefault.Close()
+					If Not (connDefault Is Nothing) Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -89,7 +92,7 @@ Public Class aQuoteTemplatesDataReader
 	End Sub
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not (dsDefault Is Nothing) Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -98,10 +101,11 @@ Public Class aQuoteTemplatesDataReader
 		scmdbuf = ""
 
 		' Set a default transaction
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			' With no transaction set, this takes the one stored in this thread's named slot, so
 			' reads join the caller's current transaction.
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
