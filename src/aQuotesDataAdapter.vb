@@ -9,6 +9,7 @@ Public Class aQuotesDataAdapter
   Implements IDataAdapter, IaQuotesDataAdapter
   Private aQuotesSet As aQuotesDataSet
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private rowaQuotes As aQuotesDataSet.aQuotesRow
   Private fillDataParameters As DbParameter()
 
@@ -24,6 +25,7 @@ Public Class aQuotesDataAdapter
     End Get
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -333,12 +335,12 @@ Public Class aQuotesDataAdapter
   End Function
 
   ''' <summary>
-  ''' After GetFillParameters has been called, only the QuoteID in its first parameter is loaded.
-  ''' That parameter's Value must hold a number because it is parsed as Long. Without parameters,
-  ''' every row is loaded.
+  ''' After GetFillParameters has been called and its first parameter's Value set, only that QuoteID
+  ''' is loaded. The Value must hold a number because it is parsed as Long. Otherwise every row is
+  ''' loaded.
   ''' </summary>
   Public Overridable Overloads Function Fill(ByVal dataSet As aQuotesDataSet) As Integer Implements IaQuotesDataAdapter.Fill
-    If Not fillDataParameters Is Nothing Then
+    If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
       Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
     Else
 
@@ -361,15 +363,15 @@ Public Class aQuotesDataAdapter
 
   Public Overridable Overloads Function FillByQuoteID(ByVal dataSet As aQuotesDataSet, ByVal quoteID As Long) As Boolean Implements IaQuotesDataAdapter.FillByQuoteID
     InitializeMembers()
-    connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-    aQuotesSet = dataSet
-
-    ' The new row only carries QuoteID for the query parameter. ScanLoadAquotes overwrites it
-    ' with the first record, and it is added to the table only if a record is found.
-    rowaQuotes = aQuotesSet.aQuotes.NewaQuotesRow()
-    rowaQuotes.QuoteID = quoteID
-
     Try
+      connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+      aQuotesSet = dataSet
+
+      ' The new row only carries QuoteID for the query parameter. ScanLoadAquotes overwrites it
+      ' with the first record, and it is added to the table only if a record is found.
+      rowaQuotes = aQuotesSet.aQuotes.NewaQuotesRow()
+      rowaQuotes.QuoteID = quoteID
+
       LoadByQuoteID(0, -1)
       dataSet.AcceptChanges()
     Finally
@@ -635,8 +637,9 @@ Public Class aQuotesDataAdapter
   ''' every statement of the batch and is rethrown. Returns 0, not the number of rows affected.
   ''' </summary>
   Public Overridable Overloads Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update, IaQuotesDataAdapter.Update
+    Dim typedSet As aQuotesDataSet = CType(dataSet, aQuotesDataSet)
     InitializeMembers()
-    aQuotesSet = dataSet
+    aQuotesSet = typedSet
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
     If Not aQuotesSet Is Nothing Then
@@ -661,8 +664,8 @@ Public Class aQuotesDataAdapter
         Next
         ' AcceptChanges runs only after every row succeeded, so a failed batch leaves the row
         ' states pending.
-        dataSet.AcceptChanges()
         connDefault.Commit()
+        dataSet.AcceptChanges()
       Catch ex As Exception
         connDefault.Rollback()
         Throw ex
@@ -670,6 +673,7 @@ Public Class aQuotesDataAdapter
         Cleanup()
       End Try
     Else
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
 
@@ -978,6 +982,11 @@ Public Class aQuotesDataAdapter
 
     End If
 
+    If insertCommand.DupKey Then
+      If Not reader Is Nothing Then reader.Close()
+      Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}: duplicate key", resourceManagerTables.GetString("aQuotes")))
+    End If
+
 
     ' On a foreign key error the parent tables are probed to name the missing one.
     ' CheckIntegrityErrorsAquotes always throws, so aQuotesUpdated is not raised and Update
@@ -1060,6 +1069,7 @@ Public Class aQuotesDataAdapter
     deleteCommand.SetParameter(0, rowaQuotes("QuoteID"))
 
     deleteCommand.ExecuteStmt()
+    If deleteCommand.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
     ' The event fires before the row is marked deleted, so handlers can still read its values.
     OnaQuotesUpdated(New aQuotesEventArgs(rowaQuotes, StatementType.Delete))
     rowaQuotes.Delete()
@@ -1394,8 +1404,9 @@ Public Class aQuotesDataAdapter
 
     ' Without an explicit transaction, the adapter takes one from the thread's named data slot,
     ' so adapters on the same thread join the caller's transaction.
-    If Transaction Is Nothing Then
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
       Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+      m_TransactionFromSlot = True
     End If
   End Sub
 
