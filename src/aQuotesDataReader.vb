@@ -9,14 +9,15 @@ Imports System.Threading
 Imports Deklarit.Data
 
 ''' <summary>
-''' Every Open or Delete call builds a new DataStore and connection, and Dispose closes only the
-''' latest ones. The caller should read the returned reader fully before disposing, because Dispose
-''' closes it.
+''' Every Open or Delete call first closes the DataStore and connection of the previous call, then
+''' builds new ones. The caller should read the returned reader fully before disposing, because
+''' Dispose closes it.
 ''' </summary>
 Public Class aQuotesDataReader
 	Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
 	Private scmdbuf As String
 	Private m_Disposed As Boolean
@@ -34,6 +35,7 @@ Public Class aQuotesDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 		dsDefault = New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 		m_Disposed = False
@@ -48,6 +50,7 @@ Public Class aQuotesDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 	
@@ -161,7 +164,7 @@ Public Class aQuotesDataReader
 				End If
 			Finally
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -174,7 +177,7 @@ Public Class aQuotesDataReader
 	End Sub
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -184,6 +187,9 @@ Public Class aQuotesDataReader
 
 		' When no transaction was set, this takes the one stored in the thread's named data slot,
 		' so reads and deletes join the caller's ambient transaction.
-		If Transaction Is Nothing Then Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+			Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+			m_TransactionFromSlot = True
+		End If
 	End Sub
 End Class
