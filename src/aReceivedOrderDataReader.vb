@@ -18,6 +18,11 @@ Public Class aReceivedOrderDataReader
 
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then
+            Call Dispose()
+            connDefault = Nothing
+            aReceivedOrderSelect6 = Nothing
+        End If
         Call Initialize()
         
         dsDefault = New DataStore(new SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -26,12 +31,14 @@ Public Class aReceivedOrderDataReader
     End Sub
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Public Property Transaction() As IDbTransaction
         Get
             Return daCurrentTransaction
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
      End Property
 
@@ -155,7 +162,7 @@ End Function
                 ' Nested Finally blocks close the connection and dispose the data store even when
                 ' closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Call Cleanup()
                 End Try
@@ -168,7 +175,7 @@ End Function
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -176,11 +183,12 @@ End Function
         m_Closed = False
         scmdbuf = ""
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' An explicitly set Transaction wins; otherwise the one stored in the thread's named
             ' slot is used, so calls on one thread join its running transaction.
             Transaction = System.Threading.Thread.GetData( _
                 System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
