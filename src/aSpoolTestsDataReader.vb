@@ -12,6 +12,7 @@ Public Class aSpoolTestsDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Private m_Disposed As Boolean
     Private m_Closed As Boolean
@@ -25,6 +26,7 @@ Public Class aSpoolTestsDataReader
     Private cmaSpoolTestsDelete3 As ReadWriteCommand
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
         ' The transaction is resolved here, before any connection is taken from the data store.
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, _
@@ -40,6 +42,7 @@ Public Class aSpoolTestsDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -150,7 +153,7 @@ Public Class aSpoolTestsDataReader
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -163,7 +166,7 @@ Public Class aSpoolTestsDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -173,8 +176,9 @@ Public Class aSpoolTestsDataReader
         scmdbuf = ""
         ' When no transaction was set, this picks up the one stored in the thread's named data
         ' slot, so reads and deletes join a transaction already open on this thread.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
