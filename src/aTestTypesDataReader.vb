@@ -15,6 +15,7 @@ Public Class aTestTypesDataReader
 	Implements IDisposable
 
        Private daCurrentTransaction As IDbTransaction
+       Private m_TransactionFromSlot As Boolean
        
        
        Dim scmdbuf As String
@@ -29,6 +30,7 @@ Public Class aTestTypesDataReader
        End Sub
        
        Private Sub init_reader()
+           If Not m_Disposed AndAlso Not dsDefault Is Nothing Then Dispose()
            Initialize()
            dsDefault = New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", RalroLix.Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
            m_Disposed = False
@@ -41,6 +43,7 @@ Public Class aTestTypesDataReader
            End Get
            Set(ByVal Value As IDbTransaction)
                daCurrentTransaction = value
+               m_TransactionFromSlot = False
            End Set
        End Property
 
@@ -87,7 +90,7 @@ Public Class aTestTypesDataReader
                    ' Nested Finally blocks still close the connection and dispose the DataStore
                    ' if closing the reader throws.
                    Try
-                       connDefault.Close()
+                       If Not connDefault Is Nothing Then connDefault.Close()
                    Finally
                        Cleanup()
                    End Try
@@ -100,7 +103,7 @@ Public Class aTestTypesDataReader
        End Sub
        
        Protected Sub Cleanup()
-           dsDefault.Dispose()
+           If Not dsDefault Is Nothing Then dsDefault.Dispose()
        End Sub
        
        Private Sub Initialize()
@@ -109,7 +112,10 @@ Public Class aTestTypesDataReader
            scmdbuf = ""
            ' With no explicit transaction, joins any DeKlarit transaction stored in the thread's
            ' named data slot.
-           If Transaction Is Nothing Then Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+           If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+               Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+               m_TransactionFromSlot = True
+           End If
        End Sub
        
 End Class
