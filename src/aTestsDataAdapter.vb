@@ -8,6 +8,7 @@ Public Class aTestsDataAdapter
     Private aTestsSet As aTestsDataSet
     'transaction variables
     Private daCurrentTransaction As Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     ' Definition of the rows
     Private rowaTests As aTestsDataSet.aTestsRow
     ' Definition of the fill parameters
@@ -42,6 +43,7 @@ Public Class aTestsDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -112,10 +114,9 @@ Public Class aTestsDataAdapter
         Return 0
     End Function
     Public Overridable Overloads Function Fill(ByVal dataSet As aTestsDataSet) As Integer Implements IaTestsDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
-            ' When GetFillParameters has been called, this Fill loads a single TestID. The
-            ' caller must first set the parameter Value to a number, since Long.Parse throws
-            ' on Nothing or non-numeric text.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+            ' When GetFillParameters has been called and its Value set, this Fill loads a single
+            ' TestID. The Value must be a number, since Long.Parse throws on non-numeric text.
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -133,14 +134,14 @@ Public Class aTestsDataAdapter
         Return 0
     End Function
     Public Overridable Overloads Function FillByTestID(ByVal dataSet As aTestsDataSet, ByVal testID As Long) As Boolean Implements IaTestsDataAdapter.FillByTestID
-        InitializeMembers()
-        connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        aTestsSet = dataSet
-        ' A detached row carries the key into the query as its parameter source.
-        ' ScanLoadAtests then fills this same row before it is added.
-        rowaTests = aTestsSet.aTests.NewaTestsRow()
-        rowaTests.TestID = testID
         Try
+            InitializeMembers()
+            connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
+            aTestsSet = dataSet
+            ' A detached row carries the key into the query as its parameter source.
+            ' ScanLoadAtests then fills this same row before it is added.
+            rowaTests = aTestsSet.aTests.NewaTestsRow()
+            rowaTests.TestID = testID
             LoadByTestID(0, -1)
 
             dataSet.AcceptChanges()
@@ -329,10 +330,10 @@ Public Class aTestsDataAdapter
                         End If
                     End If
                 Next
-                ' AcceptChanges runs before Commit. New identity keys and removed deleted rows
-                ' are already in the dataset when the commit happens.
-                dataSet.AcceptChanges()
+                ' AcceptChanges runs after Commit, so a failed commit leaves the rows marked as
+                ' changed.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As Exception
                 ' Any failure, including concurrency, lock, foreign key or delete-reference
                 ' exceptions, rolls the whole batch back and rethrows the exception.
@@ -343,6 +344,7 @@ Public Class aTestsDataAdapter
             End Try
 
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -482,10 +484,13 @@ Public Class aTestsDataAdapter
             ' the Long key 1042. It reads the identity from this INSERT's scope only, so
             ' triggers inserting elsewhere do not change it.
             rowaTests.TestID = (CType(reader.GetDecimal(0), Long))
-            reader.Close()
         End If
+        reader.Close()
         If (cmaTestsInsert22.ForeignKeyError) Then
             CheckIntegrityErrorsAtests()
+        End If
+        If (cmaTestsInsert22.DupKey) Then
+            Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aTests")))
         End If
         OnaTestsUpdated(New aTestsEventArgs(rowaTests, System.Data.StatementType.Insert))
         EndLevelAtests()
@@ -976,8 +981,9 @@ Public Class aTestsDataAdapter
         m_WhereString = ""
         ' When no transaction was assigned, the one stored in the thread's named data slot is
         ' used. Calls on the same thread then share that transaction.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
