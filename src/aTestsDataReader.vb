@@ -17,6 +17,7 @@ Public Class aTestsDataReader
            End Get
            Set(ByVal value As IDbTransaction)
                daCurrentTransaction = value
+               m_TransactionFromSlot = False
            End Set
        End Property
 
@@ -26,6 +27,7 @@ Public Class aTestsDataReader
 	''' </summary>
 	''' <remarks></remarks>
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	''' <summary>
 	''' The command buffer for the SqlCommand Class 
@@ -66,7 +68,7 @@ Public Class aTestsDataReader
                        ' The connection is closed in a Finally so it is released even when
                        ' closing the reader throws, and Cleanup runs even when closing the
                        ' connection throws.
-                       connDefault.Close()
+                       If connDefault IsNot Nothing Then connDefault.Close()
                    Finally
                        Cleanup()
                    End Try
@@ -87,7 +89,7 @@ Public Class aTestsDataReader
        ''' </summary>
        ''' <remarks>Implementation of the do-dispose pattern</remarks>
        Protected Sub Cleanup()
-           dsDefault.Dispose()
+           If dsDefault IsNot Nothing Then dsDefault.Dispose()
        End Sub
 
 #End Region
@@ -113,7 +115,10 @@ Public Class aTestsDataReader
            ' Without an explicit transaction, the one stored in the thread's DeklaritTransaction
            ' data slot is picked up, so an ongoing transaction on the same thread is joined
            ' automatically.
-           If Transaction Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+           If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+               Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+               m_TransactionFromSlot = True
+           End If
        End Sub
 
 #End Region
@@ -123,6 +128,7 @@ Public Class aTestsDataReader
        ''' </summary>
        ''' <remarks></remarks>
        Private Sub init_reader()
+           Dispose()
            Initialize()
            dsDefault = New DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
            m_Disposed = False
