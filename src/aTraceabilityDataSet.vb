@@ -173,10 +173,16 @@ Public Class aTraceabilityDataSet
             Me.InitVars()
         Else
             ' On this path the incoming XML carries no schema, so the data is read into the
-            ' existing typed table. The extended properties that InitClass added are dropped here
-            ' and are not put back.
+            ' existing typed table. The extended properties that InitClass added are put back
+            ' afterwards for any key the XML does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -875,7 +881,7 @@ Public Class aTraceabilityDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As New XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aTraceabilityDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
