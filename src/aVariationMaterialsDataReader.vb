@@ -19,7 +19,8 @@ Public Class aVariationMaterialsDataReader
     End Sub
 
     Private Sub init_reader()
-        ' Initialize runs first because it takes the transaction from the thread's named data slot
+        If Not dsDefault Is Nothing Then Dispose()
+        ' Initialize runs before the data store is created because it takes the transaction from the thread's named data slot
         ' when none was set. GetReadWriteConnection below then joins that transaction.
         Initialize()
         'Create the application data sources
@@ -32,13 +33,15 @@ Public Class aVariationMaterialsDataReader
 
     ' current transaction for this class 
     Private daCurrentTransaction As IDbTransaction = Nothing
+    Private m_TransactionFromSlot As Boolean
 
     ' current transaction property, can be used to join more than one operation into one transaction 
     Public Property Transaction() As IDbTransaction
         Set(ByVal Value As IDbTransaction)
             ' Set this before Open or DeleteByJobID to make them part of that transaction.
-            ' Initialize replaces it only while it is Nothing.
+            ' Initialize replaces it only while it is Nothing or was taken from the thread's slot.
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
         Get
             Transaction = daCurrentTransaction
@@ -169,7 +172,7 @@ aVariationMaterialsSelect6 = cmaVariationMaterialsSelect6.ExecuteReader(IIf(daCu
 		        ' connection throws.
 		        Try
                     ' dispose all not disposed read-write connections
-		            connDefault.Close()
+		            If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
 		            ' dispose all sources
                     Cleanup()
@@ -186,7 +189,7 @@ aVariationMaterialsSelect6 = cmaVariationMaterialsSelect6.ExecuteReader(IIf(daCu
     ' Dispose the data sources
     Protected Sub Cleanup()
 		' dispose all sources
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     ' Initialize the class
@@ -196,7 +199,10 @@ aVariationMaterialsSelect6 = cmaVariationMaterialsSelect6.ExecuteReader(IIf(daCu
         ' reset the last statement
         scmdbuf = ""
         ' reset the transaction to an external value
-        if Transaction is Nothing Then Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        if Transaction is Nothing OrElse m_TransactionFromSlot Then
+            Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
     End Sub
 
 End Class
