@@ -13,6 +13,7 @@ Public Class aWeldTestsDataAdapter
 	' Declare DataSet for Adapter's Access
 	Private aWeldTestsSet As aWeldTestsDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	' Declare Dataset's Row
 	Private rowaWeldTests As aWeldTestsDataSet.aWeldTestsRow
@@ -22,8 +23,8 @@ Public Class aWeldTestsDataAdapter
 #Region "Fill Overloads"
 
 	Public Overridable Overloads Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim tables(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 
 	End Function
@@ -51,10 +52,10 @@ Public Class aWeldTestsDataAdapter
 	End Function
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As aWeldTestsDataSet) As Integer Implements IaWeldTestsDataAdapter.Fill
-		' Once GetFillParameters has been called, this overload loads only the record whose
-		' WeldTestID is in the first fill parameter, taken through its text form. Until then
-		' it loads every record.
-		If Not fillDataParameters Is Nothing Then
+		' Once GetFillParameters has been called and its first parameter has a Value, this
+		' overload loads only the record whose WeldTestID is in it, taken through its text
+		' form. Until then it loads every record.
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
 		Else
 			Try
@@ -279,6 +280,7 @@ Public Class aWeldTestsDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 #End Region
@@ -345,10 +347,10 @@ Public Class aWeldTestsDataAdapter
 						End If
 					End If
 				Next
-				' AcceptChanges runs before Commit. If Commit throws, the rollback still runs,
-				' but the rows have already been marked unchanged.
-				dataSet.AcceptChanges()
+				' AcceptChanges runs after Commit. If Commit throws, the rollback runs and the
+				' rows keep their pending states.
 				connDefault.Commit()
+				dataSet.AcceptChanges()
 			Catch ex As Exception
 				connDefault.Rollback()
 				Throw ex
@@ -357,6 +359,7 @@ Public Class aWeldTestsDataAdapter
 			End Try
 
 		Else
+			Cleanup()
 			Throw New ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 		Return 0
@@ -524,6 +527,11 @@ Public Class aWeldTestsDataAdapter
 			rowaWeldTests.WeldTestID = Convert.ToInt64(aWeldTestsReader.GetDecimal(0))
 			aWeldTestsReader.Close()
 		End If
+		If cmaWeldTestsInsert.DupKey Then
+			aWeldTestsReader.Close()
+			Throw New ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, _
+				"Duplicate key in {0}.", resourceManagerTables.GetString("aWeldTests")))
+		End If
 		If cmaWeldTestsInsert.ForeignKeyError Then
 			CheckIntegrityErrorsAweldtests()
 		End If
@@ -579,6 +587,7 @@ Public Class aWeldTestsDataAdapter
 		cmaWeldTestsDelete.ErrorMask = cmaWeldTestsDelete.ErrorMask Or ErrorMask.ForeignKeyNotFound
 		cmaWeldTestsDelete.SetParameter(0, rowaWeldTests("WeldTestID"))
 		cmaWeldTestsDelete.ExecuteStmt()
+		If cmaWeldTestsDelete.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
 
 
 		' The Updated event fires after the DELETE has run, and before the local row is marked
@@ -881,11 +890,12 @@ Public Class aWeldTestsDataAdapter
 		IsModified = 0
 		m_WhereString = ""
 
-		' With no transaction set, one stored in the thread's named data slot is used, so work
-		' done on the same thread joins that transaction.
-		If Transaction Is Nothing Then
+		' With no transaction set, one stored in the thread's named data slot is used, read again
+		' on each call, so work done on the same thread joins that transaction.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData( _
 			System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 
 	End Sub
