@@ -4,6 +4,7 @@ Public Class aWeldTestsDataReader
 	Implements IDisposable
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
 
     Private dsDefault As DataStore
@@ -20,6 +21,8 @@ Public Class aWeldTestsDataReader
     ''' </summary>
     Private Sub init_reader()
 
+        If Not dsDefault Is Nothing Then Dispose()
+
         ' Initialize global variables and data structures
         Initialize()
 
@@ -35,6 +38,7 @@ Public Class aWeldTestsDataReader
     Public Property Transaction() As System.Data.IDbTransaction
 		Set
 			daCurrentTransaction = value
+			m_TransactionFromSlot = False
 		End Set
 
 		Get
@@ -123,7 +127,7 @@ Public Class aWeldTestsDataReader
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -139,7 +143,7 @@ Public Class aWeldTestsDataReader
 	End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -147,10 +151,11 @@ Public Class aWeldTestsDataReader
         m_Closed = False
         scmdbuf = ""
 
-        If Transaction Is Nothing Then
-            ' An explicitly set Transaction wins; only when it is Nothing is the transaction taken
-            ' from the thread's named DeKlarit slot.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            ' An explicitly set Transaction wins; otherwise the transaction is taken again on each
+            ' call from the thread's named DeKlarit slot.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 End Class
