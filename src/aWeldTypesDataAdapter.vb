@@ -20,6 +20,7 @@ Public Class aWeldTypesDataAdapter
     Implements IDataAdapter, IaWeldTypesDataAdapter
     Private aWeldTypesSet As aWeldTypesDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ' Strongly Typed DataRows
     Private rowaWeldTypes As aWeldTypesDataSet.aWeldTypesRow
@@ -82,6 +83,7 @@ Public Class aWeldTypesDataAdapter
         End Get
         Set(ByVal value As IDbTransaction)
             Me.daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -121,8 +123,8 @@ Public Class aWeldTypesDataAdapter
         Dim table As DataTable()
         Dim cnt As Integer
         cnt = dataSet.Tables.Count
-        table = New DataTable(cnt) {}
-        dataSet.Tables.CopyTo(table, cnt)
+        table = New DataTable(cnt - 1) {}
+        dataSet.Tables.CopyTo(table, 0)
         Return table
     End Function
 
@@ -165,10 +167,10 @@ Public Class aWeldTypesDataAdapter
     'Public Fill All Method 
     Public Overridable Function Fill(ByVal dataSet As aWeldTypesDataSet) As Integer _
                         Implements IaWeldTypesDataAdapter.Fill
-        ' Once GetFillParameters has been called, this overload fills a single row. The first
-        ' parameter's Value must then hold text that parses as a Long key, and a missing row
-        ' throws aWeldTypesNotFoundException.
-        If Not (Me.fillDataParameters Is Nothing) Then
+        ' Once GetFillParameters has been called and the first parameter has a Value, this
+        ' overload fills a single row. The Value must then hold text that parses as a Long key,
+        ' and a missing row throws aWeldTypesNotFoundException.
+        If Not (Me.fillDataParameters Is Nothing) AndAlso Not (Me.fillDataParameters(0).Value Is Nothing) Then
             Fill(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -355,9 +357,9 @@ Public Class aWeldTypesDataAdapter
 
                 ' Runs only after every row in the loop has succeeded. After a failure in the
                 ' loop, the rows keep their pending states and can be sent again.
-                dataSet.AcceptChanges()
-
                 Me.connDefault.Commit()
+
+                dataSet.AcceptChanges()
             Catch e
 
                 Me.connDefault.Rollback()
@@ -367,6 +369,7 @@ Public Class aWeldTypesDataAdapter
                 Me.Cleanup()
             End Try
         Else
+            Me.Cleanup()
             Throw New ArgumentException(Me.resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -504,6 +507,7 @@ Public Class aWeldTypesDataAdapter
         ' Long for the key. It covers only this statement's scope, so identity values made by
         ' triggers do not leak in.
         aWeldTypesInsert1 = cmaWeldTypesInsert1.FetchData()
+        If cmaWeldTypesInsert1.DupKey Then Throw New System.Data.ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", Me.resourceManagerTables.GetString("aWeldTypes")))
 
         ' Update autonumeric fields, if any, in memory dataSet & get new id.
         Me.rowaWeldTypes.WeldTypeID = Convert.ToInt64(aWeldTypesInsert1.GetDecimal(0))
@@ -935,10 +939,10 @@ Public Class aWeldTypesDataAdapter
         Me.m_WhereString = ""
 
         ' If Transaction is not set we try to get the transaction from ThreadData 
-        If (Me.Transaction Is Nothing) Then
-            ' Taken from the thread slot only when no transaction was set. Once taken, it
-            ' stays on the adapter for later calls.
+        If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
+            ' Taken from the thread slot when no transaction was set, again on each call.
             Me.Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
 
     End Sub
