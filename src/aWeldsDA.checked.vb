@@ -17,6 +17,7 @@ Public Class aWeldsDataAdapter : Implements System.Data.IDataAdapter,IaWeldsData
     
     Dim aWeldsSet         As aWeldsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Dim rowaWelds                   As aWeldsDataSet.aWeldsRow
     Private fillDataParameters() As DbParameter
     ''' <summary>
@@ -122,6 +123,7 @@ Public Class aWeldsDataAdapter : Implements System.Data.IDataAdapter,IaWeldsData
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
    
@@ -191,12 +193,12 @@ Public Class aWeldsDataAdapter : Implements System.Data.IDataAdapter,IaWeldsData
         Return 0
     End Function
  ''' <summary>
- ''' Once GetFillParameters has created the parameter array, this call loads only the weld whose ID
- ''' is in the first parameter. That value must be set and must parse as an Int64. Otherwise every
- ''' weld is loaded.
+ ''' Once GetFillParameters has created the parameter array and its first parameter has a value,
+ ''' this call loads only the weld whose ID is in it. That value must parse as an Int64. Otherwise
+ ''' every weld is loaded.
  ''' </summary>
  Public Overridable Overloads Function Fill(ByVal dataSet As aWeldsDataSet) As Integer Implements IaWeldsDataAdapter.Fill
-    If Not Me.fillDataParameters Is Nothing Then
+    If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
       Fill(dataSet, Int64.Parse(Me.fillDataParameters(0).Value.ToString))
     Else
       Try
@@ -557,8 +559,8 @@ Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet)
 
         ' AcceptChanges runs only after every row has been written. When a row throws, the dataset
         ' keeps its row states.
-        dataSet.AcceptChanges()
         connDefault.Commit()
+        dataSet.AcceptChanges()
       Catch ex As Exception
         connDefault.Rollback()
         Throw ex
@@ -566,6 +568,7 @@ Public Overridable Overloads Function Fill(ByVal dataSet As System.Data.DataSet)
         Cleanup()
       End Try
     Else
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
     Return 0
@@ -949,6 +952,7 @@ connDefaultCmd.ErrorMask = connDefaultCmd.ErrorMask Or ErrorMask.DupKey
       resultReader = connDefaultCmd.FetchData()
 
       If (connDefaultCmd.ForeignKeyError OrElse connDefaultCmd.DupKey) Then
+        resultReader.Close()
       Else
         ' SCOPE_IDENTITY returns numeric(38,0), which the reader hands back as Decimal. It is
         ' converted to Int64 to fit WeldID. The identity is read only when neither error flag is
@@ -961,6 +965,10 @@ connDefaultCmd.ErrorMask = connDefaultCmd.ErrorMask Or ErrorMask.DupKey
       ' A foreign-key failure becomes an exception that names the missing parent.
       If connDefaultCmd.ForeignKeyError Then
         CheckIntegrityErrorsAwelds()
+      End If
+      ' A duplicate key stops the save, so Update rolls back the batch.
+      If connDefaultCmd.DupKey Then
+        Throw New ConstraintException(String.Format(Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aWelds")))
       End If
       ' aWeldsUpdated fires after the INSERT, with the new WeldID already on the row.
       OnaWeldsUpdated(New aWeldsEventArgs(Me.rowaWelds, StatementType.Insert))
@@ -1535,9 +1543,11 @@ _Condition = False
  IsModified = 0
     m_WhereString = ""
     
-     ' Takes the transaction already set on this thread, so calls made inside it join it.
-     If Transaction Is Nothing Then
+     ' Takes the transaction already set on this thread, read again on each call, so calls made
+     ' inside it join it.
+     If Transaction Is Nothing OrElse m_TransactionFromSlot Then
       Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
   End Sub
  ''' <summary>
