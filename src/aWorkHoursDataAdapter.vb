@@ -18,6 +18,7 @@ Public Class aWorkHoursDataAdapter
     'This Strongly Typed Dataset is populated by this data adapter
     Private aWorkHoursSet As aWorkHoursDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private rowaWorkHours As aWorkHoursDataSet.aWorkHoursRow
 
@@ -108,6 +109,7 @@ Public Class aWorkHoursDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -203,10 +205,9 @@ Public Class aWorkHoursDataAdapter
     ''' <remarks>If you pass an empty or new DataSet to this method, it will be populated with the records retreived from the database based on the SELECT statement defined.  The method will return an initialized DataSet if an empty DataSet is passed in and records found. If you pass a DataSet containing data to FillSchema, any primary keys returned from the database will be compared to the primary key field values currently in the DataTable. If matching records currently exist in the DataTable being filled, no new records will be added.</remarks>
     Public Overridable Function Fill(ByVal dataSet As aWorkHoursDataSet) As Integer Implements IaWorkHoursDataAdapter.Fill
 
-        ' Once GetFillParameters has been called, this overload always fills a single row by key
-        ' instead of loading all rows. The first parameter's Value must already hold a WorkHourID,
-        ' because a missing value cannot be converted to text and parsed.
-        If fillDataParameters IsNot Nothing Then
+        ' Once GetFillParameters has been called and the first parameter's Value holds a
+        ' WorkHourID, this overload fills a single row by key instead of loading all rows.
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -667,8 +668,8 @@ Public Class aWorkHoursDataAdapter
                 ' AcceptChanges runs only after every changed row has been written. If an
                 ' exception occurs earlier, the rows keep their Added, Modified or Deleted state,
                 ' and the transaction is rolled back.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
 
             Catch ex As Exception
 
@@ -685,6 +686,7 @@ Public Class aWorkHoursDataAdapter
         Else
             ' A null DataSet is rejected here, after the connection has been obtained but before
             ' any transaction begins.
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
 
         End If
@@ -982,6 +984,7 @@ Public Class aWorkHoursDataAdapter
             'Chases errors
             CheckIntegrityErrorsAworkhours()
         End If
+        If cmd.DupKey Then Throw New System.Data.ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aWorkHours")))
 
         ' The Updated event fires only after the statement and any integrity check have passed. It
         ' receives the row with its server-assigned key.
@@ -1074,6 +1077,7 @@ Public Class aWorkHoursDataAdapter
 
         ' Execute delete exec
         cmd.ExecuteStmt()
+        If cmd.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
 
         ' For deletes, the event receives the detached copy of the original values, not the row in
         ' the caller's DataSet.
@@ -1611,8 +1615,8 @@ Public Class aWorkHoursDataAdapter
     ''' <remarks>This method determines which connections and commands should be closed and disposed, closes and disposes of them.</remarks>
     Protected Sub Cleanup()
         ' Disposing the DataStore releases the connection and commands made by the current call.
-        ' Every public load, count and save reaches this in a Finally block, except the
-        ' null-DataSet path of Update.
+        ' Every public load, count and save reaches this in a Finally block, and the
+        ' null-DataSet path of Update calls it before throwing.
         dsDefault.Dispose()
     End Sub
 
@@ -1645,10 +1649,11 @@ Public Class aWorkHoursDataAdapter
         m_WhereString = ""
 
         ' When no transaction was assigned, one stored in the thread's named data slot is picked
-        ' up. Work on this thread then joins that outer transaction.
-        If Transaction Is Nothing Then
+        ' up, again on each call. Work on this thread then joins that outer transaction.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' Check if an external Transaction exists.
             Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
 
         End If
 
