@@ -15,6 +15,7 @@ Public Class aWorkHoursDataReader
 
 #Region " Members "
 Private daCurrentTransaction As IDbTransaction
+Private m_TransactionFromSlot As Boolean
 Private scmdbuf As String
 Private m_Disposed As Boolean
 Private m_Closed As Boolean
@@ -30,6 +31,7 @@ Private cmaWorkHoursDelete3 As ReadWriteCommand
 
 #Region " Constructors & Destructors "
 Private Sub init_reader()
+    If dsDefault IsNot Nothing Then Dispose()
     Initialize()
     ' Each call builds a new DataStore on the SQL Server client, keyed to the same transaction
     ' slot name that Initialize reads.
@@ -47,6 +49,7 @@ Public Property Transaction() As IDbTransaction
     End Get
     Set(ByVal Value As IDbTransaction)
         daCurrentTransaction = Value
+        m_TransactionFromSlot = False
     End Set
 End Property
 
@@ -162,7 +165,7 @@ End Function
             Finally
                 Try
                     ' Explicit connection close
-                connDefault.Close()
+                If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -175,18 +178,19 @@ End Function
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
 Private Sub Initialize()
     m_Disposed = False
     m_Closed = False
     scmdbuf = ""
-    ' Only a missing transaction is looked up in the thread's named data slot, so a reader opened
-    ' inside another reader's transaction joins it, while one set through Transaction is kept.
-    If Transaction Is Nothing Then
+    ' Unless one was set through Transaction, the thread's named data slot is looked up on each
+    ' call, so a reader opened inside another reader's transaction joins it.
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
         ' search for a transaction propagated from a caller Data Reader
          Transaction = Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+         m_TransactionFromSlot = True
     End If
 End Sub
 #End Region
