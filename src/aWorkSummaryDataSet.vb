@@ -138,10 +138,16 @@ Public Class aWorkSummaryDataSet
             Me.Merge(myds, False, System.Data.MissingSchemaAction.Add)
             Me.InitVars()
         Else
-            ' This drops the DataSet-level extended properties that InitClass added, but not the
-            ' table- or column-level ones.
+            ' The DataSet-level extended properties that InitClass added are restored afterwards
+            ' for any key the XML does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -431,7 +437,7 @@ Public Class aWorkSummaryDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aWorkSummaryDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
