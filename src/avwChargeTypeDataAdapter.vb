@@ -15,6 +15,7 @@ Public Class avwChargeTypeDataAdapter
 
 	Private avwChargeTypeSet As avwChargeTypeDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -54,7 +55,7 @@ Public Class avwChargeTypeDataAdapter
 		' The store is created once here, but Cleanup disposes it after every fill.
 		dsDefault = New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 		' Order starts empty, so both order strings are "" and rows come back unsorted until
-		' Order is set.
+		' Order is set; only paged queries fall back to ChargeTypeID.
 		Init_order_Achargetype()
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
@@ -66,6 +67,7 @@ Public Class avwChargeTypeDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -138,7 +140,7 @@ Public Class avwChargeTypeDataAdapter
 	''' Only copies the tables already in dataSet; no schema is read from the database.
 	''' </summary>
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim sourceTables As DataTable() = New DataTable(dataSet.Tables.Count) {}
+		Dim sourceTables As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
 		dataSet.Tables.CopyTo(sourceTables, 0)
 		Return sourceTables
 	End Function
@@ -236,10 +238,10 @@ Public Class avwChargeTypeDataAdapter
 	Private Function GetInternalRecordCount(ByVal strDescription As String, ByVal strCategory As String) As Integer
 
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		' The count applies only the description and category conditions; the Filter property
-		' is not part of it.
-		Dim whereString As String = " WHERE ([ChargeTypeDescription] like @strDescription) AND ([ChargeTypeCategory] like '%' + @strCategory + '%')"
-		scmdbuf = "SELECT COUNT(*) FROM [aChargeType]" & whereString & "  "
+		' The count applies the Filter property and the description and category conditions,
+		' as the fills do.
+		Dim whereString As String = " WHERE " & filterString & " " & " (TM1.[ChargeTypeDescription] like @strDescription) AND (TM1.[ChargeTypeCategory] like '%' + @strCategory + '%')"
+		scmdbuf = "SELECT COUNT(*) FROM [aChargeType] TM1" & whereString & "  "
 		cmaChargeTypeSelect1 = connDefault.GetCommand(scmdbuf, False)
 		' Parameters are added only when the command has none, so a command that already
 		' carries them does not get a second set.
@@ -296,10 +298,10 @@ Public Class avwChargeTypeDataAdapter
 
 	''' <summary>
 	''' Needs criteria from an earlier search, or from GetFillParameters with Values assigned.
-	''' With no parameters at all it throws ArgumentException.
+	''' With no parameters, or no Values, it throws ArgumentException.
 	''' </summary>
 	Public Overridable Overloads Function Fill(ByVal dataSet As avwChargeTypeDataSet) As Integer Implements IavwChargeTypeDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
 			Fill(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString)
 		Else
 			Throw New ArgumentException
@@ -308,7 +310,7 @@ Public Class avwChargeTypeDataAdapter
 	End Function
 
 	Public Overridable Overloads Function FillPage(ByVal dataSet As avwChargeTypeDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwChargeTypeDataAdapter.FillPage
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
 			FillPage(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, startRow, maxRows)
 		Else
 			Throw New ArgumentException
@@ -321,8 +323,10 @@ Public Class avwChargeTypeDataAdapter
 		m_WhereString = " WHERE " & filterString & " " & " (TM1.[ChargeTypeDescription] like @strDescription) AND (TM1.[ChargeTypeCategory] like '%' + @strCategory + '%')"
 		' maxRows below 0 means no limit, and the last branch loads everything.
 		If (maxRows >= 0) Then
+			Dim pageOrder As String = orderString
+			If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[ChargeTypeID]"
 			If (startRow = 0) Then
-				scmdbuf = "SELECT TOP " & maxRows.ToString & " " & " TM1.[ChargeTypeID], TM1.[ChargeTypeDescription], TM1.[ChargeTypeRate], TM1.[ChargeTypeHyRate], TM1.[ChargeTypeCategory] FROM [aChargeType] TM1" & m_WhereString & "" & orderString & ""
+				scmdbuf = "SELECT TOP " & maxRows.ToString & " " & " TM1.[ChargeTypeID], TM1.[ChargeTypeDescription], TM1.[ChargeTypeRate], TM1.[ChargeTypeHyRate], TM1.[ChargeTypeCategory] FROM [aChargeType] TM1" & m_WhereString & "" & pageOrder & ""
 			Else
 				Dim sTemp As String
 				sTemp = m_WhereString.TrimEnd(" "c)
@@ -341,7 +345,7 @@ Public Class avwChargeTypeDataAdapter
 				' The inner TOP startRow picks the rows to skip and the middle TOP maxRows
 				' picks the next page. Both use the same WHERE and ORDER BY, which must stay
 				' identical or pages overlap or skip rows.
-				scmdbuf = "SELECT TM1.[ChargeTypeID], TM1.[ChargeTypeDescription], TM1.[ChargeTypeRate], TM1.[ChargeTypeHyRate], TM1.[ChargeTypeCategory] FROM [aChargeType] TM1 WHERE TM1.[ChargeTypeID] IN ( SELECT TOP " & maxRows.ToString & " TM1.[ChargeTypeID]  FROM [aChargeType] TM1" & m_WhereString & "" & sWhereSep & "TM1.[ChargeTypeID] NOT IN ( SELECT TOP " & startRow.ToString & " TM1.[ChargeTypeID]  FROM [aChargeType] TM1" & m_WhereString & "" & orderString & ")" & orderString & ")" & orderString & ""
+				scmdbuf = "SELECT TM1.[ChargeTypeID], TM1.[ChargeTypeDescription], TM1.[ChargeTypeRate], TM1.[ChargeTypeHyRate], TM1.[ChargeTypeCategory] FROM [aChargeType] TM1 WHERE TM1.[ChargeTypeID] IN ( SELECT TOP " & maxRows.ToString & " TM1.[ChargeTypeID]  FROM [aChargeType] TM1" & m_WhereString & "" & sWhereSep & "TM1.[ChargeTypeID] NOT IN ( SELECT TOP " & startRow.ToString & " TM1.[ChargeTypeID]  FROM [aChargeType] TM1" & m_WhereString & "" & pageOrder & ")" & pageOrder & ")" & pageOrder & ""
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[ChargeTypeID], TM1.[ChargeTypeDescription], TM1.[ChargeTypeRate], TM1.[ChargeTypeHyRate], TM1.[ChargeTypeCategory] FROM [aChargeType] TM1" & m_WhereString & "" & orderString & " "
@@ -441,10 +445,11 @@ Public Class avwChargeTypeDataAdapter
 		m_ChargeTypeHyRate = 0
 		m__ChargeTypeCategoryIsNull = False
 		m_ChargeTypeCategory = ""
-		If (Me.Transaction Is Nothing) Then
+		If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
 			' Without an explicit Transaction, joins the transaction stored in this thread's
 			' named data slot, if there is one.
 			Me.Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
