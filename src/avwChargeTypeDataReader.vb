@@ -12,6 +12,7 @@ Public Class avwChargeTypeDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -62,10 +63,13 @@ Public Class avwChargeTypeDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
     Public Function Open(ByVal strDescription As String, ByVal strCategory As String) As IDataReader
+
+        Me.Dispose()
 
         init_reader()
 
@@ -116,10 +120,10 @@ Public Class avwChargeTypeDataReader
         If (Not m_Disposed) Then
             m_Disposed = True
             Try
-                aChargeTypeSelect3.Close()
+                If aChargeTypeSelect3 IsNot Nothing Then aChargeTypeSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -189,7 +193,7 @@ Public Class avwChargeTypeDataReader
 
     Protected Sub Cleanup()
 
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
 
     End Sub
 
@@ -205,8 +209,9 @@ Public Class avwChargeTypeDataReader
         lV9strCate = ""
 
         ' Picks up this thread's ambient transaction only when none was set.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
