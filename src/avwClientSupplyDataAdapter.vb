@@ -72,6 +72,7 @@ Public Class avwClientSupplyDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -174,10 +175,10 @@ Public Class avwClientSupplyDataAdapter
     Private Sub SetFillParameters(ByVal intJobID As Long, ByVal strPartNumber As String, ByVal strPartDescription As String)
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-            fillDataParameters(0).Value = intJobID
-            fillDataParameters(1).Value = strPartNumber
-            fillDataParameters(2).Value = strPartDescription
         End If
+        fillDataParameters(0).Value = intJobID
+        fillDataParameters(1).Value = strPartNumber
+        fillDataParameters(2).Value = strPartDescription
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As avwClientSupplyDataSet, ByVal intJobID As Long, ByVal strPartNumber As String, ByVal strPartDescription As String) As Integer Implements IavwClientSupplyDataAdapter.Fill
@@ -284,11 +285,10 @@ Public Class avwClientSupplyDataAdapter
     End Function
     ''' <summary>
     ''' Reuses the values held in the fill parameters and throws ArgumentException if the
-    ''' parameters were never created. Each Value must already be set, and the first must parse
-    ''' as a Long.
+    ''' parameters were never created or a Value was never set. The first must parse as a Long.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwClientSupplyDataSet) As Integer Implements IavwClientSupplyDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), fillDataParameters(1).Value.ToString, fillDataParameters(2).Value.ToString)
         Else
             Throw New ArgumentException
@@ -296,7 +296,7 @@ Public Class avwClientSupplyDataAdapter
         Return 0
     End Function
     Public Overridable Function FillPage(ByVal dataSet As avwClientSupplyDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwClientSupplyDataAdapter.FillPage
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), fillDataParameters(1).Value.ToString, fillDataParameters(2).Value.ToString, startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -493,9 +493,10 @@ Public Class avwClientSupplyDataAdapter
         m__JobIDIsNull = False
         m_JobID = 0
         ' An explicitly set Transaction wins. Otherwise the one stored in the thread's named
-        ' data slot is used, and it stays on this instance for later fills.
-        If Transaction Is Nothing Then
+        ' data slot is used, and it is read from the slot again on later fills.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
@@ -504,6 +505,7 @@ Public Class avwClientSupplyDataAdapter
 #Region " Private properties "
     Private avwClientSupplySet As avwClientSupplyDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
