@@ -11,6 +11,7 @@ Public Class avwClientSupplyDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If dsDefault IsNot Nothing Then Dispose()
 		Initialize()
 
 		' These are recomputed here because the constructor ran with an empty Order, so Order has
@@ -50,12 +51,14 @@ Public Class avwClientSupplyDataReader
     #Region " Properties "
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
     Public Property Transaction() As IDbTransaction
 	Get
 	    Transaction = daCurrentTransaction
 	End Get
 	Set(ByVal value As IDbTransaction)
 	    daCurrentTransaction = value
+	    m_TransactionFromSlot = False
 	End Set
     End Property
 
@@ -126,10 +129,10 @@ Public Class avwClientSupplyDataReader
 			m_Disposed = True
 			Try
 				' Close DataReaders.
-				aClientSupplySelect3.Close
+				If aClientSupplySelect3 IsNot Nothing Then aClientSupplySelect3.Close
 			Finally
 				Try
-					connDefault.Close
+					If connDefault IsNot Nothing Then connDefault.Close
 				Finally
 					Cleanup()
 				End Try
@@ -235,7 +238,8 @@ Public Class avwClientSupplyDataReader
     Protected Sub Cleanup()
 
 		'- Destroy the DataStore object dsDefault.
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
+		dsDefault = Nothing
     End Sub
 
 	'# Initialization function.
@@ -246,10 +250,11 @@ Public Class avwClientSupplyDataReader
 		sWhereString = ""
 
 		'- Initialize the Transaction object if not set by user.
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			' When no transaction was assigned, the one stored in this thread's named data slot is
 			' used instead.
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
