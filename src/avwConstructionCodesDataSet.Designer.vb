@@ -100,8 +100,14 @@ Public Class avwConstructionCodesDataSet
             Me.Merge(ds, false, System.Data.MissingSchemaAction.Add)
             Me.InitVars
         Else
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars
         End If
     End Sub
@@ -414,7 +420,7 @@ Public Class avwConstructionCodesDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aConstructionCodesDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
