@@ -16,6 +16,7 @@ Public Class avwEquipmentDataAdapter
 
 	Dim avwEquipmentSet As avwEquipmentDataSet
 	Dim daCurrentTransaction As IDbTransaction
+	Dim m_TransactionFromSlot As Boolean
 
 	Dim filterCondition As String
 	Dim filterString As String
@@ -74,6 +75,7 @@ Public Class avwEquipmentDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -137,8 +139,8 @@ Public Class avwEquipmentDataAdapter
 		End Get
 	End Property
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim tables(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 	End Function
 	Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update
@@ -167,10 +169,10 @@ Public Class avwEquipmentDataAdapter
 	Private Overloads Sub SetFillParameters(ByVal strCode As String, ByVal strDescription As String, ByVal blnIsActive As Boolean)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = strCode
-			fillDataParameters(1).Value = strDescription
-			fillDataParameters(2).Value = blnIsActive
 		End If
+		fillDataParameters(0).Value = strCode
+		fillDataParameters(1).Value = strDescription
+		fillDataParameters(2).Value = blnIsActive
 	End Sub
 	''' <summary>
 	''' Returns 0 whatever the row count. Use GetRecordCount for the number of matches.
@@ -226,9 +228,9 @@ Public Class avwEquipmentDataAdapter
 	Private Overloads Function GetInternalRecordCount(ByVal strCode As String, ByVal strDescription As String, ByVal blnIsActive As Boolean) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Dim strWhere As String
-		' This count uses only the three search conditions. The Filter text is not part of it.
-		strWhere = " WHERE ([EquipmentCode] like '%' + @strCode + '%') AND ([EquipmentDescription] like '%' + @strDescription + '%') AND ([EquipmentIsActive] = @blnIsActive)"
-		scmdbuf = "SELECT COUNT(*) FROM [aEquipment]" + strWhere + "  "
+		' This count uses the Filter text and the three search conditions, as Fill does.
+		strWhere = " WHERE " & filterString & "  (TM1.[EquipmentCode] like '%' + @strCode + '%') AND (TM1.[EquipmentDescription] like '%' + @strDescription + '%') AND (TM1.[EquipmentIsActive] = @blnIsActive)"
+		scmdbuf = "SELECT COUNT(*) FROM [aEquipment] TM1" + strWhere + "  "
 		cmaEquipmentSelect1 = connDefault.GetCommand(scmdbuf, False)
 		If cmaEquipmentSelect1.IDbCommand.Parameters.Count = 0 Then
 			cmaEquipmentSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strCode", DbType.AnsiString, 250))
@@ -285,8 +287,8 @@ Public Class avwEquipmentDataAdapter
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As avwEquipmentDataSet) As Integer Implements IavwEquipmentDataAdapter.Fill
 		' The search values must have been set beforehand through GetFillParameters. A Value of
-		' Nothing fails at ToString, and Boolean.Parse accepts only "True" or "False" text.
-		If fillDataParameters IsNot Nothing Then
+		' Nothing throws ArgumentException, and Boolean.Parse accepts only "True" or "False" text.
+		If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing AndAlso fillDataParameters(2).Value IsNot Nothing Then
 			Fill(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, Boolean.Parse(fillDataParameters(2).Value.ToString))
 		Else
 			Throw New ArgumentException()
@@ -295,7 +297,7 @@ Public Class avwEquipmentDataAdapter
 	End Function
 
 	Public Overridable Overloads Function FillPage(ByVal dataSet As avwEquipmentDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwEquipmentDataAdapter.FillPage
-		If fillDataParameters IsNot Nothing Then
+		If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing AndAlso fillDataParameters(2).Value IsNot Nothing Then
 			FillPage(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, Boolean.Parse(fillDataParameters(2).Value.ToString), startRow, maxRows)
 		Else
 			Throw New ArgumentException()
@@ -310,8 +312,10 @@ Public Class avwEquipmentDataAdapter
 		' With startRow 0, a plain TOP maxRows is enough. TOP 0 returns nothing, and the loop then
 		' stops at once.
 		If maxRows >= 0 Then
+			Dim pageOrder As String = orderString
+			If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[EquipmentID]"
 			If startRow = 0 Then
-				scmdbuf = "SELECT TOP " & maxRows.ToString & "  TM1.[EquipmentID], TM1.[EquipmentCode], TM1.[EquipmentDescription], TM1.[EquipmentRate], TM1.[EquipmentIsActive] FROM [aEquipment] TM1" & m_WhereString & "" & orderString & ""
+				scmdbuf = "SELECT TOP " & maxRows.ToString & "  TM1.[EquipmentID], TM1.[EquipmentCode], TM1.[EquipmentDescription], TM1.[EquipmentRate], TM1.[EquipmentIsActive] FROM [aEquipment] TM1" & m_WhereString & "" & pageOrder & ""
 			Else
 				Dim lTempStringPos As Integer
 				If String.Compare(m_WhereString.TrimEnd(" "c), "".TrimEnd(" "c), False, System.Globalization.CultureInfo.CurrentCulture) = 0 Then
@@ -331,11 +335,12 @@ Public Class avwEquipmentDataAdapter
 				End If
 				' Paging in three steps. The innermost TOP startRow picks the rows to skip. The
 				' middle TOP maxRows takes the next rows after those. The outer query re-sorts the
-				' page. Both TOP subqueries need an Order that ranks rows uniquely, for example
-				' one that ends with EquipmentID, to cut the same boundaries.
+				' page. Both TOP subqueries need an order that ranks rows uniquely, for example
+				' one that ends with EquipmentID, to cut the same boundaries. With Order empty,
+				' pageOrder is EquipmentID.
 				scmdbuf = "SELECT TM1.[EquipmentID], TM1.[EquipmentCode], TM1.[EquipmentDescription], TM1.[EquipmentRate], TM1.[EquipmentIsActive] FROM [aEquipment] TM1" & _
 				" WHERE TM1.[EquipmentID] IN ( SELECT TOP " & maxRows.ToString & " TM1.[EquipmentID]  FROM [aEquipment] TM1" & m_WhereString & "" & sWhereSep & "TM1.[EquipmentID] " & _
-				"NOT IN ( SELECT TOP " & startRow.ToString & " TM1.[EquipmentID]  FROM [aEquipment] TM1" & m_WhereString & "" & orderString & ")" & orderString & ")" & orderString & ""
+				"NOT IN ( SELECT TOP " & startRow.ToString & " TM1.[EquipmentID]  FROM [aEquipment] TM1" & m_WhereString & "" & pageOrder & ")" & pageOrder & ")" & pageOrder & ""
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[EquipmentID], TM1.[EquipmentCode], TM1.[EquipmentDescription], TM1.[EquipmentRate], TM1.[EquipmentIsActive] FROM [aEquipment] TM1" & m_WhereString & "" & orderString & " "
@@ -445,11 +450,12 @@ Public Class avwEquipmentDataAdapter
 		m_EquipmentRate = CType(0, Decimal)
 		m__EquipmentIsActiveIsNull = False
 		m_EquipmentIsActive = False
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			' When no transaction was assigned, the adapter picks up one stored for the current
-			' thread in the DeKlarit named data slot. That way it joins work already started on
-			' that thread.
+			' thread in the DeKlarit named data slot, afresh on each call. That way it joins work
+			' already started on that thread.
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
