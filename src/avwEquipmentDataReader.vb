@@ -12,6 +12,7 @@ Imports Deklarit.Utils
 Public Class avwEquipmentDataReader
 	Implements IDisposable
 	Dim daCurrentTransaction As IDbTransaction
+	Dim m_TransactionFromSlot As Boolean
 
 	Dim filterCondition As String
 	Dim filterString As String
@@ -36,6 +37,9 @@ Public Class avwEquipmentDataReader
 		reverseOrderString = GetOrderString(Order, False)
 	End Sub
 	Private Sub init_reader()
+		If dsDefault IsNot Nothing Then
+			Dispose()
+		End If
 		Initialize()
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
@@ -50,6 +54,7 @@ Public Class avwEquipmentDataReader
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -87,10 +92,14 @@ Public Class avwEquipmentDataReader
 			' The nested Finally blocks make sure the connection is closed and the DataStore
 			' disposed even if closing the reader throws.
 			Try
-				aEquipmentSelect3.Close()
+				If aEquipmentSelect3 IsNot Nothing Then
+					aEquipmentSelect3.Close()
+				End If
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then
+						connDefault.Close()
+					End If
 				Finally
 					Cleanup()
 				End Try
@@ -151,7 +160,9 @@ Public Class avwEquipmentDataReader
 		}
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then
+			dsDefault.Dispose()
+		End If
 	End Sub
 
 	Private Sub Initialize()
@@ -161,10 +172,11 @@ Public Class avwEquipmentDataReader
 		m_WhereString = ""
 		lV8strCode = ""
 		lV9strDesc = ""
-		If Transaction Is Nothing Then
-			' When no transaction was assigned, the reader uses one stored for the current thread
-			' in the DeKlarit named data slot.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+			' When no transaction was assigned, the reader uses the one stored for the current
+			' thread in the DeKlarit named data slot, read afresh on each Open.
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
