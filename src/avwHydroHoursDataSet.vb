@@ -126,10 +126,16 @@ Public Class avwHydroHoursDataSet
       ' the columns.
       Me.InitVars()
     Else
-      ' On this path the dataset-level extended properties added by InitClass are cleared and not
-      ' restored.
+      ' On this path the dataset-level extended properties added by InitClass are cleared, and
+      ' put back after the read for any key the XML does not carry.
+      Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
       Me.ExtendedProperties.Clear()
       Me.ReadXml(reader)
+      For Each entry As System.Collections.DictionaryEntry In savedProperties
+        If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+          Me.ExtendedProperties.Add(entry.Key, entry.Value)
+        End If
+      Next
       Me.InitVars()
     End If
   End Sub
@@ -579,7 +585,7 @@ Public Class avwHydroHoursDataSet
       Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute()
       attribute2.Name = "tableTypeName"
       ' The fixed attribute values are emitted exactly as written here.
-      attribute2.FixedValue = "InvoiceDataTable"
+      attribute2.FixedValue = "aHydroHoursDataTable"
       type.Attributes.Add(attribute2)
       type.Particle = sequence
       Return type
