@@ -12,6 +12,7 @@ Public Class avwHydroSummaryDataAdapter
 
 	Private avwHydroSummarySet As avwHydroSummaryDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	''' <summary>
 	''' Indexed by the Attribute enum value, so this array must stay in the same order as the enum.
 	''' The names use the TM1 alias that executePrivate gives aHydroSummary.
@@ -130,6 +131,7 @@ Public Class avwHydroSummaryDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -195,8 +197,8 @@ Public Class avwHydroSummaryDataAdapter
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim tables As DataTable() = New DataTable(dataSet.Tables.Count) {}
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+		Dim tables As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 	End Function
 
@@ -222,8 +224,8 @@ Public Class avwHydroSummaryDataAdapter
 	Private Sub SetFillParameters(ByVal lngJobID As Long)
 		If (fillDataParameters Is Nothing) Then
 			GetFillParameters()
-			fillDataParameters(0).Value = lngJobID
 		End If
+		fillDataParameters(0).Value = lngJobID
 	End Sub
 
 	''' <summary>
@@ -337,11 +339,11 @@ Public Class avwHydroSummaryDataAdapter
 	End Function
 
 	''' <summary>
-	''' Needs the job ID parameter to exist already, otherwise ArgumentException is thrown. Its
-	''' Value must be a non-empty number, or the conversion throws.
+	''' Needs the job ID parameter to exist already with a Value, otherwise ArgumentException is
+	''' thrown. Its Value must be a number, or the conversion throws.
 	''' </summary>
 	Public Overridable Overloads Function Fill(ByVal dataSet As avwHydroSummaryDataSet) As Integer Implements IavwHydroSummaryDataAdapter.Fill
-		If (fillDataParameters IsNot Nothing) Then
+		If (fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing) Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 		Else
 			Throw New ArgumentException()
@@ -353,7 +355,7 @@ Public Class avwHydroSummaryDataAdapter
 	''' Same precondition as Fill: the stored job ID parameter must exist and hold a number.
 	''' </summary>
 	Public Overridable Overloads Function FillPage(ByVal dataSet As avwHydroSummaryDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwHydroSummaryDataAdapter.FillPage
-		If (fillDataParameters IsNot Nothing) Then
+		If (fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing) Then
 			FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), startRow, maxRows)
 		Else
 			Throw New ArgumentException()
@@ -501,9 +503,11 @@ Public Class avwHydroSummaryDataAdapter
 		m_ChargeTypeID = 0
 		m__JobIDIsNull = False
 		m_JobID = 0
-		' An explicitly set Transaction takes precedence over the thread slot.
-		If (Transaction Is Nothing) Then
+		' An explicitly set Transaction takes precedence over the thread slot, which is read
+		' afresh on each call.
+		If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
 			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 End Class
