@@ -20,6 +20,9 @@ Public Class avwHydroSummaryDataReader
     End Sub
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing AndAlso Not m_Disposed Then
+            Dispose()
+        End If
         Initialize()
         ' The order strings are rebuilt here because Order may have been replaced after
         ' construction; the constructor's strings come from the empty initial list.
@@ -34,6 +37,7 @@ Public Class avwHydroSummaryDataReader
 
 #Region " Attributes "
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -91,6 +95,7 @@ Public Class avwHydroSummaryDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -168,10 +173,10 @@ Public Class avwHydroSummaryDataReader
             ' The nested Finally blocks close the connection even if closing the reader throws,
             ' and dispose the data store even if closing the connection throws.
             Try
-                aHydroSummarySelect3.Close()
+                If aHydroSummarySelect3 IsNot Nothing Then aHydroSummarySelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -278,7 +283,7 @@ Public Class avwHydroSummaryDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
 
     End Sub
 
@@ -288,10 +293,11 @@ Public Class avwHydroSummaryDataReader
         scmdbuf = ""
         sWhereString = ""
 
-        ' The thread slot is read only when no transaction was set; once filled, later Opens keep
-        ' using that value.
-        If Transaction Is Nothing Then
+        ' The thread slot is read only when no transaction was set, and read again on every Open
+        ' while the transaction in use came from it.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
