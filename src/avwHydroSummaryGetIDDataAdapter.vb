@@ -15,6 +15,7 @@ Public Class avwHydroSummaryGetIDDataAdapter
 
     Private avwHydroSummaryGetIDSet As avwHydroSummaryGetIDDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -83,6 +84,7 @@ Public Class avwHydroSummaryGetIDDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -148,8 +150,8 @@ Public Class avwHydroSummaryGetIDDataAdapter
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
         Dim res As DataTable()
 
-        ReDim res(dataSet.Tables.Count)
-        dataSet.Tables.CopyTo(res, dataSet.Tables.Count)
+        ReDim res(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(res, 0)
 
         Return res
 
@@ -248,8 +250,8 @@ Public Class avwHydroSummaryGetIDDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts by job and type only. Filter is not applied, so the count can exceed the rows a
-    ''' filtered Fill returns. The call also stores the values for the parameterless fills.
+    ''' Counts by job and type and applies Filter, as Fill does. The call also stores the values
+    ''' for the parameterless fills.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngJobID As Long, ByVal lngTypeID As Long) As Integer Implements IavwHydroSummaryGetIDDataAdapter.GetRecordCount
 
@@ -267,10 +269,10 @@ Public Class avwHydroSummaryGetIDDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         Dim sWhere As String = " " &
-        "WHERE ([ChargeTypeID] = @lngTypeID) AND " &
-        "([JobID] = @lngJobID)"
+        "WHERE " & filterString & " " & " (TM1.[ChargeTypeID] = @lngTypeID) AND " &
+        "(TM1.[JobID] = @lngJobID)"
 
-        scmdbuf = "SELECT COUNT(*) FROM [aHydroSummary]" & sWhere & "  "
+        scmdbuf = "SELECT COUNT(*) FROM [aHydroSummary] TM1" & sWhere & "  "
 
 
         cmaHydroSummarySelect1 = connDefault.GetCommand(scmdbuf, False)
@@ -335,11 +337,11 @@ Public Class avwHydroSummaryGetIDDataAdapter
 
     ''' <summary>
     ''' Repeats the query with the job and type last stored in the fill parameters. Throws
-    ''' ArgumentException if those parameters were never created.
+    ''' ArgumentException if those parameters were never created or hold no values.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwHydroSummaryGetIDDataSet) As Integer Implements IavwHydroSummaryGetIDDataAdapter.Fill
 
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             ' Values go through ToString and Long.Parse, so they must hold whole numbers.
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString))
         Else
@@ -352,7 +354,7 @@ Public Class avwHydroSummaryGetIDDataAdapter
 
     Public Overridable Function FillPage(ByVal dataSet As avwHydroSummaryGetIDDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwHydroSummaryGetIDDataAdapter.FillPage
 
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -540,8 +542,11 @@ Public Class avwHydroSummaryGetIDDataAdapter
         m_JobID = 0
 
         ' When no transaction is assigned, takes the one stored in the thread's named data slot.
-        ' Once assigned, it is kept for later calls.
-        If Transaction Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        ' A transaction taken from the slot is read from it again on every later call.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
     End Sub
 End Class
 
@@ -553,6 +558,7 @@ Public Class avwHydroSummaryGetIDDataReader
     Implements System.IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -585,6 +591,7 @@ Public Class avwHydroSummaryGetIDDataReader
     End Sub
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
 
         orderString = GetOrderString(Order, True)
@@ -600,6 +607,7 @@ Public Class avwHydroSummaryGetIDDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -646,11 +654,11 @@ Public Class avwHydroSummaryGetIDDataReader
             m_Disposed = True
 
             Try
-                aHydroSummarySelect3.Close()
+                If Not aHydroSummarySelect3 Is Nothing Then aHydroSummarySelect3.Close()
             Finally
 
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
 
                     Cleanup()
@@ -744,7 +752,7 @@ Public Class avwHydroSummaryGetIDDataReader
          "TM1.[HydroSummaryCharge]"}
     ' Cleanup reader
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
 
@@ -755,7 +763,10 @@ Public Class avwHydroSummaryGetIDDataReader
         scmdbuf = ""
         m_WhereString = ""
         ' When no transaction is assigned, takes the one stored in the thread's named data slot.
-        ' Once assigned, it is kept for later calls.
-        If Transaction Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        ' A transaction taken from the slot is read from it again on every later call.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
     End Sub
 End Class
