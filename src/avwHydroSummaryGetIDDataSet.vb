@@ -121,9 +121,16 @@ Public Class avwHydroSummaryGetIDDataSet
         Else
             ' Without an included schema, the table built in the constructor must already match
             ' the incoming XML. The extended properties are cleared so that the ones read from the
-            ' XML replace them rather than duplicating them.
+            ' XML replace them rather than duplicating them; the earlier entries are put back
+            ' afterwards for any key the XML does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars
         End If
     End Sub
@@ -397,7 +404,7 @@ Public Class avwHydroSummaryGetIDDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As XmlSchemaAttribute = New XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aHydroSummaryDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
