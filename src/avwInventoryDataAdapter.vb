@@ -16,6 +16,7 @@ Public Class avwInventoryDataAdapter
     Implements IavwInventoryDataAdapter
     Private avwInventorySet As avwInventoryDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -76,6 +77,7 @@ Public Class avwInventoryDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
     Public Property Order() As ArrayList
@@ -144,8 +146,8 @@ Public Class avwInventoryDataAdapter
         End Get
     End Property
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim ds(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(ds, dataSet.Tables.Count)
+        Dim ds(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(ds, 0)
         Return ds
     End Function
     Public Overridable Function Update(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update
@@ -171,10 +173,10 @@ Public Class avwInventoryDataAdapter
     Private Sub SetFillParameters(ByVal lngPartID As Long, ByVal lngCategoryID As Long, ByVal strPartNumber As String)
         If Me.fillDataParameters Is Nothing Then
             Me.GetFillParameters()
-            fillDataParameters(0).Value = lngPartID
-            fillDataParameters(1).Value = lngCategoryID
-            fillDataParameters(2).Value = strPartNumber
         End If
+        fillDataParameters(0).Value = lngPartID
+        fillDataParameters(1).Value = lngCategoryID
+        fillDataParameters(2).Value = strPartNumber
     End Sub
     Public Overridable Function Fill(ByVal dataSet As avwInventoryDataSet, ByVal lngPartID As Long, ByVal lngCategoryID As Long, ByVal strPartNumber As String) As Integer Implements IavwInventoryDataAdapter.Fill
         ' Initialize must run before the connection is taken, because it may set Transaction
@@ -281,11 +283,11 @@ Public Class avwInventoryDataAdapter
     End Function
     ''' <summary>
     ''' Fills again with the values held in the fill parameters. It throws ArgumentException
-    ''' when no parameters exist yet. The ids go through ToString and Long.Parse, so they must
+    ''' when no parameters or no values exist yet. The ids go through ToString and Long.Parse, so they must
     ''' hold whole numbers.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwInventoryDataSet) As Integer Implements IavwInventoryDataAdapter.Fill
-        If (fillDataParameters Is Nothing) Then
+        If (fillDataParameters Is Nothing OrElse fillDataParameters(0).Value Is Nothing OrElse fillDataParameters(1).Value Is Nothing OrElse fillDataParameters(2).Value Is Nothing) Then
             Dim ex As New System.ArgumentException
             Throw ex
         Else
@@ -294,7 +296,7 @@ Public Class avwInventoryDataAdapter
         Return 0
     End Function
     Public Overridable Function FillPage(ByVal dataSet As avwInventoryDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwInventoryDataAdapter.FillPage
-        If (fillDataParameters Is Nothing) Then
+        If (fillDataParameters Is Nothing OrElse fillDataParameters(0).Value Is Nothing OrElse fillDataParameters(1).Value Is Nothing OrElse fillDataParameters(2).Value Is Nothing) Then
             Dim ex As New System.ArgumentException
             Throw ex
         Else
@@ -460,8 +462,9 @@ Public Class avwInventoryDataAdapter
         m__InventoryBatchNoIsNull = False
         m_InventoryBatchNo = ""
         ' tenta recuperare una eventuale transazione
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
