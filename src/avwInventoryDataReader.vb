@@ -25,6 +25,7 @@ Public Class avwInventoryDataReader
 #Region "DataReader member variables"
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -88,6 +89,7 @@ Public Class avwInventoryDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -100,6 +102,7 @@ Public Class avwInventoryDataReader
                         ByVal lngCategoryID As Long, _
                         ByVal strPartNumber As String) As IDataReader
 
+        Dispose()
         init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -158,13 +161,17 @@ Public Class avwInventoryDataReader
             m_Disposed = True
             Try
                 'Close the reader
-                aInventorySelect3.Close()
+                If aInventorySelect3 IsNot Nothing Then
+                    aInventorySelect3.Close()
+                End If
             Finally
                 ' The nested Finally blocks close the connection and dispose the store even if
                 ' closing the reader throws.
                 Try
                     'Close the connection
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then
+                        connDefault.Close()
+                    End If
                 Finally
                     Cleanup()
                 End Try
@@ -316,7 +323,9 @@ Public Class avwInventoryDataReader
 
     Protected Sub Cleanup()
         'delete the DataStore and the transient connection if it exists
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then
+            dsDefault.Dispose()
+        End If
     End Sub
 
 
@@ -327,9 +336,11 @@ Public Class avwInventoryDataReader
         scmdbuf = ""
         sWhereString = ""
         ' With no transaction set, the one stored in the thread's named data slot is used, so Open
-        ' joins a transaction begun earlier on the same thread.
-        If Me.Transaction Is Nothing Then
+        ' joins a transaction begun earlier on the same thread. The slot is read again on every
+        ' Open while the transaction in use came from it.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
