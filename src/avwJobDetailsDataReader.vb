@@ -15,12 +15,14 @@ Public Class avwJobDetailsDataReader
 
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Public Property [Transaction]() As System.Data.IDbTransaction
 		Get
 			Return daCurrentTransaction
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -106,6 +108,9 @@ Public Class avwJobDetailsDataReader
 	Public Function Open( _
 		ByVal lngJobID As Long _
 		) As IDataReader
+		If dsDefault IsNot Nothing Then Dispose()
+		aJobsSelect3 = Nothing
+		connDefault = Nothing
 		init_reader()
 
 		m_Closed = False
@@ -151,13 +156,13 @@ Public Class avwJobDetailsDataReader
 			m_Disposed = True
 			'IDbTransaction handle if supplied, otherwise close the object
 			Try
-				aJobsSelect3.Close()
+				If aJobsSelect3 IsNot Nothing Then aJobsSelect3.Close()
 			Finally
 				' The nested Finally blocks close the connection and run Cleanup even if closing
 				' the reader throws.
 				Try
 					' need to catch case where client doesn't call in the same transaction.
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 
 				Finally
 					Cleanup()
@@ -239,7 +244,7 @@ Public Class avwJobDetailsDataReader
     Protected Sub Cleanup()
         ' IDbTransaction handle if supplied, otherwise close the object
         ' Close Data Access objects, etc.
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 #End Region
 
@@ -252,9 +257,10 @@ Public Class avwJobDetailsDataReader
         Me.m_WhereString = ""
 
 		' An explicit Transaction wins. Otherwise the transaction is taken from the thread's named
-		' data slot, and it stays set for later Open calls.
-		If Me.Transaction Is Nothing Then
+		' data slot, read again on each later Open call.
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 
 	End Sub
