@@ -9,12 +9,14 @@ Public Class avwJobPartsDataAdapter
     Implements System.Data.IDataAdapter, IavwJobPartsDataAdapter
     Private avwJobPartsSet As avwJobPartsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Public Property Transaction() As IDbTransaction
         Get
             Transaction = daCurrentTransaction
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
     ' Contains the filter condition
@@ -108,8 +110,8 @@ Public Class avwJobPartsDataAdapter
     End Property
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
         ' Implementation not supported
-        Dim arrTableList(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(arrTableList, dataSet.Tables.Count)
+        Dim arrTableList(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(arrTableList, 0)
         Return arrTableList
     End Function
     ''' <summary>
@@ -145,10 +147,10 @@ Public Class avwJobPartsDataAdapter
     Private Sub SetFillParameters(ByVal lngJobID As Long, ByVal lngPartID As Long)
         If Me.fillDataParameters Is Nothing Then
             GetFillParameters()
-
-            Me.fillDataParameters(0).Value = lngJobID
-            Me.fillDataParameters(1).Value = lngPartID
         End If
+
+        Me.fillDataParameters(0).Value = lngJobID
+        Me.fillDataParameters(1).Value = lngPartID
     End Sub
     Public Overridable Overloads Function Fill(ByVal dataSet As avwJobPartsDataSet, ByVal lngJobID As Long, ByVal lngPartID As Long) As Integer Implements IavwJobPartsDataAdapter.Fill
         ' Initializes parameters and other items
@@ -288,11 +290,11 @@ Public Class avwJobPartsDataAdapter
 
         ' Filling without explicit ids relies on parameters prepared earlier. Index 0 holds the
         ' job id and index 1 the part id, and each value's text must parse as a Long.
-        If (Not Me.fillDataParameters Is Nothing) Then
+        If (Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing AndAlso Not Me.fillDataParameters(1).Value Is Nothing) Then
             Fill(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString), Long.Parse(Me.fillDataParameters(1).Value.ToString))
         Else
 
-            ' No ids are available unless the fill parameters were created first.
+            ' No ids are available unless the fill parameters were created and given values first.
             Throw New ArgumentException()
         End If
         Return 0
@@ -300,7 +302,7 @@ Public Class avwJobPartsDataAdapter
 
     ' This function fills the dataset using the StartRow and MaxRows for Paging
     Public Overridable Overloads Function FillPage(ByVal dataSet As avwJobPartsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwJobPartsDataAdapter.FillPage
-        If (Not Me.fillDataParameters Is Nothing) Then
+        If (Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing AndAlso Not Me.fillDataParameters(1).Value Is Nothing) Then
             FillPage(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString), Long.Parse(Me.fillDataParameters(1).Value.ToString), startRow, maxRows)
         Else
 
@@ -525,9 +527,11 @@ Public Class avwJobPartsDataAdapter
         m_JobID = 0
 
         ' When no transaction was set explicitly, the one stored for this thread under
-        ' DeklaritTransaction.TransactionSlotName is used, so fills on that thread join it.
-        If Transaction Is Nothing Then
+        ' DeklaritTransaction.TransactionSlotName is used, read afresh on each fill, so fills on
+        ' that thread join it.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
 
     End Sub
