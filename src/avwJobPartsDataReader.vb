@@ -6,6 +6,7 @@ Public Class avwJobPartsDataReader
    Implements IDisposable
 
    Private daCurrentTransaction               As IDbTransaction ' Current transaction context
+   Private m_TransactionFromSlot              As Boolean
 
    Private filterCondition                    As String
    Private filterString                       As String
@@ -54,6 +55,7 @@ Public Class avwJobPartsDataReader
    End Sub
 
    Private Sub init_reader()
+      If dsDefault IsNot Nothing AndAlso Not m_Disposed Then Dispose()
       Initialize()
       orderString = GetOrderString(MyClass.Order, True)
       reverseOrderString = GetOrderString(MyClass.Order, False)
@@ -73,6 +75,7 @@ Public Class avwJobPartsDataReader
       End Get
       Set(ByVal Value As System.Data.IDbTransaction)
          daCurrentTransaction = Value
+         m_TransactionFromSlot = False
       End Set
    End Property
 
@@ -140,10 +143,10 @@ Public Class avwJobPartsDataReader
          ' The nested Finally blocks close the connection and dispose the store even if closing
          ' the reader throws.
          Try
-            aJobPartsSelect3.Close()
+            If aJobPartsSelect3 IsNot Nothing Then aJobPartsSelect3.Close()
          Finally
             Try
-               connDefault.Close()
+               If connDefault IsNot Nothing Then connDefault.Close()
             Finally
                Cleanup()
             End Try
@@ -239,7 +242,7 @@ Public Class avwJobPartsDataReader
 
    ' Clean up data access objects
    Protected Sub Cleanup()
-      dsDefault.Dispose()
+      If dsDefault IsNot Nothing Then dsDefault.Dispose()
    End Sub
 
    Private Sub Initialize()
@@ -249,10 +252,11 @@ Public Class avwJobPartsDataReader
       scmdbuf = ""
       sWhereString = ""
 
-      If Transaction Is Nothing Then
-         ' With no explicit transaction, the one stored in the thread's named slot is picked up;
-         ' one set before Open takes precedence.
+      If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+         ' With no explicit transaction, the one stored in the thread's named slot is picked up,
+         ' afresh on each Open; one set before Open takes precedence.
          Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+         m_TransactionFromSlot = True
       End If
 
    End Sub
