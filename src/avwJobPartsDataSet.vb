@@ -153,10 +153,16 @@ Public Class avwJobPartsDataSet
             ' place the table and column fields can be bound.
             Me.InitVars()
         Else
-            ' Removes the entries InitClass added. After this branch the data set holds only the
-            ' extended properties that ReadXml restores.
+            ' Removes the entries InitClass added, and puts them back after the read for any key
+            ' the XML does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -478,7 +484,7 @@ Public Class avwJobPartsDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As XmlSchemaAttribute = New XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aJobPartsDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
