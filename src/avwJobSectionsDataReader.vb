@@ -26,6 +26,7 @@ Public Class avwJobSectionsDataReader
 	''' set after construction applies.
 	''' </summary>
 	Private Sub init_reader()
+		If dsDefault IsNot Nothing Then Dispose()
 		Initialize()
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
@@ -41,6 +42,7 @@ Public Class avwJobSectionsDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -80,6 +82,7 @@ End Enum
 
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -166,10 +169,10 @@ End Enum
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                aJobSectionsSelect3.Close()
+                If aJobSectionsSelect3 IsNot Nothing Then aJobSectionsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -194,7 +197,7 @@ End Enum
 	
 	
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 	End Sub
 	
 	Private Sub Initialize()
@@ -203,9 +206,10 @@ End Enum
 		scmdbuf = ""
 		sWhereString = ""
 		' Without an explicit transaction, the one in the DeKlarit named thread slot is used and
-		' kept for later Opens.
-		If Transaction Is Nothing Then
+		' read from the slot again on later Opens.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
 	End Sub
