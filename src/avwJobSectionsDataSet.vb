@@ -135,10 +135,16 @@ Option Explicit On
             Me.Merge(ds, False, System.Data.MissingSchemaAction.Add)
             Me.InitVars()
         Else
-            ' Cleared first so that the extended properties after the read come from the XML, not
-            ' from the ones InitClass added.
+            ' Cleared first so that the extended properties the XML carries replace the ones
+            ' InitClass added; the others are put back after the read.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -403,7 +409,7 @@ Option Explicit On
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aJobSectionsDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
