@@ -12,6 +12,7 @@ Public Class avwJobTestsDataReader
 	
 	
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	
 	' Filter properties
 	Private filterCondition As String
@@ -53,6 +54,7 @@ Public Class avwJobTestsDataReader
 	End Sub
 	
 	Private Sub init_reader()
+		If dsDefault IsNot Nothing Then Dispose()
 		Initialize()
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
@@ -68,6 +70,7 @@ Public Class avwJobTestsDataReader
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 	
@@ -128,12 +131,12 @@ Public Class avwJobTestsDataReader
 		If Not m_Disposed Then
 			m_Disposed = True
 			Try 
-				aJobTestsSelect3.Close()
+				If aJobTestsSelect3 IsNot Nothing Then aJobTestsSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
-					Cleanup()
+					If dsDefault IsNot Nothing Then Cleanup()
 				End Try
 			End Try
 		End If
@@ -195,8 +198,8 @@ Public Class avwJobTestsDataReader
 	End Sub
 	
 	''' <summary>
-	''' If no transaction is set, it takes the one stored in the thread's named data slot, and that
-	''' one stays assigned for later calls.
+	''' If no transaction is set, it takes the one stored in the thread's named data slot, and reads
+	''' the slot again on later calls.
 	''' </summary>
 	Private Sub Initialize()
 		m_Disposed = False
@@ -204,8 +207,9 @@ Public Class avwJobTestsDataReader
 		scmdbuf = ""
 		sWhereString = ""
 		
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 		
 	End Sub
