@@ -51,12 +51,14 @@ Public Class avwJobsDataAdapter
     End Class
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Public Property Transaction() As Data.IDbTransaction
         Get
             Return daCurrentTransaction
         End Get
         Set(ByVal Value As Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -149,8 +151,8 @@ Public Class avwJobsDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim aTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(aTables, dataSet.Tables.Count)
+        Dim aTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(aTables, 0)
         Return aTables
     End Function
 
@@ -186,16 +188,16 @@ Public Class avwJobsDataAdapter
 
 
     ''' <summary>
-    ''' Values are written only while fillDataParameters is still Nothing, that is, on the first
-    ''' call. Once the parameters exist, later calls leave the stored values as they were.
+    ''' The parameter objects are created on the first call. Every call stores the values it is
+    ''' given, so the stored values are always those of the last call.
     ''' </summary>
     Private Sub SetFillParameters(ByVal strJobNumber As String, ByVal strDescription As String, ByVal lngStatusID As Long)
         If Me.fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strJobNumber
-            fillDataParameters(1).Value = strDescription
-            fillDataParameters(2).Value = lngStatusID
         End If
+        fillDataParameters(0).Value = strJobNumber
+        fillDataParameters(1).Value = strDescription
+        fillDataParameters(2).Value = lngStatusID
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As avwJobsDataSet, ByVal strJobNumber As String, ByVal strDescription As String, ByVal lngStatusID As Long) As Integer Implements IavwJobsDataAdapter.Fill
@@ -252,10 +254,10 @@ Public Class avwJobsDataAdapter
     Private Function GetInternalRecordCount(ByVal strJobNumber As String, ByVal strDescription As String, ByVal lngStatusID As Long) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         ' StatusID must be strictly less than lngStatusID, so a job whose status equals the
-        ' argument is excluded. The Filter property is not applied in this count, only the three
-        ' arguments.
-        Dim m_WhereString As String = " WHERE (T1.[JobNumber] like '%' + @strJobNumber + '%') AND (T1.[JobDescription] like '%' + @strDescription + '%') AND (T1.[StatusID] < @lngStatusID)"
-        scmdbuf = "SELECT COUNT(*) " + "FROM (([aJobs] T1 INNER JOIN [xCompanies] T2 ON T2.[CompanyID] = T1.[CompanyID]) INNER JOIN [xStatus] T3 ON T3.[StatusID] = T1.[StatusID])" + m_WhereString + "  "
+        ' argument is excluded. The Filter property is applied in this count as in Fill, with the
+        ' three arguments.
+        Dim m_WhereString As String = " WHERE " + filterString + "  (TM1.[JobNumber] like '%' + @strJobNumber + '%') AND (TM1.[JobDescription] like '%' + @strDescription + '%') AND (TM1.[StatusID] < @lngStatusID)"
+        scmdbuf = "SELECT COUNT(*) " + "FROM (([aJobs] TM1 INNER JOIN [xCompanies] T2 ON T2.[CompanyID] = TM1.[CompanyID]) INNER JOIN [xStatus] T3 ON T3.[StatusID] = TM1.[StatusID])" + m_WhereString + "  "
         cmaJobsSelect1 = connDefault.GetCommand(scmdbuf, False)
         If (cmaJobsSelect1.IDbCommand.Parameters.Count = 0) Then
             cmaJobsSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strJobNumber", System.Data.DbType.AnsiString, 250))
@@ -313,10 +315,10 @@ Public Class avwJobsDataAdapter
 
     ''' <summary>
     ''' Without filter arguments, the values stored in fillDataParameters are reused. If they were
-    ''' never created, an ArgumentException is thrown.
+    ''' never created or hold no values, an ArgumentException is thrown.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwJobsDataSet) As Integer Implements IavwJobsDataAdapter.Fill
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             Fill(dataSet, CType(fillDataParameters(0).Value.ToString, String), CType(fillDataParameters(1).Value.ToString, String), Long.Parse(fillDataParameters(2).Value.ToString))
         Else
             Throw New ArgumentException
@@ -325,7 +327,7 @@ Public Class avwJobsDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As avwJobsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwJobsDataAdapter.FillPage
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             FillPage(dataSet, CType(fillDataParameters(0).Value.ToString, String), CType(fillDataParameters(1).Value.ToString, String), Long.Parse(fillDataParameters(2).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -556,9 +558,10 @@ Public Class avwJobsDataAdapter
         m_StatusID = 0
 
         ' A transaction set explicitly is kept. Otherwise the one stored in the thread's DeKlarit
-        ' slot is used, which may be Nothing.
-        If Transaction Is Nothing Then
+        ' slot is used, read again on each call, which may be Nothing.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
 
     End Sub
