@@ -37,6 +37,7 @@ Public Class avwJobsDataReader
 
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	Private filterCondition As String
 	Private filterString As String
@@ -96,10 +97,16 @@ Public Class avwJobsDataReader
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			Me.daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
 	Public Function Open(ByVal strJobNumber As String, ByVal strDescription As String, ByVal lngStatusID As Long) As IDataReader
+		If Not m_Disposed AndAlso dsDefault IsNot Nothing Then
+			Me.Dispose()
+		End If
+		aJobsSelect3 = Nothing
+		connDefault = Nothing
 		init_reader()
 		m_Closed = False
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -138,12 +145,18 @@ Public Class avwJobsDataReader
 			' The nested Finally blocks close the connection and dispose the store even if closing
 			' the reader throws.
 			Try
-				aJobsSelect3.Close()
+				If aJobsSelect3 IsNot Nothing Then
+					aJobsSelect3.Close()
+				End If
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then
+						connDefault.Close()
+					End If
 				Finally
-					Cleanup()
+					If dsDefault IsNot Nothing Then
+						Cleanup()
+					End If
 				End Try
 			End Try
 		End If
@@ -217,9 +230,11 @@ Public Class avwJobsDataReader
 
 		lV8strJobN = ""
 		lV9strDesc = ""
-		' When no transaction was given, the one stored in the thread's named slot is used.
-		If Transaction Is Nothing Then
+		' When no transaction was given, the one stored in the thread's named slot is used, read
+		' again on each Open.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+			m_TransactionFromSlot = True
 		End If
 	End Sub 
 
