@@ -138,10 +138,16 @@ Public Class avwJobsDataSet
             Me.InitVars()
         Else
             ' The schema is not in the XML, so the existing typed schema is kept. The extended
-            ' properties are cleared first, so the InitClass entries survive only if the XML
-            ' carries them again.
+            ' properties are cleared first, and the earlier entries are put back afterwards for
+            ' any key the XML does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -634,7 +640,7 @@ Public Class avwJobsDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aJobsDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
