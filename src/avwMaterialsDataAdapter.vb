@@ -20,6 +20,7 @@ Public Class avwMaterialsDataAdapter
 #Region "Class Member Declarations"
     Dim avwMaterialsSet As avwMaterialsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -75,6 +76,7 @@ Public Class avwMaterialsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -210,13 +212,12 @@ Public Class avwMaterialsDataAdapter
     '-------------------------------------------------------------------------------------'
     'Private SetFillParameters Function for avwMaterialsDataAdapter				   '
     '-------------------------------------------------------------------------------------'
-    'Create the fill parameters and store the given value the first time
+    'Create the fill parameters if needed and store the given value
     Private Sub SetFillParameters(ByVal strMaterial As String)
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-
-            fillDataParameters(0).Value = strMaterial
         End If
+        fillDataParameters(0).Value = strMaterial
     End Sub
     '-------------------------------------------------------------------------------------'
     'Fill Function for avwMaterialsDataAdapter										  '
@@ -294,11 +295,11 @@ Public Class avwMaterialsDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(Me.Transaction)
 
         Dim n1We0_Materials As Boolean
-        Dim strWhereClause As String = " WHERE " & _
-                "[MaterialDescription] like '%' + @strMaterial + '%'"
+        Dim strWhereClause As String = " WHERE " & filterString & _
+                "  TM1.[MaterialDescription] like '%' + @strMaterial + '%'"
 
         ' build statement for aMaterialsSelect1
-        scmdbuf = "SELECT COUNT(*) FROM [aMaterials]" + strWhereClause + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [aMaterials] TM1" + strWhereClause + "  "
         ' build command for aMaterialsSelect1
         cmaMaterialsSelect1 = connDefault.GetCommand(scmdbuf, False)
         If cmaMaterialsSelect1.IDbCommand.Parameters.Count = 0 Then
@@ -369,7 +370,7 @@ Public Class avwMaterialsDataAdapter
     Public Overridable Function Fill(ByVal dataSet As avwMaterialsDataSet) As Integer Implements IavwMaterialsDataAdapter.Fill
         ' Requires a search text stored by an earlier Fill, FillPage or GetRecordCount call that
         ' took one. Otherwise an ArgumentException is thrown.
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, fillDataParameters(0).Value.ToString())
 
         Else
@@ -386,7 +387,7 @@ Public Class avwMaterialsDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As avwMaterialsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwMaterialsDataAdapter.FillPage
         ' Same rule as the typed Fill: without a stored search text an ArgumentException is
         ' thrown.
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString(), startRow, maxRows)
         Else
             Throw New System.ArgumentException
@@ -409,6 +410,8 @@ Public Class avwMaterialsDataAdapter
 
         ' build statement for aMaterialsSelect2
         If maxRows >= 0 Then
+            Dim pageOrder As String = orderString
+            If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[MaterialID]"
             ' startRow 0 needs no skipping, so a plain TOP is enough. maxRows 0 yields "TOP 0" and
             ' no rows.
             If startRow = 0 Then
@@ -419,7 +422,7 @@ Public Class avwMaterialsDataAdapter
                             "FROM [aMaterials] TM1" & _
                    m_WhereString & _
                    "" & _
-                                   orderString & _
+                                   pageOrder & _
                                    ""
 
             Else
@@ -444,10 +447,10 @@ Public Class avwMaterialsDataAdapter
                 ' Page query. The innermost TOP startRow picks the rows to skip, the middle TOP
                 ' maxRows takes the next ones that are not among them, and the outer SELECT sorts
                 ' the result. For example, startRow 20 and maxRows 10 give rows 21 to 30. This
-                ' relies on MaterialID identifying a single row. With an empty Order the TOP
-                ' subqueries have no ORDER BY, so SQL Server chooses the rows and consecutive
-                ' pages are not guaranteed to be disjoint. @strMaterial and the filter text appear
-                ' in both subqueries, and the one named parameter serves every occurrence.
+                ' relies on MaterialID identifying a single row. With an empty Order, pageOrder
+                ' falls back to MaterialID, so consecutive pages stay disjoint. @strMaterial and
+                ' the filter text appear in both subqueries, and the one named parameter serves
+                ' every occurrence.
                 scmdbuf = "SELECT " & _
                                    "TM1.[MaterialID], " & _
                                    "TM1.[MaterialDescription] " & _
@@ -472,11 +475,11 @@ Public Class avwMaterialsDataAdapter
                             " FROM [aMaterials] TM1" & _
                    m_WhereString & _
                    "" & _
-                                               orderString & _
+                                               pageOrder & _
                                    ")" & _
-                                               orderString & _
+                                               pageOrder & _
                                    ")" & _
-                                               orderString & _
+                                               pageOrder & _
                                    ""
             End If
         Else
@@ -638,10 +641,11 @@ Public Class avwMaterialsDataAdapter
 
 
         ' initialize transaction token
-        If Transaction Is Nothing Then
-            ' An explicitly set Transaction wins. The thread slot is read only while Transaction
-            ' is Nothing, and whatever it yields is kept for later calls.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            ' An explicitly set Transaction wins. The thread slot is read while Transaction is
+            ' Nothing, and read again on later calls while the transaction came from it.
             Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
