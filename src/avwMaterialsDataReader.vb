@@ -20,6 +20,7 @@ Public Class avwMaterialsDataReader
 
 #Region "Class Member Declarations"
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -76,6 +77,7 @@ Public Class avwMaterialsDataReader
 
         ' init_reader runs on every Open. Order changes made after construction, and a transaction
         ' placed in the thread slot since, take effect here, and each Open gets a new DataStore.
+        Me.Dispose()
         init_reader()
         m_Closed = False
         ' This must follow init_reader, which may fill Transaction from the thread slot before the
@@ -131,10 +133,10 @@ Public Class avwMaterialsDataReader
             ' The nested Finally blocks make the connection close and the DataStore disposal run
             ' even when an earlier step throws.
             Try
-                Me.aMaterialsSelect3.Close()
+                If Me.aMaterialsSelect3 IsNot Nothing Then Me.aMaterialsSelect3.Close()
             Finally
                 Try
-                    Me.connDefault.Close()
+                    If Me.connDefault IsNot Nothing Then Me.connDefault.Close()
                 Finally
                     Me.Cleanup()
                 End Try
@@ -285,10 +287,11 @@ Public Class avwMaterialsDataReader
         lV8strMate = ""
 
 
-        ' An explicitly set Transaction wins. The thread slot is read only while Transaction is
-        ' Nothing, and whatever it yields is kept for later Opens.
-        If Transaction Is Nothing Then
+        ' An explicitly set Transaction wins. The thread slot is read while Transaction is
+        ' Nothing, and read again on later Opens while the transaction came from it.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
     '-------------------------------------------------------------------------------------'
@@ -300,6 +303,7 @@ Public Class avwMaterialsDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -307,7 +311,7 @@ Public Class avwMaterialsDataReader
     ' Cleanup function for avwMaterialsDataReader				   							 '
     '-------------------------------------------------------------------------------------'
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
 End Class
