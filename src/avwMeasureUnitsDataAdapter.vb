@@ -35,6 +35,7 @@ Public Class avwMeasureUnitsDataAdapter
 	
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 
 	End Property
@@ -131,8 +132,8 @@ Public Class avwMeasureUnitsDataAdapter
 	Private Sub SetFillParameters(ByVal strDescription As String)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = strDescription
 		End If
+		fillDataParameters(0).Value = strDescription
 	End Sub
 	
 	Public Overridable Function Fill(ByVal dataSet As avwMeasureUnitsDataSet, ByVal strDescription As String) As Integer Implements IavwMeasureUnitsDataAdapter.Fill
@@ -194,11 +195,10 @@ Public Class avwMeasureUnitsDataAdapter
 	
 	Private Function GetInternalRecordCount(ByVal strDescription As String) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		' Rows are counted by description prefix only; Filter is not applied here, unlike in the
-		' page query.
-		Dim sWhereDespl As String = " WHERE [MeasureUnitDescription] like @strDescription + '%'"
+		' Rows are counted by description prefix and Filter, as in the page query.
+		Dim sWhereDespl As String = " WHERE " & filterString & "  TM1.[MeasureUnitDescription] like @strDescription + '%'"
 		scmdbuf = "" _
-			& "SELECT COUNT(*) FROM [aMeasureUnits]" & sWhereDespl & "  " 
+			& "SELECT COUNT(*) FROM [aMeasureUnits] TM1" & sWhereDespl & "  " 
 		cmaMeasureUnitsSelect1 = connDefault.GetCommand(scmdbuf, False)
 		If cmaMeasureUnitsSelect1.IDbCommand.Parameters.Count = 0 Then
 			cmaMeasureUnitsSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strDescription", DbType.AnsiString, 250))
@@ -249,10 +249,10 @@ Public Class avwMeasureUnitsDataAdapter
 
 	''' <summary>
 	''' Without a description argument the value comes from the fill parameters. If none were
-	''' created yet, ArgumentException is thrown.
+	''' created or given a value yet, ArgumentException is thrown.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As avwMeasureUnitsDataSet) As Integer Implements IavwMeasureUnitsDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, fillDataParameters(0).Value.ToString())
 		Else
 			Throw New ArgumentException
@@ -261,7 +261,7 @@ Public Class avwMeasureUnitsDataAdapter
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As avwMeasureUnitsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwMeasureUnitsDataAdapter.FillPage
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			FillPage(dataSet, fillDataParameters(0).Value.ToString(), startRow, maxRows)
 		Else
 			Throw New ArgumentException
@@ -276,12 +276,14 @@ Public Class avwMeasureUnitsDataAdapter
 		m_WhereString = " WHERE " & filterString & "  TM1.[MeasureUnitDescription] like @strDescription + '%'"
 		' A negative maxRows loads all rows; startRow 0 needs only TOP.
 		If maxRows >= 0 Then			
+			Dim pageOrder As String = orderString
+			If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[MeasureUnitID]"
 			If startRow = 0 Then
 				scmdbuf = "" _
 				& "SELECT TOP " + maxRows.ToString() + "  TM1.[MeasureUnitID], TM1.[MeasureUnitDescription] FROM [aMeasureUnits] TM1" _
 				& m_WhereString _
 				& "" _
-				& orderString _
+				& pageOrder _
 				& ""
 
 			Else
@@ -301,9 +303,9 @@ Public Class avwMeasureUnitsDataAdapter
 					Return 
 				End If
 				' The page query takes the first maxRows IDs that are not among the first startRow
-				' IDs, both in orderString order. Example: startRow 20 and maxRows 10 return rows
-				' 21 to 30. MeasureUnitID must identify one row. Without an Order, SQL Server
-				' gives TOP no defined order, so pages can overlap or skip rows.
+				' IDs, both in pageOrder order. Example: startRow 20 and maxRows 10 return rows
+				' 21 to 30. MeasureUnitID must identify one row. Without an Order, pageOrder falls
+				' back to MeasureUnitID, so pages do not overlap or skip rows.
 				scmdbuf = "" _
 				& "SELECT TM1.[MeasureUnitID], TM1.[MeasureUnitDescription] FROM [aMeasureUnits] TM1" _
 				& " WHERE TM1.[MeasureUnitID] IN ( SELECT TOP " + maxRows.ToString() + " TM1.[MeasureUnitID] " _
@@ -315,11 +317,11 @@ Public Class avwMeasureUnitsDataAdapter
 				& " FROM [aMeasureUnits] TM1" _
 				& m_WhereString _
 				& "" _
-				& orderString _
+				& pageOrder _
 				& ")" _
-				& orderString _
+				& pageOrder _
 				& ")" _
-				& orderString _
+				& pageOrder _
 				& ""
 			End If
 		Else
@@ -368,6 +370,7 @@ Public Class avwMeasureUnitsDataAdapter
 	Private avwMeasureUnitsSet As avwMeasureUnitsDataSet
 	Private rowaMeasureUnits As avwMeasureUnitsDataSet.aMeasureUnitsRow
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	
 	Private filterCondition As String
 	Private filterString As String
@@ -442,9 +445,11 @@ Public Class avwMeasureUnitsDataAdapter
 		m_MeasureUnitID = 0
 		m__MeasureUnitDescriptionIsNull = False
 		m_MeasureUnitDescription = ""
-		' A transaction stored in the thread's named slot is used unless one was set explicitly.
-		If Transaction Is Nothing Then
+		' A transaction stored in the thread's named slot is used unless one was set explicitly,
+		' and read from the slot again on each call.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 	
