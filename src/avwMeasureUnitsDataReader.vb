@@ -44,12 +44,14 @@ Public Class avwMeasureUnitsDataReader
 	
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 
 	End Property
 	
 	Public Function Open(ByVal strDescription As String) As IDataReader
 
+		If dsDefault IsNot Nothing AndAlso Not m_Disposed Then Dispose()
 	init_reader()
 		m_Closed = False
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -87,10 +89,10 @@ Public Class avwMeasureUnitsDataReader
 			' The nested Try/Finally blocks make the connection close and the DataStore disposal
 			' run even when closing the reader throws.
 			Try
-				aMeasureUnitsSelect3.Close
+				If aMeasureUnitsSelect3 IsNot Nothing Then aMeasureUnitsSelect3.Close
 			Finally
 				Try
-					connDefault.Close
+					If connDefault IsNot Nothing Then connDefault.Close
 				Finally
 					
 					Cleanup()
@@ -172,6 +174,7 @@ Public Class avwMeasureUnitsDataReader
 	REM Declarations
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 		Public Enum Attribute As Integer
 			MeasureUnitID
 			MeasureUnitDescription
@@ -207,7 +210,7 @@ Public Class avwMeasureUnitsDataReader
 	REM Private Methods
 	
 	Protected Sub Cleanup
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 	End Sub
 
 	REM Define attributes
@@ -221,10 +224,11 @@ Public Class avwMeasureUnitsDataReader
 		scmdbuf = ""
 		m_WhereString = ""
 		lV8strDesc = ""
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			' A transaction stored in the thread's named slot is used unless one was set
-			' explicitly.
+			' explicitly, and read from the slot again on each Open.
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 	
