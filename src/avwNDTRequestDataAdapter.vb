@@ -17,6 +17,7 @@ Public Class avwNDTRequestDataAdapter
 
  'current transaction shared with other data adapters
  Private daCurrentTransaction As IDbTransaction
+ Private m_TransactionFromSlot As Boolean
 
  Private filterCondition As String
  Private filterString As String
@@ -104,6 +105,7 @@ Public Class avwNDTRequestDataAdapter
   End Get
   Set(ByVal Value As IDbTransaction)
    daCurrentTransaction = Value
+   m_TransactionFromSlot = False
   End Set
  End Property
 
@@ -177,8 +179,8 @@ Public Class avwNDTRequestDataAdapter
  End Property
 
  Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-  Dim tmp As DataTable() = New DataTable(dataSet.Tables.Count) {}
-  dataSet.Tables.CopyTo(tmp, dataSet.Tables.Count)
+  Dim tmp As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+  dataSet.Tables.CopyTo(tmp, 0)
   Return tmp
  End Function
 
@@ -353,9 +355,9 @@ Public Class avwNDTRequestDataAdapter
 #Region "fill et fillpage implementation de IavwNDTRequestDataAdapter"
  Public Overridable Function Fill(ByVal dataSet As avwNDTRequestDataSet) As Integer Implements IavwNDTRequestDataAdapter.Fill
   ' This overload needs the parameter values from an earlier call, such as a typed Fill, FillPage
-  ' or GetRecordCount. It parses them back from their text form. Without parameters it throws
-  ' ArgumentException.
-  If Not fillDataParameters Is Nothing Then
+  ' or GetRecordCount. It parses them back from their text form. Without parameters or values it
+  ' throws ArgumentException.
+  If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing AndAlso Not fillDataParameters(3).Value Is Nothing Then
    Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), _
    Boolean.Parse(fillDataParameters(1).Value.ToString), _
    Boolean.Parse(fillDataParameters(2).Value.ToString), _
@@ -367,7 +369,7 @@ Public Class avwNDTRequestDataAdapter
  End Function
 
  Public Overridable Function FillPage(ByVal dataSet As avwNDTRequestDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwNDTRequestDataAdapter.FillPage
-  If Not fillDataParameters Is Nothing Then
+  If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing AndAlso Not fillDataParameters(3).Value Is Nothing Then
    FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), _
    Boolean.Parse(fillDataParameters(1).Value.ToString), _
    Boolean.Parse(fillDataParameters(2).Value.ToString), _
@@ -630,9 +632,10 @@ Public Class avwNDTRequestDataAdapter
   m__NDTRequestTypeIsNull = False
   m_NDTRequestType = ""
   ' A transaction assigned explicitly takes precedence. Otherwise the transaction stored in the
-  ' thread's named data slot is used, and it may be Nothing.
-  If (Me.Transaction Is Nothing) Then
+  ' thread's named data slot is used, read again on each call, and it may be Nothing.
+  If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
    Me.Transaction = DirectCast(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+   m_TransactionFromSlot = True
   End If
  End Sub
 #End Region
