@@ -6,6 +6,7 @@ Imports Deklarit.Utils.StringUtil
 Public Class avwNDTRequestDataReader
 	Implements System.IDisposable
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 	Dim filterCondition As String
     Dim filterString As String
     Dim filterStringCond As String
@@ -72,6 +73,7 @@ Public Class avwNDTRequestDataReader
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 	
@@ -81,6 +83,7 @@ Public Class avwNDTRequestDataReader
 	''' connection and the data store.
 	''' </summary>
 	Public Function Open(ByVal lngWeldID As Long, ByVal blnIsComplete As Boolean, ByVal blnIsCancelled As Boolean, ByVal lngJobID As Long) As System.Data.IDataReader
+        If Not dsDefault Is Nothing Then Dispose()
         init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -120,12 +123,12 @@ Public Class avwNDTRequestDataReader
 			' The nested Finally blocks still close the connection and dispose the store when
 			' closing the reader throws.
 			Try
-				aNDTRequestSelect3.Close()
+				If Not aNDTRequestSelect3 Is Nothing Then aNDTRequestSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
-					Cleanup()
+					If Not dsDefault Is Nothing Then Cleanup()
 				End Try
 			End Try
 		End If
@@ -187,10 +190,11 @@ Public Class avwNDTRequestDataReader
 		scmdbuf = ""
 		sWhereString = ""
 		
-		' With no explicit transaction, the one stored in the thread's named slot is picked up.
-		' The connection then joins it.
-		If (Transaction Is Nothing) Then
+		' With no explicit transaction, the one stored in the thread's named slot is picked up,
+		' afresh on each Open. The connection then joins it.
+		If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
 			Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(RalroLix.DeklaritTransaction.TransactionSlotName))
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 	
