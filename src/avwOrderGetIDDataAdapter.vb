@@ -15,7 +15,7 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
 
     ''' <summary>
     ''' Order starts empty, so both order strings start as "" and queries carry no ORDER BY until
-    ''' sort keys are added to Order.
+    ''' sort keys are added to Order; paged queries then fall back to OrderID.
     ''' </summary>
     Public Sub New()
         MyBase.New()
@@ -26,12 +26,14 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
     End Sub
     Private avwOrderGetIDSet As avwOrderGetIDDataSet
     Dim daCurrentTransaction As IDbTransaction
+    Dim m_TransactionFromSlot As Boolean
     Public Property Transaction() As IDbTransaction
         Get
             Return daCurrentTransaction
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -197,9 +199,9 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
     Private Sub SetFillParameters(ByVal strNumber As String, ByVal strDescription As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strNumber
-            fillDataParameters(1).Value = strDescription
         End If
+        fillDataParameters(0).Value = strNumber
+        fillDataParameters(1).Value = strDescription
     End Sub
 
     ''' <summary>
@@ -281,13 +283,13 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         ' The match uses LIKE, so % and _ inside the supplied values act as wildcards, and rows
-        ' with a NULL number or description never match.
-        Dim sWhereStr As String = " WHERE ([OrderNumber] like @strNumber) AND ([OrderDescription] like @strDescription)"
+        ' with a NULL number or description never match. Filter applies as in Fill.
+        Dim sWhereStr As String = " WHERE " & filterString + "  (TM1.[OrderNumber] like @strNumber) AND (TM1.[OrderDescription] like @strDescription)"
 
         scmdbuf = "" +
                 "SELECT " +
                     "COUNT(*) " +
-                            "FROM [aOrders]" + sWhereStr + "  "
+                            "FROM [aOrders] TM1" + sWhereStr + "  "
 
         cmaOrdersSelect1 = connDefault.GetCommand(scmdbuf, False)
 
@@ -356,12 +358,12 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
     End Function
 
     ''' <summary>
-    ''' Requires fill parameters created by an earlier call. If none exist it throws
-    ''' ArgumentException.
+    ''' Requires fill parameters created by an earlier call. If none exist or they hold no values it
+    ''' throws ArgumentException.
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As avwOrderGetIDDataSet) As Int32 Implements IavwOrderGetIDDataAdapter.Fill
 
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing AndAlso Not Me.fillDataParameters(1).Value Is Nothing Then
             Fill(dataSet, fillDataParameters(0).Value.ToString(), fillDataParameters(1).Value.ToString())
         Else
             Throw New ArgumentException
@@ -372,7 +374,7 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As avwOrderGetIDDataSet, ByVal startRow As Int32, ByVal maxRows As Int32) As Int32 Implements IavwOrderGetIDDataAdapter.FillPage
 
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing AndAlso Not Me.fillDataParameters(1).Value Is Nothing Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -428,11 +430,13 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
         ' A page starting at row 0 needs only TOP. Later pages skip the first startRow rows with
         ' NOT IN.
         If maxRows >= 0 Then
+            Dim pageOrder As String = orderString
+            If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[OrderID]"
             If startRow = 0 Then
                 scmdbuf = "" +
                     "SELECT TOP " & maxRows.ToString() & " " +
                             " TM1.[OrderID], TM1.[OrderDescription], TM1.[OrderNumber] " +
-                            "FROM [aOrders] TM1" + m_WhereString + "" + orderString + ""
+                            "FROM [aOrders] TM1" + m_WhereString + "" + pageOrder + ""
             Else
                 If m_WhereString.TrimEnd(" "c) = "".TrimEnd(" "c) Then
                     sWhereSep = " WHERE "
@@ -452,8 +456,8 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
 
                 ' The innermost query takes the first startRow IDs in sort order. The middle query
                 ' takes the next maxRows IDs not among them, and the outer query re-reads those
-                ' rows and sorts them. If Order has no entries, no ORDER BY is emitted and SQL
-                ' Server does not fix which rows TOP picks, so pages can overlap or miss rows.
+                ' rows and sorts them. If Order has no entries, pageOrder falls back to OrderID, so
+                ' pages do not overlap or miss rows.
                 scmdbuf = "" +
                             "SELECT TM1.[OrderID], TM1.[OrderDescription], TM1.[OrderNumber] " +
                             "FROM [aOrders] TM1 WHERE TM1.[OrderID] " +
@@ -461,8 +465,8 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
                             "FROM [aOrders] TM1" + m_WhereString + "" + sWhereSep + "TM1.[OrderID] " +
                             "NOT IN ( SELECT TOP " & startRow.ToString() & " " +
                             "TM1.[OrderID] " + " " +
-                            "FROM [aOrders] TM1" + m_WhereString + "" + orderString +
-                            ")" + orderString + ")" + orderString + ""
+                            "FROM [aOrders] TM1" + m_WhereString + "" + pageOrder +
+                            ")" + pageOrder + ")" + pageOrder + ""
             End If
         Else
             scmdbuf = "" +
@@ -582,10 +586,11 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
         m__OrderNumberIsNull = False
         m_OrderNumber = ""
 
-        ' When no transaction was set, the one stored in the thread's named data slot is used. A
-        ' transaction set earlier is kept across calls.
-        If Me.Transaction Is Nothing Then
+        ' When no transaction was set, the one stored in the thread's named data slot is used, and
+        ' read from the slot again on each call. A transaction set explicitly is kept across calls.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
