@@ -28,6 +28,7 @@ Implements System.IDisposable
     ''' </summary>
     Private Sub init_reader()
 
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
 
         orderString = GetOrderString(Order, True)
@@ -60,8 +61,8 @@ Implements System.IDisposable
                     ,               ByVal strDescription As String _
                                     ) As System.Data.IDataReader
 
-        ' Call Dispose before opening again, because init_reader replaces the store, connection
-        ' and reader fields and Dispose releases only the current ones.
+        ' init_reader disposes the store, connection and reader of an earlier Open before it
+        ' replaces them.
         init_reader()
 
         m_Closed = False
@@ -113,15 +114,15 @@ Implements System.IDisposable
     Public Sub Dispose() Implements System.IDisposable.Dispose
 
         ' Calls after the first do nothing. The nested Finally blocks close the connection and
-        ' dispose the store even if closing the reader throws. Calling this before Open fails
-        ' because the fields are still Nothing.
+        ' dispose the store even if closing the reader throws. Fields still Nothing, before Open or
+        ' after a failed one, are skipped.
         If m_Disposed = False Then
             m_Disposed = True
             Try
-                aOrdersSelect3.Close()
+                If Not aOrdersSelect3 Is Nothing Then aOrdersSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -253,6 +254,7 @@ Implements System.IDisposable
     Private m_WhereString As String
     Private m_Disposed As Boolean
     Private m_Closed As Boolean
+    Private m_SlotTransaction As IDbTransaction
 
     Private dsDefault As DataStore
 
@@ -271,7 +273,7 @@ Implements System.IDisposable
 
     Protected Overloads Sub Cleanup()
 
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
 
     End Sub
 
@@ -290,9 +292,11 @@ Implements System.IDisposable
         lV8strNumb = ""
         lV9strDesc = ""
 
-        ' Falls back to the transaction in the thread's named data slot only when none was set.
-        If Me.Transaction Is Nothing Then
-            Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        ' Falls back to the transaction in the thread's named data slot when none was set by the
+        ' caller; a transaction taken from the slot earlier is read from the slot again.
+        If Me.Transaction Is Nothing OrElse Me.Transaction Is m_SlotTransaction Then
+            m_SlotTransaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            Me.Transaction = m_SlotTransaction
         End If
 
     End Sub
