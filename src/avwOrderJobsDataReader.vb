@@ -16,6 +16,7 @@ Public Class avwOrderJobsDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -37,6 +38,7 @@ Public Class avwOrderJobsDataReader
     End Sub
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -54,6 +56,7 @@ Public Class avwOrderJobsDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -106,13 +109,13 @@ Public Class avwOrderJobsDataReader
         If m_Disposed = False Then
             m_Disposed = True
             Try
-                aOrderJobsSelect3.Close()
+                If aOrderJobsSelect3 IsNot Nothing Then aOrderJobsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
 
                 Finally
-                    Cleanup()
+                    If dsDefault IsNot Nothing Then Cleanup()
 
                 End Try
             End Try
@@ -174,8 +177,10 @@ Public Class avwOrderJobsDataReader
         scmdbuf = ""
         sWhereString = ""
 
-        If Transaction Is Nothing Then
+        ' The thread slot is read again on each Open while the transaction came from it.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = Thread.GetData((Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
