@@ -13,6 +13,7 @@ Public Class avwOrderPartsDataAdapter
     ''' </summary>
     Private avwOrderPartsSet As avwOrderPartsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ' The file name is "avwOrderPartsDataAdapter.vb", which gives us, "avwOrderPartsDataAdapter" as class name.
     ' We remove the "Data" part from the end of the class name, and use "avwOrderParts" as base for the variables.
@@ -34,6 +35,7 @@ Public Class avwOrderPartsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
     ' POB Order Properties & GetString
@@ -125,8 +127,8 @@ Public Class avwOrderPartsDataAdapter
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() _
     Implements System.Data.IDataAdapter.FillSchema
 
-        Dim dta(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(dta, dataSet.Tables.Count)
+        Dim dta(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(dta, 0)
         Return dta
     End Function
 
@@ -166,8 +168,8 @@ Public Class avwOrderPartsDataAdapter
         Return fillDataParameters
     End Function
     ''' <summary>
-    ''' Values are written only when the array is first created. Later calls keep whatever
-    ''' values the array already holds.
+    ''' The array is created on the first call. Every call writes its values, replacing the
+    ''' earlier ones.
     ''' </summary>
     Private Sub SetFillParameters(ByVal lngOrderID As Int64, ByVal lngPartID As Int64)
 
@@ -175,9 +177,9 @@ Public Class avwOrderPartsDataAdapter
         ' we don't need to initialize the parameter array here.
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngOrderID
-            fillDataParameters(1).Value = lngPartID
         End If
+        fillDataParameters(0).Value = lngOrderID
+        fillDataParameters(1).Value = lngPartID
     End Sub
 
     ''' <summary>
@@ -407,13 +409,12 @@ Public Class avwOrderPartsDataAdapter
 
     ''' <summary>
     ''' This overload takes its filters from fillDataParameters, so GetFillParameters must have
-    ''' been called first. Otherwise it throws ArgumentException. A parameter whose Value was
-    ''' never set fails when it is parsed.
+    ''' been called first and the Values set. Otherwise it throws ArgumentException.
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As avwOrderPartsDataSet) As Integer _
     Implements IavwOrderPartsDataAdapter.Fill
 
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString), Int64.Parse(fillDataParameters(1).Value.ToString))
         Else
             Throw New ArgumentException()
@@ -423,7 +424,7 @@ Public Class avwOrderPartsDataAdapter
     Public Overridable Overloads Function FillPage(ByVal dataSet As avwOrderPartsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer _
     Implements IavwOrderPartsDataAdapter.FillPage
 
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             FillPage(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString), Int64.Parse(fillDataParameters(1).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -678,10 +679,11 @@ Public Class avwOrderPartsDataAdapter
         m_OrderPartBackOrderQuantity = 0
 
         ' With no explicit transaction, the adapter picks up the transaction stored in this
-        ' thread's named data slot. It is kept in the property, so later calls on this
-        ' instance reuse it.
-        If (Transaction Is Nothing) Then
+        ' thread's named data slot. It is read again on every call, so an ended transaction is
+        ' not reused.
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
 
         End If
 
