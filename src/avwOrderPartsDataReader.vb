@@ -6,6 +6,7 @@ Public Class avwOrderPartsDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -55,10 +56,14 @@ Public Class avwOrderPartsDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
     Public Function Open(ByVal lngOrderID As Long, ByVal lngPartID As Long) As System.Data.IDataReader
+        If dsDefault IsNot Nothing Then Dispose()
+        aOrderPartsSelect3 = Nothing
+        connDefault = Nothing
         init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -108,10 +113,10 @@ Public Class avwOrderPartsDataReader
             ' The nested Finally blocks close the connection and dispose the data store even
             ' if closing the reader throws.
             Try
-                aOrderPartsSelect3.Close()
+                If aOrderPartsSelect3 IsNot Nothing Then aOrderPartsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -199,7 +204,7 @@ Public Class avwOrderPartsDataReader
         Return attributeNames(attribute)
     End Function
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -209,7 +214,10 @@ Public Class avwOrderPartsDataReader
         sWhereString = ""
         ' Only when no transaction was set explicitly, the one stored in the thread's named
         ' data slot is picked up, so the query joins it.
-        If Transaction Is Nothing Then Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
     End Sub
 
 End Class
