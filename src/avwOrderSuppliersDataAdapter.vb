@@ -23,6 +23,7 @@ Public Class avwOrderSuppliersDataAdapter
     Dim avwOrderSuppliersSet As avwOrderSuppliersDataSet
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -77,6 +78,7 @@ Public Class avwOrderSuppliersDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
     ''' <summary>Order of the returned rows</summary>
@@ -163,8 +165,8 @@ Public Class avwOrderSuppliersDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim dataTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
     End Function
 
@@ -193,16 +195,16 @@ Public Class avwOrderSuppliersDataAdapter
     End Function
 
     ''' <summary>
-    ''' Values are stored only on the call that creates the array. Once the array exists, later
-    ''' calls leave the earlier values in place.
+    ''' The array is created on the first call. Every call stores its values, replacing the
+    ''' earlier ones.
     ''' </summary>
     Private Sub SetFillParameters(ByVal lngOrderID As Long, ByVal lngSupplierID As Long)
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-
-            fillDataParameters(0).Value = lngOrderID
-            fillDataParameters(1).Value = lngSupplierID
         End If
+
+        fillDataParameters(0).Value = lngOrderID
+        fillDataParameters(1).Value = lngSupplierID
     End Sub
 
     '''<summary>Fills the dataset with the requested attributes of the 
@@ -293,10 +295,10 @@ Public Class avwOrderSuppliersDataAdapter
         ' Get the default connection
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim whereString As String
-        ' The count uses the two key conditions only. It ignores Filter and Order.
-        whereString = " WHERE ([OrderID] = @lngOrderID) AND ([OrderSuppliersSupplierID] = @lngSupplierID)"
+        ' The count uses the two key conditions and Filter, as the fill does. It ignores Order.
+        whereString = " WHERE " + Me.filterString + "  ([OrderID] = @lngOrderID) AND ([OrderSuppliersSupplierID] = @lngSupplierID)"
 
-        scmdbuf = "SELECT COUNT(*) FROM [aOrderSuppliers]" + whereString + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [aOrderSuppliers] TM1" + whereString + "  "
         cmaOrderSuppliersSelect1 = connDefault.GetCommand(scmdbuf, False)
 
 
@@ -358,9 +360,9 @@ Public Class avwOrderSuppliersDataAdapter
     ''' filter condition.</summary>
     Public Overridable Function Fill(ByVal dataSet As avwOrderSuppliersDataSet) As Integer Implements IavwOrderSuppliersDataAdapter.Fill
         ' Parameter values from an earlier keyed fill are reused. Without any parameter array this
-        ' throws ArgumentException. An array created by GetFillParameters alone has no values, so
-        ' parsing them fails.
-        If (Not (fillDataParameters) Is Nothing) Then
+        ' throws ArgumentException, as does an array created by GetFillParameters alone, which has
+        ' no values.
+        If (Not (fillDataParameters) Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing) Then
             Fill(dataSet, _
                     Int64.Parse(fillDataParameters(0).Value.ToString), Int64.Parse(fillDataParameters(1).Value.ToString))
         Else
@@ -374,7 +376,7 @@ Public Class avwOrderSuppliersDataAdapter
     ''' is maxRows</summary>
     Public Overridable Function FillPage(ByVal dataSet As avwOrderSuppliersDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwOrderSuppliersDataAdapter.FillPage
         ' The same stored-value rule applies as in the parameterless Fill.
-        If (Not (fillDataParameters) Is Nothing) Then
+        If (Not (fillDataParameters) Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing) Then
             FillPage(dataSet, _
                 Int64.Parse(fillDataParameters(0).Value.ToString), Int64.Parse(fillDataParameters(1).Value.ToString), _
                 startRow, maxRows)
@@ -540,10 +542,11 @@ Public Class avwOrderSuppliersDataAdapter
         m__OrderIDIsNull = False
         'refer to SCMA.vb.xml\ExtractDataobjectInfo\MetaData\SetNullFromEmptyList 
         m_OrderID = 0
-        If (Transaction Is Nothing) Then
-            ' A transaction found in the thread slot is kept in Transaction. Later calls on this
-            ' adapter then reuse it without checking the slot again.
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
+            ' A transaction found in the thread slot is not kept: later calls on this adapter read
+            ' the slot again.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
