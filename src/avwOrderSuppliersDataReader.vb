@@ -14,6 +14,7 @@ Public Class avwOrderSuppliersDataReader
 
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -66,6 +67,7 @@ Public Class avwOrderSuppliersDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -75,6 +77,7 @@ Public Class avwOrderSuppliersDataReader
     ''' </returns>
     Public Function Open(ByVal lngOrderID As Long _
 , ByVal lngSupplierID As Long) As IDataReader
+        If dsDefault IsNot Nothing Then Dispose()
         init_reader()
         m_Closed = False
         ' Get the default connection
@@ -119,10 +122,10 @@ Public Class avwOrderSuppliersDataReader
             m_Disposed = True
 
             Try
-                aOrderSuppliersSelect3.Close()
+                If aOrderSuppliersSelect3 IsNot Nothing Then aOrderSuppliersSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -216,7 +219,7 @@ Public Class avwOrderSuppliersDataReader
 
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -225,10 +228,10 @@ Public Class avwOrderSuppliersDataReader
         scmdbuf = ""
         m_WhereString = ""
 
-        If (Transaction Is Nothing) Then
-            ' A transaction found in the thread slot stays in Transaction for later Opens on this
-            ' reader.
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
+            ' A transaction found in the thread slot is read again on every Open of this reader.
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
