@@ -20,6 +20,7 @@ Public Class avwOrdersBySupplierDataReader
     'MODULE=RalroLix
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -60,6 +61,7 @@ Public Class avwOrdersBySupplierDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -68,6 +70,7 @@ Public Class avwOrdersBySupplierDataReader
     ''' this call. A supplier ID of 0 returns orders from all suppliers.
     ''' </summary>
     Public Function Open(ByVal lngSupplierID As Int64, ByVal blnComplete As Boolean) As System.Data.IDataReader
+        Dispose()
         init_reader()
         m_Closed = False
         connDefault = Me.dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -96,10 +99,10 @@ Public Class avwOrdersBySupplierDataReader
         m_Disposed = True
         Try
 
-            aOrdersSelect3.Close()
+            If Not aOrdersSelect3 Is Nothing Then aOrdersSelect3.Close()
         Finally
             Try
-                connDefault.Close()
+                If Not connDefault Is Nothing Then connDefault.Close()
             Finally
 
                 Cleanup()
@@ -187,7 +190,7 @@ Public Class avwOrdersBySupplierDataReader
 
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
 
@@ -200,8 +203,9 @@ Public Class avwOrdersBySupplierDataReader
         m_Closed = False
         scmdbuf = ""
         sWhereString = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
