@@ -173,10 +173,17 @@ Public Class avwOrdersBySupplierDataSet
             ' looks them up by name.
             Me.InitVars()
         Else
-            ' Only extended properties are cleared here; tables and rows already in the set
-            ' are kept when ReadXml adds to them.
+            ' Tables and rows already in the set are kept when ReadXml adds to them. Extended
+            ' properties are cleared, and the earlier entries are put back for any key the XML
+            ' does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
 
@@ -504,7 +511,7 @@ Public Class avwOrdersBySupplierDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aOrdersDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
