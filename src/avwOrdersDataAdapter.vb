@@ -24,12 +24,14 @@ Public Class avwOrdersDataAdapter
     End Sub
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Public Property Transaction() As IDbTransaction
         Get
             Return daCurrentTransaction
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -161,12 +163,11 @@ Public Class avwOrdersDataAdapter
 
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-
-            fillDataParameters(0).Value = strNumber
-            fillDataParameters(1).Value = strDescription
-            fillDataParameters(2).Value = blnComplete
-
         End If
+
+        fillDataParameters(0).Value = strNumber
+        fillDataParameters(1).Value = strDescription
+        fillDataParameters(2).Value = blnComplete
 
     End Sub
 
@@ -291,9 +292,9 @@ Public Class avwOrdersDataAdapter
     Private Function GetInternalRecordCount(ByVal strNumber As String, ByVal strDescription As String, ByVal blnComplete As Boolean) As Integer
 
         Me.connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
-        ' Only the three parameters are applied here; Filter and Order play no part in the count.
-        Dim strWhere As String = " WHERE ([OrderNumber] like '%' + @strNumber + '%') AND ([OrderDescription] like '%' + @strDescription + '%') AND ([OrderComplete] = @blnComplete)"
-        scmdbuf = "SELECT COUNT(*) FROM [aOrders]" + strWhere + "  "
+        ' The three parameters and Filter are applied here, as in the fill; Order plays no part.
+        Dim strWhere As String = " WHERE " + Me.filterString + "  ([OrderNumber] like '%' + @strNumber + '%') AND ([OrderDescription] like '%' + @strDescription + '%') AND ([OrderComplete] = @blnComplete)"
+        scmdbuf = "SELECT COUNT(*) FROM [aOrders] TM1" + strWhere + "  "
 
         Me.cmaOrdersSelect1 = Me.connDefault.GetCommand(scmdbuf, False)
         ' Parameters are added only when the command has none, so a command that already carries
@@ -369,7 +370,7 @@ Public Class avwOrdersDataAdapter
         ' This overload reuses the values stored in fillDataParameters and throws
         ' ArgumentException when there are none. The Boolean round-trips through ToString and
         ' Parse as "True" or "False".
-        If (Not (Me.fillDataParameters) Is Nothing) Then
+        If (Not (Me.fillDataParameters) Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing) Then
 
             Me.Fill(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, Boolean.Parse(fillDataParameters(2).Value.ToString))
 
@@ -387,7 +388,7 @@ Public Class avwOrdersDataAdapter
 
         ' This overload reuses the values stored in fillDataParameters and throws
         ' ArgumentException when there are none.
-        If (Not (Me.fillDataParameters) Is Nothing) Then
+        If (Not (Me.fillDataParameters) Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing) Then
 
             Me.FillPage(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, Boolean.Parse(fillDataParameters(2).Value.ToString), startRow, maxRows)
 
@@ -613,11 +614,12 @@ Public Class avwOrdersDataAdapter
         Me.m__OrderCompleteIsNull = False
         Me.m_OrderComplete = False
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' When no transaction was assigned, the one stored in the thread's named data slot is
-            ' used, so a transaction already open on this thread is joined. Once set, it is kept
-            ' for later calls.
+            ' used, so a transaction already open on this thread is joined. The slot is read again
+            ' on every call.
             Me.Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
@@ -633,12 +635,14 @@ Public Class avwOrdersDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Public Property Transaction() As IDbTransaction
         Get
             Return daCurrentTransaction
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -681,6 +685,7 @@ Public Class avwOrdersDataReader
 
     Private Sub init_reader()
 
+        If Not Me.dsDefault Is Nothing Then Me.Dispose()
         Initialize()
         Me.orderString = GetOrderString(Me.Order, True)
         Me.reverseOrderString = GetOrderString(Me.Order, False)
@@ -738,12 +743,12 @@ Public Class avwOrdersDataReader
             ' when closing the reader throws. m_Disposed makes any further call do nothing.
             Try
 
-                Me.aOrdersSelect3.Close()
+                If Not Me.aOrdersSelect3 Is Nothing Then Me.aOrdersSelect3.Close()
 
             Finally
 
                 Try
-                    Me.connDefault.Close()
+                    If Not Me.connDefault Is Nothing Then Me.connDefault.Close()
                 Finally
                     Me.Cleanup()
                 End Try
@@ -838,7 +843,7 @@ Public Class avwOrdersDataReader
 
     Protected Sub Cleanup()
 
-        Me.dsDefault.Dispose()
+        If Not Me.dsDefault Is Nothing Then Me.dsDefault.Dispose()
 
     End Sub
 
@@ -851,10 +856,11 @@ Public Class avwOrdersDataReader
         Me.lV8strNumb = ""
         Me.lV9strDesc = ""
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' When no transaction was assigned, the one stored in the thread's named data slot is
             ' used, so a transaction already open on this thread is joined.
             Me.Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
 
