@@ -136,9 +136,16 @@ Public Class avwOrdersDataSet
 			' produced.
 			Me.InitVars
 		Else
-			' This clears the properties InitClass added, so only those the stream carries remain.
+			' The properties InitClass added are cleared, and put back for any key the stream does
+			' not carry.
+			Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
 			Me.ExtendedProperties.Clear
 			Me.ReadXml(reader)
+			For Each entry As System.Collections.DictionaryEntry In savedProperties
+				If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+					Me.ExtendedProperties.Add(entry.Key, entry.Value)
+				End If
+			Next
 			Me.InitVars
 		End If
 	End Sub
@@ -429,7 +436,7 @@ Public Class avwOrdersDataSet
 			type.Attributes.Add(attribute1)
 			Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute
 			attribute2.Name = "tableTypeName"
-			attribute2.FixedValue = "InvoiceDataTable"
+			attribute2.FixedValue = "aOrdersDataTable"
 			type.Attributes.Add(attribute2)
 			type.Particle = sequence
 			Return type
