@@ -21,6 +21,7 @@ Public Class avwPartCategoriesDataAdapter
 
     Private avwPartCategoriesSet As avwPartCategoriesDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
 
     Private filterString As String
@@ -48,6 +49,7 @@ Public Class avwPartCategoriesDataAdapter
 
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -199,10 +201,10 @@ Public Class avwPartCategoriesDataAdapter
         ' Get the parameters if they don't already exist
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-
-            ' Set the values of the parameters
-            fillDataParameters(0).Value = strDescription
         End If
+
+        ' Set the values of the parameters
+        fillDataParameters(0).Value = strDescription
     End Sub
 #End Region
 #Region "Explicit logical view adapter fills"
@@ -291,11 +293,10 @@ Public Class avwPartCategoriesDataAdapter
     Private Function GetInternalRecordCount(ByVal strDescription As String) As Integer
         ' Establish the existing Connection
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        ' Only the description test is applied. The Filter text is not part of this count, so with
-        ' a Filter set the count can exceed what executePrivate returns.
-        Dim m_WhereString As String = " WHERE [PartCategoryDescription] like '%' + @strDescription + '%'"
+        ' The Filter text and the description test are applied, as in executePrivate.
+        Dim m_WhereString As String = " WHERE " + filterString + "  [PartCategoryDescription] like '%' + @strDescription + '%'"
 
-        scmdbuf = "SELECT COUNT(*) FROM [aPartCategories]" + m_WhereString + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [aPartCategories] TM1" + m_WhereString + "  "
 
         cmaPartCategoriesSelect1 = connDefault.GetCommand(scmdbuf, False)
         ' The parameter is added only when the command has none, so a command that already carries
@@ -383,7 +384,7 @@ Public Class avwPartCategoriesDataAdapter
     Public Overridable Function Fill(ByVal dataSet As avwPartCategoriesDataSet) As Integer Implements IavwPartCategoriesDataAdapter.Fill
         ' If the fillDataParameters array is currently set, then
         ' call the public single parameter Fill version
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
             Me.Fill(dataSet, Me.fillDataParameters(0).Value.ToString)
         Else
             Throw New ArgumentException
@@ -400,7 +401,7 @@ Public Class avwPartCategoriesDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As avwPartCategoriesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwPartCategoriesDataAdapter.FillPage
         ' If the fillDataParameters array is currently set, then
         ' call the public single parameter Fill version
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
             Me.FillPage(dataSet, Me.fillDataParameters(0).Value.ToString, startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -588,10 +589,11 @@ Public Class avwPartCategoriesDataAdapter
 
         ' If the transaction handle isn't set explicitly, try getting it from
         ' the TransactionHolder
-        If Me.Transaction Is Nothing Then
-            ' A transaction found here stays assigned, so later fills on this adapter reuse it
-            ' without reading the slot again.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            ' A transaction found here is not kept: later fills on this adapter read the slot
+            ' again.
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
