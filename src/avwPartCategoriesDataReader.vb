@@ -20,6 +20,7 @@ Public Class avwPartCategoriesDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
 
     Private filterString As String
@@ -38,6 +39,7 @@ Public Class avwPartCategoriesDataReader
 #Region "Initialization"
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
         ' Initialize reader variables
         Initialize()
 
@@ -60,6 +62,7 @@ Public Class avwPartCategoriesDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 #End Region
@@ -67,8 +70,8 @@ Public Class avwPartCategoriesDataReader
 #Region "Open"
 
     ''' <summary>
-    ''' Call Dispose before calling Open again, because the previous reader and connection fields
-    ''' are overwritten, not closed.
+    ''' A reader still open from an earlier Open is closed first, with its connection and data
+    ''' store.
     ''' </summary>
     Public Overloads Function Open(ByVal strDescription As String) As IDataReader
 
@@ -107,18 +110,18 @@ Public Class avwPartCategoriesDataReader
 
     ''' <summary>
     ''' m_Disposed makes a second call do nothing. The nested Finally blocks still close the
-    ''' connection and dispose the DataStore when closing the reader throws. Dispose assumes Open
-    ''' has run; before that, the reader field is Nothing.
+    ''' connection and dispose the DataStore when closing the reader throws. Fields that Open has
+    ''' not yet set are Nothing and are skipped.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
 
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                aPartCategoriesSelect3.Close()
+                If aPartCategoriesSelect3 IsNot Nothing Then aPartCategoriesSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -237,7 +240,7 @@ Public Class avwPartCategoriesDataReader
 
     ' General utility methods
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
     Private Sub Initialize()
         m_Disposed = False
@@ -250,8 +253,9 @@ Public Class avwPartCategoriesDataReader
 
         ' If the transaction handle isn't set explicitly, try getting it from
         ' the TransactionHolder
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 #End Region
