@@ -15,6 +15,7 @@ Public Class avwPartCategoryCheckDataReader
   Implements IDisposable
 
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private filterCondition As String
   Private filterString As String
   Private filterStringCond As String
@@ -81,6 +82,7 @@ Public Class avwPartCategoryCheckDataReader
     End Get
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -89,6 +91,7 @@ Public Class avwPartCategoryCheckDataReader
   ''' characters as the adapter.
   ''' </summary>
   Public Function Open(ByVal strDescription As String) As IDataReader
+    Dispose()
     init_reader()
     m_Closed = False
     connDefault = Me.dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -121,10 +124,10 @@ Public Class avwPartCategoryCheckDataReader
     If Not m_Disposed Then
       m_Disposed = True
       Try
-        aPartCategoriesSelect3.Close()
+        If aPartCategoriesSelect3 IsNot Nothing Then aPartCategoriesSelect3.Close()
       Finally
         Try
-          connDefault.Close()
+          If connDefault IsNot Nothing Then connDefault.Close()
         Finally
           Cleanup()
         End Try
@@ -199,12 +202,12 @@ Public Class avwPartCategoryCheckDataReader
 
   Protected Sub Cleanup()
 
-    dsDefault.Dispose()
+    If dsDefault IsNot Nothing Then dsDefault.Dispose()
   End Sub
 
   ''' <summary>
-  ''' A transaction from the thread slot is taken only when none is set, and it then stays for later
-  ''' Open calls.
+  ''' A transaction from the thread slot is taken only when none is set explicitly, and the slot is
+  ''' read again on every Open.
   ''' </summary>
   Private Sub Initialize()
 
@@ -213,8 +216,9 @@ Public Class avwPartCategoryCheckDataReader
     scmdbuf = ""
     m_WhereString = ""
     lV8strDesc = ""
-    If (Transaction Is Nothing) Then
+    If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
       Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+      m_TransactionFromSlot = True
     End If
   End Sub
 End Class
