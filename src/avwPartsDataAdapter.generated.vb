@@ -18,6 +18,7 @@ Public Class avwPartsDataAdapter
 
 	Dim avwPartsSet As avwPartsDataSet ' The dataset instance.
 	Dim daCurrentTransaction As System.Data.IDbTransaction ' Current database transaction.
+	Private m_TransactionFromSlot As Boolean
 
 	Dim filterCondition As String
 	Dim filterString As String
@@ -78,6 +79,7 @@ Public Class avwPartsDataAdapter
 		End Get
 		Set(Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -160,8 +162,8 @@ Public Class avwPartsDataAdapter
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim tables(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 	End Function
 
@@ -205,9 +207,9 @@ Public Class avwPartsDataAdapter
 
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = strPartNumber
-			fillDataParameters(1).Value = lngCategoryID
 		End If
+		fillDataParameters(0).Value = strPartNumber
+		fillDataParameters(1).Value = lngCategoryID
 	End Sub
 
 	Public Overridable Function Fill(ByVal dataSet As avwPartsDataSet, ByVal strPartNumber As String, ByVal lngCategoryID As Long) As Integer Implements IavwPartsDataAdapter.Fill
@@ -360,7 +362,7 @@ Public Class avwPartsDataAdapter
 
 		' Reuses the part number and category stored by an earlier call that took them; if no
 		' parameters have been created yet this throws ArgumentException.
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
 			Fill(dataSet, fillDataParameters(0).Value.ToString(), Long.Parse(fillDataParameters(1).Value.ToString()))
 		Else
 			Throw New ArgumentException
@@ -370,7 +372,7 @@ Public Class avwPartsDataAdapter
 
 	Public Overridable Function FillPage(ByVal dataSet As avwPartsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwPartsDataAdapter.FillPage
 
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
 			FillPage(dataSet, fillDataParameters(0).Value.ToString(), Long.Parse(fillDataParameters(1).Value.ToString()), startRow, maxRows)
 		Else
 			Throw New ArgumentException
@@ -541,9 +543,10 @@ Public Class avwPartsDataAdapter
 		m_PartCategoryID = 0
 
 		' A transaction set explicitly is kept; otherwise the one stored in the thread's named
-		' data slot is taken, and it then stays assigned for later calls.
-		If Transaction Is Nothing Then
+		' data slot is taken, read again on every call.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
