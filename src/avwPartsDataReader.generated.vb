@@ -16,6 +16,7 @@ Public Class avwPartsDataReader
 	Implements IDisposable
 
 	Dim daCurrentTransaction As System.Data.IDbTransaction ' Current database transaction.
+	Private m_TransactionFromSlot As Boolean
 
 	Dim filterCondition As String
 	Dim filterString As String
@@ -58,6 +59,7 @@ Public Class avwPartsDataReader
 		End Get
 		Set(Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -68,6 +70,7 @@ Public Class avwPartsDataReader
 	''' </summary>
 	Public Function Open(ByVal strPartNumber As String, ByVal lngCategoryID As Long) As System.Data.IDataReader
 
+		Dispose()
 		init_reader()
 		m_Closed = False
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -106,10 +109,10 @@ Public Class avwPartsDataReader
 		If Not (m_Disposed) Then
 			m_Disposed = True
 			Try
-				aPartsSelect3.Close()
+				If aPartsSelect3 IsNot Nothing Then aPartsSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If connDefault IsNot Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -186,7 +189,7 @@ Public Class avwPartsDataReader
 		Return attributeNames(attribute)
 	End Function
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If dsDefault IsNot Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -196,9 +199,10 @@ Public Class avwPartsDataReader
 		sWhereString = ""
 
 		' An explicitly set transaction is kept; otherwise the one in the thread's named data
-		' slot is taken and stays assigned.
-		If Transaction Is Nothing Then
+		' slot is taken, read again on every Open.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
