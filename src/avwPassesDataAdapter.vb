@@ -28,6 +28,7 @@ Public Class avwPassesDataAdapter
  ''' </summary>
  Private avwPassesSet as avwPassesDataSet
     Private daCurrentTransaction As IDbTransaction             ' Holds current transaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String                  ' Holds filter condition
     Private filterStringCond As String                  ' Holds filter condition
@@ -86,6 +87,7 @@ Public Class avwPassesDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -172,8 +174,8 @@ Public Class avwPassesDataAdapter
     '</Summary>
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
         ' Barebones (without constraints) merge of schema and all Apasses
-        Dim DataTableArray(dataSet.tables.Count) As DataTable
-        dataSet.Tables.CopyTo(DataTableArray, dataSet.Tables.Count)
+        Dim DataTableArray(dataSet.tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(DataTableArray, 0)
         Return DataTableArray
     End Function
 
@@ -210,8 +212,8 @@ Public Class avwPassesDataAdapter
     Private Sub SetFillParameters(ByVal strDescription As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strDescription
         End If
+        fillDataParameters(0).Value = strDescription
     End Sub
 
     '<Summary>
@@ -295,8 +297,8 @@ Public Class avwPassesDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         Dim AV7WhereString As String
-        AV7WhereString = " WHERE [PassDescription] like @strDescription + '%'"
-        scmdbuf = "SELECT COUNT(*) FROM [aPasses]" & AV7WhereString & "  "
+        AV7WhereString = " WHERE " & filterString & " " & " TM1.[PassDescription] like @strDescription + '%'"
+        scmdbuf = "SELECT COUNT(*) FROM [aPasses] TM1" & AV7WhereString & "  "
         cmaPassesSelect1 = connDefault.GetCommand(scmdbuf, False)
         If cmaPassesSelect1.IDbCommand.Parameters.Count = 0 Then
             cmaPassesSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strDescription", DbType.AnsiString, 250))
@@ -367,7 +369,7 @@ Public Class avwPassesDataAdapter
         ' Uses the description held in the fill parameter, so an earlier Fill, FillPage or
         ' GetRecordCount with a description must have created it. If none has, this throws
         ' ArgumentException.
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
             Fill(dataSet, fillDataParameters(0).Value.ToString)
         Else
             Throw New ArgumentException()
@@ -378,7 +380,7 @@ Public Class avwPassesDataAdapter
                 ByVal startRow As Integer, _
                 ByVal maxRows As Integer) As Integer Implements IavwPassesDataAdapter.FillPage
 
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString, startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -540,8 +542,9 @@ Public Class avwPassesDataAdapter
         m_PassDescription = ""
         ' When no transaction was set, this picks up one stored in the thread's named DeKlarit
         ' data slot.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
