@@ -18,6 +18,7 @@ Public Class avwPassesDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction  ' Holds current transaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String               ' Holds filter condition
     Private filterString As String                  ' Holds filter condition
     Private filterStringCond As String              ' Holds filter condition
@@ -53,6 +54,8 @@ Public Class avwPassesDataReader
     '</Summary>
     Private Sub init_reader()
 
+        ' A previous Open on this instance is released before the next one starts.
+        If dsDefault IsNot Nothing Then Dispose()
         Initialize()
 
         ' Rebuilt on every Open, so Filter and Order values set after construction apply.
@@ -76,6 +79,7 @@ Public Class avwPassesDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -128,10 +132,10 @@ Public Class avwPassesDataReader
             ' The nested Finally blocks still close the connection and release the data store
             ' if closing the reader throws.
             Try
-                aPassesSelect3.Close()
+                If aPassesSelect3 IsNot Nothing Then aPassesSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     ' Cleanup data store
                     Call Cleanup()
@@ -205,7 +209,7 @@ Public Class avwPassesDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     '<Summary>
@@ -217,10 +221,11 @@ Public Class avwPassesDataReader
         scmdbuf = ""
         m_WhereString = ""
         lV8strDesc = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' When no transaction was set, this picks up one stored in the thread's named
             ' DeKlarit data slot.
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 
