@@ -19,6 +19,7 @@ Public Class avwProceduresDataAdapter
     Private avwProceduresSet As avwProceduresDataSet
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -73,6 +74,7 @@ Public Class avwProceduresDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -183,9 +185,9 @@ Public Class avwProceduresDataAdapter
     Private Sub SetFillParameters(ByVal strDescription As String)
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-            ' set the new parameters for filling.
-            fillDataParameters(0).Value = strDescription
         End If
+        ' set the new parameters for filling.
+        fillDataParameters(0).Value = strDescription
     End Sub
 
     ''' <summary>
@@ -288,14 +290,13 @@ Public Class avwProceduresDataAdapter
     Private m_ProcedureDescription As String
 
     ''' <summary>
-    ''' The count applies only the description match. Filter is not part of this query, so with a
-    ''' Filter set it can exceed the number of rows executePrivate returns.
+    ''' The count applies Filter and the description match, as executePrivate does.
     ''' </summary>
     Private Function GetInternalRecordCount(ByVal strDescription As String) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim sWhere As String
-        sWhere = " WHERE [ProcedureDescription] like '%' + @strDescription + '%'"
-        scmdbuf = "SELECT COUNT(*) FROM [aProcedures]" & sWhere & "  "
+        sWhere = " WHERE " & filterString & "  [ProcedureDescription] like '%' + @strDescription + '%'"
+        scmdbuf = "SELECT COUNT(*) FROM [aProcedures] TM1" & sWhere & "  "
         cmaProceduresSelect1 = connDefault.GetCommand(scmdbuf, False)
         ' The parameter is added only when the command has none, so @strDescription appears once.
         If (cmaProceduresSelect1.IDbCommand.Parameters.Count = 0) Then
@@ -356,7 +357,7 @@ Public Class avwProceduresDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwProceduresDataSet) As Integer Implements IavwProceduresDataAdapter.Fill
         ' Dispatch the simple fill method.
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, fillDataParameters(0).Value.ToString())
         Else
             Throw New ArgumentException
@@ -366,7 +367,7 @@ Public Class avwProceduresDataAdapter
 
     Public Overridable Function FillPage(ByVal dataSet As avwProceduresDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwProceduresDataAdapter.FillPage
         ' Dispatch the simple fill method.
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString(), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -520,8 +521,9 @@ Public Class avwProceduresDataAdapter
         m_ProcedureDescription = ""
         ' An explicitly set Transaction takes precedence. Otherwise the one stored in the thread's
         ' named data slot is picked up.
-        If (Transaction Is Nothing) Then
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
 
     End Sub
