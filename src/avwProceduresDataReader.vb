@@ -16,6 +16,7 @@ Public Class avwProceduresDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private daTransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -86,6 +87,7 @@ Public Class avwProceduresDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            daTransactionFromSlot = False
         End Set
     End Property
 
@@ -95,6 +97,7 @@ Public Class avwProceduresDataReader
     ''' reader, to release the connection and the data store.
     ''' </summary>
     Public Function Open(ByVal strDescription As String) As IDataReader
+        Call Dispose()
         Call init_reader()
         m_Closed = False
 
@@ -133,10 +136,10 @@ Public Class avwProceduresDataReader
         If (Not m_Disposed) Then
             m_Disposed = True
             Try
-                aProceduresSelect3.Close()
+                If (aProceduresSelect3 IsNot Nothing) Then aProceduresSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If (connDefault IsNot Nothing) Then connDefault.Close()
                 Finally
                     Call Cleanup()
                 End Try
@@ -206,7 +209,7 @@ Public Class avwProceduresDataReader
 
     Protected Sub Cleanup()
         ' Dispose the data store.
-        dsDefault.Dispose()
+        If (dsDefault IsNot Nothing) Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -218,8 +221,9 @@ Public Class avwProceduresDataReader
         lV8strDesc = ""
         ' An explicitly set Transaction takes precedence. Otherwise the one stored in the thread's
         ' named data slot is used.
-        If (Transaction Is Nothing) Then
+        If (Transaction Is Nothing OrElse daTransactionFromSlot) Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            daTransactionFromSlot = True
         End If
     End Sub
 
