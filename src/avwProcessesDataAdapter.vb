@@ -23,6 +23,7 @@ Public Class avwProcessesDataAdapter
 
     ' internal transaction
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ' filter related data
     Private filterCondition As String
@@ -57,6 +58,7 @@ Public Class avwProcessesDataAdapter
         End Get
         Set(Value As IDbTransaction)
             Me.daCurrentTransaction = Value
+            Me.m_TransactionFromSlot = False
         End Set
     End Property ' Transaction
 
@@ -128,8 +130,8 @@ Public Class avwProcessesDataAdapter
     End Property
 
     Public Overridable Function FillSchema(dataSet As DataSet, schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim schemaTables As DataTable() = New DataTable(dataSet.Tables.Count) {} ' one extra slot
-        dataSet.Tables.CopyTo(schemaTables, dataSet.Tables.Count)
+        Dim schemaTables As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(schemaTables, 0)
 
         Return schemaTables
     End Function
@@ -157,8 +159,8 @@ Public Class avwProcessesDataAdapter
     Private Sub SetFillParameters(strDescription As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strDescription
         End If
+        fillDataParameters(0).Value = strDescription
     End Sub
 
     Public Overridable Function Fill(dataSet As avwProcessesDataSet, strDescription As String) As Integer Implements IavwProcessesDataAdapter.Fill
@@ -218,9 +220,9 @@ Public Class avwProcessesDataAdapter
     Private Function GetInternalRecordCount(strDescription As String) As Integer
 
         connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
-        ' Only the description test is applied here. Filter does not narrow this count.
-        Dim strWhereString As String = " WHERE [ProcessDescription] like '%' + @strDescription + '%'"
-        scmdbuf = "SELECT COUNT(*) FROM [aProcesses]" & strWhereString & "  "
+        ' Filter and the description test are applied here, as in the fill.
+        Dim strWhereString As String = " WHERE " & filterString & " " & " [ProcessDescription] like '%' + @strDescription + '%'"
+        scmdbuf = "SELECT COUNT(*) FROM [aProcesses] TM1" & strWhereString & "  "
         cmaProcessesSelect1 = connDefault.GetCommand(scmdbuf, False)
         ' The parameter is added only when the command has none, so a command that already
         ' carries it does not get a second.
@@ -295,7 +297,7 @@ Public Class avwProcessesDataAdapter
     Public Overridable Function Fill(dataSet As avwProcessesDataSet) As Integer Implements IavwProcessesDataAdapter.Fill
         ' check we have a value for argument 'strDescription' 
 
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, fillDataParameters(0).Value.ToString())
         Else
             Throw New ArgumentException()
@@ -306,7 +308,7 @@ Public Class avwProcessesDataAdapter
 
     Public Overridable Function FillPage(dataSet As avwProcessesDataSet, startRow As Integer, maxRows As Integer) As Integer Implements IavwProcessesDataAdapter.FillPage
         ' check we have a value for argument 'strDescription' 
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString(), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -497,8 +499,9 @@ Public Class avwProcessesDataAdapter
         ' With no Transaction set, the one stored in the current thread's named slot is used.
         ' The slot is per thread, so a transaction stored on another thread is not seen, and
         ' an empty slot leaves Transaction as Nothing.
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = DirectCast(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
