@@ -14,6 +14,7 @@ Public Class avwProcessesDataReader
 
     ' internal transaction
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ' filter related data
     Private filterCondition As String
@@ -36,6 +37,7 @@ Public Class avwProcessesDataReader
     ''' opened again after Dispose.
     ''' </summary>
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -51,6 +53,7 @@ Public Class avwProcessesDataReader
         End Get
         Set(Value As IDbTransaction)
             Me.daCurrentTransaction = Value
+            Me.m_TransactionFromSlot = False
         End Set
     End Property ' Transaction
 
@@ -97,10 +100,10 @@ Public Class avwProcessesDataReader
         If m_Disposed = False Then
             m_Disposed = True
             Try
-                aProcessesSelect3.Close()
+                If aProcessesSelect3 IsNot Nothing Then aProcessesSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -192,7 +195,7 @@ Public Class avwProcessesDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
     ' sql commands
     Private scmdbuf As String
@@ -226,8 +229,9 @@ Public Class avwProcessesDataReader
         lV8strDesc = ""
         ' With no Transaction set, the one in the current thread's named slot is used, and an
         ' empty slot leaves it as Nothing.
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = DirectCast(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
