@@ -140,9 +140,16 @@ Public Class avwProcessesDataSet
             InitVars()
         Else
             ' This path keeps the typed table from the constructor and reads the rows into it.
-            ' The entries InitClass added are cleared first.
+            ' The entries InitClass added are cleared first and put back for any key the XML does
+            ' not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             InitVars()
         End If
 
@@ -410,7 +417,7 @@ Public Class avwProcessesDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As New System.Xml.Schema.XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aProcessesDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type
