@@ -30,6 +30,7 @@ Public Class avwQuoteCategoriesDataReader
   End Enum
 
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private filterCondition As String
   Private filterString As String
   Private filterStringCond As String
@@ -78,6 +79,7 @@ Public Class avwQuoteCategoriesDataReader
     End Get
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -91,6 +93,9 @@ Public Class avwQuoteCategoriesDataReader
   ''' A zero argument means no filter on that column. With all three zero, every row is returned.
   ''' </summary>
   Public Function Open(ByVal lngJobSectionID As Long, ByVal lngGroup As Decimal, ByVal lngSectionID As Long) As IDataReader
+    If (Not dsDefault Is Nothing AndAlso Not m_Disposed) Then Me.Dispose()
+    connDefault = Nothing
+    aQuotesSelect3 = Nothing
     Init_reader()
     m_Closed = False
     connDefault = dsDefault.GetReadWriteConnection(Me.daCurrentTransaction)
@@ -139,10 +144,10 @@ Public Class avwQuoteCategoriesDataReader
       ' Nested Finally blocks make the connection close and the data store cleanup run even if an
       ' earlier close throws.
       Try
-        aQuotesSelect3.Close()
+        If (Not aQuotesSelect3 Is Nothing) Then aQuotesSelect3.Close()
       Finally
         Try
-          connDefault.Close()
+          If (Not connDefault Is Nothing) Then connDefault.Close()
         Finally
           Me.Cleanup()
         End Try
@@ -200,7 +205,7 @@ Public Class avwQuoteCategoriesDataReader
   End Function
 
   Protected Sub Cleanup()
-    dsDefault.Dispose()
+    If (Not dsDefault Is Nothing) Then dsDefault.Dispose()
   End Sub
 
   Private Sub Initialize()
@@ -211,8 +216,10 @@ Public Class avwQuoteCategoriesDataReader
 
     ' A transaction set by the caller wins. Otherwise the one stored in the thread's named data
     ' slot is used, which may be Nothing.
-    If Me.Transaction Is Nothing Then _
+    If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
       Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+      m_TransactionFromSlot = True
+    End If
   End Sub
 
   Public Class OrderAttribute
