@@ -39,6 +39,7 @@ Public Class avwQuoteCheckDataReader
     ''' order strings are rebuilt, so the current Order applies.
     ''' </summary>
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         orderString = GetOrderString(Me.Order, True)
         reverseOrderString = GetOrderString(Me.Order, False)
@@ -51,6 +52,7 @@ Public Class avwQuoteCheckDataReader
     End Sub
 
     Private daCurrentTransaction As IDbTransaction
+    Private transactionFromSlot As Boolean
 
     Public Property Transaction() As IDbTransaction
         Get
@@ -58,6 +60,7 @@ Public Class avwQuoteCheckDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             Me.daCurrentTransaction = Value
+            Me.transactionFromSlot = False
         End Set
     End Property
 
@@ -112,17 +115,17 @@ Public Class avwQuoteCheckDataReader
 
     ''' <summary>
     ''' Only the first call does any work. The nested Finally blocks make sure the connection
-    ''' close and Cleanup still run if an earlier step throws. Open must have run first, because
-    ''' before it the reader, connection and data store fields are Nothing.
+    ''' close and Cleanup still run if an earlier step throws. Fields that Open has not set yet
+    ''' are Nothing and are skipped.
     ''' </summary>
     Public Sub Dispose() Implements System.IDisposable.Dispose
         If m_Disposed Then Return
         m_Disposed = True
         Try
-            aQuotesSelect3.Close()
+            If Not aQuotesSelect3 Is Nothing Then aQuotesSelect3.Close()
         Finally
             Try
-                connDefault.Close()
+                If Not connDefault Is Nothing Then connDefault.Close()
             Finally
                 Cleanup()
             End Try
@@ -200,7 +203,7 @@ Public Class avwQuoteCheckDataReader
 
 
     Protected Sub Cleanup()
-        Me.dsDefault.Dispose()
+        If Not Me.dsDefault Is Nothing Then Me.dsDefault.Dispose()
     End Sub
 
     ''' <summary>
@@ -212,8 +215,9 @@ Public Class avwQuoteCheckDataReader
         scmdbuf = ""
         sWhereString = ""
 
-        If (Transaction Is Nothing) Then
+        If (Transaction Is Nothing OrElse transactionFromSlot) Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            transactionFromSlot = True
         End If
 
     End Sub
