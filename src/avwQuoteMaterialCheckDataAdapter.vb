@@ -36,6 +36,7 @@ Public Class avwQuoteMaterialCheckDataAdapter
 	Private sDynRevOrderString As String
 	Private sWhereSep As String
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
 	Public Property Transaction() As IDbTransaction
 		Get
@@ -43,6 +44,7 @@ Public Class avwQuoteMaterialCheckDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -170,8 +172,8 @@ Public Class avwQuoteMaterialCheckDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim dataTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
     End Function
 
@@ -206,9 +208,9 @@ Public Class avwQuoteMaterialCheckDataAdapter
     Private Sub SetFillParameters(ByVal lngJobSectionID As Long, ByVal lngPartID As Long)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngJobSectionID
-            fillDataParameters(1).Value = lngPartID
         End If
+        fillDataParameters(0).Value = lngJobSectionID
+        fillDataParameters(1).Value = lngPartID
     End Sub
 
 #End Region
@@ -359,7 +361,7 @@ Public Class avwQuoteMaterialCheckDataAdapter
     ' ' a nivel de clase durante la invocacion a GetFillParameters()
     Public Overridable Function Fill(ByVal dataSet As avwQuoteMaterialCheckDataSet) As Integer Implements IavwQuoteMaterialCheckDataAdapter.Fill
         ' Both parameter Values must be set, because Long.Parse is applied to their text.
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString))
         Else
             ' Raised when GetFillParameters was never called, since no filter values exist.
@@ -370,7 +372,7 @@ Public Class avwQuoteMaterialCheckDataAdapter
     ' ' Se completa la implementacion para aceptar los parametros que tienen sido establecidos
     ' ' a nivel de clase durante la invocacion a GetFillParameters()
     Public Overridable Function FillPage(ByVal dataSet As avwQuoteMaterialCheckDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteMaterialCheckDataAdapter.FillPage
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -534,8 +536,9 @@ Public Class avwQuoteMaterialCheckDataAdapter
         m_PartID = 0
         m__JobSectionIDIsNull = False
         m_JobSectionID = 0
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
