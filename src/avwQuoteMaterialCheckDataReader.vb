@@ -19,6 +19,7 @@ Public Class avwQuoteMaterialCheckDataReader
 	Private sWhereString As String
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
 	Public Property Transaction() As IDbTransaction
 		Get
@@ -26,6 +27,7 @@ Public Class avwQuoteMaterialCheckDataReader
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -112,6 +114,9 @@ Public Class avwQuoteMaterialCheckDataReader
 
     Private Sub init_reader()
 
+        ' Release what an earlier Open left open before its fields are replaced.
+        If dsDefault IsNot Nothing AndAlso Not m_Disposed Then Dispose()
+
         Initialize()
 
         ' ' Recalculate the sort orders just in case a User has changed
@@ -186,7 +191,7 @@ Public Class avwQuoteMaterialCheckDataReader
 
     ' ' Metodo para Liberar los Recursos del Data Store
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
     ''' <summary>
     ''' m_Disposed makes repeated calls do nothing. The nested Finally blocks still close the
@@ -197,11 +202,11 @@ Public Class avwQuoteMaterialCheckDataReader
             m_Disposed = True
             Try
                 ' ' Cierra el Cursor abierto para el recorrido de filas
-                AquotematerialsSelect3.Close()
+                If AquotematerialsSelect3 IsNot Nothing Then AquotematerialsSelect3.Close()
             Finally
                 Try
                     '  ' Elimina la conexion abierta
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -223,8 +228,9 @@ Public Class avwQuoteMaterialCheckDataReader
         ' Working Variables
         scmdbuf = ""
         sWhereString = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
