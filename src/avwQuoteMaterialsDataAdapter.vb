@@ -148,9 +148,9 @@ Public Class avwQuoteMaterialsDataAdapter
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As avwQuoteMaterialsDataSet) As Integer Implements IavwQuoteMaterialsDataAdapter.Fill
         ' DK.NET 2 Deklarit Compatibility Begin 
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing Then
             ' The section id comes from the stored fill parameter, whose Value must hold a
-            ' whole number. An unset Value fails in ToString, and other text fails in
+            ' whole number. An unset Value throws ArgumentException, and other text fails in
             ' Long.Parse.
             Me.Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
@@ -165,7 +165,7 @@ Public Class avwQuoteMaterialsDataAdapter
     Public Overridable Overloads Function FillPage(ByVal dataSet As avwQuoteMaterialsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteMaterialsDataAdapter.FillPage
 
         ' DK.NET 2 Deklarit Compatibility Begin 
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Me.FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -175,6 +175,7 @@ Public Class avwQuoteMaterialsDataAdapter
     End Function
     Private avwQuoteMaterialsSet As avwQuoteMaterialsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Dim filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -425,6 +426,7 @@ Public Class avwQuoteMaterialsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
     ' End of Transaction property
@@ -462,8 +464,8 @@ Public Class avwQuoteMaterialsDataAdapter
         End Get
     End Property
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements IDataAdapter.FillSchema
-        Dim result(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(result, dataSet.Tables.Count)
+        Dim result(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(result, 0)
         Return result
     End Function
     ''' <summary>
@@ -488,14 +490,14 @@ Public Class avwQuoteMaterialsDataAdapter
     End Function
 
     ''' <summary>
-    ''' Value is written only when the parameter array is first created. Later keyed calls leave
-    ''' the stored id unchanged, so the overloads without an id keep using the first id given.
+    ''' The parameter array is created on the first call. Every keyed call writes its id, so the
+    ''' overloads without an id use the latest id given.
     ''' </summary>
     Private Sub SetFillParameters(ByVal lngJobSectionID As Long)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngJobSectionID
         End If
+        fillDataParameters(0).Value = lngJobSectionID
     End Sub
     ''' <summary>
     ''' An element is written plain when its flag matches AscendingOrder and with DESC
@@ -558,9 +560,10 @@ Public Class avwQuoteMaterialsDataAdapter
         m__JobSectionIDIsNull = False
         m_JobSectionID = 0
         ' An explicitly set Transaction takes precedence. Otherwise the one in the thread's
-        ' named data slot is used, and it stays set for later calls.
-        If Me.Transaction Is Nothing Then
+        ' named data slot is used, read again on every call.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
