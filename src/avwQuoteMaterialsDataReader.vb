@@ -2,6 +2,7 @@ Public Class avwQuoteMaterialsDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -29,6 +30,7 @@ Public Class avwQuoteMaterialsDataReader
     ' Initializes the DataStore, Connection, Clears for SQL buffer and where clause string, sets the condition
     Private Sub init_reader()
 
+        If dsDefault IsNot Nothing AndAlso Not m_Disposed Then Dispose()
         Initialize()
 
         ' Order strings are rebuilt on every Open, so changes made to Order after construction
@@ -49,6 +51,7 @@ Public Class avwQuoteMaterialsDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -106,10 +109,10 @@ Public Class avwQuoteMaterialsDataReader
             ' The nested Finally blocks close the connection and dispose the DataStore even if
             ' closing the reader throws.
             Try
-                aQuoteMaterialsSelect3.Close()
+                If aQuoteMaterialsSelect3 IsNot Nothing Then aQuoteMaterialsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -231,7 +234,7 @@ Public Class avwQuoteMaterialsDataReader
 #Region "Cleanup method"
     ' CLASS DISPOSAL - Disposes the datastore.
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
 #End Region
@@ -248,8 +251,9 @@ Public Class avwQuoteMaterialsDataReader
 
         ' When no transaction was set, the one stored in this thread's named data slot is used,
         ' which may also be Nothing.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
 
     End Sub
