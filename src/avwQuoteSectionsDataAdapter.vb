@@ -82,7 +82,7 @@ Public Class avwQuoteSectionsDataAdapter
     ''' Returns the tables already in dataSet; nothing is read from the database.
     ''' </summary>
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim DtStruture(dataSet.Tables.Count) As DataTable
+        Dim DtStruture(dataSet.Tables.Count - 1) As DataTable
         dataSet.Tables.CopyTo(DtStruture, 0)
         Return DtStruture
     End Function
@@ -96,6 +96,7 @@ Public Class avwQuoteSectionsDataAdapter
 
     Private avwQuoteSectionsSet As avwQuoteSectionsDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Public Property Transaction() As IDbTransaction
         Get
@@ -103,6 +104,7 @@ Public Class avwQuoteSectionsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -137,14 +139,13 @@ Public Class avwQuoteSectionsDataAdapter
     End Function
 
     ''' <summary>
-    ''' The description is stored only when the array is first created. Once the array exists, later
-    ''' calls leave the stored value as it was.
+    ''' The array is created on first use, and each call stores the given description in it.
     ''' </summary>
     Private Sub SetFillParameters(ByVal strDescription As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = strDescription
         End If
+        fillDataParameters(0).Value = strDescription
     End Sub
 
     Public Overridable Function Fill(dataSet As avwQuoteSectionsDataSet, strDescription As String) As Integer Implements IavwQuoteSectionsDataAdapter.Fill
@@ -210,14 +211,14 @@ Public Class avwQuoteSectionsDataAdapter
     Private m_RecordCount As Integer
 
     ''' <summary>
-    ''' Counts rows matching the description only; Filter is not applied.
+    ''' Counts rows matching Filter and the description, as the fill does.
     ''' </summary>
     Private Function GetInternalRecordCount(ByVal strDescription As String) As Integer
 
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim WhereClause As String = ""
-        WhereClause = " WHERE [QuoteSectionDescription] like '%' + @strDescription + '%'"
-        scmdbuf = "SELECT COUNT(*) FROM [aQuoteSections]" & WhereClause & "  "
+        WhereClause = " WHERE " & filterString & " " & " [QuoteSectionDescription] like '%' + @strDescription + '%'"
+        scmdbuf = "SELECT COUNT(*) FROM [aQuoteSections] TM1" & WhereClause & "  "
         cmaQuoteSectionsSelect1 = connDefault.GetCommand(scmdbuf, False)
 
         If cmaQuoteSectionsSelect1.IDbCommand.Parameters.Count = 0 Then
@@ -287,8 +288,8 @@ Public Class avwQuoteSectionsDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As avwQuoteSectionsDataSet) As Integer Implements IavwQuoteSectionsDataAdapter.Fill
         ' This reuses the description held in the fill parameter. With no parameter array yet it
-        ' throws ArgumentException, and with an array whose Value was never set, ToString throws.
-        If Not fillDataParameters Is Nothing Then
+        ' throws ArgumentException, as it does with an array whose Value was never set.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, fillDataParameters(0).Value.ToString())
 
         Else
@@ -298,7 +299,7 @@ Public Class avwQuoteSectionsDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As avwQuoteSectionsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteSectionsDataAdapter.FillPage
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString(), startRow, maxRows)
 
         Else
@@ -336,7 +337,6 @@ Public Class avwQuoteSectionsDataAdapter
                 If m_TopRowCount = 0 Then
                     ' With 25 matching rows, startRow 20 and maxRows 10, m_TopRowCount is 5. With
                     ' 15 rows it is 0, so nothing is queried and the data set is left untouched.
-                    ' The count ignores Filter, so it can exceed the filtered result.
                     Return
                 End If
                 ' The innermost NOT IN drops the first startRow IDs in order, the middle TOP takes
@@ -493,10 +493,11 @@ Public Class avwQuoteSectionsDataAdapter
         m_QuoteSectionDescription = ""
         m__QuoteSectionCodeIsNull = False
         m_QuoteSectionCode = ""
-        ' The thread's transaction is taken only when none is set, and it then stays on the
-        ' adapter for later calls.
-        If Transaction Is Nothing Then
+        ' The thread's transaction is taken only when none is set explicitly, and it is read
+        ' again on every call.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
