@@ -41,6 +41,7 @@ Public Class avwQuoteSectionsDataReader
     End Function
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Public Property Transaction() As IDbTransaction
         Get
@@ -48,6 +49,7 @@ Public Class avwQuoteSectionsDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -73,6 +75,7 @@ Public Class avwQuoteSectionsDataReader
 
         ' This resets state, rebuilds the order strings and creates a new data store, so Order and
         ' Filter changes made before each Open take effect.
+        Dispose()
         init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -121,11 +124,13 @@ Public Class avwQuoteSectionsDataReader
             ' The nested Finally blocks close the connection and dispose the store even if closing
             ' the reader throws.
             Try
-                aQuoteSectionsSelect3.Close()
+                If aQuoteSectionsSelect3 IsNot Nothing Then aQuoteSectionsSelect3.Close()
             Finally
+                aQuoteSectionsSelect3 = Nothing
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
+                    connDefault = Nothing
                     Cleanup()
                 End Try
             End Try
@@ -197,7 +202,8 @@ Public Class avwQuoteSectionsDataReader
     End Enum
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
+        dsDefault = Nothing
     End Sub
 
 
@@ -210,10 +216,11 @@ Public Class avwQuoteSectionsDataReader
 
         m_WhereString = ""
         lV8strDesc = ""
-        ' The thread's transaction is taken only when none is set, and it stays for later Open
-        ' calls.
-        If Transaction Is Nothing Then
+        ' The thread's transaction is taken only when none is set explicitly, and it is read
+        ' again on every Open.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
