@@ -10,6 +10,7 @@ Public Class avwQuoteSummaryDataReader
     Implements System.IDisposable
 
     Private daCurrentTransaction As System.Data.IDbTransaction 
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -65,12 +66,14 @@ Public Class avwQuoteSummaryDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
     
     Public Shadows Function Open(ByVal lngSectionJobID As Long) As System.Data.IDataReader
 
 '## Visual Basic Generated Code. DO NOT DELETE OR MODIFY ANY LINE BELOW.
+        If dsDefault IsNot Nothing Then Dispose()
         init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -123,12 +126,14 @@ Public Class avwQuoteSummaryDataReader
             ' The flag is set first so a second Dispose or Close does nothing.
             m_Disposed = True
             Try
-                aQuoteSummarySelect3.Close()
+                If aQuoteSummarySelect3 IsNot Nothing Then aQuoteSummarySelect3.Close()
+                aQuoteSummarySelect3 = Nothing
             Finally
                 ' The nested Finally blocks close the connection and dispose the data store even
                 ' when closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
+                    connDefault = Nothing
                 Finally
                     Cleanup()
                 End Try
@@ -243,7 +248,8 @@ Public Class avwQuoteSummaryDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
+        dsDefault = Nothing
     End Sub
     
     Private Sub Initialize()
@@ -253,8 +259,9 @@ Public Class avwQuoteSummaryDataReader
         sWhereString = ""
         ' When no transaction was set, the one stored in the thread's named data slot is used, so
         ' set Transaction before Open to choose another.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
    End Sub
 '## End Generated Code. 
