@@ -17,6 +17,7 @@ Public Class avwSpoolTestsDataAdapter
     Private avwSpoolTestsSet As avwSpoolTestsDataSet
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
 #Region "Interface IDataAdapter"
 
@@ -26,6 +27,7 @@ Public Class avwSpoolTestsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -160,9 +162,9 @@ Public Class avwSpoolTestsDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
         ' Minimal implementation of the IDataAdapter.FillSchema method (just
-        ' returns a non-empty array of tables)
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        ' returns the data set's tables)
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -177,7 +179,7 @@ Public Class avwSpoolTestsDataAdapter
 
 #Region "IDataAdapter-implicit"
 
-    ' fillDataParameters variable is used to hold the parameters set by the first
+    ' fillDataParameters variable is used to hold the parameters set by the last
     ' call to SetFillParameters().
     Private fillDataParameters() As System.Data.Common.DbParameter
     ''' <summary>
@@ -200,13 +202,12 @@ Public Class avwSpoolTestsDataAdapter
     End Function
 
     Private Sub SetFillParameters(ByVal lngSpoolID As Int64, ByVal lngTestID As Int64)
-        ' Values are written only when the array is created here. Once it exists, later calls
-        ' leave the stored keys unchanged.
+        ' The array is created on the first call; every call stores its keys.
         If (Me.fillDataParameters Is Nothing) Then
             Me.GetFillParameters()
-            Me.fillDataParameters(0).Value = lngSpoolID
-            Me.fillDataParameters(1).Value = lngTestID
         End If
+        Me.fillDataParameters(0).Value = lngSpoolID
+        Me.fillDataParameters(1).Value = lngTestID
     End Sub
 
     Public Overridable Overloads Function Fill(ByVal dataSet As avwSpoolTestsDataSet, ByVal lngSpoolID As Int64, ByVal lngTestID As Int64) As Integer Implements IavwSpoolTestsDataAdapter.Fill
@@ -282,9 +283,9 @@ Public Class avwSpoolTestsDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 
-        ' Only the two key conditions apply here. Filter is not part of the count query.
-        strWhereString = " WHERE ([TestID] = @lngTestID) AND ([SpoolID] = @lngSpoolID)"
-        scmdbuf = "SELECT COUNT(*) FROM [aSpoolTests]" + strWhereString + "  "
+        ' The same conditions as the fill query, Filter included.
+        strWhereString = " WHERE " + Me.filterString + "  (TM1.[TestID] = @lngTestID) AND (TM1.[SpoolID] = @lngSpoolID)"
+        scmdbuf = "SELECT COUNT(*) FROM [aSpoolTests] TM1" + strWhereString + "  "
 
         cmaSpoolTestsSelect1 = connDefault.GetCommand(scmdbuf, False)
         If cmaSpoolTestsSelect1.IDbCommand.Parameters.Count = 0 Then
@@ -362,10 +363,10 @@ Public Class avwSpoolTestsDataAdapter
 
     ''' <summary>
     ''' Keys come from the fill parameter array, so SetFillParameters or GetFillParameters must have
-    ''' run with both values set. Without the array this throws an ArgumentException.
+    ''' run with both values set. Without the array or its values this throws an ArgumentException.
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As avwSpoolTestsDataSet) As Integer Implements IavwSpoolTestsDataAdapter.Fill
-        If (Not fillDataParameters Is Nothing) Then
+        If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing) Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString))
         Else
             Throw New System.ArgumentException()
@@ -374,7 +375,7 @@ Public Class avwSpoolTestsDataAdapter
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As avwSpoolTestsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwSpoolTestsDataAdapter.FillPage
-        If (Not fillDataParameters Is Nothing) Then
+        If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing) Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString), startRow, maxRows)
         Else
             Throw New System.ArgumentException()
@@ -669,9 +670,10 @@ Public Class avwSpoolTestsDataAdapter
         m_TestID = 0
 
         ' An explicitly set transaction wins. Otherwise the one stored in the thread's named data
-        ' slot is used, which may be Nothing.
-        If Me.Transaction Is Nothing Then
+        ' slot is used, which may be Nothing; it is read again on every call.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 #End Region
