@@ -12,6 +12,7 @@ Public Class avwSpoolTestsDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
 #Region "Interface IDataAdapter"
 
@@ -21,6 +22,7 @@ Public Class avwSpoolTestsDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -78,6 +80,7 @@ Public Class avwSpoolTestsDataReader
     ''' transaction that Open then passes to the connection.
     ''' </summary>
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
         Initialize()
 
         ' Initialize private order strings.
@@ -141,8 +144,8 @@ Public Class avwSpoolTestsDataReader
 
 
     ''' <summary>
-    ''' Every call builds a new data store and connection. Dispose must be called after each Open to
-    ''' release them.
+    ''' Every call builds a new data store and connection, first releasing those of an earlier
+    ''' Open. Dispose must be called after the last Open to release them.
     ''' </summary>
     Public Function Open(ByVal lngSpoolID As Int64, ByVal lngTestID As Int64) As IDataReader
         init_reader()
@@ -179,7 +182,7 @@ Public Class avwSpoolTestsDataReader
     End Function
 
     ''' <summary>
-    ''' Releases reader, connection and data store in that order. Dispose expects Open to have run.
+    ''' Releases reader, connection and data store in that order.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not (m_Disposed) Then
@@ -187,11 +190,11 @@ Public Class avwSpoolTestsDataReader
             m_Disposed = True
             Try
                 ' releases resources
-                aSpoolTestsSelect3.Close()
+                If aSpoolTestsSelect3 IsNot Nothing Then aSpoolTestsSelect3.Close()
             Finally
                 Try
                     ' and then the connection
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -268,7 +271,7 @@ Public Class avwSpoolTestsDataReader
 
 #Region "InternalCodes"
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
 #End Region
@@ -300,8 +303,9 @@ Public Class avwSpoolTestsDataReader
 
         m_WhereString = ""
 
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 #End Region
