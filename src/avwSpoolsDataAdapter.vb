@@ -10,6 +10,7 @@ Public Class avwSpoolsDataAdapter
 
     Private avwSpoolsSet As avwSpoolsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -80,6 +81,7 @@ Public Class avwSpoolsDataAdapter
         End Get
         Set(ByVal AData As IDbTransaction)
             daCurrentTransaction = AData
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -224,16 +226,16 @@ Public Class avwSpoolsDataAdapter
     End Function
 
     ''' <summary>
-    ''' Values are stored only when no parameter array exists yet. Later calls leave the values from
-    ''' the first call in place, and those are what the parameterless Fill and FillPage reuse.
+    ''' The parameter array is created on the first call. Each call stores its values, and the
+    ''' parameterless Fill and FillPage reuse those from the most recent call.
     ''' </summary>
     Private Sub SetFillParameters(ByVal lngJobID As Long, ByVal strNumber As String, ByVal strDrawing As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngJobID
-            fillDataParameters(1).Value = strNumber
-            fillDataParameters(2).Value = strDrawing
         End If
+        fillDataParameters(0).Value = lngJobID
+        fillDataParameters(1).Value = strNumber
+        fillDataParameters(2).Value = strDrawing
     End Sub
 
     ' Entry function that gets called by the wrapper routine
@@ -303,11 +305,11 @@ Public Class avwSpoolsDataAdapter
     Private Function GetInternalRecordCount(ByVal lngJobID As Long, ByVal strNumber As String, ByVal strDrawing As String) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-        ' The count uses only the job and the two partial-match conditions, without the Filter
-        ' string. It can therefore differ from a fill made while a Filter is set.
-        Dim whereString As String = " WHERE ([JobID] = @lngJobID) AND ([SpoolNumber] like '%' + @strNumber + '%') AND ([SpoolDrawing] like '%' + @strDrawing + '%')"
+        ' The count uses the Filter string and the job and two partial-match conditions, as the
+        ' fill does.
+        Dim whereString As String = " WHERE " & filterString & "  ([JobID] = @lngJobID) AND ([SpoolNumber] like '%' + @strNumber + '%') AND ([SpoolDrawing] like '%' + @strDrawing + '%')"
 
-        scmdbuf = "SELECT COUNT(*) FROM [aSpools]" + whereString + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [aSpools] TM1" + whereString + "  "
         cmaSpoolsSelect1 = connDefault.GetCommand(scmdbuf, False)
         ' Parameters are added only when the command has none, so reusing a command does not
         ' duplicate them.
@@ -376,7 +378,7 @@ Public Class avwSpoolsDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwSpoolsDataSet) As Integer Implements IavwSpoolsDataAdapter.Fill
         ' Make sure the parameters are set
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             ' Values round-trip through strings, so the job ID must still parse as a Long.
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString())
         Else
@@ -386,7 +388,7 @@ Public Class avwSpoolsDataAdapter
 
     Public Overridable Function FillPage(ByVal dataSet As avwSpoolsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwSpoolsDataAdapter.FillPage
         ' Make sure the parameters are set
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), fillDataParameters(1).Value.ToString(), fillDataParameters(2).Value.ToString(), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -572,10 +574,11 @@ Public Class avwSpoolsDataAdapter
         m_JobID = 0
 
 
-        If (Transaction Is Nothing) Then
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
             ' Without an explicit transaction, the one stored in the thread's named DeKlarit slot
             ' is used, so the adapter can join an ambient transaction.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
