@@ -12,6 +12,7 @@ Imports System.Configuration
 Public Class avwSpoolsDataReader : Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     'Declaration of Filter variables
     Private filterCondition As String
@@ -78,6 +79,9 @@ Public Class avwSpoolsDataReader : Implements IDisposable
     End Sub
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
+        aSpoolsSelect3 = Nothing
+        connDefault = Nothing
         Initialize()
         ' The order strings are rebuilt on each open, so changes made to Order after construction
         ' take effect.
@@ -94,6 +98,7 @@ Public Class avwSpoolsDataReader : Implements IDisposable
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -143,10 +148,10 @@ Public Class avwSpoolsDataReader : Implements IDisposable
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                aSpoolsSelect3.Close()
+                If aSpoolsSelect3 IsNot Nothing Then aSpoolsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -238,7 +243,7 @@ Public Class avwSpoolsDataReader : Implements IDisposable
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
     Private Sub Initialize()
         m_Disposed = False
@@ -249,8 +254,9 @@ Public Class avwSpoolsDataReader : Implements IDisposable
         lV10strDra = ""
         ' An explicitly set Transaction wins. Otherwise the one stored in the current thread's
         ' named data slot is used.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
