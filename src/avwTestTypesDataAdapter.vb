@@ -15,6 +15,7 @@ Public Class avwTestTypesDataAdapter
 #Region " Class Member Declarations "
     Private avwTestTypesSet As avwTestTypesDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -114,6 +115,7 @@ Public Class avwTestTypesDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -240,8 +242,8 @@ Public Class avwTestTypesDataAdapter
     Private Sub SetFillParameters(ByVal strType As String)
         If (Me.fillDataParameters Is Nothing) Then
             GetFillParameters()
-            Me.fillDataParameters(0).Value = strType
         End If
+        Me.fillDataParameters(0).Value = strType
     End Sub
 
     ''' <summary>
@@ -306,8 +308,8 @@ Public Class avwTestTypesDataAdapter
     Private Function GetInternalRecordCount(ByVal strType As String) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         Dim WhereString As String
-        WhereString = " WHERE [TestTypeDescription] like '%' + @strType + '%'"
-        Me.scmdbuf = "SELECT COUNT(*) FROM [aTestTypes]" & WhereString & "  "
+        WhereString = " WHERE " & (Me.filterString) & "  TM1.[TestTypeDescription] like '%' + @strType + '%'"
+        Me.scmdbuf = "SELECT COUNT(*) FROM [aTestTypes] TM1" & WhereString & "  "
         Me.cmaTestTypesSelect1 = connDefault.GetCommand(Me.scmdbuf, False)
         ' Adds @strType only when the command has no parameters, so a command that already carries
         ' it does not get a second one.
@@ -367,9 +369,9 @@ Public Class avwTestTypesDataAdapter
     ''' <param name="dataSet">DataSet to fill</param>
     Public Overloads Overridable Function Fill(ByVal dataSet As avwTestTypesDataSet) As Integer Implements IavwTestTypesDataAdapter.Fill
         ' Needs a stored parameter from an earlier Fill, FillPage or GetRecordCount with a search
-        ' term. If GetFillParameters was called but Value was never set, ToString on Nothing
-        ' throws NullReferenceException.
-        If (Not (Me.fillDataParameters) Is Nothing) Then
+        ' term. If GetFillParameters was called but Value was never set, ArgumentException is
+        ' thrown as well.
+        If (Not (Me.fillDataParameters) Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing) Then
             Call Fill(dataSet, Me.fillDataParameters(0).Value.ToString())
         Else
             Throw New System.ArgumentException()
@@ -384,7 +386,7 @@ Public Class avwTestTypesDataAdapter
     ''' <param name="startRow">Starting row</param>
     ''' <param name="maxRows">Maximum number of rows to return</param>
     Public Overloads Overridable Function FillPage(ByVal dataSet As avwTestTypesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwTestTypesDataAdapter.FillPage
-        If (Not (Me.fillDataParameters) Is Nothing) Then
+        If (Not (Me.fillDataParameters) Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing) Then
             Call FillPage(dataSet, Me.fillDataParameters(0).Value.ToString(), startRow, maxRows)
         Else
             Throw New System.ArgumentException()
@@ -400,8 +402,10 @@ Public Class avwTestTypesDataAdapter
         ' A negative maxRows means no paging; Fill passes -1. A maxRows of 0 with startRow 0
         ' builds "TOP 0" and loads nothing.
         If Not (maxRows < 0) Then 'avw with pagesize
+            Dim pageOrder As String = Me.orderString
+            If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[TestTypeID]"
             If (startRow = 0) Then 'first page, using SQL TOP
-                Me.scmdbuf = "SELECT TOP " & (maxRows.ToString) & "  TM1.[TestTypeID], TM1.[TestTypeDescription] FROM [aTestTypes] TM1" & Me.m_WhereString & "" & (Me.orderString) & ""
+                Me.scmdbuf = "SELECT TOP " & (maxRows.ToString) & "  TM1.[TestTypeID], TM1.[TestTypeDescription] FROM [aTestTypes] TM1" & Me.m_WhereString & "" & (pageOrder) & ""
             Else 'sequence of TOPs
                 Dim sWhereString = Me.m_WhereString.TrimEnd(" "c)
                 Dim sEmpty = ""
@@ -419,9 +423,9 @@ Public Class avwTestTypesDataAdapter
                 ' Pages by nesting TOP queries. The innermost query picks the first startRow IDs,
                 ' the middle one takes the next maxRows IDs not among them, and the outer one
                 ' reads those rows and sorts them. For example, startRow 20 with maxRows 10 yields
-                ' rows 21 to 30. All three levels use the same orderString. SQL Server gives TOP
-                ' no defined row order without ORDER BY, so pages only line up when Order is set.
-                Me.scmdbuf = "SELECT TM1.[TestTypeID], TM1.[TestTypeDescription] FROM [aTestTypes] TM1 WHERE TM1.[TestTypeID] IN ( SELECT TOP " & (maxRows.ToString) & " TM1.[TestTypeID]  FROM [aTestTypes] TM1" & Me.m_WhereString & "" & (Me.sWhereSep) & "TM1.[TestTypeID] NOT IN ( SELECT TOP " & (startRow.ToString) & " TM1.[TestTypeID]  FROM [aTestTypes] TM1" & (Me.m_WhereString) & "" & (Me.orderString) & ")" & (Me.orderString) & ")" & (Me.orderString) & ""
+                ' rows 21 to 30. All three levels use the same pageOrder, which falls back to
+                ' TestTypeID when Order is empty, so the pages line up.
+                Me.scmdbuf = "SELECT TM1.[TestTypeID], TM1.[TestTypeDescription] FROM [aTestTypes] TM1 WHERE TM1.[TestTypeID] IN ( SELECT TOP " & (maxRows.ToString) & " TM1.[TestTypeID]  FROM [aTestTypes] TM1" & Me.m_WhereString & "" & (Me.sWhereSep) & "TM1.[TestTypeID] NOT IN ( SELECT TOP " & (startRow.ToString) & " TM1.[TestTypeID]  FROM [aTestTypes] TM1" & (Me.m_WhereString) & "" & (pageOrder) & ")" & (pageOrder) & ")" & (pageOrder) & ""
             End If
         Else
             Me.scmdbuf = "SELECT TM1.[TestTypeID], TM1.[TestTypeDescription] FROM [aTestTypes] TM1" & Me.m_WhereString & "" & (Me.orderString) & " "
@@ -505,10 +509,13 @@ Public Class avwTestTypesDataAdapter
         Me.m_TestTypeID = 0
         Me.m__TestTypeDescriptionIsNull = False
         Me.m_TestTypeDescription = ""
-        ' Takes the transaction from the thread's named data slot only when none is set. Once set,
-        ' it is kept for later calls on this instance, because Transaction is never cleared.
-        If Me.Transaction Is Nothing Then Me.Transaction = CType(System.Threading.Thread.GetData( _
-            System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), Data.IDbTransaction)
+        ' Takes the transaction from the thread's named data slot when none is set. A transaction
+        ' taken from the slot is read again on every call.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Me.Transaction = CType(System.Threading.Thread.GetData( _
+                System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), Data.IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
     End Sub
 
 #End Region
@@ -524,6 +531,7 @@ Public Class avwTestTypesDataReader
 
 #Region " Class Member Declarations "
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -587,6 +595,7 @@ Public Class avwTestTypesDataReader
     Private Sub init_reader()
         ' Initialize runs first, so the connection opened in Open sees the transaction from the
         ' thread slot.
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         Me.orderString = GetOrderString(Me.Order, True)
         Me.reverseOrderString = GetOrderString(Me.Order, False)
@@ -613,6 +622,7 @@ Public Class avwTestTypesDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -646,14 +656,14 @@ Public Class avwTestTypesDataReader
             ' throws.
             m_Disposed = True
             Try
-                Me.aTestTypesSelect3.Close()
+                If Not Me.aTestTypesSelect3 Is Nothing Then Me.aTestTypesSelect3.Close()
             Finally
                 ' The nested Finally blocks still close the connection and dispose the store when
                 ' closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
-                    Cleanup()
+                    If Not dsDefault Is Nothing Then Cleanup()
                 End Try
             End Try
         End If
@@ -736,8 +746,11 @@ Public Class avwTestTypesDataReader
         Me.scmdbuf = ""
         Me.m_WhereString = ""
         Me.lV8strType = ""
-        If Me.Transaction Is Nothing Then Me.Transaction = CType(System.Threading.Thread.GetData( _
-            System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), Data.IDbTransaction)
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Me.Transaction = CType(System.Threading.Thread.GetData( _
+                System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), Data.IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
     End Sub
 
 #End Region
