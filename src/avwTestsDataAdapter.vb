@@ -14,6 +14,7 @@ Public Class avwTestsDataAdapter
 
 #Region "Private members"
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Dim filterCondition As String
     Dim filterString As String
@@ -60,8 +61,8 @@ Public Class avwTestsDataAdapter
         Call Me.Init_order_Atests()
         'Process the Order attrbute info, and modify the SortString accordingly
         Me.orderString = GetOrderString(Order, True)
-        ' With the empty Order list both strings are empty, so queries carry no ORDER BY until
-        ' Order is filled.
+        ' With the empty Order list both strings are empty, so only paged queries, which fall
+        ' back to TestID, carry an ORDER BY until Order is filled.
         Me.reverseOrderString = GetOrderString(Order, False)
     End Sub
 
@@ -72,6 +73,7 @@ Public Class avwTestsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -145,8 +147,8 @@ Public Class avwTestsDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tabList(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tabList, dataSet.Tables.Count)
+        Dim tabList(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tabList, 0)
         Return tabList
     End Function
 
@@ -257,7 +259,7 @@ Public Class avwTestsDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts with the two text filters only. The Filter property is not part of this query.
+    ''' Counts with the two text filters and the Filter property, as Fill does.
     ''' </summary>
     Public Overridable Function GetRecordCount( _
                                                ByVal strDescription As System.String, _
@@ -279,8 +281,8 @@ Public Class avwTestsDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         ' Both conditions are LIKE with '%' on each side, so they match text anywhere in the
         ' column. Rows whose column is NULL never match.
-        Dim whereString As String = " WHERE (T1.[TestDescription] like '%' + @strDescription + '%') AND (T2.[TestTypeDescription] like '%' + @strType + '%')"
-        scmdbuf = "SELECT COUNT(*) FROM ([aTests] T1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = T1.[TestTypeID])" & whereString & "  "
+        Dim whereString As String = " WHERE " & filterString & "  (TM1.[TestDescription] like '%' + @strDescription + '%') AND (T2.[TestTypeDescription] like '%' + @strType + '%')"
+        scmdbuf = "SELECT COUNT(*) FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID])" & whereString & "  "
 
         cmaTestsSelect1 = connDefault.GetCommand(scmdbuf, False)
         If (cmaTestsSelect1.IDbCommand.Parameters.Count = 0) Then
@@ -350,7 +352,7 @@ Public Class avwTestsDataAdapter
     ''' stored yet, ArgumentException is thrown.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As RalroLix.avwTestsDataSet) As Integer Implements IavwTestsDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             Fill(dataSet, _
                  fillDataParameters(0).Value.ToString(), _
                  fillDataParameters(1).Value.ToString())
@@ -364,7 +366,7 @@ Public Class avwTestsDataAdapter
                                         ByVal startRow As System.Int32, _
                                         ByVal maxRows As System.Int32) As Integer Implements IavwTestsDataAdapter.FillPage
 
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             FillPage(dataSet, _
                      fillDataParameters(0).Value.ToString(), _
                      fillDataParameters(1).Value.ToString(), _
@@ -388,8 +390,10 @@ Public Class avwTestsDataAdapter
         ' string.
         m_WhereString = " WHERE " & filterString & "  (TM1.[TestDescription] like '%' + @strDescription + '%') AND (T2.[TestTypeDescription] like '%' + @strType + '%')"
         If Not (maxRows < 0) Then
+            Dim pageOrder As String = Me.orderString
+            If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[TestID]"
             If startRow = 0 Then
-                Me.scmdbuf = "SELECT TOP " & maxRows.ToString & "  TM1.[TestID], TM1.[TestDescription], TM1.[TestWeldType], T2.[TestTypeDescription], TM1.[TestTypeID] FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID])" & m_WhereString & "" & Me.orderString & ""
+                Me.scmdbuf = "SELECT TOP " & maxRows.ToString & "  TM1.[TestID], TM1.[TestDescription], TM1.[TestWeldType], T2.[TestTypeDescription], TM1.[TestTypeID] FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID])" & m_WhereString & "" & pageOrder & ""
             Else
                 If m_WhereString.TrimEnd(" "c) = "".TrimEnd(" "c) Then
                     sWhereSep = " WHERE "
@@ -407,9 +411,9 @@ Public Class avwTestsDataAdapter
                 If m_TopRowCount = 0 Then Exit Sub
 
                 ' Takes the first maxRows TestIDs that are not among the first startRow
-                ' TestIDs, both in orderString order. TestID must identify one row for IN and
+                ' TestIDs, both in pageOrder order. TestID must identify one row for IN and
                 ' NOT IN to select exactly that page.
-                Me.scmdbuf = "SELECT TM1.[TestID], TM1.[TestDescription], TM1.[TestWeldType], T2.[TestTypeDescription], TM1.[TestTypeID] FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID]) WHERE TM1.[TestID] IN ( SELECT TOP " & maxRows.ToString & " TM1.[TestID] " & " FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID])" & m_WhereString & "" & sWhereSep & "TM1.[TestID] NOT IN ( SELECT TOP " & startRow.ToString & " TM1.[TestID] " & " FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID])" & m_WhereString & "" & Me.orderString & ")" & Me.orderString & ")" & Me.orderString & ""
+                Me.scmdbuf = "SELECT TM1.[TestID], TM1.[TestDescription], TM1.[TestWeldType], T2.[TestTypeDescription], TM1.[TestTypeID] FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID]) WHERE TM1.[TestID] IN ( SELECT TOP " & maxRows.ToString & " TM1.[TestID] " & " FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID])" & m_WhereString & "" & sWhereSep & "TM1.[TestID] NOT IN ( SELECT TOP " & startRow.ToString & " TM1.[TestID] " & " FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID])" & m_WhereString & "" & pageOrder & ")" & pageOrder & ")" & pageOrder & ""
             End If
         Else
             Me.scmdbuf = "SELECT TM1.[TestID], TM1.[TestDescription], TM1.[TestWeldType], T2.[TestTypeDescription], TM1.[TestTypeID] FROM ([aTests] TM1 INNER JOIN [aTestTypes] T2 ON T2.[TestTypeID] = TM1.[TestTypeID])" & m_WhereString & "" & Me.orderString & " "
@@ -590,8 +594,11 @@ Public Class avwTestsDataAdapter
         m_TestTypeID = 0
 
         ' When no transaction was assigned, the one in the named thread slot is used, which
-        ' may be Nothing. Once taken, it stays for later calls.
-        If (Me.Transaction Is Nothing) Then Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        ' may be Nothing. It is read again on every call.
+        If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
+            Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
 
     End Sub
 
