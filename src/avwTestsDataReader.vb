@@ -11,6 +11,7 @@ Public Class avwTestsDataReader
 
 #Region "Fields"
     Dim daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Dim filterCondition As String
     Dim filterString As String
@@ -41,6 +42,7 @@ Public Class avwTestsDataReader
     ''' Runs on every Open, so Order and Filter changes made between opens are applied.
     ''' </summary>
     Private Sub init_reader()
+        If Not m_Disposed Then Dispose()
         Initialize()
         'Process the Order attrbute info, and modify the SortString accordingly
         Me.orderString = GetOrderString(Order, True)
@@ -61,6 +63,7 @@ Public Class avwTestsDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -109,12 +112,12 @@ Public Class avwTestsDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                aTestsSelect3.Close()
+                If aTestsSelect3 IsNot Nothing Then aTestsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
-                    Cleanup()
+                    If dsDefault IsNot Nothing Then Cleanup()
                 End Try
             End Try
         End If
@@ -248,7 +251,10 @@ Public Class avwTestsDataReader
         lV8strDesc = ""
         lV9strType = ""
 
-        If (Me.Transaction Is Nothing) Then Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
+            Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
 
     End Sub
 
