@@ -93,12 +93,14 @@ Public Class avwTraceabilityDataAdapter
 
 	Private avwTraceabilitySet As avwTraceabilityDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Public Property Transaction() As IDbTransaction
 		Get
 			Return daCurrentTransaction
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			Me.daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 	Private filterCondition As String
@@ -216,8 +218,8 @@ Public Class avwTraceabilityDataAdapter
 	Private Sub SetFillParameters(ByVal lngJobID As Long)
 		If (fillDataParameters Is Nothing) Then
 			GetFillParameters()
-			fillDataParameters(0).Value = lngJobID
 		End If
+		fillDataParameters(0).Value = lngJobID
 	End Sub
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As avwTraceabilityDataSet, ByVal lngJobID As Long) As Integer Implements IavwTraceabilityDataAdapter.Fill
@@ -266,14 +268,14 @@ Public Class avwTraceabilityDataAdapter
 	End Function
 
 	''' <summary>
-	''' Counts every row of the job in aTraceability. Filter is not applied here, so the count can
-	''' exceed the rows a filtered fill returns. A NULL count is read as 0.
+	''' Counts the rows of the job in aTraceability that pass Filter, as a fill does. A NULL count
+	''' is read as 0.
 	''' </summary>
 	Private Function GetInternalRecordCount(ByVal lngJobID As Long) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		Dim whereString As String
-		whereString = " WHERE [JobID] = @lngJobID"
-		scmdbuf = "SELECT COUNT(*) FROM [aTraceability]" + whereString + "  "
+		whereString = " WHERE " & filterString & "  TM1.[JobID] = @lngJobID"
+		scmdbuf = "SELECT COUNT(*) FROM [aTraceability] TM1" + whereString + "  "
 		cmaTraceabilitySelect1 = connDefault.GetCommand(scmdbuf, False)
 		' The parameter is added only when the command carries none, so a command that already has
 		' it does not get a second one.
@@ -324,10 +326,10 @@ Public Class avwTraceabilityDataAdapter
 
 	''' <summary>
 	''' Reuses the job id held in the first fill parameter. Throws ArgumentException when
-	''' GetFillParameters has never created that array.
+	''' GetFillParameters has never created that array or its value was never set.
 	''' </summary>
 	Public Overridable Overloads Function Fill(ByVal dataSet As avwTraceabilityDataSet) As Integer Implements IavwTraceabilityDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
 		Else
 			Throw New ArgumentException
@@ -340,7 +342,7 @@ Public Class avwTraceabilityDataAdapter
 	''' ArgumentException is thrown when none exists.
 	''' </summary>
 	Public Overridable Overloads Function FillPage(ByVal dataSet As avwTraceabilityDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwTraceabilityDataAdapter.FillPage
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), startRow, maxRows)
 		Else
 			Throw New ArgumentException
@@ -664,10 +666,11 @@ Public Class avwTraceabilityDataAdapter
 		m__TraceabilityIDIsNull = False
 		m_TraceabilityID = 0
 
-		' When no transaction was set, the one stored in the thread's named data slot is used. The
-		' connection lookup in the fill methods then receives it.
-		If Transaction Is Nothing Then
+		' When no transaction was set, the one stored in the thread's named data slot is used, read
+		' again on every call. The connection lookup in the fill methods then receives it.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
