@@ -17,6 +17,8 @@ Public Class avwTraceabilityDataReader
 
   Private Sub init_reader()
 
+    If Not m_Disposed AndAlso dsDefault IsNot Nothing Then Dispose()
+
     Call Initialize()
 
     ' This is recomputed here so that changes made to Order after construction apply to the next
@@ -100,10 +102,10 @@ Public Class avwTraceabilityDataReader
       ' The nested Finally blocks close the connection and dispose the data store even if closing
       ' the reader throws.
       Try
-        aTraceabilitySelect3.Close()
+        If aTraceabilitySelect3 IsNot Nothing Then aTraceabilitySelect3.Close()
       Finally
         Try
-          connDefault.Close()
+          If connDefault IsNot Nothing Then connDefault.Close()
         Finally
           Call Cleanup()
         End Try
@@ -252,6 +254,7 @@ Public Class avwTraceabilityDataReader
 
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
 
   End Property
@@ -260,7 +263,7 @@ Public Class avwTraceabilityDataReader
 
   Protected Sub Cleanup()
 
-    dsDefault.Dispose()
+    If dsDefault IsNot Nothing Then dsDefault.Dispose()
 
   End Sub
 
@@ -271,12 +274,13 @@ Public Class avwTraceabilityDataReader
     scmdbuf = ""
     m_WhereString = ""
 
-    If Transaction Is Nothing Then
-      ' When no transaction was set, the one stored in the thread's named slot is used, so this
-      ' reader joins the thread's ambient transaction.
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+      ' When no transaction was set, the one stored in the thread's named slot is used, read
+      ' again on every Open, so this reader joins the thread's current ambient transaction.
       Transaction = _
         CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot( _
         DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
 
   End Sub
@@ -285,6 +289,7 @@ Public Class avwTraceabilityDataReader
 
 
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private filterCondition As String
   Private filterString, filterStringCond As String
   Private orderString, reverseOrderString As String
