@@ -16,6 +16,7 @@ Public Class avwVariationDataAdapter
 
     Private avwVariationSet As avwVariationDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -79,6 +80,7 @@ Public Class avwVariationDataAdapter
         End Get
         Set(ByVal value As IDbTransaction)
             Me.daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -207,8 +209,8 @@ Public Class avwVariationDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim args(dataSet.Tables.Count) As Data.DataTable
-        dataSet.Tables.CopyTo(args, dataSet.Tables.Count)
+        Dim args(dataSet.Tables.Count - 1) As Data.DataTable
+        dataSet.Tables.CopyTo(args, 0)
         Return args
     End Function
 
@@ -393,7 +395,7 @@ Public Class avwVariationDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As avwVariationDataSet) As Integer Implements IavwVariationDataAdapter.Fill
 
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             ' Round-trips the stored parameter value to recover the job ID from the last explicit
             ' call.
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
@@ -407,7 +409,7 @@ Public Class avwVariationDataAdapter
     ByVal startRow As Integer, _
     ByVal maxRows As Integer) As Integer Implements IavwVariationDataAdapter.FillPage
 
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), _
                  startRow, _
                  maxRows)
@@ -558,10 +560,11 @@ Public Class avwVariationDataAdapter
         m_ChargeTypeID = CLng(0)
         m__JobIDIsNull = False
         m_JobID = CLng(0)
-        ' The thread-slot transaction is used only when none was set explicitly. Once set, it
-        ' stays for later calls on this instance.
-        If Me.Transaction Is Nothing Then
+        ' The thread-slot transaction is used only when none was set explicitly. It is read again
+        ' on every call.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
