@@ -28,6 +28,7 @@ Public Class avwVariationDataReader
     Dim sWhereString As String
     Private m_Disposed As Boolean
     Private m_Closed As Boolean
+    Private m_AmbientTransaction As Boolean
     Private dsDefault As DataStore
     Private connDefault As ReadWriteConnection
     Private cmaVariationsSelect3 As ReadWriteCommand
@@ -61,11 +62,13 @@ Public Class avwVariationDataReader
         End Get
         Set(ByVal value As IDbTransaction)
             Me.daCurrentTransaction = value
+            Me.m_AmbientTransaction = False
         End Set
     End Property
 
     Public Function Open(ByVal lngJobID As Long) As System.Data.IDataReader
 
+        Me.Dispose()
         Me.init_reader()
         Me.m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -109,10 +112,10 @@ Public Class avwVariationDataReader
             ' Releases the reader, then the connection, then the DataStore. Nested Finally blocks
             ' ensure a failure in one step does not skip the later ones.
             Try
-                Me.aVariationsSelect3.Close()
+                If Me.aVariationsSelect3 IsNot Nothing Then Me.aVariationsSelect3.Close()
             Finally
                 Try
-                    Me.connDefault.Close()
+                    If Me.connDefault IsNot Nothing Then Me.connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -220,7 +223,7 @@ Public Class avwVariationDataReader
     End Enum
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -229,8 +232,9 @@ Public Class avwVariationDataReader
         scmdbuf = ""
         sWhereString = ""
         ' The thread-slot transaction is used only when none was set explicitly.
-        If Me.Transaction Is Nothing Then
-            Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        If Me.Transaction Is Nothing OrElse Me.m_AmbientTransaction Then
+            Me.daCurrentTransaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            Me.m_AmbientTransaction = True
         End If
     End Sub
 
