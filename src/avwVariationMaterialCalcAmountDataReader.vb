@@ -10,6 +10,7 @@ Public Class avwVariationMaterialCalcAmountDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
 
@@ -64,6 +65,7 @@ Public Class avwVariationMaterialCalcAmountDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -76,6 +78,7 @@ Public Class avwVariationMaterialCalcAmountDataReader
         intID As Int64) As IDataReader
 
 
+        Dispose()
         init_reader()
         m_Closed = False
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -117,10 +120,10 @@ Public Class avwVariationMaterialCalcAmountDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                aVariationMaterialsSelect3.Close()
+                If aVariationMaterialsSelect3 IsNot Nothing Then aVariationMaterialsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -203,12 +206,12 @@ Public Class avwVariationMaterialCalcAmountDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     ''' <summary>
     ''' A transaction set through the Transaction property is kept; otherwise the one in the
-    ''' thread's named DeklaritTransaction slot is used.
+    ''' thread's named DeklaritTransaction slot is used, read again on every Open.
     ''' </summary>
     Private Sub Initialize()
         m_Disposed = False
@@ -216,8 +219,9 @@ Public Class avwVariationMaterialCalcAmountDataReader
 
         scmdbuf = ""
         sWhereString = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
