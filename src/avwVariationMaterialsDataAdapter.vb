@@ -38,6 +38,7 @@ Public Class avwVariationMaterialsDataAdapter
            End Get
            Set(ByVal Value As System.Data.IDbTransaction)
                daCurrentTransaction = Value
+               m_TransactionFromSlot = False
            End Set
        End Property
 
@@ -149,8 +150,8 @@ Public Class avwVariationMaterialsDataAdapter
        Private Sub SetFillParameters(ByVal intJobID As Long)
            If (fillDataParameters Is Nothing) Then
                GetFillParameters()
-               fillDataParameters(0).Value = intJobID
            End If
+           fillDataParameters(0).Value = intJobID
        End Sub
 #End Region
 
@@ -283,10 +284,10 @@ Public Class avwVariationMaterialsDataAdapter
 
        ''' <summary>
        ''' The job ID comes from the value stored on the fill parameter. If GetFillParameters has
-       ''' never run, there is nothing to read, and ArgumentException is thrown.
+       ''' never run or no value was stored, there is nothing to read, and ArgumentException is thrown.
        ''' </summary>
        Public Overridable Function Fill(ByVal dataSet As avwVariationMaterialsDataSet) As Integer Implements IavwVariationMaterialsDataAdapter.Fill
-           If Not fillDataParameters Is Nothing Then
+           If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
                ' The stored value is converted through its string form, so it must be text that
                ' Long.Parse accepts.
                Fill = Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
@@ -296,7 +297,7 @@ Public Class avwVariationMaterialsDataAdapter
        End Function
 
        Public Overridable Function FillPage(ByVal dataSet As avwVariationMaterialsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationMaterialsDataAdapter.FillPage
-           If Not fillDataParameters Is Nothing Then
+           If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
                FillPage = FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), startRow, maxRows)
            Else
                Throw New ArgumentException
@@ -541,14 +542,16 @@ Public Class avwVariationMaterialsDataAdapter
            m_CompanyID = 0
 
            ' If no transaction was set on the adapter, it takes the one held in the thread's
-           ' named data slot, so the fill runs inside that transaction.
-           If Transaction Is Nothing Then
+           ' named data slot, read again on every call, so the fill runs inside that transaction.
+           If Transaction Is Nothing OrElse m_TransactionFromSlot Then
                Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+               m_TransactionFromSlot = True
            End If
        End Sub
 
        Private avwVariationMaterialsSet As avwVariationMaterialsDataSet
        Private daCurrentTransaction As System.Data.IDbTransaction
+       Private m_TransactionFromSlot As Boolean
        Private filterCondition As String
        Private filterString As String
        Private filterStringCond As String
