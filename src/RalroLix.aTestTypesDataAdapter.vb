@@ -13,6 +13,7 @@ Public Class aTestTypesDataAdapter
 
     Private aTestTypesSet As aTestTypesDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaTestTypes As aTestTypesDataSet.aTestTypesRow
     Private fillDataParameters As System.Data.Common.DbParameter()
     ''' <summary>
@@ -57,6 +58,7 @@ Public Class aTestTypesDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -96,8 +98,8 @@ Public Class aTestTypesDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim list As DataTable() = New DataTable(dataSet.Tables.Count) {}
-        dataSet.Tables.CopyTo(list, dataSet.Tables.Count)
+        Dim list As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(list, 0)
         Return list
     End Function
 
@@ -135,9 +137,9 @@ Public Class aTestTypesDataAdapter
     ''' Gets all the records and fills the DataSet
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As aTestTypesDataSet) As Integer Implements IaTestTypesDataAdapter.Fill
-        ' Once GetFillParameters has been called, this overload loads only the key held in
-        ' parameter 0. That value must convert to text that parses as Int64.
-        If Not fillDataParameters Is Nothing Then
+        ' Once GetFillParameters has been called and parameter 0 has a value, this overload
+        ' loads only that key. The value must convert to text that parses as Int64.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -310,9 +312,9 @@ Public Class aTestTypesDataAdapter
                 ' Runs only after every row has been written without error. Deleted rows leave
                 ' the table and the rest become Unchanged, so the same changes are not sent
                 ' again.
-                dataSet.AcceptChanges()
-
                 Me.connDefault.Commit()
+
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 Me.connDefault.Rollback()
                 Throw ex
@@ -320,6 +322,7 @@ Public Class aTestTypesDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -850,9 +853,10 @@ Public Class aTestTypesDataAdapter
 
         ' A Transaction set on the adapter takes precedence. Otherwise the transaction stored
         ' in the DeKlarit thread slot is used, so calls on this thread join that transaction.
-        ' Once picked up, it stays set on this instance for later calls.
-        If Not Transaction Is Nothing Then Exit Sub
+        ' It is picked up again on each call.
+        If Not Transaction Is Nothing AndAlso Not m_TransactionFromSlot Then Exit Sub
         Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+        m_TransactionFromSlot = True
 
     End Sub
 

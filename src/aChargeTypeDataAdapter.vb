@@ -17,6 +17,7 @@ Public Class aChargeTypeDataAdapter
   ''' </summary>
   Private aChargeTypeSet As aChargeTypeDataSet
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private rowaChargeType As aChargeTypeDataSet.aChargeTypeRow
   Private fillDataParameters() As DbParameter
   Private ReadOnly m_SelectString37 As String = "TM1.[ChargeTypeID], TM1.[ChargeTypeDescription], TM1.[ChargeTypeRate], TM1.[ChargeTypeHyRate], TM1.[ChargeTypeGroup], TM1.[ChargeTypeOrder], TM1.[ChargeTypeCategory]"
@@ -58,6 +59,7 @@ Public Class aChargeTypeDataAdapter
     End Get
     Set(ByVal value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -133,9 +135,9 @@ Public Class aChargeTypeDataAdapter
   ''' </summary>
   ''' <param name="dataSet">The dataSet to be filled or updated</param>
   Public Overridable Overloads Function Fill(ByVal dataSet As aChargeTypeDataSet) As Integer Implements IaChargeTypeDataAdapter.Fill
-    ' Once GetFillParameters has been called, Fill(dataSet) loads only the ID held in the first
-    ' parameter. Its Value must be set to something that parses as a Long.
-    If (Not fillDataParameters Is Nothing) Then
+    ' Once GetFillParameters has been called and the first parameter's Value set, Fill(dataSet)
+    ' loads only that ID. The Value must be something that parses as a Long.
+    If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
       Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
     Else
       Try
@@ -293,9 +295,9 @@ Public Class aChargeTypeDataAdapter
             End If
           End If
         Next
-        dataSet.AcceptChanges()
-
         connDefault.Commit()
+
+        dataSet.AcceptChanges()
       Catch ex As Exception
         connDefault.Rollback()
         Throw ex
@@ -303,6 +305,7 @@ Public Class aChargeTypeDataAdapter
         Cleanup()
       End Try
     Else
+      Cleanup()
       Throw New ArgumentException(resourceManager.GetString("nulldset"))
     End If
     Return 0
@@ -785,8 +788,9 @@ Public Class aChargeTypeDataAdapter
     ' Without an assigned transaction, the adapter takes whatever transaction is stored in the
     ' thread's named slot, so work on the same thread can join it. The result is Nothing when the
     ' slot is empty.
-    If Transaction Is Nothing Then
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
       Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
   End Sub
 

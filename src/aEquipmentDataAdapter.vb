@@ -22,6 +22,7 @@ Public Class aEquipmentDataAdapter
 
     Private aEquipmentSet As aEquipmentDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaEquipment As aEquipmentDataSet.aEquipmentRow
     Private fillDataParameters() As DbParameter
     Private ReadOnly m_SelectString34 As String = "TM1.[EquipmentID], TM1.[EquipmentCode], TM1.[EquipmentDescription], TM1.[EquipmentIsActive], TM1.[EquipmentRate]"
@@ -64,6 +65,7 @@ Public Class aEquipmentDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -95,8 +97,8 @@ End Get
 End Property
 
 Public Overridable Function [FillSchema](ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-Dim dataTables() As DataTable = New DataTable(dataSet.Tables.Count) {}
-dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+Dim dataTables() As DataTable = New DataTable(dataSet.Tables.Count - 1) {}
+dataSet.Tables.CopyTo(dataTables, 0)
 Return dataTables
 End Function
 
@@ -118,10 +120,10 @@ Public Overridable Function Fill(ByVal dataSet As aEquipmentDataSet, ByVal equip
 End Function
 
    Public Overridable Function Fill(ByVal dataSet As aEquipmentDataSet) As Integer Implements IaEquipmentDataAdapter.Fill
-        ' Once GetFillParameters has been called, this overload loads only the record whose ID
-        ' is in that parameter's Value. The Value must hold an integer string or the parse
-        ' throws.
-        If (Not (fillDataParameters Is Nothing)) Then
+        ' Once GetFillParameters has been called and its Value set, this overload loads only the
+        ' record whose ID is in that parameter's Value. The Value must hold an integer string or
+        ' the parse throws.
+        If (Not (fillDataParameters Is Nothing) AndAlso Not (fillDataParameters(0).Value Is Nothing)) Then
             Me.Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -255,9 +257,9 @@ Public Overridable Function Update(ByVal dataSet As System.Data.DataSet) As Inte
                         End If
                     End If
                 Next
-                ' Changes are accepted in the dataset before the database commit.
-                dataSet.AcceptChanges()
+                ' Changes are accepted in the dataset after the database commit.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch executionException As Exception
                 connDefault.Rollback()
                 Throw executionException
@@ -265,6 +267,7 @@ Public Overridable Function Update(ByVal dataSet As System.Data.DataSet) As Inte
                 Me.Cleanup()
             End Try
         Else
+            Me.Cleanup()
             Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -631,8 +634,9 @@ Public Event aEquipmentUpdating As aEquipmentUpdateEventHandler
         m_WhereString = ""
         ' When no transaction has been assigned, this uses one stored in the named thread
         ' slot, so the adapter runs inside a transaction started elsewhere on the same thread.
-        If (Me.Transaction Is Nothing) Then
+        If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

@@ -33,6 +33,7 @@ Public Class aJobSectionsDataAdapter
 
     Private aJobSectionsSet As aJobSectionsDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaJobSections As aJobSectionsDataSet.aJobSectionsRow
     Private fillDataParameters() As DbParameter
 
@@ -127,6 +128,7 @@ Public Class aJobSectionsDataAdapter
         End Get
         Set(ByVal value As System.Data.IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -162,8 +164,8 @@ Public Class aJobSectionsDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As SchemaType) As System.Data.DataTable() Implements IDataAdapter.FillSchema
         Dim tArr As DataTable()
-        ReDim tArr(dataSet.Tables.Count)
-        dataSet.Tables.CopyTo(tArr, dataSet.Tables.Count)
+        ReDim tArr(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(tArr, 0)
         Return tArr
     End Function
 
@@ -185,9 +187,9 @@ Public Class aJobSectionsDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As aJobSectionsDataSet) As Int32 Implements IaJobSectionsDataAdapter.Fill
-        ' Once GetFillParameters has been called, this overload loads only the section whose
-        ' JobSectionID is in the first parameter, instead of all sections.
-        If Me.fillDataParameters IsNot Nothing Then
+        ' Once the first parameter from GetFillParameters has a Value, this overload loads only
+        ' the section whose JobSectionID it holds, instead of all sections.
+        If Me.fillDataParameters IsNot Nothing AndAlso Me.fillDataParameters(0).Value IsNot Nothing Then
             Me.Fill(dataSet, Int64.Parse(Me.fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -349,8 +351,8 @@ Public Class aJobSectionsDataAdapter
     End Function
 
     ''' <summary>
-    ''' The parameter is created once and kept. Its Value must hold a JobSectionID before
-    ''' Fill(dataSet) is called, or that call fails.
+    ''' The parameter is created once and kept. Once its Value holds a JobSectionID,
+    ''' Fill(dataSet) loads only that section.
     ''' </summary>
     Public Overridable Function GetFillParameters() As IDataParameter() Implements IDataAdapter.GetFillParameters
         If Me.fillDataParameters Is Nothing Then
@@ -386,11 +388,10 @@ Public Class aJobSectionsDataAdapter
                         End If
                     End If
                 Next
-                ' AcceptChanges runs inside the try before Commit. If it fails, the database
-                ' work is rolled back too. Rows then lose their Added, Modified or Deleted
-                ' state, and inserted rows keep the identity read back from the server.
-                dataSet.AcceptChanges()
+                ' AcceptChanges runs only after Commit, so a failed commit leaves the rows with
+                ' their Added, Modified or Deleted state.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As System.Exception
                 ' Any exception, including one thrown by an Updating or Updated handler, rolls
                 ' back every row written in this call.
@@ -400,6 +401,7 @@ Public Class aJobSectionsDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -553,7 +555,7 @@ Public Class aJobSectionsDataAdapter
         s4c0 = cs4c0.FetchData()
 
         ' The new identity is read only on success. On a duplicate key nothing is read and the
-        ' row keeps its client-side JobSectionID.
+        ' check below throws.
         If Not cs4c0.ForeignKeyError AndAlso Not cs4c0.DupKey Then
             ' SCOPE_IDENTITY returns numeric(38,0), so it is read as Decimal and narrowed. For
             ' example, 42.0 becomes 42.
@@ -563,6 +565,9 @@ Public Class aJobSectionsDataAdapter
 
         If cs4c0.ForeignKeyError Then
             CheckIntegrityErrorsAjobsections()
+        End If
+        If cs4c0.DupKey Then
+            Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aJobSections")))
         End If
 
         ' Updated fires before commit. A handler sees the new row inside the open transaction,
@@ -1057,7 +1062,10 @@ Public Class aJobSectionsDataAdapter
         ' When no transaction was set on the adapter, one stored in the DeklaritTransaction
         ' thread slot is picked up. The adapter then joins a transaction already open on the
         ' same thread.
-        If (Transaction Is Nothing) Then Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+        If (Transaction Is Nothing) OrElse m_TransactionFromSlot Then
+            Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
 
     End Sub
 #End Region

@@ -24,6 +24,7 @@ Public Class aJobTestsDataAdapter
 	
 	Private aJobTestsSet As aJobTestsDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	Private rowaJobTests As aJobTestsDataSet.aJobTestsRow
 	Private fillDataParameters() As DbParameter
@@ -259,6 +260,7 @@ Public Class aJobTestsDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -298,8 +300,8 @@ Public Class aJobTestsDataAdapter
 	End Property
 
 	Public Overridable Overloads Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim dt(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(dt, dataSet.Tables.Count)
+		Dim dt(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(dt, 0)
 
 		Return dt
 	End Function
@@ -327,9 +329,9 @@ Public Class aJobTestsDataAdapter
 	End Function
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As aJobTestsDataSet) As Integer Implements IaJobTestsDataAdapter.Fill
-		' Once GetFillParameters has been called, Fill loads a single row by the first parameter.
-		' Its Value must be set and parse as an Int64.
-		If Not fillDataParameters Is Nothing Then
+		' Once the first parameter from GetFillParameters has a Value, Fill loads a single row by
+		' it. That Value must parse as an Int64.
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 		Else
 			Try
@@ -664,10 +666,10 @@ Public Class aJobTestsDataAdapter
 					End If
 				Next	
 				
-				' Row states are reset only after every statement has succeeded, so a failed save
-				' leaves the pending changes in place for a retry.
-				dataSet.AcceptChanges()
+				' Row states are reset only after every statement and the commit have succeeded, so
+				' a failed save leaves the pending changes in place for a retry.
 				connDefault.Commit()
+				dataSet.AcceptChanges()
 			Catch ex As Exception
 				connDefault.Rollback()
 				Throw ex
@@ -677,6 +679,7 @@ Public Class aJobTestsDataAdapter
 
 			End Try
 		Else
+			Cleanup()
 			Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 
@@ -859,6 +862,9 @@ Public Class aJobTestsDataAdapter
 		If cmdInsertAjobtests.ForeignKeyError Then
 			CheckIntegrityErrorsAjobtests()
 		End If
+		If cmdInsertAjobtests.DupKey Then
+			Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aJobTests")))
+		End If
 
 		' The Updated event fires inside the open transaction. An exception from a handler rolls
 		' back every row saved in this call.
@@ -889,6 +895,9 @@ Public Class aJobTestsDataAdapter
 
 		If cmdUpdateAjobtests.ForeignKeyError Then
 			CheckIntegrityErrorsAjobtests()
+		End If
+		If cmdUpdateAjobtests.DupKey Then
+			Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aJobTests")))
 		End If
 
 		OnaJobTestsUpdated(New aJobTestsEventArgs(Me.rowaJobTests, StatementType.Update))
@@ -1239,10 +1248,11 @@ Public Class aJobTestsDataAdapter
 		
 		' If no transaction was set, the one stored in the thread's named data slot is used, so
 		' the adapter joins the caller's DeKlarit transaction.
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData( _
 				System.Threading.Thread.GetNamedDataSlot( DeklaritTransaction.TransactionSlotName)), _
 				IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 		
 	End Sub

@@ -9,6 +9,7 @@ Public Class aOrderSuppliersDataAdapter
 #Region "Private data members"
     Private aOrderSuppliersSet As aOrderSuppliersDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaOrderSuppliers As aOrderSuppliersDataSet.aOrderSuppliersRow
     Private fillDataParameters() As DbParameter
     ''' <summary>
@@ -86,6 +87,7 @@ Public Class aOrderSuppliersDataAdapter
         End Get
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -119,8 +121,8 @@ Public Class aOrderSuppliersDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -148,10 +150,10 @@ Public Class aOrderSuppliersDataAdapter
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As aOrderSuppliersDataSet) As Integer Implements IaOrderSuppliersDataAdapter.Fill
-        ' Once GetFillParameters has created the parameter array, this overload loads only the row
-        ' whose ID is the first parameter's value, parsed from its string form; otherwise it loads
-        ' the whole table.
-        If fillDataParameters Is Nothing = False Then
+        ' Once the first parameter from GetFillParameters has a value, this overload loads only the
+        ' row whose ID is that value, parsed from its string form; otherwise it loads the whole
+        ' table.
+        If fillDataParameters Is Nothing = False AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -363,10 +365,10 @@ Public Class aOrderSuppliersDataAdapter
                         End If
                     End If
                 Next row
-                ' Runs only after every row was written and before Commit; a row that throws
-                ' earlier leaves the DataSet with its pending changes.
-                dataSet.AcceptChanges()
+                ' Runs only after every row was written and after Commit; a row or a commit that
+                ' throws earlier leaves the DataSet with its pending changes.
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As Exception
                 connDefault.Rollback()
                 Throw ex
@@ -376,6 +378,7 @@ Public Class aOrderSuppliersDataAdapter
         Else
             ' Reached only when dataSet is Nothing; a DataSet of another type fails in CType above
             ' with InvalidCastException.
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -562,6 +565,9 @@ Public Class aOrderSuppliersDataAdapter
         If cmaOrderSuppliersSelect4.ForeignKeyError Then
             CheckIntegrityErrorsAordersuppliers()
         End If
+        If cmaOrderSuppliersSelect4.DupKey Then
+            Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aOrderSuppliers")))
+        End If
         OnaOrderSuppliersUpdated(New aOrderSuppliersEventArgs(Me.rowaOrderSuppliers, StatementType.Insert))
         EndLevelAordersuppliers()
     End Sub
@@ -617,6 +623,9 @@ Public Class aOrderSuppliersDataAdapter
         cmaOrderSuppliersSelect4.ErrorMask = cmaOrderSuppliersSelect4.ErrorMask Or ErrorMask.ForeignKeyExists
         cmaOrderSuppliersSelect4.SetParameter(0, Me.rowaOrderSuppliers("OrderSuppliersID"))
         cmaOrderSuppliersSelect4.ExecuteStmt()
+        If cmaOrderSuppliersSelect4.ForeignKeyError Then
+            Throw New Deklarit.InvalidDeleteException()
+        End If
         ' Updated is raised with the row before it is marked deleted.
         OnaOrderSuppliersUpdated(New aOrderSuppliersEventArgs(Me.rowaOrderSuppliers, StatementType.Delete))
         Me.rowaOrderSuppliers.Delete()
@@ -1051,8 +1060,9 @@ Public Class aOrderSuppliersDataAdapter
         Me.m_WhereString = ""
         ' A transaction set by the caller wins; otherwise one stored in the thread's named slot is
         ' adopted, so work begun elsewhere on the same thread joins that transaction.
-        If (Me.Transaction Is Nothing) Then
+        If (Me.Transaction Is Nothing) OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 #End Region

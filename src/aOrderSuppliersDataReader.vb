@@ -14,6 +14,7 @@ Imports Microsoft.VisualBasic
 Public Class aOrderSuppliersDataReader : Implements IDisposable
 
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private scmdbuf As String
 
 #Region " Class Based Variables "
@@ -34,6 +35,7 @@ Public Class aOrderSuppliersDataReader : Implements IDisposable
         ' Initialize has to run before the connection is opened, because it fills
         ' daCurrentTransaction from the thread slot and the connection is bound to that
         ' transaction.
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler(), "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
     m_Disposed = False
@@ -48,6 +50,7 @@ Public Class aOrderSuppliersDataReader : Implements IDisposable
     End Get
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -213,7 +216,7 @@ End Function
         ' The nested Finally blocks close the connection and dispose the DataStore even when
         ' closing the reader throws.
         Try
-            connDefault.Close()
+            If Not connDefault Is Nothing Then connDefault.Close()
         Finally
           Cleanup()
         End Try
@@ -229,7 +232,7 @@ End Function
   End Sub
 
   Protected Sub Cleanup()
-    dsDefault.Dispose()
+    If Not dsDefault Is Nothing Then dsDefault.Dispose()
   End Sub
 
   Private Sub Initialize()
@@ -238,10 +241,11 @@ End Function
     scmdbuf = ""
     ' A transaction set through the Transaction property takes precedence; only when none is set
     ' is the one stored in the thread's DeKlarit slot joined.
-    If (Transaction Is Nothing) Then
+    If (Transaction Is Nothing) OrElse m_TransactionFromSlot Then
       Transaction = CType( _
         Thread.GetData(Thread.GetNamedDataSlot( _
         DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
   End Sub
 

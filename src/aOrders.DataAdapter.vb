@@ -12,6 +12,7 @@ Public Class aOrdersDataAdapter
 
     Private aOrdersSet As aOrdersDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaOrders As aOrdersDataSet.aOrdersRow
     Private fillDataParameters() As System.Data.Common.DbParameter
 
@@ -112,6 +113,7 @@ Public Class aOrdersDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -152,8 +154,8 @@ Public Class aOrdersDataAdapter
     ''' Returns the dataset's existing tables. No schema is read from the database.
     ''' </summary>
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As System.Data.DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As System.Data.DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -179,10 +181,9 @@ Public Class aOrdersDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As aOrdersDataSet) As Integer Implements IaOrdersDataAdapter.Fill
-        ' Once GetFillParameters has been called, Fill loads one order by the first parameter's
-        ' value instead of all orders. The value must be set, since it is parsed from its text
-        ' form into a Long.
-        If Not fillDataParameters Is Nothing Then
+        ' Once the first parameter from GetFillParameters has a value, Fill loads one order by it
+        ' instead of all orders. The value is parsed from its text form into a Long.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -344,8 +345,8 @@ Public Class aOrdersDataAdapter
 
                 ' Every changed row is written inside one transaction. Any exception in the loop
                 ' rolls back all of them, and the exception is rethrown.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As Exception
                 connDefault.Rollback()
                 Throw e
@@ -353,6 +354,7 @@ Public Class aOrdersDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -494,6 +496,7 @@ Public Class aOrdersDataAdapter
         cmd.SetParameter(4, rowaOrders.Item("OrderComplete"))
 
         reader = cmd.FetchData
+        If cmd.DupKey Then Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aOrders")))
         ' SCOPE_IDENTITY() comes back as a numeric and is read as a decimal, so it is converted to
         ' Long. It covers only this scope, so an identity made by a trigger's insert does not
         ' replace it. OrderID is not in the column list and takes the generated key.
@@ -812,8 +815,9 @@ Public Class aOrdersDataAdapter
 
         ' With no transaction set, the one stored in the thread's named data slot is used.
         ' Adapters called on the same thread can then share one ambient transaction.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

@@ -131,6 +131,7 @@ Public Class aProcessesDataAdapter
 
     Private aProcessesSet As aProcessesDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private rowaProcesses As aProcessesDataSet.aProcessesRow
     Private fillDataParameters() As System.Data.Common.DbParameter
 
@@ -176,6 +177,7 @@ Public Class aProcessesDataAdapter
         End Get
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -213,8 +215,8 @@ Public Class aProcessesDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -241,9 +243,9 @@ Public Class aProcessesDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As aProcessesDataSet) As Integer Implements IaProcessesDataAdapter.Fill
-        ' Once GetFillParameters has created the parameter, Fill loads only the ProcessID held
-        ' in its value, which must parse as a Long. Without it, Fill loads every row.
-        If Not (fillDataParameters Is Nothing) Then
+        ' Once GetFillParameters has created the parameter and its value is set, Fill loads only
+        ' the ProcessID held in that value, which must parse as a Long. Otherwise Fill loads every row.
+        If Not (fillDataParameters Is Nothing) AndAlso Not (fillDataParameters(0).Value Is Nothing) Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
 
@@ -437,8 +439,8 @@ Public Class aProcessesDataAdapter
                     End If
                 Next
 
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
 
             Catch pError As Exception
 
@@ -452,6 +454,7 @@ Public Class aProcessesDataAdapter
             End Try
         Else
 
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
 
         End If
@@ -605,6 +608,11 @@ Public Class aProcessesDataAdapter
 
         pReader = cmaProcessesInsert.FetchData()
 
+        If cmaProcessesInsert.DupKey Then
+            pReader.Close()
+            Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aProcesses")))
+        End If
+
         ' SCOPE_IDENTITY() comes back as a decimal, so it is converted to Int64. The generated
         ' key is written into the row before the Updated event, so handlers see the real
         ' ProcessID.
@@ -668,6 +676,7 @@ Public Class aProcessesDataAdapter
         cmaProcessesDelete.SetParameter(0, rowaProcesses("ProcessID"))
 
         cmaProcessesDelete.ExecuteStmt()
+        If cmaProcessesDelete.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
 
         OnaProcessesUpdated(New aProcessesEventArgs(rowaProcesses, StatementType.Delete))
 
@@ -912,8 +921,9 @@ Public Class aProcessesDataAdapter
         ' When no transaction was set on the adapter, the one stored in the thread's named
         ' data slot is used. This lets the adapter join a transaction opened elsewhere on the
         ' same thread.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

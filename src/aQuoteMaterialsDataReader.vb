@@ -3,9 +3,8 @@ Imports Deklarit.Data
 Imports Microsoft.Practices.EnterpriseLibrary.PolicyInjection
 
 ''' <summary>
-''' Reads and deletes rows of aQuoteMaterials. Each Open or Delete call builds a fresh data store
-''' and connection and overwrites the fields, so Dispose releases only those of the most recent
-''' call.
+''' Reads and deletes rows of aQuoteMaterials. Each Open or Delete call first releases the data
+''' store and connection of the previous call, then builds fresh ones.
 ''' </summary>
 Public Class aQuoteMaterialsDataReader
     Implements IDisposable
@@ -20,12 +19,14 @@ Public Class aQuoteMaterialsDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
 #Region "Variables"
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
 
     Private m_Disposed As Boolean
@@ -39,6 +40,7 @@ Public Class aQuoteMaterialsDataReader
 #Region "Reader Methods"
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         ' This must run before the connection is taken, because it fills in the ambient
         ' transaction that GetReadWriteConnection receives.
         Me.Initialize()
@@ -156,7 +158,7 @@ Public Class aQuoteMaterialsDataReader
                 Try
                     ' The connection is closed even if closing the reader throws, and the data
                     ' store is disposed even if closing the connection throws.
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -169,7 +171,7 @@ Public Class aQuoteMaterialsDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -177,7 +179,10 @@ Public Class aQuoteMaterialsDataReader
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        If Transaction Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
     End Sub
 
 End Class

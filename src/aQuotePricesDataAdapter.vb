@@ -25,6 +25,7 @@ Public Class aQuotePricesDataAdapter
 		''' Represents the current transaction.
 		''' </summary>
 		Private daCurrentTransaction As IDbTransaction
+		Private m_TransactionFromSlot As Boolean
 
 		''' <summary>
 		''' Represents the current row.
@@ -184,6 +185,7 @@ Public Class aQuotePricesDataAdapter
 			End Get
 			Set(ByVal Value As IDbTransaction)
 				daCurrentTransaction = Value
+				m_TransactionFromSlot = False
 			End Set
 		End Property
 	#End Region ' Transaction
@@ -229,8 +231,8 @@ Public Class aQuotePricesDataAdapter
 		''' <param name="schemaType">One of the SchemaType values.</param>
 		''' <returns>The DataSet filled with the current schema.</returns>
 		Public Overridable Function FillSchema(dataSet As DataSet, schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-			Dim arrDataTable(dataSet.Tables.Count) As DataTable
-			dataSet.Tables.CopyTo(arrDataTable,dataSet.Tables.Count)
+			Dim arrDataTable(dataSet.Tables.Count - 1) As DataTable
+			dataSet.Tables.CopyTo(arrDataTable,0)
 			Return arrDataTable
 		End Function
 
@@ -285,9 +287,9 @@ Public Class aQuotePricesDataAdapter
 		''' It is possible to specify query parameters on the fill array.
 		''' </remarks>
 		Public Overridable Overloads Function Fill(dataSet As aQuotePricesDataSet) As Integer Implements IaQuotePricesDataAdapter.Fill
-			' Set once GetFillParameters has been called. The first parameter's value must then be
-			' text that Long.Parse accepts, and it is used as QuotePriceID.
-			If (fillDataParameters IsNot Nothing)
+			' Set once GetFillParameters has been called and the first parameter's value set. That value
+			' must be text that Long.Parse accepts, and it is used as QuotePriceID.
+			If (fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing)
 				Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 			Else
 				Try
@@ -542,8 +544,8 @@ Public Class aQuotePricesDataAdapter
 								End If
 							End If
 						Next rowaQuotePrices
-						dataSet.AcceptChanges()
 						connDefault.Commit()
+						dataSet.AcceptChanges()
 				Catch ex As Exception
 						connDefault.Rollback()
 						Throw ex
@@ -551,6 +553,7 @@ Public Class aQuotePricesDataAdapter
 						Cleanup()
 				End Try
 			Else
+				Cleanup()
 				Throw New ArgumentException(resourceManager.GetString("nulldset"))
 			End If
 			Return 0
@@ -744,6 +747,10 @@ Public Class aQuotePricesDataAdapter
 				' rolls back.
 				CheckIntegrityErrorsAquoteprices
 			End If
+			If (cmd.DupKey) Then
+				reader.Close
+				Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aQuotePrices")))
+			End If
 			' Fires before Update commits. A rollback can still follow, so handlers see work that
 			' may not be kept.
 			OnaQuotePricesUpdated( New aQuotePricesEventArgs(Me.rowaQuotePrices, StatementType.Insert) )
@@ -806,6 +813,7 @@ Public Class aQuotePricesDataAdapter
 			cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.ForeignKeyError
 			cmd.SetParameter(0, rowaQuotePrices.Item("QuotePriceID"))
 			cmd.ExecuteStmt()
+			If (cmd.ForeignKeyError) Then Throw New Deklarit.InvalidDeleteException()
 			OnaQuotePricesUpdated( New aQuotePricesEventArgs(rowaQuotePrices, StatementType.Delete) )
 			' The row is marked deleted only after the DELETE statement and the Updated event.
 			rowaQuotePrices.Delete()
@@ -1165,8 +1173,9 @@ Public Class aQuotePricesDataAdapter
 			m_WhereString = ""
 			' With no transaction set, the one stored in the current thread's named data slot is
 			' used. Calls on the same thread then join that ambient transaction.
-			If (Me.Transaction Is Nothing) Then
+			If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
 				Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+				m_TransactionFromSlot = True
 			End If
 		End Sub
 	#End Region ' Functions

@@ -17,6 +17,7 @@ Public Class aQuoteSummaryDataReader
 
 #Region " Private Data Members "
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private scmdbuf As String
 	Private m_Disposed As Boolean
 	Private m_Closed As Boolean
@@ -44,6 +45,7 @@ Public Class aQuoteSummaryDataReader
 #Region " Private Subs and Functions "
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 
 		' Datastore
@@ -68,6 +70,7 @@ Public Class aQuoteSummaryDataReader
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property 
 
@@ -243,7 +246,7 @@ Public Class aQuoteSummaryDataReader
 				' The nested Finally blocks make sure the connection is closed and the DataStore
 				' disposed even if closing the reader throws.
 				Try
-				connDefault.Close()
+				If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 				Cleanup()
 				End Try
@@ -267,7 +270,7 @@ Public Class aQuoteSummaryDataReader
 	' Sub	Cleanup
 	'------------------------------------------------------------------
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub 'Cleanup
 
 	'------------------------------------------------------------------
@@ -283,8 +286,9 @@ Public Class aQuoteSummaryDataReader
 		' A transaction set through the property wins. Otherwise the one in the thread's named
 		' DeKlarit slot is used, so calls made inside such a thread transaction join it without it
 		' being passed in.
-		If (Transaction Is Nothing) Then
+		If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
 			Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+			m_TransactionFromSlot = True
 		End If
 
 	End Sub 'Initialize

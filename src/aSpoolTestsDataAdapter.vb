@@ -13,6 +13,7 @@ Public Class aSpoolTestsDataAdapter
 
     Private aSpoolTestsSet As aSpoolTestsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private rowaSpoolTests As aSpoolTestsDataSet.aSpoolTestsRow
 
@@ -254,6 +255,7 @@ Public Class aSpoolTestsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
     ''' <summary>
@@ -286,8 +288,8 @@ Public Class aSpoolTestsDataAdapter
         End Get
     End Property
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
     Public Overridable Overloads Function Fill(ByVal dataSet As aSpoolTestsDataSet, ByVal dataRecord As IDataRecord) As Integer
@@ -306,10 +308,10 @@ Public Class aSpoolTestsDataAdapter
     End Function
     Public Overridable Overloads Function Fill(ByVal dataSet As aSpoolTestsDataSet) As Integer Implements IaSpoolTestsDataAdapter.Fill
 
-        ' After GetFillParameters has been called, this overload loads only the SpoolTestID
-        ' held in that parameter. Its Value must convert to text that parses as a Long, for
-        ' example 42.
-        If Not Me.fillDataParameters Is Nothing Then
+        ' After GetFillParameters has been called and its Value set, this overload loads only
+        ' the SpoolTestID held in that parameter. Its Value must convert to text that parses as
+        ' a Long, for example 42.
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
             Me.Fill(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -610,8 +612,8 @@ Public Class aSpoolTestsDataAdapter
 
                 ' Row states must stay intact until every row is written, because each row's
                 ' action is chosen from its RowState.
-                dataSet.AcceptChanges()
                 Me.connDefault.Commit()
+                dataSet.AcceptChanges()
 
             Catch ex As Exception
                 Me.connDefault.Rollback()
@@ -621,6 +623,7 @@ Public Class aSpoolTestsDataAdapter
             End Try
         Else
             ' A DataSet of Nothing is rejected before any transaction is opened.
+            Me.Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -780,10 +783,13 @@ Public Class aSpoolTestsDataAdapter
 
         Else
             rowaSpoolTests.SpoolTestID = System.Convert.ToInt64(aSpoolTestsInsert0.GetDecimal(0))
-            aSpoolTestsInsert0.Close()
         End If
+        aSpoolTestsInsert0.Close()
         If (cmaSpoolTestsInsert0.ForeignKeyError) Then
             CheckIntegrityErrorsAspooltests()
+        End If
+        If (cmaSpoolTestsInsert0.DupKey) Then
+            Throw New System.Data.ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aSpoolTests")))
         End If
         ' Updated fires inside the open transaction, before Commit. A later row's failure
         ' still rolls back the write this event reported.
@@ -834,6 +840,7 @@ Public Class aSpoolTestsDataAdapter
 
         cmaSpoolTestsDelete0.SetParameter(0, rowaSpoolTests("SpoolTestID"))
         cmaSpoolTestsDelete0.ExecuteStmt()
+        If cmaSpoolTestsDelete0.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
         ' The event fires while the row copy still holds its values. The call to Delete that
         ' follows marks it as removed.
         OnaSpoolTestsUpdated(New aSpoolTestsEventArgs(rowaSpoolTests, StatementType.Delete))
@@ -1115,9 +1122,10 @@ Public Class aSpoolTestsDataAdapter
         m_WhereString = ""
 
         ' When no transaction was set, the one stored in the thread's named data slot is used.
-        ' Once taken, it stays in Transaction for later calls on this instance.
-        If (Me.Transaction Is Nothing) Then
+        ' It is read from the slot again on each later call on this instance.
+        If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
             Me.Transaction = Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
 
     End Sub

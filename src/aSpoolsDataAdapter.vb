@@ -49,6 +49,7 @@ Public Class aSpoolsDataAdapter
 
 	Private aSpoolsSet As aSpoolsDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
     Private rowaSpools As aSpoolsDataSet.aSpoolsRow
 
 	Private fillDataParameters() As DbParameter
@@ -132,6 +133,7 @@ Public Class aSpoolsDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			Me.daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -196,10 +198,10 @@ Public Class aSpoolsDataAdapter
 
     Public Overridable Function [Fill](ByVal dataSet As aSpoolsDataSet) As Integer Implements IaSpoolsDataAdapter.Fill
 
-        ' Once GetFillParameters has created the SpoolID parameter, Fill loads only the spool
-        ' whose ID is that parameter's value, parsed as Long. Without the parameter, every spool
+        ' Once the SpoolID parameter from GetFillParameters has a Value, Fill loads only the spool
+        ' whose ID is that value, parsed as Long. Without the parameter or its Value, every spool
         ' is loaded.
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             [Fill](dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -392,8 +394,8 @@ Public Class aSpoolsDataAdapter
                         End If
                     End If
                 Next
-				dataSet.AcceptChanges()
                 Me.connDefault.Commit()
+				dataSet.AcceptChanges()
             Catch ex As Exception
                 Me.connDefault.Rollback()
 				Throw ex
@@ -403,6 +405,7 @@ Public Class aSpoolsDataAdapter
 		Else
 			' A null data set is rejected before any row is written, and the transaction is never
 			' started.
+			Me.Cleanup()
 			Throw New ArgumentException(Me.resourceManager.GetString("nulldset"))
 		End If
 		Return 0
@@ -634,12 +637,15 @@ Public Class aSpoolsDataAdapter
 		' SpoolID is not read into the row.
 		If Not (cmdInsert.ForeignKeyError OrElse cmdInsert.DupKey) Then
 			Me.rowaSpools.SpoolID = Convert.ToInt64(reader.GetDecimal(0))
-			reader.Close()
         End If
+		reader.Close()
         ' CheckIntegrityErrorsAspools throws on every path, so a foreign-key failure never reaches
         ' the Updated event.
         If cmdInsert.ForeignKeyError Then
             CheckIntegrityErrorsAspools()
+        End If
+        If cmdInsert.DupKey Then
+            Throw New System.Data.ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aSpools")))
         End If
 		' The Updated event fires after the new SpoolID has been written into the row, so handlers
 		' see the generated key.
@@ -987,8 +993,9 @@ Public Class aSpoolsDataAdapter
 		' When no transaction was assigned, the one stored in this thread's named data slot is
 		' used. Adapters on the same thread can share it that way. The data store is created with
 		' the same slot name.
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 	End Sub
 

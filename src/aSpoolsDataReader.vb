@@ -12,6 +12,7 @@ Public Class aSpoolsDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
 
 
@@ -28,6 +29,7 @@ Public Class aSpoolsDataReader
 
     Private Sub init_reader()
 
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         ' This resets the disposed flag, so an instance that was closed can be opened again and
@@ -44,6 +46,7 @@ Public Class aSpoolsDataReader
         End Get
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -166,7 +169,7 @@ Public Class aSpoolsDataReader
                 End If
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -179,7 +182,7 @@ Public Class aSpoolsDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -188,10 +191,11 @@ Public Class aSpoolsDataReader
         scmdbuf = ""
         ' A transaction set through the property wins. Only when none is set is the one stored in
         ' the thread's named slot used, so this must run before the connection is requested.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(Threading.Thread.GetData(Threading.Thread. _
                         GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), _
                     IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

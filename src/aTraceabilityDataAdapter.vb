@@ -169,6 +169,7 @@ Public Class aTraceabilityDataAdapter
     ' Declare temporary data set, data adapters and data readers
     Private aTraceabilitySet As aTraceabilityDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ''' <summary>
     ''' The adapter's loads, checks and writes all work through rowaTraceability. It and the other
@@ -204,6 +205,7 @@ Public Class aTraceabilityDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -248,8 +250,8 @@ Public Class aTraceabilityDataAdapter
     ''' Fill the schema for <b>Table</b> including constraints.
     ''' </summary>
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim returnValue(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(returnValue, dataSet.Tables.Count)
+        Dim returnValue(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(returnValue, 0)
         Return returnValue
     End Function
 
@@ -277,10 +279,10 @@ Public Class aTraceabilityDataAdapter
     ''' Fills a <see cref="System.Data.DataSet">ADO.NET Dataset</see>.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As aTraceabilityDataSet) As Integer Implements IaTraceabilityDataAdapter.Fill
-        ' Once GetFillParameters has created fillDataParameters, this overload loads only the
-        ' record with the TraceabilityID in the first parameter. It throws
+        ' Once GetFillParameters has created fillDataParameters and its Value is set, this
+        ' overload loads only the record with the TraceabilityID in the first parameter. It throws
         ' aTraceabilityNotFoundException when that record does not exist.
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
         Else
             Try
@@ -514,8 +516,8 @@ Public Class aTraceabilityDataAdapter
                     End If
                 Next
 
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As Exception
                 connDefault.Rollback()
                 Throw e
@@ -526,6 +528,7 @@ Public Class aTraceabilityDataAdapter
         Else
             ' Only a Nothing argument reaches this branch. A DataSet of any other type fails
             ' earlier in CType with an InvalidCastException.
+            Cleanup()
             Throw New System.ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -844,12 +847,15 @@ Public Class aTraceabilityDataAdapter
         ' 1057L and is written back into the DataSet row.
         If Not (cmaTraceabilityInsert.ForeignKeyError OrElse cmaTraceabilityInsert.DupKey) Then
             rowaTraceability.TraceabilityID = Convert.ToInt64(aTraceabilitySelect.GetDecimal(0))
-            aTraceabilitySelect.Close()
         End If
+        aTraceabilitySelect.Close()
         ' CheckIntegrityErrorsAtraceability always throws, so after a foreign key error neither
         ' the Updated event nor EndLevelAtraceability runs.
         If cmaTraceabilityInsert.ForeignKeyError Then
             CheckIntegrityErrorsAtraceability()
+        End If
+        If cmaTraceabilityInsert.DupKey Then
+            Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aTraceability")))
         End If
         OnaTraceabilityUpdated(New aTraceabilityEventArgs(rowaTraceability, StatementType.Insert))
         EndLevelAtraceability()
@@ -954,6 +960,9 @@ Public Class aTraceabilityDataAdapter
         cmaTraceabilityDelete.ErrorMask = cmaTraceabilityDelete.ErrorMask Or Deklarit.Data.ErrorMask.ForeignKeyError
         cmaTraceabilityDelete.SetParameter(0, rowaTraceability("TraceabilityID"))
         cmaTraceabilityDelete.ExecuteStmt()
+        If cmaTraceabilityDelete.ForeignKeyError Then
+            Throw New Deklarit.InvalidDeleteException()
+        End If
         ' Updated is raised after the DELETE has run but before the local row is marked deleted,
         ' and still inside the uncommitted transaction.
         OnaTraceabilityUpdated(New aTraceabilityEventArgs(rowaTraceability, StatementType.Delete))
@@ -1264,10 +1273,11 @@ Public Class aTraceabilityDataAdapter
         m_WhereString = ""
 
         ' When no Transaction is set, one stored in the thread's named data slot is used, so the
-        ' adapter joins a transaction started elsewhere on the same thread. Once picked up, it
-        ' stays in Transaction for later calls on this instance.
-        If Transaction Is Nothing Then
+        ' adapter joins a transaction started elsewhere on the same thread. Once picked up, it is
+        ' read from the slot again on each later call on this instance.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 

@@ -7,6 +7,7 @@ Imports Deklarit.Data
 Public Class aTraceabilityDataReader : Implements System.IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private scmdbuf As String
     Private m_Disposed As Boolean
     Private m_Closed As Boolean
@@ -18,6 +19,7 @@ Public Class aTraceabilityDataReader : Implements System.IDisposable
 
     '// Open cursor
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         dsDefault = New DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 
@@ -33,6 +35,7 @@ Public Class aTraceabilityDataReader : Implements System.IDisposable
         End Get
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -114,7 +117,7 @@ Public Class aTraceabilityDataReader : Implements System.IDisposable
                 ' The nested Finally blocks still close the connection and dispose the
                 ' DataStore when closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -132,7 +135,7 @@ Public Class aTraceabilityDataReader : Implements System.IDisposable
 
     '// Clean up resource from the pool
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     '// Initialize DataReader
@@ -140,10 +143,11 @@ Public Class aTraceabilityDataReader : Implements System.IDisposable
         m_Disposed = False
         m_Closed = False
         scmdbuf = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' When no transaction was set, this takes the one held in the thread's DeKlarit
             ' named data slot. A transaction set explicitly is kept.
             Transaction = Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 

@@ -29,6 +29,7 @@ Public Class aVariationMaterialsDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 #End Region
@@ -36,6 +37,7 @@ Public Class aVariationMaterialsDataAdapter
 
     Private aVariationMaterialsSet As aVariationMaterialsDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ''' <summary>
     ''' The getter always returns Passthrough, and the setter discards its value.
@@ -73,8 +75,8 @@ Public Class aVariationMaterialsDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -97,9 +99,10 @@ Public Class aVariationMaterialsDataAdapter
     End Function
 
     Public Overloads Overridable Function Fill(ByVal dataSet As aVariationMaterialsDataSet) As Integer Implements IaVariationMaterialsDataAdapter.Fill
-        ' After GetFillParameters has been called, this overload loads by the key in the first
-        ' parameter, whose value must parse as a Long. Otherwise it loads the whole table.
-        If Not fillDataParameters Is Nothing Then
+        ' After GetFillParameters has been called and its value set, this overload loads by the
+        ' key in the first parameter, whose value must parse as a Long. Otherwise it loads the
+        ' whole table.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -337,8 +340,8 @@ Public Class aVariationMaterialsDataAdapter
                 ' AcceptChanges runs only after every row has been written. On failure the rows
                 ' keep their pending states, so after the rollback the same dataset can be saved
                 ' again.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As Exception
                 connDefault.Rollback()
                 Throw e
@@ -346,6 +349,7 @@ Public Class aVariationMaterialsDataAdapter
                 cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -572,8 +576,8 @@ Public Class aVariationMaterialsDataAdapter
             ' example, 1234D becomes the Int64 key 1234. It returns only the identity made in this
             ' scope, so identities created by triggers elsewhere do not change it.
             Me.rowaVariationMaterials.VariationMaterialID = Convert.ToInt64(adReader.GetDecimal(0))
-            adReader.Close()
         End If
+        adReader.Close()
 
         If cmad.ForeignKeyError Then
             ' This runs only after the database reported a foreign-key failure. A missing job
@@ -581,6 +585,9 @@ Public Class aVariationMaterialsDataAdapter
             ' raised, so the method never returns normally.
             CheckIntegrityErrorsAvariationmaterials()
 
+        End If
+        If cmad.DupKey Then
+            Throw New System.Data.ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aVariationMaterials")))
         End If
         OnaVariationMaterialsUpdated(New aVariationMaterialsEventArgs(Me.rowaVariationMaterials, System.Data.StatementType.Insert))
         EndLevelAvariationmaterials()
@@ -655,6 +662,9 @@ Public Class aVariationMaterialsDataAdapter
         cmad.SetParameter(0, Me.rowaVariationMaterials("VariationMaterialID"))
 
         cmad.ExecuteStmt()
+        If cmad.ForeignKeyError Then
+            Throw New Deklarit.InvalidDeleteException()
+        End If
 
         ' The Updated event gets the row before Delete marks it, so handlers can still read its
         ' values.
@@ -1146,10 +1156,11 @@ Private Sub Initialize()
     Me.IsModified = 0
     Me.m_WhereString = ""
     'Track the current transaction
-    If Transaction Is Nothing Then
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
         ' When no transaction was set, one stored in the thread's named data slot is used, so
         ' calls on that thread run inside it.
         Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+        m_TransactionFromSlot = True
     End If
 End Sub
 

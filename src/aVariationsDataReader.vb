@@ -14,6 +14,7 @@ Public Class aVariationsDataReader
 
 	#Region "private members"
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private scmdbuf As String
 	Private m_Disposed As Boolean
 	Private m_Closed As Boolean
@@ -36,6 +37,7 @@ Public Class aVariationsDataReader
 	End Sub
 	
 	private Sub init_reader()		
+		If Not (Me.dsDefault Is Nothing) Then Dispose()
 		Initialize()
 
 		' The DataStore is given the same slot name that Initialize reads, so it can share a
@@ -61,13 +63,14 @@ Public Class aVariationsDataReader
 	Public Property Transaction() As IDbTransaction
 		Get 
 			' An explicit value wins. If none is set, Initialize takes the transaction from
-			' the thread slot, and it then stays set for later calls.
+			' the thread slot, and takes it again from the slot on each later call.
 			Return Me.daCurrentTransaction
 		End Get
 		Set(ByVal value As IDbTransaction)
 			' Set this before calling an Open or Delete method, because the connection is
 			' obtained from it during that call.
 			Me.daCurrentTransaction = value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 	
@@ -362,7 +365,7 @@ Public Class aVariationsDataReader
 				' The nested Finally blocks run the connection close and Cleanup even if
 				' closing the reader throws.
 				Try
-					connDefault.Close()
+					If Not (connDefault Is Nothing) Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -383,7 +386,7 @@ Public Class aVariationsDataReader
 	'''	Cleanup - release resources.
 	''' </summary>
 	Protected Sub Cleanup()
-		Me.dsDefault.Dispose()
+		If Not (Me.dsDefault Is Nothing) Then Me.dsDefault.Dispose()
 	End Sub
 
 	#End Region
@@ -398,10 +401,11 @@ Public Class aVariationsDataReader
 		' init_reader sets m_Closed back to true right after this.
 		m_Closed = false
 		scmdbuf = ""
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			' This uses the transaction stored in the thread's named data slot. It is read
 			' only when no transaction was assigned, and it may be Nothing.
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 

@@ -8,6 +8,7 @@ Public Class aVariationsSummaryDataAdapter
 #Region " Non Updateable aVariationsSummary Members Declaration "
 	Dim aVariationsSummarySet As aVariationsSummaryDataSet
 	Dim daCurrentTransaction As System.Data.IDbTransaction
+	Dim m_TransactionFromSlot As Boolean
 	Dim rowaVariationsSummary As aVariationsSummaryDataSet.aVariationsSummaryRow
     Dim fillDataParameters() As System.Data.Common.DbParameter
     ''' <summary>
@@ -61,6 +62,7 @@ Public Class aVariationsSummaryDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -94,8 +96,8 @@ Public Class aVariationsSummaryDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As System.Data.DataTable() Implements IDataAdapter.FillSchema
-        Dim dt(dataSet.Tables.Count) As System.Data.DataTable
-        dataSet.Tables.CopyTo(dt, dataSet.Tables.Count)
+        Dim dt(dataSet.Tables.Count - 1) As System.Data.DataTable
+        dataSet.Tables.CopyTo(dt, 0)
         Return dt
     End Function
 
@@ -121,9 +123,9 @@ Public Class aVariationsSummaryDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As aVariationsSummaryDataSet) As Integer Implements IaVariationsSummaryDataAdapter.Fill
 
-        If Not fillDataParameters Is Nothing Then
-            ' The caller's parameter value is parsed as the key. A value of Nothing throws
-            ' NullReferenceException, and DBNull, whose text is empty, throws FormatException.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
+            ' The caller's parameter value is parsed as the key. DBNull, whose text is empty,
+            ' throws FormatException.
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Try
@@ -393,8 +395,8 @@ Public Class aVariationsSummaryDataAdapter
                         End If
                     End If
                 Next
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch ex As System.Exception
                 connDefault.Rollback()
                 Throw ex
@@ -403,6 +405,7 @@ Public Class aVariationsSummaryDataAdapter
             End Try
         Else
             ' No transaction is begun for a null data set.
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -597,12 +600,15 @@ Public Class aVariationsSummaryDataAdapter
             ' conversion. Writing it back gives the data set row its new key. Example: 1045D
             ' becomes 1045L.
             rowaVariationsSummary.VariationSummaryID = Convert.ToInt64(rd.GetDecimal(0))
-            rd.Close()
         End If
+        rd.Close()
         ' On a foreign-key error the parent tables are queried to name the missing parent.
         ' CheckIntegrityErrorsAvariationssummary always ends in an exception.
         If cmd.ForeignKeyError Then
             CheckIntegrityErrorsAvariationssummary()
+        End If
+        If cmd.DupKey Then
+            Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aVariationsSummary")))
         End If
         OnaVariationsSummaryUpdated(New aVariationsSummaryEventArgs(rowaVariationsSummary, System.Data.StatementType.Insert))
         EndLevelAvariationssummary()
@@ -662,6 +668,9 @@ Public Class aVariationsSummaryDataAdapter
 
         cmd.SetParameter(0, rowaVariationsSummary.Item("VariationSummaryID"))
         cmd.ExecuteStmt()
+        If cmd.ForeignKeyError Then
+            Throw New Deklarit.InvalidDeleteException()
+        End If
         ' Updated is raised before the row is marked deleted.
         OnaVariationsSummaryUpdated(New aVariationsSummaryEventArgs(rowaVariationsSummary, System.Data.StatementType.Delete))
         rowaVariationsSummary.Delete()
@@ -1132,8 +1141,9 @@ Public Class aVariationsSummaryDataAdapter
         ' Without an explicit transaction, the one stored in the thread's named slot for
         ' DeklaritTransaction is used. The adapter thereby joins a transaction opened elsewhere on
         ' the same thread.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

@@ -13,6 +13,7 @@ Public Class aVariationsSummaryDataReader
   Implements IDisposable
 
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
 
   Private scmdbuf As String
 
@@ -30,11 +31,12 @@ Public Class aVariationsSummaryDataReader
   End Sub
 
   ''' <summary>
-  ''' Each Open or Delete call builds a new data store and connection, so Dispose releases only
-  ''' those from the latest call.
+  ''' Each Open or Delete call first disposes the previous call's data store and connection,
+  ''' then builds new ones.
   ''' </summary>
   Private Sub init_reader()
 
+    If Not dsDefault Is Nothing Then Dispose()
     Initialize()
 
     dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -53,6 +55,7 @@ Public Class aVariationsSummaryDataReader
     End Get
     Set(ByVal Value As IDbTransaction)
         daCurrentTransaction = Value
+        m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -177,7 +180,7 @@ Public Class aVariationsSummaryDataReader
             End If
       Finally
             Try
-                connDefault.Close()
+                If Not connDefault Is Nothing Then connDefault.Close()
             Finally
                 Cleanup()
             End Try
@@ -194,7 +197,7 @@ Public Class aVariationsSummaryDataReader
   End Sub
 
   Protected Sub Cleanup()
-    dsDefault.Dispose()    
+    If Not dsDefault Is Nothing Then dsDefault.Dispose()    
   End Sub
 
   Private Sub Initialize()
@@ -203,9 +206,10 @@ Public Class aVariationsSummaryDataReader
     scmdbuf = ""
 
         ' Retrieve a Transaction object if one has been associated with the thread.
-    If Transaction Is Nothing Then
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
       ' An explicitly set Transaction always wins; the thread slot is read only when none was set.
       Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+      m_TransactionFromSlot = True
     End If
   End Sub
 

@@ -22,6 +22,7 @@ Public Class aWeldEmployeeLinkDataAdapter
 
     'Keeps reference to the current transaction running on this thread
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     'Holds a single row of data (aWeldEmployeeLink)
     Private rowaWeldEmployeeLink As aWeldEmployeeLinkDataSet.aWeldEmployeeLinkRow
@@ -34,6 +35,7 @@ Public Class aWeldEmployeeLinkDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -71,8 +73,8 @@ Public Class aWeldEmployeeLinkDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim ReturnedTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(ReturnedTables, dataSet.Tables.Count)
+        Dim ReturnedTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(ReturnedTables, 0)
         Return ReturnedTables
     End Function
 
@@ -100,10 +102,10 @@ Public Class aWeldEmployeeLinkDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As aWeldEmployeeLinkDataSet) As Integer Implements IaWeldEmployeeLinkDataAdapter.Fill
-        ' Once GetFillParameters has been called, only its first parameter is used. Its Value
-        ' is parsed as a Long and that single link is loaded, or
-        ' aWeldEmployeeLinkNotFoundException is thrown. A Value of Nothing fails on ToString.
-        If Not fillDataParameters Is Nothing Then
+        ' Once GetFillParameters has been called and its first parameter has a Value, that
+        ' Value is parsed as a Long and that single link is loaded, or
+        ' aWeldEmployeeLinkNotFoundException is thrown.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             '
@@ -323,8 +325,8 @@ Public Class aWeldEmployeeLinkDataAdapter
 
                 ' Row states are accepted only after every row has gone through, so a failure
                 ' leaves the caller's rows in their changed states.
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
 
             Catch ex As Exception
                 connDefault.Rollback()
@@ -335,6 +337,7 @@ Public Class aWeldEmployeeLinkDataAdapter
 
         Else
 
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
         Return 0
@@ -490,6 +493,7 @@ Public Class aWeldEmployeeLinkDataAdapter
             ' back.
             CheckIntegrityErrorsAweldemployeelink()
         End If
+        If cmdInsert.DupKey Then Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aWeldEmployeeLink")))
         ' Raised after the insert, with the new WeldEmployeeLinkID already set on the row.
         OnaWeldEmployeeLinkUpdated(New aWeldEmployeeLinkEventArgs(rowaWeldEmployeeLink, StatementType.Insert))
         EndLevelAweldemployeelink()
@@ -539,6 +543,7 @@ Public Class aWeldEmployeeLinkDataAdapter
         cmdDelete.ErrorMask = cmdDelete.ErrorMask Or CType(2, Deklarit.Data.ErrorMask)
         cmdDelete.SetParameter(0, rowaWeldEmployeeLink("WeldEmployeeLinkID"))
         cmdDelete.ExecuteStmt()
+        If cmdDelete.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
         ' Handlers receive the cloned row holding the values that were deleted.
         OnaWeldEmployeeLinkUpdated(New aWeldEmployeeLinkEventArgs(rowaWeldEmployeeLink, StatementType.Delete))
         ' Marks the clone as deleted; the caller's row is already in the Deleted state.
@@ -926,10 +931,11 @@ Public Class aWeldEmployeeLinkDataAdapter
         IsModified = 0
         m_WhereString = ""
         ' When no transaction was set explicitly, the one stored in the thread's named data
-        ' slot is used, so calls join a transaction opened elsewhere on the same thread. If
-        ' the slot is empty, this stays Nothing.
-        If Transaction Is Nothing Then
+        ' slot is used, read again on each call, so calls join a transaction opened elsewhere on
+        ' the same thread. If the slot is empty, this stays Nothing.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 

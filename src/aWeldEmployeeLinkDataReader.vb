@@ -14,6 +14,7 @@ Imports System.Threading
 Public Class aWeldEmployeeLinkDataReader
 	Implements IDisposable
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private scmdbuf As String
 	Private m_Disposed As Boolean
 	Private m_Closed As Boolean
@@ -28,6 +29,7 @@ Public Class aWeldEmployeeLinkDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 
 		dsDefault = New DataStore(New SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -47,6 +49,7 @@ Public Class aWeldEmployeeLinkDataReader
 		Set(ByVal Value As IDbTransaction)
 			' Property set
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -129,7 +132,7 @@ Public Class aWeldEmployeeLinkDataReader
 				' The connection is closed and the data store is disposed even if closing the
 				' reader throws.
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -144,7 +147,7 @@ Public Class aWeldEmployeeLinkDataReader
 
 	Protected Sub Cleanup()
 
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 
 	End Sub
 
@@ -155,8 +158,11 @@ Public Class aWeldEmployeeLinkDataReader
 		scmdbuf = ""
 
 		' An explicitly set Transaction takes precedence. Otherwise the transaction stored in
-		' the thread's named data slot is adopted, so commands join it.
-		If Transaction Is Nothing Then Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+		' the thread's named data slot is adopted on each call, so commands join it.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
+		End If
 	End Sub
 
 End Class

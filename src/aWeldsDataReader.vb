@@ -10,6 +10,7 @@ Public Class aWeldsDataReader
 
 	#Region " Class Member Declarations "
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private scmdbuf As String _
 	,m_Disposed _
 	,m_Closed As Boolean
@@ -23,6 +24,7 @@ Public Class aWeldsDataReader
 
 	#Region " Construction "
 	Private Sub init_reader()
+		If Not IsNothing(dsDefault) Then Dispose()
 		Initialize()
 
 		'Create the DataStore
@@ -44,6 +46,7 @@ Public Class aWeldsDataReader
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -209,7 +212,7 @@ Public Class aWeldsDataReader
 				End If
 			Finally
 				Try
-					connDefault.Close()
+					If Not IsNothing(connDefault) Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -223,7 +226,7 @@ Public Class aWeldsDataReader
 
 	Protected Sub Cleanup()
 		'' User code
-		dsDefault.Dispose()
+		If Not IsNothing(dsDefault) Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -233,9 +236,12 @@ Public Class aWeldsDataReader
 		scmdbuf = ""
 
 		' An explicitly set Transaction wins; only when none is set is the transaction stored in
-		' the thread's named slot picked up, so calls join a running transaction without being
-		' passed one. If the slot is empty, Transaction stays Nothing.
-		If Transaction Is Nothing Then Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+		' the thread's named slot picked up, again on each call, so calls join a running
+		' transaction without being passed one. If the slot is empty, Transaction stays Nothing.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+			Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+			m_TransactionFromSlot = True
+		End If
 	End Sub
 
 	#End Region

@@ -11,6 +11,7 @@ Public Class aWorkSummaryDataAdapter
 	Implements System.Data.IDataAdapter, IaWorkSummaryDataAdapter
 	Private aWorkSummarySet As aWorkSummaryDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private rowaWorkSummary As aWorkSummaryDataSet.aWorkSummaryRow
 	Private fillDataParameters() As DbParameter
 
@@ -36,6 +37,7 @@ Public Class aWorkSummaryDataAdapter
 		Set(ByVal Value As System.Data.IDbTransaction)
 			' Read by GetReadWriteConnection on the next load, count or Update.
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 			Return
 		End Set
 	End Property
@@ -120,9 +122,9 @@ Public Class aWorkSummaryDataAdapter
 	''' <param name="dataSet">The aWorkSummaryDataSet.</param>
 	''' <returns>Int32 value: 0 = No error | Other = Sql Error code.</returns>
 	Public Overridable Function Fill(ByVal dataSet As aWorkSummaryDataSet) As Integer Implements RalroLix.IaWorkSummaryDataAdapter.Fill
-		' Once GetFillParameters has created the array, this overload loads only the record whose
-		' WorkSummaryID is in the first parameter's Value, parsed as Int64.
-		If (Not (Me.fillDataParameters) Is Nothing) Then
+		' Once GetFillParameters has created the array and the first parameter has a Value, this
+		' overload loads only the record whose WorkSummaryID is in it, parsed as Int64.
+		If (Not (Me.fillDataParameters) Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing) Then
 			Return Me.Fill(dataSet, Int64.Parse(Me.fillDataParameters(0).Value.ToString()))
 		End If
 		' InitializeMembers makes a new DataStore on each call and Cleanup disposes it. Only
@@ -514,8 +516,8 @@ Public Class aWorkSummaryDataAdapter
 				' Reached only when every changed row was written. An exception from any row, any
 				' event handler or the commit goes to the rollback below, so the batch is all or
 				' nothing.
-				dataSet.AcceptChanges()
 				connDefault.Commit()
+				dataSet.AcceptChanges()
 			Catch ex As Exception
 				connDefault.Rollback()
 				Throw ex
@@ -524,6 +526,7 @@ Public Class aWorkSummaryDataAdapter
 			End Try
 
 		Else
+			Call Cleanup()
 			Throw New ArgumentException(resourceManager.GetString("nulldset"))
 		End If
 		Return 0
@@ -733,6 +736,7 @@ Public Class aWorkSummaryDataAdapter
 		If (addCmd.ForeignKeyError) Then
 			Call CheckIntegrityErrorsAworksummary()
 		End If
+		If addCmd.DupKey Then Throw New ConstraintException(String.Format(Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", Me.resourceManagerTables.GetString("aWorkSummary")))
 
 		' Fires after the statement but before Update commits, so handlers see uncommitted data. A
 		' handler that throws rolls back every row of the batch.
@@ -794,6 +798,7 @@ Public Class aWorkSummaryDataAdapter
 		delCmd.ErrorMask = delCmd.ErrorMask Or ErrorMask.IntegrityViolation
 		delCmd.SetParameter(0, rowaWorkSummary("WorkSummaryID"))
 		delCmd.ExecuteStmt()
+		If (delCmd.ForeignKeyError) Then Throw New Deklarit.InvalidDeleteException()
 
 		OnaWorkSummaryUpdated(New aWorkSummaryEventArgs(Me.rowaWorkSummary, StatementType.Delete))
 		' The row deleted here is the copy of the original values made in ReadRowAworksummary.
@@ -1118,9 +1123,11 @@ Public Class aWorkSummaryDataAdapter
 		Me.IsModified = 0
 		Me.m_WhereString = ""
 		' A transaction set by the caller takes precedence. Otherwise the one stored in this
-		' thread's named data slot is used. An empty slot leaves Transaction as Nothing.
-		If (Me.Transaction Is Nothing) Then
+		' thread's named data slot is used, read again on each call. An empty slot leaves
+		' Transaction as Nothing.
+		If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 	#Region "Events"

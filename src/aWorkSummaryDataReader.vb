@@ -10,6 +10,7 @@ Public Class aWorkSummaryDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private scmdbuf As String
     Private m_Disposed As Boolean
@@ -34,6 +35,7 @@ Public Class aWorkSummaryDataReader
     ''' reader close.
     ''' </summary>
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
 
         dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
@@ -48,6 +50,7 @@ Public Class aWorkSummaryDataReader
         End Get
         Set(ByVal newValue As System.Data.IDbTransaction)
             daCurrentTransaction = newValue
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -172,7 +175,7 @@ Public Class aWorkSummaryDataReader
                 ' The nested Finally blocks close the connection and dispose the data store
                 ' even if closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -188,7 +191,7 @@ Public Class aWorkSummaryDataReader
     End Sub
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -198,10 +201,11 @@ Public Class aWorkSummaryDataReader
         scmdbuf = ""
 
         ' A transaction set through the property wins. Otherwise the one stored in the
-        ' thread's named data slot is picked up, so calls made inside the caller's transaction
-        ' join it without being handed it.
-        If (Transaction Is Nothing) Then
+        ' thread's named data slot is picked up on each call, so calls made inside the caller's
+        ' transaction join it without being handed it.
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 

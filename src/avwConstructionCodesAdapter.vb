@@ -24,6 +24,7 @@ Public Class avwConstructionCodesDataAdapter
 #Region " Class Member Declarations "
 	Private avwConstructionCodesSet As avwConstructionCodesDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -87,6 +88,7 @@ Public Class avwConstructionCodesDataAdapter
 
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -112,8 +114,8 @@ Public Class avwConstructionCodesDataAdapter
 		Dim orderStringBuf As String = ""
 		Dim orderSep As String = ""
 
-		' ListOrder must not be Nothing. An empty list yields an empty string, so the queries
-		' get no ORDER BY clause.
+		' ListOrder must not be Nothing. An empty list yields an empty string, so the unpaged
+		' queries get no ORDER BY clause.
 		Dim bHasOrder As Boolean = (ListOrder.Count > 0)
 		If (bHasOrder) Then
 			orderSep = " ORDER BY "
@@ -196,8 +198,8 @@ Public Class avwConstructionCodesDataAdapter
 	''' </summary>
 	''' -----------------------------------------------------------------------------
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As System.Data.SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim dt() As DataTable = New DataTable(dataSet.Tables.Count) {}
-		dataSet.Tables.CopyTo(dt, dataSet.Tables.Count)
+		Dim dt() As DataTable = New DataTable(dataSet.Tables.Count - 1) {}
+		dataSet.Tables.CopyTo(dt, 0)
 		FillSchema = dt
 	End Function
 
@@ -235,8 +237,8 @@ Public Class avwConstructionCodesDataAdapter
 	Private Sub SetFillParameters(ByVal strDescription As String)
 		If (fillDataParameters Is Nothing) Then
 			GetFillParameters()
-			fillDataParameters(0).Value = strDescription
 		End If
+		fillDataParameters(0).Value = strDescription
 	End Sub
 
 	''' -----------------------------------------------------------------------------
@@ -320,10 +322,9 @@ Public Class avwConstructionCodesDataAdapter
 		Dim lStrWhereString As String
 		Dim sTempString As String
 
-		' The count applies only the description test. filterString is not part of this WHERE
-		' clause, so with a Filter set the count also includes rows the filter would exclude.
-		lStrWhereString = " WHERE [ConstructionCodeDescription] like '%' + @strDescription + '%'"
-		scmdbuf = "SELECT COUNT(*) FROM [aConstructionCodes]" + lStrWhereString + "  "
+		' The count applies filterString and the description test, as the fills do.
+		lStrWhereString = " WHERE " & filterString + "  TM1.[ConstructionCodeDescription] like '%' + @strDescription + '%'"
+		scmdbuf = "SELECT COUNT(*) FROM [aConstructionCodes] TM1" + lStrWhereString + "  "
 
 		cmaConstructionCodesSelect1 = connDefault.GetCommand(scmdbuf, False)
 
@@ -393,8 +394,8 @@ Public Class avwConstructionCodesDataAdapter
 	''' -----------------------------------------------------------------------------
 	Public Overridable Overloads Function Fill(ByVal dataSet As avwConstructionCodesDataSet) As Integer Implements IavwConstructionCodesDataAdapter.Fill
 		' Without a description argument, the value held in fillDataParameters is reused. This
-		' needs the parameters to exist already; otherwise ArgumentException is thrown.
-		If (Not fillDataParameters Is Nothing) Then
+		' needs the parameters to exist already with a Value; otherwise ArgumentException is thrown.
+		If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
 			Fill(dataSet, fillDataParameters(0).Value.ToString())
 		Else
 			Throw New ArgumentException
@@ -409,7 +410,7 @@ Public Class avwConstructionCodesDataAdapter
 	''' </summary>
 	''' -----------------------------------------------------------------------------
 	Public Overridable Overloads Function FillPage(ByVal dataSet As avwConstructionCodesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwConstructionCodesDataAdapter.FillPage
-		If (Not fillDataParameters Is Nothing) Then
+		If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
 			FillPage(dataSet, fillDataParameters(0).Value.ToString(), startRow, maxRows)
 		Else
 			Throw New ArgumentException
@@ -433,10 +434,12 @@ Public Class avwConstructionCodesDataAdapter
 
 		' A negative maxRows means no limit; Fill passes -1 to load every matching row.
 		If maxRows >= 0 Then
+			Dim pageOrder As String = orderString
+			If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[ConstructionCodeID]"
 			' A first page needs no skipping, so a plain TOP is enough and no count query
 			' runs.
 			If startRow = 0 Then
-				scmdbuf = "SELECT TOP " + maxRows.ToString + "  TM1.[ConstructionCodeID], TM1.[ConstructionCodeDescription]" + " FROM [aConstructionCodes] TM1" + m_WhereString + "" + orderString + ""
+				scmdbuf = "SELECT TOP " + maxRows.ToString + "  TM1.[ConstructionCodeID], TM1.[ConstructionCodeDescription]" + " FROM [aConstructionCodes] TM1" + m_WhereString + "" + pageOrder + ""
 			Else
 				' m_WhereString was just set to a clause starting with " WHERE ", so its
 				' trimmed form is never empty and sWhereSep is always " AND " here.
@@ -459,12 +462,12 @@ Public Class avwConstructionCodesDataAdapter
 					Return
 				End If
 				' Pages after the first are built by exclusion. The innermost query takes the
-				' first startRow IDs in orderString order. The middle query takes the next
+				' first startRow IDs in pageOrder order. The middle query takes the next
 				' maxRows IDs not among them, and the outer query returns those rows sorted
 				' again. For startRow 20 and maxRows 10 it skips 20 IDs and returns up to 10.
-				' Page boundaries follow orderString; with an empty Order no ORDER BY is
-				' emitted at any of the three levels.
-				scmdbuf = "SELECT TM1.[ConstructionCodeID], TM1.[ConstructionCodeDescription]" + " FROM [aConstructionCodes] TM1" + " WHERE TM1.[ConstructionCodeID] IN ( SELECT TOP " + maxRows.ToString + " TM1.[ConstructionCodeID] " + " FROM [aConstructionCodes] TM1" + m_WhereString + "" + sWhereSep + "TM1.[ConstructionCodeID]" + " NOT IN ( SELECT TOP " + startRow.ToString + " TM1.[ConstructionCodeID] " + " FROM [aConstructionCodes] TM1" + m_WhereString + "" + orderString + ")" + orderString + ")" + orderString + ""
+				' Page boundaries follow pageOrder; with an empty Order that is
+				' ConstructionCodeID at all three levels.
+				scmdbuf = "SELECT TM1.[ConstructionCodeID], TM1.[ConstructionCodeDescription]" + " FROM [aConstructionCodes] TM1" + " WHERE TM1.[ConstructionCodeID] IN ( SELECT TOP " + maxRows.ToString + " TM1.[ConstructionCodeID] " + " FROM [aConstructionCodes] TM1" + m_WhereString + "" + sWhereSep + "TM1.[ConstructionCodeID]" + " NOT IN ( SELECT TOP " + startRow.ToString + " TM1.[ConstructionCodeID] " + " FROM [aConstructionCodes] TM1" + m_WhereString + "" + pageOrder + ")" + pageOrder + ")" + pageOrder + ""
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[ConstructionCodeID], TM1.[ConstructionCodeDescription]" + " FROM [aConstructionCodes] TM1" + m_WhereString + "" + orderString + " "
@@ -575,11 +578,12 @@ Public Class avwConstructionCodesDataAdapter
 		m__ConstructionCodeDescriptionIsNull = False
 		m_ConstructionCodeDescription = ""
 
-		If (Transaction Is Nothing) Then
+		If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
 			' With no transaction assigned, the one stored in this thread's named data slot is
 			' picked up, so the commands run under that transaction if there is one. Once
-			' taken, it stays on this adapter for later calls.
+			' taken, it is read from the slot again on later calls.
 			Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 
@@ -636,6 +640,7 @@ Public Class avwConstructionCodesDataReader
 #Region " Class Member Declarations "
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -674,6 +679,7 @@ Public Class avwConstructionCodesDataReader
 #Region " Class Specific Code "
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 
 		orderString = GetOrderString(Order, True)
@@ -696,6 +702,7 @@ Public Class avwConstructionCodesDataReader
 
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -745,10 +752,10 @@ Public Class avwConstructionCodesDataReader
 			' The nested Finally blocks close the connection and release the data store even
 			' when closing the reader throws.
 			Try
-				aConstructionCodesSelect3.Close()
+				If Not aConstructionCodesSelect3 Is Nothing Then aConstructionCodesSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -845,7 +852,7 @@ Public Class avwConstructionCodesDataReader
 	End Function
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -856,10 +863,11 @@ Public Class avwConstructionCodesDataReader
 		m_WhereString = ""
 		lV8strDesc = ""
 
-		If (Transaction Is Nothing) Then
+		If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
 			' With no transaction assigned, the reader uses the one stored in this thread's
-			' named data slot, and keeps it for later opens.
+			' named data slot, and reads it from the slot again on later opens.
 			Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 

@@ -22,6 +22,7 @@ Public Class avwContactUserDataAdapter
 	#Region "Transaction"
 
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	Property Transaction() As System.Data.IDbTransaction
 
@@ -30,6 +31,7 @@ Public Class avwContactUserDataAdapter
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 
 	End Property
@@ -108,8 +110,8 @@ Public Class avwContactUserDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim tadbuf(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(tadbuf, dataSet.Tables.Count)
+		Dim tadbuf(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tadbuf, 0)
 		Return tadbuf
     End Function
 
@@ -146,8 +148,8 @@ Public Class avwContactUserDataAdapter
 
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngUserID
         End If
+        fillDataParameters(0).Value = lngUserID
 
     End Sub
     Public Overloads Overridable Function Fill(ByVal dataSet As avwContactUserDataSet, ByVal lngUserID As Long) As Integer Implements IavwContactUserDataAdapter.Fill
@@ -189,8 +191,7 @@ Public Class avwContactUserDataAdapter
 	End Function
 
 	''' <summary>
-	''' The count uses only the user condition and ignores Filter, so with a filter set it can be
-	''' larger than the number of rows Fill loads.
+	''' The count uses the same Filter and user condition as Fill.
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal lngUserID As Long) As Integer Implements IavwContactUserDataAdapter.GetRecordCount
 		Dim nRecordCount As Integer
@@ -206,8 +207,8 @@ Public Class avwContactUserDataAdapter
 	Private Function GetInternalRecordCount(ByVal lngUserID As Long) As Integer
 
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		Dim sWhereCount As String = " WHERE T1.[UserID] = @lngUserID"
-		scmdbuf = "SELECT COUNT(*) FROM ([aContactUserLnk] T1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = T1.[ContactID])" + sWhereCount + "  "
+		Dim sWhereCount As String = " WHERE " + filterString + "  TM1.[UserID] = @lngUserID"
+		scmdbuf = "SELECT COUNT(*) FROM ([aContactUserLnk] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" + sWhereCount + "  "
         cmaContactUserLnkSelect1 = connDefault.GetCommand(scmdbuf, False)
         ' Same guard as in executePrivate: @lngUserID is added once per command.
         If cmaContactUserLnkSelect1.IDbCommand.Parameters.Count = 0 Then
@@ -253,11 +254,10 @@ Public Class avwContactUserDataAdapter
 
     ''' <summary>
     ''' Reuses the user id held in the fill parameter. It throws ArgumentException when no
-    ''' parameters exist yet. A parameter created through GetFillParameters must have its Value set
-    ''' first, because its text is parsed as a Long.
+    ''' parameters exist yet or their Value was never set. The Value's text is parsed as a Long.
     ''' </summary>
     Public Overloads Overridable Function Fill(ByVal dataSet As avwContactUserDataSet) As Integer Implements IavwContactUserDataAdapter.Fill
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Throw New ArgumentException
@@ -267,7 +267,7 @@ Public Class avwContactUserDataAdapter
     End Function
 
     Public Overloads Overridable Function FillPage(ByVal dataSet As avwContactUserDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwContactUserDataAdapter.FillPage
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -528,8 +528,9 @@ Public Class avwContactUserDataAdapter
 
         ' When no transaction was assigned, the one stored in the thread's named data slot is
         ' joined, so work started on the same thread shares it.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
@@ -580,6 +581,7 @@ Public Class avwContactUserDataReader
 	#Region "Transaction"
 
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	Property Transaction() As System.Data.IDbTransaction
 
@@ -588,6 +590,7 @@ Public Class avwContactUserDataReader
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 
 	End Property
@@ -599,6 +602,7 @@ Public Class avwContactUserDataReader
     ''' through Cleanup.
     ''' </summary>
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -649,10 +653,10 @@ Public Class avwContactUserDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                aContactUserLnkSelect3.Close()
+                If Not aContactUserLnkSelect3 Is Nothing Then aContactUserLnkSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -764,10 +768,11 @@ Public Class avwContactUserDataReader
         scmdbuf = ""
         m_WhereString = ""
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' Same rule as the adapter: without an explicit transaction, the thread's slot
             ' transaction is used.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub
@@ -777,7 +782,7 @@ Public Class avwContactUserDataReader
     Protected Sub Cleanup()
 
         'dispose DataStores 
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
 
     End Sub
 

@@ -18,6 +18,7 @@ Public Class avwEmployeeProceduresDataAdapter
     'DA level variables
     Private avwEmployeeProceduresSet As avwEmployeeProceduresDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -125,6 +126,7 @@ Public Class avwEmployeeProceduresDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -192,9 +194,9 @@ Public Class avwEmployeeProceduresDataAdapter
 
     'Interface method avwEmployeeProceduresDataSet.
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        ' The array is sized one past the table count, and the copy starts at index Count.
-        Dim tables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+        ' The array holds one entry per table, copied from index 0.
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
         Return tables
     End Function
 
@@ -224,8 +226,8 @@ Public Class avwEmployeeProceduresDataAdapter
     Private Sub SetFillParameters(ByVal intContactID As Integer)
         If Me.fillDataParameters Is Nothing Then
             GetFillParameters()
-            Me.fillDataParameters(0).Value = intContactID
         End If
+        Me.fillDataParameters(0).Value = intContactID
     End Sub
 
     'Fill avwEmployeeProceduresDataSet
@@ -363,9 +365,9 @@ Public Class avwEmployeeProceduresDataAdapter
     'Fill avwEmployeeProceduresDataSet
     Public Overridable Function Fill(ByVal dataSet As RalroLix.avwEmployeeProceduresDataSet) As Integer Implements IavwEmployeeProceduresDataAdapter.Fill
 
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
             ' Filling without a contact ID reuses the value held in the stored fill parameter.
-            ' ArgumentException is thrown when the parameters were never created.
+            ' ArgumentException is thrown when the parameters were never created or have no Value.
             Fill(dataSet, Int32.Parse(Me.fillDataParameters(0).Value.ToString()))
         Else
             ' Raised when GetFillParameters and SetFillParameters have not run yet, so there is no
@@ -379,7 +381,7 @@ Public Class avwEmployeeProceduresDataAdapter
     'FillPage avwEmployeeProceduresDataSet
     Public Overridable Function FillPage(ByVal dataSet As RalroLix.avwEmployeeProceduresDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwEmployeeProceduresDataAdapter.FillPage
 
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, Int32.Parse(Me.fillDataParameters(0).Value.ToString()), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -559,10 +561,11 @@ Public Class avwEmployeeProceduresDataAdapter
 
 
         ' Use the current thread's active transaction, if none is set.
-        If Me.Transaction Is Nothing Then
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' Only Fill and FillPage call Initialize. GetRecordCount runs with whatever
             ' Transaction already holds, or none.
             Me.Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

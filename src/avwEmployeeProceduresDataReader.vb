@@ -14,6 +14,7 @@ Public Class avwEmployeeProceduresDataReader
 
 	'Transaction variables
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	' Deklarit generated variables
 	Dim filterCondition As String
@@ -53,6 +54,7 @@ Public Class avwEmployeeProceduresDataReader
 #Region "Initialize Reader"
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 		' Order strings are rebuilt on each open, so changes to Order made after construction
 		' take effect here.
@@ -74,6 +76,7 @@ Public Class avwEmployeeProceduresDataReader
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -136,11 +139,11 @@ Public Class avwEmployeeProceduresDataReader
 			' Nested Finally blocks ensure a failure closing the reader still closes the
 			' connection.
 			Try
-				aEmployeeProceduresSelect3.Close()
+				If Not aEmployeeProceduresSelect3 Is Nothing Then aEmployeeProceduresSelect3.Close()
 			Finally
 				Try
 					' Call connDefault.Close() in a finally block, but call Cleanup in the 2nd level finally
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -254,7 +257,7 @@ Public Class avwEmployeeProceduresDataReader
 	''' Disposes the data store.
 	''' </summary>
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub
 
 	''' <summary>
@@ -268,9 +271,10 @@ Public Class avwEmployeeProceduresDataReader
 		sWhereString = ""
 
 		'Get the transaction from the "ThreadData"
-		If (Me.Transaction Is Nothing) Then
+		If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
 			' The thread slot is read only when no transaction was set explicitly.
 			Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 

@@ -20,6 +20,7 @@ Public Class avwHydroHoursDataAdapter
 #Region "Member Variables"
 	Private avwHydroHoursSet As avwHydroHoursDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -103,6 +104,7 @@ Public Class avwHydroHoursDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -185,8 +187,8 @@ Public Class avwHydroHoursDataAdapter
 
 #Region "FillSchema"
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim schemas(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(schemas, dataSet.Tables.Count)
+		Dim schemas(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(schemas, 0)
 
 		Return schemas
 	End Function
@@ -220,8 +222,8 @@ Public Class avwHydroHoursDataAdapter
 	Private Sub SetFillParameters(ByVal intJobID As Long)
 		If (fillDataParameters Is Nothing) Then
 			GetFillParameters()
-			fillDataParameters(0).Value = intJobID
 		End If
+		fillDataParameters(0).Value = intJobID
 	End Sub
 
 #End Region
@@ -359,7 +361,7 @@ Public Class avwHydroHoursDataAdapter
 	''' exist yet.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As avwHydroHoursDataSet) As Integer Implements IavwHydroHoursDataAdapter.Fill
-		If (Not (fillDataParameters) Is Nothing) Then
+		If (Not (fillDataParameters) Is Nothing AndAlso Not (fillDataParameters(0).Value) Is Nothing) Then
 			Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString))
 		Else
 			Throw New ArgumentException()
@@ -368,7 +370,7 @@ Public Class avwHydroHoursDataAdapter
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As avwHydroHoursDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwHydroHoursDataAdapter.FillPage
-		If (Not (fillDataParameters) Is Nothing) Then
+		If (Not (fillDataParameters) Is Nothing AndAlso Not (fillDataParameters(0).Value) Is Nothing) Then
 			FillPage(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString), startRow, maxRows)
 		Else
 			Throw New ArgumentException()
@@ -585,11 +587,12 @@ Public Class avwHydroHoursDataAdapter
 		m_JobID = 0
 
 		' With no transaction set, any transaction stored in the thread's named data slot is
-		' used, so work on the same thread shares it.
-		If Transaction Is Nothing Then
+		' used, read afresh on each fill, so work on the same thread shares it.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData( _
 			   System.Threading.Thread.GetNamedDataSlot( _
 			   DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 
 	End Sub
@@ -607,6 +610,7 @@ Public Class avwHydroHoursDataReader
 
 #Region "Member Variables"
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -651,6 +655,7 @@ Public Class avwHydroHoursDataReader
 	''' A new DataStore is made on each Open because Dispose disposes the previous one.
 	''' </summary>
 	Private Sub init_reader()
+		If Not (dsDefault Is Nothing) Then Dispose()
 		Initialize()
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
@@ -667,6 +672,7 @@ Public Class avwHydroHoursDataReader
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 #End Region
@@ -716,10 +722,10 @@ Public Class avwHydroHoursDataReader
 			' Nested Finally blocks ensure the connection close and the store cleanup still
 			' run when an earlier step throws.
 			Try
-				aHydroHoursSelect3.Close()
+				If Not (aHydroHoursSelect3 Is Nothing) Then aHydroHoursSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If Not (connDefault Is Nothing) Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -825,14 +831,14 @@ Public Class avwHydroHoursDataReader
 
 #Region "Cleanup"
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not (dsDefault Is Nothing) Then dsDefault.Dispose()
 	End Sub
 #End Region
 
 #Region "Initialize"
 	''' <summary>
 	''' Clears per-open state and picks up any transaction stored in the thread's named data
-	''' slot when none is set.
+	''' slot when none is set, afresh on each Open.
 	''' </summary>
 	Private Sub Initialize()
 
@@ -840,10 +846,11 @@ Public Class avwHydroHoursDataReader
 		m_Closed = False
 		scmdbuf = ""
 		sWhereString = ""
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData( _
 			   System.Threading.Thread.GetNamedDataSlot( _
 			   DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 #End Region

@@ -16,12 +16,14 @@ Public Class avwJobDetailsDataAdapter
 
 	Private avwJobDetailsSet As avwJobDetailsDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Public Property [Transaction]() As System.Data.IDbTransaction
 		Get
 			Return daCurrentTransaction
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -146,8 +148,8 @@ Public Class avwJobDetailsDataAdapter
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
 		' do nothing
-		Dim ret(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(ret, dataSet.Tables.Count)
+		Dim ret(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(ret, 0)
 		Return ret
 	End Function
 #End Region 'Dummy FillSchema
@@ -263,16 +265,15 @@ Public Class avwJobDetailsDataAdapter
 		End Try
 	End Function
     ''' <summary>
-    ''' Counts only jobs that join to a row in xCompanies. The Filter property is not part of this
-    ''' count.
+    ''' Counts only jobs that join to a row in xCompanies. The Filter property applies, as in Fill.
     ''' </summary>
     Private Function GetInternalRecordCount(ByVal lngJobID As Long) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(Me.Transaction)
 
 		Dim sWhereString As String
-		sWhereString = " WHERE T1.[JobID] = @lngJobID"
+		sWhereString = " WHERE " + filterString + "  TM1.[JobID] = @lngJobID"
 
-		scmdbuf = "SELECT COUNT(*) FROM ([aJobs] T1 INNER JOIN [xCompanies] T2 ON T2.[CompanyID] = T1.[CompanyID])" + sWhereString + "  "
+		scmdbuf = "SELECT COUNT(*) FROM ([aJobs] TM1 INNER JOIN [xCompanies] T2 ON T2.[CompanyID] = TM1.[CompanyID])" + sWhereString + "  "
 
 		'Create the command
 		cmaJobsSelect1 = connDefault.GetCommand(scmdbuf, False)
@@ -331,10 +332,10 @@ Public Class avwJobDetailsDataAdapter
 
     ''' <summary>
     ''' Needs a job ID stored by an earlier call that set the fill parameters. Without one it throws
-    ''' ArgumentException.
+    ''' ArgumentException, also when the parameters were taken with no value set.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwJobDetailsDataSet) As Integer Implements IavwJobDetailsDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 		Else
 			Throw New System.ArgumentException
@@ -343,7 +344,7 @@ Public Class avwJobDetailsDataAdapter
 	End Function
 
     Public Overridable Function FillPage(ByVal dataSet As avwJobDetailsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwJobDetailsDataAdapter.FillPage
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), startRow, maxRows)
 		Else
 			Throw New System.ArgumentException
@@ -590,9 +591,10 @@ Public Class avwJobDetailsDataAdapter
 		Me.m_CompanyID = 0
 
 		' An explicit Transaction wins. Otherwise the transaction is taken from the thread's named
-		' data slot, and it stays set for later calls on this instance.
-		If Me.Transaction Is Nothing Then
+		' data slot, read again on each later call on this instance.
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 
 	End Sub

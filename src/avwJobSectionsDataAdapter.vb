@@ -35,6 +35,7 @@ Public Class avwJobSectionsDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 		
@@ -78,6 +79,7 @@ End Enum
 
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -149,8 +151,8 @@ End Enum
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim localTable As DataTable() = New DataTable(dataSet.Tables.Count) {}
-        dataSet.Tables.CopyTo(localTable, dataSet.Tables.Count)
+        Dim localTable As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(localTable, 0)
         Return localTable
     End Function
 
@@ -180,9 +182,8 @@ End Enum
 	Private Sub SetFillParameters(ByVal lngJobID As Long)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-
-			fillDataParameters(0).Value = lngJobID
 		End If
+		fillDataParameters(0).Value = lngJobID
 	End Sub
 
 	''' <summary>
@@ -318,7 +319,7 @@ End Enum
     ''' it throws ArgumentException.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwJobSectionsDataSet) As Integer Implements IavwJobSectionsDataAdapter.Fill
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not (fillDataParameters(0).Value Is Nothing) Then
                 Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
             Else
                 Throw New ArgumentException
@@ -328,7 +329,7 @@ End Enum
 
 	Public Overridable Function FillPage(ByVal dataSet As avwJobSectionsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwJobSectionsDataAdapter.FillPage
 
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not (fillDataParameters(0).Value Is Nothing) Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -501,9 +502,10 @@ End Enum
 		m__JobIDIsNull = False
 		m_JobID = Nothing
 		' Without an explicit transaction, the one stored in the DeKlarit named thread slot is
-		' used, so calls on the same thread join it. Once set, it is kept for later calls.
-		If Transaction Is Nothing Then
+		' used, so calls on the same thread join it. It is read from the slot again on later calls.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
 	End Sub

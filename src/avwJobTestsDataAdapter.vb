@@ -18,6 +18,7 @@ Public Class avwJobTestsDataAdapter
 	Private avwJobTestsSet as avwJobTestsDataSet
 	
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	
 	' Filter properties
 	Private filterCondition As String
@@ -95,6 +96,7 @@ Public Class avwJobTestsDataAdapter
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 	
@@ -168,9 +170,9 @@ Public Class avwJobTestsDataAdapter
 	End Property
 	
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim dataTables(dataSet.Tables.Count) as DataTable
+		Dim dataTables(dataSet.Tables.Count - 1) as DataTable
 		
-		dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+		dataSet.Tables.CopyTo(dataTables, 0)
 		Return (dataTables)
 	End Function
 	
@@ -199,13 +201,13 @@ Public Class avwJobTestsDataAdapter
 	
 	Private Sub SetFillParameters(ByVal intJobID as Int64, ByVal intTestID as Int64)
 		
-		' Values are written only when the array is first created here. Once GetFillParameters has
-		' run, later calls leave the stored values as they are.
+		' The array is created here on first use. Every call stores its values, so the stored
+		' values are those of the last call.
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = intJobID
-			fillDataParameters(1).Value = intTestID
 		End If
+		fillDataParameters(0).Value = intJobID
+		fillDataParameters(1).Value = intTestID
 		
 	End Sub
 	
@@ -357,8 +359,8 @@ Public Class avwJobTestsDataAdapter
 	
 	Public Overridable Function Fill(ByVal dataSet As avwJobTestsDataSet) As Integer Implements IavwJobTestsDataAdapter.Fill
 		' Relies on the values set by an earlier SetFillParameters. Throws ArgumentException when
-		' no parameters exist yet.
-		If fillDataParameters IsNot Nothing Then
+		' no parameters or values exist yet.
+		If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing Then
 			Fill(dataSet , Long.Parse(fillDataParameters(0).Value.ToString) , Long.Parse(fillDataParameters(1).Value.ToString))
 		Else
 			Throw New ArgumentException()
@@ -368,7 +370,7 @@ Public Class avwJobTestsDataAdapter
 	
 	' FillPage to return only part of the result
 	Public Overridable Function FillPage(ByVal  dataSet As avwJobTestsDataSet, ByVal startRow As int32, ByVal maxRows As int32) As Integer Implements IavwJobTestsDataAdapter.FillPage
-		If fillDataParameters IsNot Nothing Then
+		If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing Then
 			FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString) , Long.Parse(fillDataParameters(1).Value.ToString), startRow, maxRows)
 		Else
 			Throw New ArgumentException()
@@ -485,7 +487,7 @@ Public Class avwJobTestsDataAdapter
 	
 	''' <summary>
 	''' Resets the per-call state. If no transaction is set, it takes the one stored in the thread's
-	''' named data slot, and that one stays assigned for later calls.
+	''' named data slot, and reads the slot again on later calls.
 	''' </summary>
 	Private Sub Initialize()
 		resourceManager = deklarit.utils.ResourceManager.Instance
@@ -509,8 +511,9 @@ Public Class avwJobTestsDataAdapter
 		m__JobIDIsNull = false
 		m_JobID = 0
 		
-		If Me.Transaction Is Nothing Then
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 		
 	End Sub

@@ -22,6 +22,7 @@ Public Class avwLocationsDataAdapter
 
     ' Current (optional) transaction
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ' Master table query filter condition (in SQL string format).
     Private filterCondition As String
@@ -111,6 +112,7 @@ Private aLocationsSelect2 As IDataReader
 
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -156,9 +158,9 @@ Private aLocationsSelect2 As IDataReader
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-        Dim dataTables(dataSet.Tables.Count) As DataTable
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
 
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        dataSet.Tables.CopyTo(dataTables, 0)
 
         Return dataTables
 
@@ -188,14 +190,12 @@ Private aLocationsSelect2 As IDataReader
 
     Private Sub SetFillParameters(ByVal strDescription As String)
 
-        ' The value is stored only when the parameter array is first created. Later calls leave
-        ' the stored description unchanged, so the overloads without a description reuse the first
-        ' one given.
+        ' The parameter array is created on first use, and every call stores its description, so
+        ' the overloads without a description reuse the last one given.
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-            fillDataParameters(0).Value = strDescription
-
         End If
+        fillDataParameters(0).Value = strDescription
 
     End Sub
 
@@ -284,10 +284,10 @@ Private aLocationsSelect2 As IDataReader
 
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-        ' The count applies only the description test; Filter is not included.
-        Dim whereString As String = " WHERE [LocationDescription] like @strDescription + '%'"
+        ' The count applies Filter and the description test, as Fill does.
+        Dim whereString As String = " WHERE " & filterString & "  TM1.[LocationDescription] like @strDescription + '%'"
 
-        scmdbuf = "SELECT COUNT(*) FROM [aLocations]" + whereString + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [aLocations] TM1" + whereString + "  "
 
         cmaLocationsSelect1 = connDefault.GetCommand(scmdbuf, False)
 
@@ -355,7 +355,7 @@ Private aLocationsSelect2 As IDataReader
     ' Fills the dataSet with the data fetched from the DataReader
     Public Overridable Function Fill(ByVal dataSet As avwLocationsDataSet) As Integer Implements IavwLocationsDataAdapter.Fill
 
-        If (Not (fillDataParameters) Is Nothing) Then
+        If (Not (fillDataParameters) Is Nothing AndAlso Not (fillDataParameters(0).Value) Is Nothing) Then
 
             ' Reuses the description stored by an earlier call. Before any such call there is
             ' nothing stored, so it throws.
@@ -370,7 +370,7 @@ Private aLocationsSelect2 As IDataReader
     Public Overridable Function FillPage(ByVal dataSet As avwLocationsDataSet, ByVal startRow As Integer, _
            ByVal maxRows As Integer) As Integer Implements IavwLocationsDataAdapter.FillPage
 
-        If (Not (fillDataParameters) Is Nothing) Then
+        If (Not (fillDataParameters) Is Nothing AndAlso Not (fillDataParameters(0).Value) Is Nothing) Then
 
             FillPage(dataSet, fillDataParameters(0).Value.ToString(), startRow, maxRows)
 
@@ -385,10 +385,12 @@ Public Sub executePrivate(ByVal startRow As Integer, ByVal maxRows As Integer)
     ' connector. If Filter was never set it is Nothing, and & treats it as an empty string.
     m_WhereString=" WHERE " & filterString & "  TM1.[LocationDescription] like @strDescription + '%'"
     If maxRows >= 0 Then
+        Dim pageOrder As String = orderString
+        If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[LocationID]"
         If startRow = 0 Then
 
 
-            scmdbuf = "SELECT TOP " & maxRows.ToString() &  "  TM1.[LocationID], TM1.[LocationDescription] FROM [aLocations] TM1" & m_WhereString & "" & orderString & ""
+            scmdbuf = "SELECT TOP " & maxRows.ToString() &  "  TM1.[LocationID], TM1.[LocationDescription] FROM [aLocations] TM1" & m_WhereString & "" & pageOrder & ""
 
         Else
             Dim rowCount As Integer
@@ -408,7 +410,7 @@ Public Sub executePrivate(ByVal startRow As Integer, ByVal maxRows As Integer)
             ' unchanged.
             If m_TopRowCount = 0 Then Exit Sub
             ' Paged fetch with order
-            scmdbuf = "SELECT TM1.[LocationID], TM1.[LocationDescription] FROM [aLocations] TM1 WHERE TM1.[LocationID] IN ( SELECT TOP " & maxRows.ToString() &  " TM1.[LocationID]  FROM [aLocations] TM1" & m_WhereString & "" & sWhereSep & "TM1.[LocationID] NOT IN ( SELECT TOP " & startRow.ToString() &  " TM1.[LocationID]  FROM [aLocations] TM1" & m_WhereString & "" & orderString & ")" & orderString & ")" & orderString & ""
+            scmdbuf = "SELECT TM1.[LocationID], TM1.[LocationDescription] FROM [aLocations] TM1 WHERE TM1.[LocationID] IN ( SELECT TOP " & maxRows.ToString() &  " TM1.[LocationID]  FROM [aLocations] TM1" & m_WhereString & "" & sWhereSep & "TM1.[LocationID] NOT IN ( SELECT TOP " & startRow.ToString() &  " TM1.[LocationID]  FROM [aLocations] TM1" & m_WhereString & "" & pageOrder & ")" & pageOrder & ")" & pageOrder & ""
 
 
         End If
@@ -562,10 +564,11 @@ End Function
     m__LocationDescriptionIsNull = False
     m_LocationDescription = ""
         ' Get the transaction
-        If (Transaction Is Nothing) Then
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
             ' The transaction is read from the thread's named slot only when none was set, so an
-            ' explicitly assigned Transaction takes precedence.
+            ' explicitly assigned Transaction takes precedence. The slot is read again on each call.
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
@@ -581,6 +584,7 @@ Public Class avwLocationsDataReader
 
     ' Current (optional) transaction
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ' Master table query filter condition (in SQL string format).
     Private filterCondition As String
@@ -622,6 +626,7 @@ Private aLocationsSelect3 As IDataReader
 
     Private Sub init_reader()
 
+	    If (Not (dsDefault) Is Nothing) Then Dispose()
 	    Initialize()
 
 	    orderString = GetOrderString(Order, True)
@@ -642,6 +647,7 @@ Private aLocationsSelect3 As IDataReader
 
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -685,12 +691,12 @@ End Function
 		 
 			Try
 				' Can throw if the user tries to Close us after the call to Dispose
-				Me.aLocationsSelect3.Close()
+				If (Not (Me.aLocationsSelect3) Is Nothing) Then Me.aLocationsSelect3.Close()
 			Finally
                 ' The nested Finally blocks close the connection and dispose the DataStore even
                 ' when closing the reader throws.
                 Try
-                    connDefault.Close()
+                    If (Not (connDefault) Is Nothing) Then connDefault.Close()
                 Finally
                     
 			        Me.Cleanup()
@@ -801,7 +807,7 @@ End Function
 #Region " Initialization and Cleanup "
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If (Not (dsDefault) Is Nothing) Then dsDefault.Dispose()
 
     End Sub
 
@@ -812,9 +818,10 @@ End Function
     scmdbuf = ""
     m_WhereString = ""
     lV8strDesc = ""
-        ' Get the Transaction
-        If (Transaction Is Nothing) Then
+        ' Get the Transaction, again from the slot on each Open when it came from there
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 

@@ -19,6 +19,7 @@ Public Class avwOrderJobsDataAdapter
     Implements IavwOrderJobsDataAdapter
     Private avwOrderJobsSet As avwOrderJobsDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -86,6 +87,7 @@ Public Class avwOrderJobsDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -149,8 +151,8 @@ Public Class avwOrderJobsDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
         Dim dataTables As DataTable()
-        ReDim dataTables(dataSet.Tables.Count)
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        ReDim dataTables(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
     End Function
 
@@ -181,16 +183,15 @@ Public Class avwOrderJobsDataAdapter
     End Function
 
     ''' <summary>
-    ''' The values are stored only when the parameter array is first created. A later call with
-    ''' other IDs leaves the first pair in place, and the parameterless Fill and FillPage read
-    ''' that pair back.
+    ''' The parameter array is created on first use. Every call stores its IDs, and the
+    ''' parameterless Fill and FillPage read the last pair back.
     ''' </summary>
     Private Sub SetFillParameters(ByVal lngOrderID As Long, ByVal lngJobID As Long)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngOrderID
-            fillDataParameters(1).Value = lngJobID
         End If
+        fillDataParameters(0).Value = lngOrderID
+        fillDataParameters(1).Value = lngJobID
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As avwOrderJobsDataSet, ByVal lngOrderID As Long, ByVal lngJobID As Long) As Integer Implements IavwOrderJobsDataAdapter.Fill
@@ -317,9 +318,9 @@ Public Class avwOrderJobsDataAdapter
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As avwOrderJobsDataSet) As Integer Implements IavwOrderJobsDataAdapter.Fill
-        ' A previous call must have stored order and job IDs in fillDataParameters; otherwise
-        ' this throws ArgumentException.
-        If fillDataParameters IsNot Nothing Then
+        ' A previous call must have stored order and job IDs in fillDataParameters; otherwise,
+        ' also when the parameters hold no values, this throws ArgumentException.
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), Long.Parse(fillDataParameters(1).Value.ToString()))
         Else
             Throw New ArgumentException()
@@ -328,7 +329,7 @@ Public Class avwOrderJobsDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As avwOrderJobsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwOrderJobsDataAdapter.FillPage
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), Long.Parse(fillDataParameters(1).Value.ToString()), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -480,9 +481,10 @@ Public Class avwOrderJobsDataAdapter
         Me.m_CompanyID = 0
 
         ' A transaction set through the property takes priority. Otherwise the one stored in
-        ' the thread's named data slot is used, which may be Nothing.
-        If Transaction Is Nothing Then
+        ' the thread's named data slot is used, read again on each call, which may be Nothing.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = Thread.GetData((Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)))
+            m_TransactionFromSlot = True
         End If
     End Sub
 

@@ -21,6 +21,7 @@ Public Class avwOrdersBySupplierDataAdapter
 
 	Private avwOrdersBySupplierSet As avwOrdersBySupplierDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -76,6 +77,7 @@ Public Class avwOrdersBySupplierDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -188,15 +190,15 @@ Public Class avwOrdersBySupplierDataAdapter
 	End Function
 
 	''' <summary>
-	''' Values are written only when the array is still Nothing. Once the parameters are cached,
-	''' later calls leave the stored values as they were first set.
+	''' The array is created only when it is still Nothing. Every call writes its values, so the
+	''' parameterless overloads use those of the latest call.
 	''' </summary>
 	Private Sub SetFillParameters(ByVal lngSupplierID As Int64, ByVal blnComplete As Boolean)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = lngSupplierID
-			fillDataParameters(1).Value = blnComplete
 		End If
+		fillDataParameters(0).Value = lngSupplierID
+		fillDataParameters(1).Value = blnComplete
 	End Sub
 	''' <summary>
 	''' Initialize must run before the connection is obtained, because it may take the
@@ -317,7 +319,7 @@ Public Class avwOrdersBySupplierDataAdapter
 	''' before reuse.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As avwOrdersBySupplierDataSet) As Integer Implements IavwOrdersBySupplierDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
 			Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString), Boolean.Parse(fillDataParameters(1).Value.ToString))
 		Else
 			Throw New ArgumentException
@@ -326,7 +328,7 @@ Public Class avwOrdersBySupplierDataAdapter
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As avwOrdersBySupplierDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwOrdersBySupplierDataAdapter.FillPage
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
 			FillPage(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString), Boolean.Parse(fillDataParameters(1).Value.ToString), startRow, maxRows)
 		Else
 			Throw New ArgumentException
@@ -480,8 +482,9 @@ Public Class avwOrdersBySupplierDataAdapter
 		m_OrderSupplierID = 0
 		m__OrderCompleteIsNull = False
 		m_OrderComplete = False
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 

@@ -17,6 +17,7 @@ Public Class avwPartCategoryCheckDataAdapter
 
   Private avwPartCategoryCheckSet As avwPartCategoryCheckDataSet
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private filterCondition As String
   Private filterString As String
   Private filterStringCond As String
@@ -90,6 +91,7 @@ Public Class avwPartCategoryCheckDataAdapter
     End Get
     Set(ByVal Value As IDbTransaction)
       daCurrentTransaction = Value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -173,8 +175,8 @@ Public Class avwPartCategoryCheckDataAdapter
 
   Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-    Dim tables(dataSet.Tables.Count) As DataTable
-    dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+    Dim tables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(tables, 0)
     Return tables
   End Function
 
@@ -207,8 +209,8 @@ Public Class avwPartCategoryCheckDataAdapter
     If (fillDataParameters Is Nothing) Then
 
       GetFillParameters()
-      fillDataParameters(0).Value = strDescription
     End If
+    fillDataParameters(0).Value = strDescription
   End Sub
 
   Public Overridable Overloads Function Fill(ByVal dataSet As avwPartCategoryCheckDataSet, ByVal strDescription As String) As Integer Implements IavwPartCategoryCheckDataAdapter.Fill
@@ -271,9 +273,9 @@ Public Class avwPartCategoryCheckDataAdapter
 
     connDefault = Me.dsDefault.GetReadWriteConnection(daCurrentTransaction)
     Dim temp278 As String
-    ' Only the description pattern applies here; Filter and Order do not change the count.
-    temp278 = " WHERE [PartCategoryDescription] like @strDescription"
-    scmdbuf = "SELECT COUNT(*) FROM [aPartCategories]" & temp278 & "  "
+    ' The Filter and the description pattern apply here, as in the fill; Order does not.
+    temp278 = " WHERE " & filterString & "  [PartCategoryDescription] like @strDescription"
+    scmdbuf = "SELECT COUNT(*) FROM [aPartCategories] TM1" & temp278 & "  "
     cmaPartCategoriesSelect1 = connDefault.GetCommand(scmdbuf, False)
     ' The parameter is added only when the command has none, so a command that already holds it
     ' does not get a second one.
@@ -332,7 +334,7 @@ Public Class avwPartCategoryCheckDataAdapter
   ''' </summary>
   Public Overridable Overloads Function Fill(ByVal dataSet As avwPartCategoryCheckDataSet) As Integer Implements IavwPartCategoryCheckDataAdapter.Fill
 
-    If (Not fillDataParameters Is Nothing) Then
+    If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
       Fill(dataSet, fillDataParameters(0).Value.ToString)
     Else
       Throw New ArgumentException
@@ -344,7 +346,7 @@ Public Class avwPartCategoryCheckDataAdapter
 
   Public Overridable Overloads Function FillPage(ByVal dataSet As avwPartCategoryCheckDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwPartCategoryCheckDataAdapter.FillPage
 
-    If (Not fillDataParameters Is Nothing) Then
+    If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
       FillPage(dataSet, fillDataParameters(0).Value.ToString, startRow, maxRows)
     Else
       Throw New ArgumentException
@@ -457,7 +459,7 @@ Public Class avwPartCategoryCheckDataAdapter
 
   ''' <summary>
   ''' Resets the state held between calls. A transaction from the thread slot is taken only when
-  ''' none is set, and it then stays for later calls.
+  ''' none is set explicitly, and the slot is read again on every call.
   ''' </summary>
   Private Sub Initialize()
     resourceManager = Deklarit.Utils.ResourceManager.Instance
@@ -474,8 +476,9 @@ Public Class avwPartCategoryCheckDataAdapter
     m__PartCategoryDescriptionIsNull = False
     m_PartCategoryDescription = ""
 
-    If (Transaction Is Nothing) Then
+    If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
       Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+      m_TransactionFromSlot = True
     End If
   End Sub
 

@@ -61,6 +61,7 @@ Public Class avwPartCheckNumberDataAdapter
 
     'Current Transaction
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ' Adapter filtering properties
     Private filterCondition As String
@@ -120,6 +121,7 @@ Public Class avwPartCheckNumberDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -210,11 +212,11 @@ Public Class avwPartCheckNumberDataAdapter
     End Function
 
     Private Sub SetFillParameters(ByVal strNumber As String)
-        ' The value is stored only when the parameters are first created.
+        ' The parameters are created on the first call; every call stores its value.
         If (fillDataParameters Is Nothing) Then
             GetFillParameters()
-            fillDataParameters(0).Value = strNumber
         End If
+        fillDataParameters(0).Value = strNumber
     End Sub
 
     ' Pure ADO.NET fill.
@@ -270,8 +272,8 @@ Public Class avwPartCheckNumberDataAdapter
     Private Function GetInternalRecordCount(ByVal strNumber As String) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-        Dim strWhere As String = " WHERE [PartNumber] like @strNumber"
-        scmdbuf = "SELECT COUNT(*) FROM [aParts]" & strWhere & "  "
+        Dim strWhere As String = " WHERE " & filterString & "  [PartNumber] like @strNumber"
+        scmdbuf = "SELECT COUNT(*) FROM [aParts] TM1" & strWhere & "  "
         cmaPartsSelect1 = connDefault.GetCommand(scmdbuf, False)
 
         ' The parameter is added only when the command has none, so a command that already carries
@@ -325,7 +327,7 @@ Public Class avwPartCheckNumberDataAdapter
     Public Overridable Overloads Function Fill(ByVal dataSet As avwPartCheckNumberDataSet) As Integer Implements IavwPartCheckNumberDataAdapter.Fill
         ' This overload reuses the search text stored in the fill parameter. If no fill parameters
         ' exist yet, it throws ArgumentException.
-        If (fillDataParameters IsNot Nothing) Then
+        If (fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing) Then
             Fill(dataSet, fillDataParameters(0).Value.ToString())
         Else
             Throw New ArgumentException()
@@ -334,7 +336,7 @@ Public Class avwPartCheckNumberDataAdapter
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As avwPartCheckNumberDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwPartCheckNumberDataAdapter.FillPage
-        If (fillDataParameters IsNot Nothing) Then
+        If (fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing) Then
             FillPage(dataSet, fillDataParameters(0).Value.ToString(), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -492,10 +494,11 @@ Public Class avwPartCheckNumberDataAdapter
         m_PartNumber = ""
 
         ' check if 'current' transaction is set
-        If (Transaction Is Nothing) Then
-            ' The thread's named transaction slot is read only while no transaction is set. Once
-            ' picked up, it stays for later calls.
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
+            ' The thread's named transaction slot is read only while no transaction is set
+            ' explicitly, and again on every call.
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 End Class
@@ -545,6 +548,7 @@ Public Class avwPartCheckNumberDataReader
 
     'Current Transaction
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ' Adapter filtering properties
     Private filterCondition As String
@@ -575,6 +579,7 @@ Public Class avwPartCheckNumberDataReader
     End Sub
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
         ' Initialize
         Initialize()
         orderString = GetOrderString(Me.Order, True)
@@ -595,6 +600,7 @@ Public Class avwPartCheckNumberDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -636,11 +642,11 @@ Public Class avwPartCheckNumberDataReader
             ' the reader throws.
             Try
                 ' close reader
-                aPartsSelect3.Close()
+                If aPartsSelect3 IsNot Nothing Then aPartsSelect3.Close()
             Finally
                 Try
                     ' close connection
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -722,7 +728,7 @@ Public Class avwPartCheckNumberDataReader
 #End Region
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -733,10 +739,11 @@ Public Class avwPartCheckNumberDataReader
         lV8strNumb = ""
 
         ' check if 'current' transaction is set
-        If (Transaction Is Nothing) Then
-            ' The thread's named transaction slot is read only while no transaction is set. Once
-            ' picked up, it stays for later calls.
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
+            ' The thread's named transaction slot is read only while no transaction is set
+            ' explicitly, and again on every call.
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 End Class

@@ -71,6 +71,7 @@ Public Class avwQuoteCategoriesDataAdapter
 #Region "Class Member Declarations"
     Private avwQuoteCategoriesSet As avwQuoteCategoriesDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	''' <summary>
 	''' Parts of the generated SQL are kept in fields and reset by Initialize.
@@ -164,6 +165,7 @@ End Sub
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			Me.daCurrentTransaction = Value
+			Me.m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -234,8 +236,8 @@ End Sub
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim cTables() As DataTable : ReDim cTables(dataSet.Tables.Count)
-        dataSet.Tables.CopyTo(cTables, dataSet.Tables.Count)
+        Dim cTables() As DataTable : ReDim cTables(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(cTables, 0)
         Return cTables
     End Function
 
@@ -271,16 +273,16 @@ End Sub
     End Function
 
     ''' <summary>
-    ''' Values are stored only when this call creates the parameter array. If the array already
-    ''' exists, its stored values are left as they are.
+    ''' The parameter array is created when it does not exist yet. Every call stores its values
+    ''' in it, replacing the earlier ones.
     ''' </summary>
     Private Sub SetFillParameters(ByVal lngJobSectionID As Long, ByVal lngGroup As Decimal, ByVal lngSectionID As Long)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngJobSectionID
-            fillDataParameters(1).Value = lngGroup
-            fillDataParameters(2).Value = lngSectionID
         End If
+        fillDataParameters(0).Value = lngJobSectionID
+        fillDataParameters(1).Value = lngGroup
+        fillDataParameters(2).Value = lngSectionID
     End Sub
 
 #Region "Implementation of the Fill Methods"
@@ -430,7 +432,7 @@ End Sub
     Public Overridable Function Fill(ByVal dataSet As avwQuoteCategoriesDataSet) As Integer Implements IavwQuoteCategoriesDataAdapter.Fill
         ' This overload takes its filter from the stored fill parameters. It throws
         ' ArgumentException until GetFillParameters or a filtered fill has created them.
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing AndAlso fillDataParameters(2).Value IsNot Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Decimal.Parse(fillDataParameters(1).Value.ToString), Long.Parse(fillDataParameters(2).Value.ToString))
         Else
             Throw New ArgumentException
@@ -442,7 +444,7 @@ End Sub
     ''' Same rule as Fill: the stored parameters must exist, or ArgumentException is thrown.
     ''' </summary>
     Public Overridable Function FillPage(ByVal dataSet As avwQuoteCategoriesDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteCategoriesDataAdapter.FillPage
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing AndAlso fillDataParameters(2).Value IsNot Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Decimal.Parse(fillDataParameters(1).Value.ToString), Long.Parse(fillDataParameters(2).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -645,7 +647,10 @@ End Sub
 
         ' A fill with no transaction set joins the one stored in the thread's named slot. This
         ' must run before the connection is taken in Fill and FillPage.
-        If Transaction Is Nothing Then Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(TransactionSlotName)), IDbTransaction)
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
 
     End Sub
 

@@ -50,6 +50,7 @@ Public Class avwQuoteCheckDataAdapter
 
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Public Property Transaction() As IDbTransaction
         Get
@@ -57,6 +58,7 @@ Public Class avwQuoteCheckDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             Me.daCurrentTransaction = Value
+            Me.m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -160,8 +162,8 @@ Public Class avwQuoteCheckDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim datatables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(datatables, dataSet.Tables.Count)
+        Dim datatables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(datatables, 0)
         Return datatables
     End Function
 
@@ -196,8 +198,8 @@ Public Class avwQuoteCheckDataAdapter
     Private Sub SetFillParameters(ByVal lngSectionID As Int64)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngSectionID
         End If
+        fillDataParameters(0).Value = lngSectionID
     End Sub
 
     ''' <summary>
@@ -346,7 +348,7 @@ Public Class avwQuoteCheckDataAdapter
     ''' Value, otherwise this throws.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwQuoteCheckDataSet) As Integer Implements IavwQuoteCheckDataAdapter.Fill
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Throw New ArgumentException
@@ -354,7 +356,7 @@ Public Class avwQuoteCheckDataAdapter
         Return 0
     End Function
     Public Overridable Function FillPage(ByVal dataSet As avwQuoteCheckDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteCheckDataAdapter.FillPage
-        If Not (fillDataParameters Is Nothing) Then
+        If Not (fillDataParameters Is Nothing) AndAlso Not fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -485,8 +487,9 @@ Public Class avwQuoteCheckDataAdapter
         m__JobSectionIDIsNull = False
         m_JobSectionID = 0
 
-        If (Transaction Is Nothing) Then
+        If (Transaction Is Nothing OrElse m_TransactionFromSlot) Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

@@ -12,6 +12,7 @@ Public Class avwQuoteSummaryDataAdapter
     ''' This transaction is handed to GetReadWriteConnection on every fill and count.
     ''' </summary>
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ''' <summary>
     ''' Order starts as an empty list, which makes both order strings empty until sort terms are
@@ -29,6 +30,7 @@ Public Class avwQuoteSummaryDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -276,7 +278,7 @@ Public Class avwQuoteSummaryDataAdapter
     ''' ArgumentException.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwQuoteSummaryDataSet) As Integer Implements IavwQuoteSummaryDataAdapter.Fill
-        If (Not (Me.fillDataParameters) Is Nothing) Then
+        If (Not (Me.fillDataParameters) Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing) Then
             Fill(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString()))
         Else
             Throw New System.ArgumentException
@@ -286,7 +288,7 @@ Public Class avwQuoteSummaryDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As avwQuoteSummaryDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwQuoteSummaryDataAdapter.FillPage
-        If (Not (Me.fillDataParameters) Is Nothing) Then
+        If (Not (Me.fillDataParameters) Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing) Then
             FillPage(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString()), startRow, maxRows)
         Else
             Throw New System.ArgumentException
@@ -586,8 +588,9 @@ Public Class avwQuoteSummaryDataAdapter
         ' * Perform initialization
 
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 

@@ -26,6 +26,7 @@ Public Class avwVariationGetNextNumberDataAdapter
    ''' </summary>
    Private avwVariationGetNextNumberSet As avwVariationGetNextNumberDataSet
    Private daCurrentTransaction As IDbTransaction
+   Private m_TransactionFromSlot As Boolean
    Private filterCondition, filterString, filterStringCond, orderString, reverseOrderString As String
    
    ''' <summary>
@@ -45,6 +46,7 @@ Public Class avwVariationGetNextNumberDataAdapter
        End Get
        Set(ByVal Value As IDbTransaction)
            daCurrentTransaction = Value
+           m_TransactionFromSlot = False
        End Set
    End Property
 
@@ -176,8 +178,8 @@ Public Class avwVariationGetNextNumberDataAdapter
    End Property
 
    Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-       Dim AData(dataSet.Tables.Count) As DataTable
-       dataSet.Tables.CopyTo(AData, dataSet.Tables.Count)
+       Dim AData(dataSet.Tables.Count - 1) As DataTable
+       dataSet.Tables.CopyTo(AData, 0)
        Return AData
    End Function
 
@@ -363,11 +365,11 @@ Public Class avwVariationGetNextNumberDataAdapter
    End Function
 
    ''' <summary>
-   ''' Throws ArgumentException until GetFillParameters or a job-specific Fill has created the
-   ''' parameter array. The stored Value is turned back into a Long through its string form.
+   ''' Throws ArgumentException until a job-specific Fill, or a caller through GetFillParameters,
+   ''' has stored a job id. The stored Value is turned back into a Long through its string form.
    ''' </summary>
    Public Overridable Function Fill(ByVal dataSet As avwVariationGetNextNumberDataSet) As Integer Implements IavwVariationGetNextNumberDataAdapter.Fill
-       If (Not (fillDataParameters) Is Nothing) Then
+       If (Not (fillDataParameters) Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
            Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
        Else
            Throw New ArgumentException()
@@ -376,7 +378,7 @@ Public Class avwVariationGetNextNumberDataAdapter
    End Function
 
    Public Overridable Function FillPage(ByVal dataSet As avwVariationGetNextNumberDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationGetNextNumberDataAdapter.FillPage
-       If (Not (fillDataParameters) Is Nothing) Then
+       If (Not (fillDataParameters) Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
            FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), startRow, maxRows)
        Else
            Throw New ArgumentException()
@@ -511,8 +513,8 @@ Public Class avwVariationGetNextNumberDataAdapter
 #Region " Initialize Method "
    ''' <summary>
    ''' Resets all per-call query state. When no transaction has been set, it takes the one stored
-   ''' in the thread's named data slot, so calls on the same thread join that transaction. Once
-   ''' set, it stays set for later calls on this instance.
+   ''' in the thread's named data slot, so calls on the same thread join that transaction. The
+   ''' slot is read again on every call; a transaction set by the caller stays set.
    ''' </summary>
    Private Sub Initialize()
        resourceManager = Deklarit.Utils.ResourceManager.Instance
@@ -534,8 +536,9 @@ Public Class avwVariationGetNextNumberDataAdapter
        Me.m__JobIDIsNull = False
        Me.m_JobID = 0
 
-       If Transaction Is Nothing Then
+       If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
        End If
        
    End Sub

@@ -19,6 +19,7 @@ Public Class avwVariationGetNextNumberDataReader
 #Region "Ctor & Member Variables & Methods for Query Components"
 
 Private daCurrentTransaction As IDbTransaction
+Private m_TransactionFromSlot As Boolean
 Private filterCondition, filterString, filterStringCond, orderString, reverseOrderString As String
 
    ''' <summary>
@@ -38,6 +39,7 @@ Private filterCondition, filterString, filterStringCond, orderString, reverseOrd
        End Get
        Set(ByVal Value As IDbTransaction)
            daCurrentTransaction = Value
+           m_TransactionFromSlot = False
        End Set
    End Property
 #End Region
@@ -48,6 +50,7 @@ Private filterCondition, filterString, filterStringCond, orderString, reverseOrd
        ''' Close.
        ''' </summary>
        Private Sub init_reader()
+           If Not dsDefault Is Nothing Then Dispose()
            Initialize()
            orderString = GetOrderString(Me.Order, True)
            reverseOrderString = GetOrderString(Me.Order, False)
@@ -117,10 +120,10 @@ Private filterCondition, filterString, filterStringCond, orderString, reverseOrd
            If (Not (m_Disposed)) Then
                m_Disposed = True
                Try
-                   aVariationsSelect3.Close()
+                   If Not aVariationsSelect3 Is Nothing Then aVariationsSelect3.Close()
                Finally
                    Try
-                       connDefault.Close()
+                       If Not connDefault Is Nothing Then connDefault.Close()
                    Finally
                        Cleanup()
                    End Try
@@ -202,12 +205,12 @@ Private filterCondition, filterString, filterStringCond, orderString, reverseOrd
        Private aVariationsSelect3 As IDataReader
 
        Protected Sub Cleanup()
-           dsDefault.Dispose()
+           If Not dsDefault Is Nothing Then dsDefault.Dispose()
        End Sub
 #Region " Initialize Method "
        ''' <summary>
-       ''' When no transaction has been set, it uses the one in the thread's named data slot; once
-       ''' set, it is kept for later Open calls.
+       ''' When no transaction has been set, it uses the one in the thread's named data slot, read
+       ''' again on every Open.
        ''' </summary>
        Private Sub Initialize()
            m_Disposed = False
@@ -215,8 +218,9 @@ Private filterCondition, filterString, filterStringCond, orderString, reverseOrd
            scmdbuf = ""
            sWhereString = ""
        
-           If Transaction Is Nothing Then
+           If Transaction Is Nothing OrElse m_TransactionFromSlot Then
                Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+               m_TransactionFromSlot = True
            End If
        End Sub
 #End Region

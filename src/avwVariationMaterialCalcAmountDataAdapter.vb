@@ -19,6 +19,7 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
     Private avwVariationMaterialCalcAmountSet As avwVariationMaterialCalcAmountDataSet
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
 
@@ -80,6 +81,7 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -151,9 +153,9 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim schemaTables(dataSet.Tables.Count) As DataTable
+        Dim schemaTables(dataSet.Tables.Count - 1) As DataTable
         ' Copy the original schema tables to the target schema tables
-        dataSet.Tables.CopyTo(schemaTables, dataSet.Tables.Count)
+        dataSet.Tables.CopyTo(schemaTables, 0)
         Return schemaTables
     End Function
 
@@ -188,10 +190,10 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
 
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-
-            fillDataParameters(0).Value = intID
-
         End If
+
+        fillDataParameters(0).Value = intID
+
     End Sub
 
     ''' <summary>
@@ -340,10 +342,10 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
 
     ''' <summary>
     ''' Uses the parameter from GetFillParameters. It throws ArgumentException if that was never
-    ''' called, and Value must hold a number whose text Int64.Parse accepts.
+    ''' called or Value was never set, and Value must hold a number whose text Int64.Parse accepts.
     ''' </summary>
     Public Overridable Overloads Function Fill(ByVal dataSet As avwVariationMaterialCalcAmountDataSet) As Integer Implements IavwVariationMaterialCalcAmountDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 
             Fill( _
                 dataSet, _
@@ -355,7 +357,7 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
     End Function
 
     Public Overridable Overloads Function FillPage(ByVal dataSet As avwVariationMaterialCalcAmountDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationMaterialCalcAmountDataAdapter.FillPage
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 
             FillPage( _
                 dataSet, _
@@ -517,7 +519,8 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
 
     ''' <summary>
     ''' Resets per-call state. A transaction set through the Transaction property is kept; otherwise
-    ''' the one stored in the thread's named DeklaritTransaction slot is used, which may be Nothing.
+    ''' the one stored in the thread's named DeklaritTransaction slot is used, read again on every
+    ''' call, which may be Nothing.
     ''' </summary>
     Private Sub Initialize()
         resourceManager = Deklarit.Utils.ResourceManager.Instance()
@@ -543,8 +546,9 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
         m__VariationMaterialQuantityIsNull = False
         m_VariationMaterialQuantity = 0
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 

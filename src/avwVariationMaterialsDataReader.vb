@@ -60,6 +60,7 @@ Public Class avwVariationMaterialsDataReader
 
     'Transaction Object for the data reader
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition, filterString, filterStringCond As String
     Private orderString As String
@@ -89,6 +90,7 @@ Public Class avwVariationMaterialsDataReader
     ''' at Open.
     ''' </summary>
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -107,6 +109,7 @@ Public Class avwVariationMaterialsDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -151,10 +154,10 @@ Public Class avwVariationMaterialsDataReader
             ' The nested Finally blocks still close the connection and dispose the data store if
             ' closing the reader throws.
             Try
-                aVariationMaterialsSelect3.Close()
+                If Not aVariationMaterialsSelect3 Is Nothing Then aVariationMaterialsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -206,7 +209,7 @@ Public Class avwVariationMaterialsDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -214,8 +217,9 @@ Public Class avwVariationMaterialsDataReader
         m_Closed = False
         scmdbuf = ""
         sWhereString = ""
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 

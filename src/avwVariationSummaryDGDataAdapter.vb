@@ -54,6 +54,7 @@ Public Class avwVariationSummaryDGDataAdapter : Implements System.Data.IDataAdap
 	Private avwVariationSummaryDGSet as avwVariationSummaryDGDataSet
 	
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -70,6 +71,7 @@ Public Class avwVariationSummaryDGDataAdapter : Implements System.Data.IDataAdap
 	End Get
 	Set
 		Me.daCurrentTransaction = Value
+		m_TransactionFromSlot = False
 	End Set
 	End Property
 	
@@ -180,9 +182,9 @@ Public Class avwVariationSummaryDGDataAdapter : Implements System.Data.IDataAdap
 	Private Sub SetFillParameters(ByVal lngJobID as Integer, ByVal intVariationNumber as Integer)
 		If fillDataParameters Is Nothing Then
 			Me.GetFillParameters()
-			fillDataParameters(0).Value = lngJobID
-			fillDataParameters(1).Value = intVariationNumber
 		End If
+		fillDataParameters(0).Value = lngJobID
+		fillDataParameters(1).Value = intVariationNumber
 	End Sub
 	
 	Public Overridable Function Fill(dataSet as avwVariationSummaryDGDataSet, ByVal lngJobID as Integer, ByVal intVariationNumber as Integer) As Integer _
@@ -416,9 +418,9 @@ Public Class avwVariationSummaryDGDataAdapter : Implements System.Data.IDataAdap
 	Public Overridable Function Fill(ByVal dataSet as avwVariationSummaryDGDataSet) as Integer _
 		Implements IavwVariationSummaryDGDataAdapter.Fill
 
-		' Reuses the job and variation values stored by an earlier filtered fill or count. If no
-		' such call has created the parameters, it throws ArgumentException.
-		If Not fillDataParameters Is Nothing Then
+		' Reuses the job and variation values stored by the last filtered fill or count. If no
+		' such call has stored them, it throws ArgumentException.
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
 			   Me.Fill(dataSet, _
 			                                   Integer.Parse(fillDataParameters(0).Value.ToString()),Integer.Parse(fillDataParameters(1).Value.ToString()))
 		Else
@@ -431,7 +433,7 @@ Public Class avwVariationSummaryDGDataAdapter : Implements System.Data.IDataAdap
 	Public Overridable Function FillPage(ByVal dataSet as avwVariationSummaryDGDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) as Integer _
 		Implements IavwVariationSummaryDGDataAdapter.FillPage
 
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
 			   Me.FillPage(dataSet, _
 			                                   Integer.Parse(fillDataParameters(0).Value.ToString()),Integer.Parse(fillDataParameters(1).Value.ToString()), startRow, maxRows)
 		Else
@@ -634,9 +636,10 @@ Public Class avwVariationSummaryDGDataAdapter : Implements System.Data.IDataAdap
 		m_ChargeTypeID = 0
 
 		' When no transaction has been set, the one stored in the thread's named data slot is
-		' taken. It then stays on this adapter for later calls.
-		If Me.Transaction Is Nothing Then
+		' taken, read again on every call.
+		If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Me.Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
    End Sub
 		

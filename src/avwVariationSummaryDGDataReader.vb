@@ -5,6 +5,7 @@ Public Class avwVariationSummaryDGDataReader
 	Implements IDisposable
 
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	Private filterCondition, filterString, filterStringCond As String
 	Private orderString As String
@@ -33,6 +34,7 @@ Public Class avwVariationSummaryDGDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Me.Initialize()
 		' Rebuilt on every Open, so changes to Order after construction take effect.
 		orderString = GetOrderString(Order, True)
@@ -47,6 +49,7 @@ Public Class avwVariationSummaryDGDataReader
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 	Public Function Open(ByVal lngJobID As Integer, ByVal intVariationNumber As Integer) As IDataReader
@@ -98,10 +101,10 @@ Public Class avwVariationSummaryDGDataReader
 		If m_Disposed = False Then
 			m_Disposed = True
 			Try
-				aVariationsSummarySelect3.Close()
+				If Not aVariationsSummarySelect3 Is Nothing Then aVariationsSummarySelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -200,7 +203,7 @@ Public Class avwVariationSummaryDGDataReader
 	End Function
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -210,9 +213,11 @@ Public Class avwVariationSummaryDGDataReader
 		scmdbuf = ""
 		sWhereString = ""
 
-		' With no transaction set, the one held in the thread's named data slot is used, if any.
-		If Transaction Is Nothing Then
+		' With no transaction set, the one held in the thread's named data slot is used, if any,
+		' read again on every Open.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 

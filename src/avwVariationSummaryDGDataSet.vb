@@ -153,10 +153,16 @@ Public Class avwVariationSummaryDGDataSet
             ' Nothing and every typed row accessor would fail.
             InitVars()
         Else
-            ' On this path the extended properties set by InitClass are cleared and are not
-            ' restored by ReadXml. Code that reads them after such a load finds them missing.
+            ' On this path the extended properties set by InitClass are cleared, and put back
+            ' afterwards for any key the XML does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             InitVars()
         End If
     End Sub
@@ -459,7 +465,7 @@ Public Class avwVariationSummaryDGDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As System.Xml.Schema.XmlSchemaAttribute = New System.Xml.Schema.XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aVariationsSummaryDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type

@@ -25,9 +25,10 @@ Public Class avwVariationSummaryDataAdapter
     Private avwVariationSummarySet As avwVariationSummaryDataSet
 
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     ''' <summary>
-    ''' When left as Nothing, Initialize fills this from the thread's DeKlarit transaction slot.
-    ''' Once set, it stays for every later call on this instance.
+    ''' When left as Nothing, Initialize fills this from the thread's DeKlarit transaction slot,
+    ''' again on every call. Once set by the caller, it stays for every later call on this instance.
     ''' </summary>
     Public Property Transaction() As System.Data.IDbTransaction
         Get
@@ -35,6 +36,7 @@ Public Class avwVariationSummaryDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -219,9 +221,9 @@ Public Class avwVariationSummaryDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-        Dim tempArray As System.Data.DataTable() = New System.Data.DataTable(dataSet.Tables.Count) {}
+        Dim tempArray As System.Data.DataTable() = New System.Data.DataTable(dataSet.Tables.Count - 1) {}
 
-        dataSet.Tables.CopyTo(tempArray, dataSet.Tables.Count)
+        dataSet.Tables.CopyTo(tempArray, 0)
         Return tempArray
     End Function
 
@@ -264,9 +266,9 @@ Public Class avwVariationSummaryDataAdapter
     Private Sub SetFillParameters(ByVal lngJobID As Int64, ByVal intVariationNumber As Int32)
         If Me.fillDataParameters Is Nothing Then
             Me.GetFillParameters()
-            Me.fillDataParameters(0).Value = lngJobID
-            Me.fillDataParameters(1).Value = intVariationNumber
         End If
+        Me.fillDataParameters(0).Value = lngJobID
+        Me.fillDataParameters(1).Value = intVariationNumber
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As avwVariationSummaryDataSet, ByVal lngJobID As Int64, ByVal intVariationNumber As Int32) As Integer Implements IavwVariationSummaryDataAdapter.Fill
@@ -420,7 +422,7 @@ Public Class avwVariationSummaryDataAdapter
     ''' ArgumentException.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwVariationSummaryDataSet) As Integer Implements IavwVariationSummaryDataAdapter.Fill
-        If Not (Me.fillDataParameters Is Nothing) Then
+        If Not (Me.fillDataParameters Is Nothing) AndAlso Not Me.fillDataParameters(0).Value Is Nothing AndAlso Not Me.fillDataParameters(1).Value Is Nothing Then
             Me.Fill(dataSet, Int64.Parse(Me.fillDataParameters(0).Value.ToString()), Int32.Parse(Me.fillDataParameters(1).Value.ToString()))
         Else
             Throw New System.ArgumentException()
@@ -429,7 +431,7 @@ Public Class avwVariationSummaryDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As avwVariationSummaryDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationSummaryDataAdapter.FillPage
-        If Not (Me.fillDataParameters Is Nothing) Then
+        If Not (Me.fillDataParameters Is Nothing) AndAlso Not Me.fillDataParameters(0).Value Is Nothing AndAlso Not Me.fillDataParameters(1).Value Is Nothing Then
             Me.FillPage(dataSet, Int64.Parse(Me.fillDataParameters(0).Value.ToString()), Int32.Parse(Me.fillDataParameters(1).Value.ToString()), startRow, maxRows)
         Else
             Throw New System.ArgumentException()
@@ -597,8 +599,9 @@ Public Class avwVariationSummaryDataAdapter
         m__JobIDIsNull = False
         m_JobID = 0
         ' Joins any DeKlarit transaction already stored in this thread's named data slot.
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 

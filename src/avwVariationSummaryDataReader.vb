@@ -9,6 +9,7 @@ Public Class avwVariationSummaryDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -52,6 +53,7 @@ Public Class avwVariationSummaryDataReader
 
     Private Sub init_reader()
 
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         ' Recomputed on every Open, so changes made to Order after construction take effect.
         orderString = GetOrderString(Order, True)
@@ -72,6 +74,7 @@ Public Class avwVariationSummaryDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -135,10 +138,10 @@ Public Class avwVariationSummaryDataReader
             ' The nested Finally blocks close the connection and release the data store even if
             ' closing the reader throws.
             Try
-                aVariationsSummarySelect3.Close()
+                If Not aVariationsSummarySelect3 Is Nothing Then aVariationsSummarySelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -230,7 +233,7 @@ Public Class avwVariationSummaryDataReader
     End Function
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -244,9 +247,10 @@ Public Class avwVariationSummaryDataReader
 
 
         ' A transaction set explicitly wins. Otherwise the one stored in the thread's named slot
-        ' is used, and it stays on Transaction for later Opens.
-        If Me.Transaction Is Nothing Then
+        ' is used, read again on every Open.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 End Class

@@ -174,9 +174,15 @@ Public Class avwVariationSummaryDataSet
             Me.InitVars()
         Else
             ' Clears the ExtendedProperties that InitClass added before the incoming XML is read
-            ' into this instance.
+            ' into this instance, and puts them back afterwards for any key the XML does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -480,7 +486,7 @@ Public Class avwVariationSummaryDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As XmlSchemaAttribute = New XmlSchemaAttribute()
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aVariationsSummaryDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type

@@ -6,6 +6,7 @@ Public Class avwVariationSummaryGetIDDataAdapter
 	' fields
         Private avwVariationSummaryGetIDSet As avwVariationSummaryGetIDDataSet
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -97,6 +98,7 @@ Public Class avwVariationSummaryGetIDDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -160,8 +162,8 @@ Public Class avwVariationSummaryGetIDDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
         Dim arrDt() As System.Data.DataTable
-        ReDim arrDt(dataSet.Tables.Count)
-        dataSet.Tables.CopyTo(arrDt, dataSet.Tables.Count)
+        ReDim arrDt(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(arrDt, 0)
         Return arrDt
     End Function
 
@@ -191,10 +193,10 @@ Public Class avwVariationSummaryGetIDDataAdapter
     Private Sub SetFillParameters(ByVal lngJobID As Long, ByVal lngTypeID As Long, ByVal lintVarNumber As Integer)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngJobID
-            fillDataParameters(1).Value = lngTypeID
-            fillDataParameters(2).Value = lintVarNumber
         End If
+        fillDataParameters(0).Value = lngJobID
+        fillDataParameters(1).Value = lngTypeID
+        fillDataParameters(2).Value = lintVarNumber
     End Sub
     Public Overridable Overloads Function Fill(ByVal dataSet As avwVariationSummaryGetIDDataSet, ByVal lngJobID As Long, ByVal lngTypeID As Long, ByVal lintVarNumber As Integer) As Integer Implements IavwVariationSummaryGetIDDataAdapter.Fill
         ' Initialize zeroes AV8lngJobI, AV9lngType and AV10lintVa, and it may take the transaction
@@ -247,10 +249,9 @@ Public Class avwVariationSummaryGetIDDataAdapter
     End Function
     Private Function GetInternalRecordCount(ByVal lngJobID As Long, ByVal lngTypeID As Long, ByVal lintVarNumber As Integer) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        ' This count applies neither Filter nor Order. With a Filter set, it can be larger than
-        ' the number of rows Fill adds.
-        Dim lcFilterCondition As String = " WHERE ([ChargeTypeID] = @lngTypeID) AND ([JobID] = @lngJobID) AND ([VariationSummaryNumber] = @lintVarNumber)"
-        scmdbuf = "SELECT COUNT(*) FROM [aVariationsSummary]" & lcFilterCondition & "  "
+        ' This count applies Filter as Fill does, but not Order.
+        Dim lcFilterCondition As String = " WHERE " & filterString & "  (TM1.[ChargeTypeID] = @lngTypeID) AND (TM1.[JobID] = @lngJobID) AND (TM1.[VariationSummaryNumber] = @lintVarNumber)"
+        scmdbuf = "SELECT COUNT(*) FROM [aVariationsSummary] TM1" & lcFilterCondition & "  "
 
         ' Select Variations Summary
         cmaVariationsSummarySelect1 = connDefault.GetCommand(scmdbuf, False)
@@ -312,9 +313,8 @@ Public Class avwVariationSummaryGetIDDataAdapter
 
     Public Overridable Overloads Function Fill(ByVal dataSet As avwVariationSummaryGetIDDataSet) As Integer Implements IavwVariationSummaryGetIDDataAdapter.Fill
         ' The three values come from fillDataParameters in job, type, number order. Without them
-        ' an ArgumentException is thrown. Each value must be set, since it is turned into text and
-        ' parsed.
-        If fillDataParameters IsNot Nothing Then
+        ' an ArgumentException is thrown, as it is when a value was never set.
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing AndAlso fillDataParameters(2).Value IsNot Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString), Integer.Parse(fillDataParameters(2).Value.ToString))
         Else
             Throw New ArgumentException
@@ -323,7 +323,7 @@ Public Class avwVariationSummaryGetIDDataAdapter
     End Function
     Public Overridable Overloads Function FillPage(ByVal dataSet As avwVariationSummaryGetIDDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwVariationSummaryGetIDDataAdapter.FillPage
         ' This takes the same stored values as the Fill overload and has the same precondition.
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing AndAlso fillDataParameters(2).Value IsNot Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString), Integer.Parse(fillDataParameters(2).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -457,10 +457,11 @@ Public Class avwVariationSummaryGetIDDataAdapter
         m_JobID = 0
 
         ' set the transaction either directly or via the thread
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' When no transaction was set directly, the one stored in the thread's named slot is
-            ' taken.
+            ' taken, again on every call.
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
 
     End Sub
@@ -472,6 +473,7 @@ Public Class avwVariationSummaryGetIDDataReader
 	Implements IDisposable
 	' fields
     Private daCurrentTransaction As System.Data.IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -545,6 +547,7 @@ Public Class avwVariationSummaryGetIDDataReader
 	' Return Value :
 	' ===========================================================================
 	Private Sub init_reader()
+		If dsDefault IsNot Nothing Then Dispose()
 		Initialize()
 		orderString = GetOrderString(Order, True)
 		reverseOrderString = GetOrderString(Order, False)
@@ -561,6 +564,7 @@ Public Class avwVariationSummaryGetIDDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -604,16 +608,16 @@ Public Class avwVariationSummaryGetIDDataReader
             m_Disposed = True
             Try
                 ' Close the reader
-                aVariationsSummarySelect3.Close()
+                If aVariationsSummarySelect3 IsNot Nothing Then aVariationsSummarySelect3.Close()
             Finally
                 ' This will be executed even if we get a problem closing the reader
                 Try
                     ' Close the default connection (so close command and release to transaction pool)
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     ' This will be executed even if we get a problem closing the connection
                     ' Release data store
-                    Cleanup()
+                    If dsDefault IsNot Nothing Then Cleanup()
                 End Try
             End Try
         End If
@@ -683,8 +687,9 @@ Public Class avwVariationSummaryGetIDDataReader
         scmdbuf = ""
         m_WhereString = ""
         ' set the transaction either directly or via the thread
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 

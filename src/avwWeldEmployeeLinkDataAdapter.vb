@@ -18,6 +18,7 @@ Public Class avwWeldEmployeeLinkDataAdapter
 #Region " Variable Declaration "
     Dim avwWeldEmployeeLinkSet As avwWeldEmployeeLinkDataSet
     Dim daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Dim filterCondition As String
     Dim filterString As String
     Dim filterStringCond As String
@@ -51,6 +52,7 @@ Public Class avwWeldEmployeeLinkDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -133,8 +135,8 @@ Public Class avwWeldEmployeeLinkDataAdapter
 #Region " System.Data.IDataAdapter members "
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim dataTables((dataSet.Tables.Count)) As DataTable
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables((dataSet.Tables.Count - 1)) As DataTable
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
     End Function
 
@@ -165,10 +167,10 @@ Public Class avwWeldEmployeeLinkDataAdapter
 
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-
-            Me.fillDataParameters(0).Value = lngWeldID
-
         End If
+
+        Me.fillDataParameters(0).Value = lngWeldID
+
 
     End Sub
 
@@ -235,7 +237,8 @@ Public Class avwWeldEmployeeLinkDataAdapter
     End Function
 
     ''' <summary>
-    ''' The count query uses only the WeldID condition. Filter and Order play no part in it.
+    ''' The count query uses the WeldID condition and Filter, as the fills do. Order plays no part
+    ''' in it.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngWeldID As Long) As Integer Implements IavwWeldEmployeeLinkDataAdapter.GetRecordCount
 
@@ -256,10 +259,10 @@ Public Class avwWeldEmployeeLinkDataAdapter
 
 
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-        Dim m_WhereString As String = " WHERE [WeldID] = @lngWeldID"
+        Dim m_WhereString As String = " WHERE " & filterString & "  TM1.[WeldID] = @lngWeldID"
 
         ' gets command text
-        scmdbuf = "SELECT COUNT(*) FROM [aWeldEmployeeLink]" & m_WhereString & "  "
+        scmdbuf = "SELECT COUNT(*) FROM [aWeldEmployeeLink] TM1" & m_WhereString & "  "
 
         ' creates a command
         cmaWeldEmployeeLinkSelect1 = connDefault.GetCommand(scmdbuf, False)
@@ -337,7 +340,7 @@ Public Class avwWeldEmployeeLinkDataAdapter
     ''' run on this instance yet, it throws ArgumentException.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwWeldEmployeeLinkDataSet) As Integer Implements IavwWeldEmployeeLinkDataAdapter.Fill
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
             Fill(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString))
         Else
             Throw New ArgumentException()
@@ -347,7 +350,7 @@ Public Class avwWeldEmployeeLinkDataAdapter
     End Function
 
     Public Overridable Function FillPage(ByVal dataSet As avwWeldEmployeeLinkDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWeldEmployeeLinkDataAdapter.FillPage
-        If Not Me.fillDataParameters Is Nothing Then
+        If Not Me.fillDataParameters Is Nothing AndAlso Not Me.fillDataParameters(0).Value Is Nothing Then
             FillPage(dataSet, Long.Parse(Me.fillDataParameters(0).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -493,8 +496,8 @@ Public Class avwWeldEmployeeLinkDataAdapter
     End Sub
 
     ''' <summary>
-    ''' Setting Filter rewrites filterString at once. The new filter applies to the row queries
-    ''' of later fills.
+    ''' Setting Filter rewrites filterString at once. The new filter applies to the queries of
+    ''' later fills and counts.
     ''' </summary>
     Public Property Filter() As String Implements IavwWeldEmployeeLinkDataAdapter.Filter
         Get
@@ -577,10 +580,11 @@ Public Class avwWeldEmployeeLinkDataAdapter
         m__WeldIDIsNull = False
         m_WeldID = Nothing
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             ' The slot is thread-local, so a transaction stored by another thread is not seen
-            ' here.
+            ' here. It is read again on every call.
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)) ' Rev 3.0.2
+            m_TransactionFromSlot = True
         End If
     End Sub
 

@@ -16,6 +16,7 @@ Public Class avwWeldEmployeeLinkDataReader
 
 #Region " Variable Declaration "
     Dim daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Dim filterCondition As String
     Dim filterString As String
     Dim filterStringCond As String
@@ -38,6 +39,7 @@ Public Class avwWeldEmployeeLinkDataReader
     End Sub
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
 
         orderString = GetOrderString(Order, True)
@@ -65,6 +67,7 @@ Public Class avwWeldEmployeeLinkDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -123,10 +126,10 @@ Public Class avwWeldEmployeeLinkDataReader
         m_Disposed = True
 
         Try
-            aWeldEmployeeLinkSelect3.Close()
+            If Not aWeldEmployeeLinkSelect3 Is Nothing Then aWeldEmployeeLinkSelect3.Close()
         Finally
             Try
-                connDefault.Close()
+                If Not connDefault Is Nothing Then connDefault.Close()
             Finally
                 Cleanup()
             End Try
@@ -243,7 +246,7 @@ Public Class avwWeldEmployeeLinkDataReader
 #Region " Cleanup "
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
 #End Region
@@ -257,9 +260,11 @@ Public Class avwWeldEmployeeLinkDataReader
 
         scmdbuf = ""
         m_WhereString = ""
-        ' The slot is thread-local. An explicitly assigned Transaction takes priority over it.
-        If Transaction Is Nothing Then
+        ' The slot is thread-local and read again on every Open. An explicitly assigned
+        ' Transaction takes priority over it.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)) ' Rev 3.0.2
+            m_TransactionFromSlot = True
         End If
     End Sub
 

@@ -139,10 +139,16 @@ Public Class avwWeldEmployeeLinkDataSet
             ' keep pointing at the table removed by Reset.
             Me.InitVars()
         Else
-            ' The dataset-level entries added by InitClass do not survive this path. Afterwards
-            ' ExtendedProperties holds only what the XML read supplies.
+            ' The dataset-level entries added by InitClass are cleared, and put back afterwards for
+            ' any key the XML does not carry.
+            Dim savedProperties As New System.Collections.Hashtable(Me.ExtendedProperties)
             Me.ExtendedProperties.Clear()
             Me.ReadXml(reader)
+            For Each entry As System.Collections.DictionaryEntry In savedProperties
+                If Not Me.ExtendedProperties.ContainsKey(entry.Key) Then
+                    Me.ExtendedProperties.Add(entry.Key, entry.Value)
+                End If
+            Next
             Me.InitVars()
         End If
     End Sub
@@ -596,7 +602,7 @@ Public Class avwWeldEmployeeLinkDataSet
             type.Attributes.Add(attribute1)
             Dim attribute2 As XmlSchemaAttribute = New XmlSchemaAttribute
             attribute2.Name = "tableTypeName"
-            attribute2.FixedValue = "InvoiceDataTable"
+            attribute2.FixedValue = "aWeldEmployeeLinkDataTable"
             type.Attributes.Add(attribute2)
             type.Particle = sequence
             Return type

@@ -17,6 +17,7 @@ Public Class avwWeldIDDataAdapter
 	
 	Private avwWeldIDSet As avwWeldIDDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -77,6 +78,7 @@ Public Class avwWeldIDDataAdapter
         End Get
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -140,8 +142,8 @@ Public Class avwWeldIDDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As System.Data.SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim s As DataTable() = New DataTable(dataSet.Tables.Count) {}
-        dataSet.Tables.CopyTo(s, dataSet.Tables.Count)
+        Dim s As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(s, 0)
         Return s
     End Function
 
@@ -172,9 +174,9 @@ Public Class avwWeldIDDataAdapter
   Private Sub SetFillParameters(ByVal lngSpoolID As System.Int64, ByVal strWeldNumber As System.String)
     If fillDataParameters Is Nothing Then
         GetFillParameters()
-        fillDataParameters(0).Value = lngSpoolID
-        fillDataParameters(1).Value = strWeldNumber
     End If
+    fillDataParameters(0).Value = lngSpoolID
+    fillDataParameters(1).Value = strWeldNumber
   End Sub
 
   Public Overridable Function Fill(ByVal dataSet As avwWeldIDDataSet, ByVal lngSpoolID As System.Int64, ByVal strWeldNumber As System.String) As Integer Implements IavwWeldIDDataAdapter.Fill
@@ -225,8 +227,8 @@ Public Class avwWeldIDDataAdapter
 
   Private Function GetInternalRecordCount(ByVal lngSpoolID As System.Int64, ByVal strWeldNumber As System.String) As Integer
     connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-    Dim sWhereCondCount    As String = " WHERE ([SpoolID] = @lngSpoolID) AND ([WeldNumber] like @strWeldNumber)"
-      scmdbuf = "SELECT COUNT(*) FROM [aWelds]" + sWhereCondCount + "  "
+    Dim sWhereCondCount    As String = " WHERE " & Me.filterString & "  (TM1.[SpoolID] = @lngSpoolID) AND (TM1.[WeldNumber] like @strWeldNumber)"
+      scmdbuf = "SELECT COUNT(*) FROM [aWelds] TM1" + sWhereCondCount + "  "
       cmaWeldsSelect1 = connDefault.GetCommand(scmdbuf, False)
     ' Parameters are added only when the command has none, so a command that already carries them
     ' does not get duplicates.
@@ -281,11 +283,11 @@ Public Class avwWeldIDDataAdapter
 
 
   ''' <summary>
-  ''' Reuses the values set by an earlier call with explicit spool and prefix arguments. With none
+  ''' Reuses the values set by the last call with explicit spool and prefix arguments. With none
   ''' stored it throws ArgumentException.
   ''' </summary>
   Public Overridable Function Fill(ByVal dataSet As avwWeldIDDataSet) As Integer Implements IavwWeldIDDataAdapter.Fill
-    If Not Me.fillDataParameters Is Nothing Then
+    If Not Me.fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
         Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), fillDataParameters(1).Value.ToString())
     Else
     Throw New ArgumentException()
@@ -294,7 +296,7 @@ Public Class avwWeldIDDataAdapter
   End Function
 
   Public Overridable Function FillPage(ByVal dataSet As avwWeldIDDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWeldIDDataAdapter.FillPage
-    If Not Me.fillDataParameters Is Nothing Then
+    If Not Me.fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
         FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), fillDataParameters(1).Value.ToString(), startRow, maxRows)
     Else
         Throw New ArgumentException()
@@ -430,10 +432,11 @@ Public Class avwWeldIDDataAdapter
         m_WeldNumber = ""
         m__SpoolIDIsNull = False
     m_SpoolID = 0
-    ' With no explicit transaction, the one stored in the thread's named data slot is used, so
-    ' calls join the caller's ambient transaction.
-    If Transaction Is Nothing Then
+    ' With no explicit transaction, the one stored in the thread's named data slot is used, read
+    ' again on every call, so calls join the caller's current ambient transaction.
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
         Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        m_TransactionFromSlot = True
     End If
   End Sub
 
@@ -472,6 +475,7 @@ Public Class avwWeldIDDataReader
 	Implements IDisposable
 	
   Private daCurrentTransaction As IDbTransaction
+  Private m_TransactionFromSlot As Boolean
   Private filterCondition As String
   Private filterString As String
   Private filterStringCond As String
@@ -510,6 +514,7 @@ Public Class avwWeldIDDataReader
     ''' disposed.
     ''' </summary>
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         orderString = GetOrderString(Me.Order(), True)
         reverseOrderString = GetOrderString(Me.Order(), False)
@@ -524,6 +529,7 @@ Public Class avwWeldIDDataReader
     End Get
     Set(ByVal value As IDbTransaction)
       daCurrentTransaction = value
+      m_TransactionFromSlot = False
     End Set
   End Property
 
@@ -557,18 +563,18 @@ Public Class avwWeldIDDataReader
     ''' <summary>
     ''' m_Disposed is set first so repeated Dispose or Close calls do nothing. The nested Finally
     ''' blocks make sure the connection is closed and the store disposed even if closing the reader
-    ''' throws. Open must have run first, because aWeldsSelect3 is used without a check.
+    ''' throws.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
     If Not m_Disposed Then
       m_Disposed = True
       Try
-        aWeldsSelect3.Close()
+        If Not aWeldsSelect3 Is Nothing Then aWeldsSelect3.Close()
       Finally
         Try
-          connDefault.Close()
+          If Not connDefault Is Nothing Then connDefault.Close()
         Finally
-          Cleanup()
+          If Not dsDefault Is Nothing Then Cleanup()
         End Try
       End Try
     End If
@@ -635,9 +641,11 @@ Public Class avwWeldIDDataReader
       m_WhereString = ""
     lV9strWeld = ""
 
-    ' Picks up the ambient transaction from the thread's named data slot when none was assigned.
-    If Transaction Is Nothing Then
+    ' Picks up the ambient transaction from the thread's named data slot when none was assigned,
+    ' again on every Open.
+    If Transaction Is Nothing OrElse m_TransactionFromSlot Then
         Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        m_TransactionFromSlot = True
     End If
   End Sub
 

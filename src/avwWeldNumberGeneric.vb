@@ -18,6 +18,7 @@ Public Class avwWeldNumberDataAdapter
     Private avwWeldNumberSet As avwWeldNumberDataSet
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -82,6 +83,7 @@ Public Class avwWeldNumberDataAdapter
     Public Property Transaction() As IDbTransaction
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
         Get
             Transaction = daCurrentTransaction
@@ -234,10 +236,10 @@ Public Class avwWeldNumberDataAdapter
       ByVal blnIsActive As Boolean)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngSpoolID
-            fillDataParameters(1).Value = strWeldNumber
-            fillDataParameters(2).Value = blnIsActive
         End If
+        fillDataParameters(0).Value = lngSpoolID
+        fillDataParameters(1).Value = strWeldNumber
+        fillDataParameters(2).Value = blnIsActive
     End Sub
 
     Public Overridable Function [Fill]( _
@@ -392,8 +394,8 @@ Public Class avwWeldNumberDataAdapter
      ByVal dataSet As avwWeldNumberDataSet) As Integer Implements IavwWeldNumberDataAdapter.Fill
         ' Requires the parameters from GetFillParameters to carry values. They are read back
         ' through their string forms, so the spool ID must parse as Int64 and the flag as
-        ' Boolean. Without parameters this throws ArgumentException.
-        If Not fillDataParameters Is Nothing Then
+        ' Boolean. Without parameters or their values this throws ArgumentException.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             [Fill](dataSet, _
               Int64.Parse(fillDataParameters(0).Value.ToString), _
               fillDataParameters(1).Value.ToString, _
@@ -409,8 +411,8 @@ Public Class avwWeldNumberDataAdapter
      ByVal startRow As Integer, _
      ByVal maxRows As Integer) As Integer Implements IavwWeldNumberDataAdapter.FillPage
         ' Same rule as Fill: the stored parameter values supply the filter, and with no
-        ' parameters this throws ArgumentException.
-        If Not fillDataParameters Is Nothing Then
+        ' parameters or their values this throws ArgumentException.
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             [FillPage](dataSet, _
               Int64.Parse(fillDataParameters(0).Value.ToString), _
               fillDataParameters(1).Value.ToString, _
@@ -559,13 +561,14 @@ Public Class avwWeldNumberDataAdapter
         m__WeldIsActiveIsNull = False
         m_WeldIsActive = False
 
-        ' Once taken from the slot, the transaction stays on this instance for later calls.
-        If Transaction Is Nothing Then
+        ' A transaction taken from the slot is read again on every call.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = _
             CType(System.Threading.Thread. _
             GetData(System.Threading.Thread. _
             GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)),  _
             IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 
@@ -579,6 +582,7 @@ Public Class avwWeldNumberDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Private filterCondition As String
     Private filterString As String
@@ -611,6 +615,7 @@ Public Class avwWeldNumberDataReader
     End Sub
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         '***Begin Initializing public variables***
         orderString = GetOrderString(Order, True)
@@ -628,6 +633,7 @@ Public Class avwWeldNumberDataReader
     Public Property Transaction() As System.Data.IDbTransaction
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
         Get
             Transaction = daCurrentTransaction
@@ -681,12 +687,12 @@ Public Class avwWeldNumberDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                aWeldsSelect3.Close()
+                If Not aWeldsSelect3 Is Nothing Then aWeldsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
-                    Cleanup()
+                    If Not dsDefault Is Nothing Then Cleanup()
                 End Try
             End Try
         End If
@@ -774,12 +780,13 @@ Public Class avwWeldNumberDataReader
         scmdbuf = ""
         sWhereString = ""
 
-        If Transaction Is Nothing Then
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = _
             CType(System.Threading.Thread. _
             GetData(System.Threading.Thread. _
             GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)),  _
             IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 

@@ -35,6 +35,7 @@ Public Class avwWeldOrderDataReader
 	End Class
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -72,6 +73,7 @@ Public Class avwWeldOrderDataReader
     End Sub
     Private Sub init_reader()
 
+        If Not dsDefault Is Nothing Then Dispose()
         Call Initialize()
         ' The order strings are rebuilt on every Open, so a change to Order made after
         ' construction still takes effect.
@@ -92,6 +94,7 @@ Public Class avwWeldOrderDataReader
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -154,12 +157,12 @@ Public Class avwWeldOrderDataReader
         If Not m_Disposed Then
             m_Disposed = True
             Try
-                aWeldsSelect3.Close()
+                If Not aWeldsSelect3 Is Nothing Then aWeldsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
-                    Cleanup()
+                    If Not dsDefault Is Nothing Then Cleanup()
                 End Try
             End Try
         End If
@@ -236,9 +239,10 @@ Public Class avwWeldOrderDataReader
         sWhereString = ""
 
         ' The transaction stored in the thread's named data slot is used only when none was set
-        ' explicitly. An explicit Transaction always wins.
-        If Transaction Is Nothing Then
+        ' explicitly, and it is read again on every Open. An explicit Transaction always wins.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 End Class
@@ -250,6 +254,7 @@ Public Class avwWeldOrderDataAdapter
     'Specifies the DataSet on which to set and get data
     Private avwWeldOrderSet As avwWeldOrderDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -316,6 +321,7 @@ Public Class avwWeldOrderDataAdapter
         End Get
         Set(ByVal Value As System.Data.IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -425,10 +431,10 @@ Public Class avwWeldOrderDataAdapter
     ByVal strWeldNumber As String)
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngSpoolID
-            fillDataParameters(1).Value = lngWeldID
-            fillDataParameters(2).Value = strWeldNumber
         End If
+        fillDataParameters(0).Value = lngSpoolID
+        fillDataParameters(1).Value = lngWeldID
+        fillDataParameters(2).Value = strWeldNumber
     End Sub
 
     ''' <summary>
@@ -604,7 +610,7 @@ Public Class avwWeldOrderDataAdapter
 
     ' Fills using the parameters of the previous call
     Public Overloads Overridable Function Fill(ByVal dataSet As avwWeldOrderDataSet) As Integer Implements IavwWeldOrderDataAdapter.Fill
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), Long.Parse(fillDataParameters(1).Value.ToString()), fillDataParameters(2).Value.ToString())
         Else
             Throw New ArgumentException
@@ -614,7 +620,7 @@ Public Class avwWeldOrderDataAdapter
 
     ' Fills a page using the parameters of the previous call
     Public Overloads Overridable Function FillPage(ByVal dataSet As avwWeldOrderDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWeldOrderDataAdapter.FillPage
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), Long.Parse(fillDataParameters(1).Value.ToString()), fillDataParameters(2).Value.ToString(), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -804,9 +810,10 @@ Public Class avwWeldOrderDataAdapter
 
 
         ' The transaction stored in the thread's named data slot is used only when none was set
-        ' explicitly.
-        If Transaction Is Nothing Then
+        ' explicitly, and it is read again on every call.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName))
+            m_TransactionFromSlot = True
         End If
     End Sub
 End Class

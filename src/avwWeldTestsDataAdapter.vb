@@ -28,6 +28,7 @@ Public Class avwWeldTestsDataAdapter
 
     Dim avwWeldTestsSet As avwWeldTestsDataSet
     Dim daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Dim filterCondition as String
     Dim filterString as String
     Dim filterStringCond as String
@@ -89,6 +90,7 @@ Public Class avwWeldTestsDataAdapter
         End Get
         Set(ByVal tmp As IDbTransaction)
             daCurrentTransaction = tmp
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -170,8 +172,8 @@ Public Class avwWeldTestsDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim dataTables(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(dataTables, dataSet.Tables.Count)
+        Dim dataTables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(dataTables, 0)
         Return dataTables
     End Function
 
@@ -206,10 +208,10 @@ Public Class avwWeldTestsDataAdapter
 
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-
-            fillDataParameters(0).Value = lngWeldID
-            fillDataParameters(1).Value = lngTestID
         End If
+
+        fillDataParameters(0).Value = lngWeldID
+        fillDataParameters(1).Value = lngTestID
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As avwWeldTestsDataSet, _
@@ -362,8 +364,8 @@ Public Class avwWeldTestsDataAdapter
     Public Overridable Function Fill(ByVal dataSet As avwWeldTestsDataSet) As Integer Implements IavwWeldTestsDataAdapter.Fill
         ' The overloads without ids reuse the values stored in fillDataParameters.
         ' GetFillParameters must have been called and both Values set first; otherwise an
-        ' ArgumentException is thrown, or Value.ToString fails on a missing value.
-        If fillDataParameters IsNot Nothing Then
+        ' ArgumentException is thrown.
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing Then
             Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()), Int64.Parse(fillDataParameters(1).Value.ToString()))
         Else
             Throw New ArgumentException()
@@ -374,7 +376,7 @@ Public Class avwWeldTestsDataAdapter
     Public Overridable Function FillPage(ByVal dataSet As avwWeldTestsDataSet, _
                                         ByVal startRow As Integer, _
                                         ByVal maxRows As Integer) As Integer Implements IavwWeldTestsDataAdapter.FillPage
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing AndAlso fillDataParameters(1).Value IsNot Nothing Then
             FillPage(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString()), Int64.Parse(fillDataParameters(1).Value.ToString()), startRow, maxRows)
         Else
             Throw New ArgumentException()
@@ -553,11 +555,12 @@ Public Class avwWeldTestsDataAdapter
         m__WeldTestTestIDIsNull = False
         m_WeldTestTestID = 0
 
-        ' The transaction is taken from the thread slot only while Transaction is unset. Once
-        ' set, it stays for later calls on this instance.
-        If Transaction Is Nothing Then
+        ' The transaction is taken from the thread slot, again on each call, unless one was set
+        ' through Transaction.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             'If there is an active transaction add it to the Transaction.
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
 
@@ -573,6 +576,7 @@ Public Class avwWeldTestsDataReader
     Implements IDisposable
 
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition as String
     Private filterString as String
     Private filterStringCond as String
@@ -601,6 +605,7 @@ Public Class avwWeldTestsDataReader
     End Sub
 
     Private Sub init_reader()
+        If dsDefault IsNot Nothing Then Dispose()
         Initialize()
 
         ' Recomputed on every Open, so changes to Order made after construction take effect.
@@ -621,6 +626,7 @@ Public Class avwWeldTestsDataReader
         End Get
         Set(ByVal tmp As IDbTransaction)
             daCurrentTransaction = tmp
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -659,18 +665,17 @@ Public Class avwWeldTestsDataReader
 
     ''' <summary>
     ''' m_Disposed is set first, so a second call does nothing. The nested Finally blocks still
-    ''' close the connection and dispose the store if closing the reader throws. Open must have
-    ''' run before this is called.
+    ''' close the connection and dispose the store if closing the reader throws.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         If m_Disposed = False Then
             m_Disposed = True
 
             Try
-                aWeldTestsSelect3.Close()
+                If aWeldTestsSelect3 IsNot Nothing Then aWeldTestsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If connDefault IsNot Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -761,7 +766,7 @@ Public Class avwWeldTestsDataReader
 
 
     Protected Sub Cleanup()
-        dsDefault.Dispose()
+        If dsDefault IsNot Nothing Then dsDefault.Dispose()
     End Sub
 
     Private Sub Initialize()
@@ -771,11 +776,12 @@ Public Class avwWeldTestsDataReader
         scmdbuf = ""
         sWhereString = ""
 
-        ' The transaction is taken from the thread slot only while Transaction is unset. Once
-        ' set, it stays for later calls on this instance.
-        If Transaction Is Nothing Then
+        ' The transaction is taken from the thread slot, again on each call, unless one was set
+        ' through Transaction.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             'If there is an active transaction add it to the Transaction.
             Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 

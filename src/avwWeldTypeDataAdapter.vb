@@ -38,6 +38,7 @@ Public Class avwWeldTypeDataAdapter
 	Private avwWeldTypeSet As avwWeldTypeDataSet
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	'Members for parameter support 
 	Private filterCondition As String, filterString As String, filterStringCond As String, orderString As String, reverseOrderString As String, orderArray As ArrayList
 	Private fillDataParameters As DbParameter()
@@ -81,6 +82,7 @@ Public Class avwWeldTypeDataAdapter
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			Me.daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -150,8 +152,8 @@ Public Class avwWeldTypeDataAdapter
 	End Property
 
 	Overridable Public Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim tt(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(tt, dataSet.Tables.Count)
+		Dim tt(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tt, 0)
 		Return tt
 	End Function
 
@@ -179,12 +181,12 @@ Public Class avwWeldTypeDataAdapter
 
 	Private Sub SetFillParameters(ByVal strType As String)
 
-		' Only the first call stores strType, and later values are not written. The parameterless
-		' Fill and FillPage overloads replay whatever value was stored first.
+		' Every call stores strType. The parameterless Fill and FillPage overloads replay the value
+		' stored last.
 		If Me.fillDataParameters Is Nothing Then
 			GetFillParameters()
-			Me.fillDataParameters(0).Value = strType
 		End If
+		Me.fillDataParameters(0).Value = strType
 	End Sub
 
 	Overridable Public Overloads Function Fill(ByVal dataSet As avwWeldTypeDataSet, ByVal strType As String) As Integer Implements IavwWeldTypeDataAdapter.Fill
@@ -244,8 +246,8 @@ Public Class avwWeldTypeDataAdapter
 	Private Function GetInternalRecordCount(ByVal strType As String) As Integer
 		Me.connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-		Dim sFilterCond As String = " WHERE [WeldTypeDescription] like '%' + @strType + '%'"
-		scmdbuf = "SELECT COUNT(*) FROM [aWeldTypes]" & sFilterCond & "  "
+		Dim sFilterCond As String = " WHERE " & filterString & "  TM1.[WeldTypeDescription] like '%' + @strType + '%'"
+		scmdbuf = "SELECT COUNT(*) FROM [aWeldTypes] TM1" & sFilterCond & "  "
 
 		cmaWeldTypesSelect1 = connDefault.GetCommand(scmdbuf, False)
 		If cmaWeldTypesSelect1.IDbCommand.Parameters.Count = 0 Then cmaWeldTypesSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strType", System.Data.DbType.AnsiString, 250))
@@ -296,7 +298,7 @@ Public Class avwWeldTypeDataAdapter
 	Public Overridable Overloads Function Fill(ByVal dataSet As avwWeldTypeDataSet) As Integer Implements IavwWeldTypeDataAdapter.Fill
 		' Reuses the strType stored by an earlier typed call, and raises ArgumentException when
 		' none was ever stored.
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, fillDataParameters(0).Value.ToString)
 		Else
 			Throw New ArgumentException
@@ -305,7 +307,7 @@ Public Class avwWeldTypeDataAdapter
 	End Function
 
 	Public Overridable Overloads Function FillPage(ByVal dataSet As avwWeldTypeDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWeldTypeDataAdapter.FillPage
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			FillPage(dataSet, fillDataParameters(0).Value.ToString(), startRow, maxRows)
 		Else
 			Throw New ArgumentException
@@ -318,9 +320,11 @@ Public Class avwWeldTypeDataAdapter
 
 		m_WhereString = " WHERE " & filterString & "  TM1.[WeldTypeDescription] like '%' + @strType + '%'"
 		If maxRows >= 0 Then
+			Dim pageOrder As String = Me.orderString
+			If pageOrder = "" Then pageOrder = " ORDER BY  TM1.[WeldTypeID]"
 			' The first page needs no skipping, so a plain TOP is enough.
 			If startRow = 0 Then
-				scmdbuf = "SELECT TOP " & maxRows.ToString() & "  TM1.[WeldTypeID], TM1.[WeldTypeDescription] FROM [aWeldTypes] TM1" & m_WhereString & "" & Me.orderString & ""
+				scmdbuf = "SELECT TOP " & maxRows.ToString() & "  TM1.[WeldTypeID], TM1.[WeldTypeDescription] FROM [aWeldTypes] TM1" & m_WhereString & "" & pageOrder & ""
 			Else
 				If m_WhereString.TrimEnd(CChar(" ")) = "".TrimEnd(CChar(" ")) Then
 					sWhereSep = " WHERE "
@@ -339,9 +343,9 @@ Public Class avwWeldTypeDataAdapter
 				End If
 
 				' For later pages, the innermost NOT IN removes the first startRow IDs in
-				' orderString order. The middle TOP then takes the next maxRows, and the outer
-				' query restores the ordering. All three levels must use the same orderString.
-				scmdbuf = "SELECT TM1.[WeldTypeID], TM1.[WeldTypeDescription] FROM [aWeldTypes] TM1 WHERE TM1.[WeldTypeID] IN ( SELECT TOP " & maxRows.ToString() & " TM1.[WeldTypeID]  FROM [aWeldTypes] TM1" & m_WhereString & "" & sWhereSep & "TM1.[WeldTypeID] NOT IN ( SELECT TOP " & startRow.ToString() & " TM1.[WeldTypeID]  FROM [aWeldTypes] TM1" & m_WhereString & "" & Me.orderString & ")" & Me.orderString & ")" & Me.orderString & ""
+				' pageOrder order. The middle TOP then takes the next maxRows, and the outer
+				' query restores the ordering. All three levels must use the same pageOrder.
+				scmdbuf = "SELECT TM1.[WeldTypeID], TM1.[WeldTypeDescription] FROM [aWeldTypes] TM1 WHERE TM1.[WeldTypeID] IN ( SELECT TOP " & maxRows.ToString() & " TM1.[WeldTypeID]  FROM [aWeldTypes] TM1" & m_WhereString & "" & sWhereSep & "TM1.[WeldTypeID] NOT IN ( SELECT TOP " & startRow.ToString() & " TM1.[WeldTypeID]  FROM [aWeldTypes] TM1" & m_WhereString & "" & pageOrder & ")" & pageOrder & ")" & pageOrder & ""
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[WeldTypeID], TM1.[WeldTypeDescription] FROM [aWeldTypes] TM1" & m_WhereString & "" & Me.orderString & " "
@@ -446,8 +450,11 @@ Public Class avwWeldTypeDataAdapter
 		m_WeldTypeID = 0
 		Me.m__WeldTypeDescriptionIsNull = False
 		m_WeldTypeDescription = ""
-		' With no explicit Transaction, the one stored in the thread's named data slot is used, so
-		' calls join a transaction opened on the same thread.
-		If Transaction Is Nothing Then Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+		' With no explicit Transaction, the one stored in the thread's named data slot is used,
+		' read again on each call, so calls join a transaction opened on the same thread.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+			Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
+		End If
 	End Sub
 End Class

@@ -33,6 +33,7 @@ Public Class avwWeldTypeDataReader
 	}
 
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	'Members for parameter support
 	Private filterCondition As String, filterString As String, filterStringCond As String, orderString As String, reverseOrderString As String, orderArray As ArrayList
@@ -51,6 +52,7 @@ Public Class avwWeldTypeDataReader
 		Me.reverseOrderString = GetOrderString(Order, False)
 	End Sub
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 		' Order may change after construction, so the ORDER BY clauses are rebuilt on every Open.
 		Me.orderString = GetOrderString(Order, True)
@@ -67,6 +69,7 @@ Public Class avwWeldTypeDataReader
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			Me.daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -102,10 +105,10 @@ Public Class avwWeldTypeDataReader
 			' The nested Finally blocks close the connection and dispose the DataStore even if
 			' closing the reader throws.
 			Try
-				Me.aWeldTypesSelect3.Close()
+				If Not Me.aWeldTypesSelect3 Is Nothing Then Me.aWeldTypesSelect3.Close()
 			Finally
 				Try
-					Me.connDefault.Close()
+					If Not Me.connDefault Is Nothing Then Me.connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -188,7 +191,7 @@ Public Class avwWeldTypeDataReader
 
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -199,7 +202,11 @@ Public Class avwWeldTypeDataReader
 		m_WhereString = ""
 		lV8strType = ""
 
-		' With no explicit Transaction, the one in the thread's named data slot is used.
-		If Transaction Is Nothing Then Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+		' With no explicit Transaction, the one in the thread's named data slot is used, read
+		' again on each Open.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+			Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
+		End If
 	End Sub
 End Class

@@ -9,6 +9,7 @@ Public Class avwWeldsAllDataAdapter
 
     Private avwWeldsAllSet As avwWeldsAllDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String
     Private filterString As String
     Private filterStringCond As String
@@ -23,6 +24,7 @@ Public Class avwWeldsAllDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -207,9 +209,8 @@ Public Class avwWeldsAllDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts by spool id only. Filter is not applied, so with a filter set the count can
-    ''' exceed the rows Fill returns. Initialize is not called here, so Transaction is used as
-    ''' it stands.
+    ''' Counts by spool id and Filter, as Fill does. Initialize is not called here, so
+    ''' Transaction is used as it stands.
     ''' </summary>
     Public Overridable Function GetRecordCount( _
         ByVal lngSpoolID As Int64) As Integer Implements IavwWeldsAllDataAdapter.GetRecordCount
@@ -228,9 +229,8 @@ Public Class avwWeldsAllDataAdapter
         ByVal lngSpoolID As Int64) As Integer
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-        ' The table is not aliased here, so the column is not prefixed with TM1.
-        Dim sWhere As String = " WHERE [SpoolID] = @lngSpoolID"
-        scmdbuf = "SELECT COUNT(*) FROM [aWelds]" + sWhere + "  "
+        Dim sWhere As String = " WHERE " + filterString + "  TM1.[SpoolID] = @lngSpoolID"
+        scmdbuf = "SELECT COUNT(*) FROM [aWelds] TM1" + sWhere + "  "
         cmaWeldsSelect1 = connDefault.GetCommand(scmdbuf, False)
 
         If cmaWeldsSelect1.IDbCommand.Parameters.Count = 0 Then 'first time
@@ -282,10 +282,10 @@ Public Class avwWeldsAllDataAdapter
     ''' <summary>
     ''' The spool id comes from the value last stored by SetFillParameters. Fill, FillPage or
     ''' GetRecordCount with an explicit lngSpoolID must therefore have run on this instance.
-    ''' With no parameter array yet this throws ArgumentException.
+    ''' With no parameter array or value yet this throws ArgumentException.
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwWeldsAllDataSet) As Integer Implements IavwWeldsAllDataAdapter.Fill
-        If (Not fillDataParameters Is Nothing) Then
+        If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
         Else
             Throw New ArgumentException
@@ -298,7 +298,7 @@ Public Class avwWeldsAllDataAdapter
     ''' fillDataParameters.
     ''' </summary>
     Public Overridable Function FillPage(ByVal dataSet As avwWeldsAllDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWeldsAllDataAdapter.FillPage
-        If (Not fillDataParameters Is Nothing) Then
+        If (Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing) Then
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException
@@ -764,12 +764,13 @@ Public Class avwWeldsAllDataAdapter
         m__WeldTypeIDIsNull = False
         m_WeldTypeID = 0
 
-        ' Only fills an unset Transaction. Once taken from the thread's named data slot, it
-        ' stays in daCurrentTransaction for later calls on this instance.
-        If Transaction Is Nothing Then
+        ' Only fills an unset Transaction. One taken from the thread's named data slot is read
+        ' again on every call on this instance.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread. _
                 GetData(System.Threading.Thread. _
                     GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

@@ -68,6 +68,7 @@ Public Class avwWeldsAllDataReader
     End Class
 
     Private daCurrentTransaction As IDbTransaction ' Indicates the current transaction set by the user
+    Private m_TransactionFromSlot As Boolean
     Private filterCondition As String ' Indicates the filter condition set by the user
     Private filterString As String
     Private filterStringCond As String
@@ -90,6 +91,7 @@ Public Class avwWeldsAllDataReader
     ''' </summary>
     Private Shared attributeNames As String() = New String(33) {"TM1.[WeldID]", "TM1.[WeldNumber]", "TM1.[SpoolID]", "TM1.[WeldDate]", "TM1.[WeldNote]", "TM1.[WeldStatus]", "TM1.[WeldHasHistory]", "TM1.[WeldIsActive]", "TM1.[WeldCompleteDate]", "TM1.[WeldIsInspected]", "TM1.[WeldInspectedDate]", "TM1.[WeldIsNDTRequired]", "TM1.[WeldNDTID]", "TM1.[WeldNDTReportLocation]", "TM1.[WeldNDTReportName]", "TM1.[WeldNDTResultPass]", "TM1.[WeldNDTResultDNC]", "TM1.[WeldDrawing]", "TM1.[WeldProcessID]", "TM1.[WeldProcedureID]", "TM1.[WeldPart1HeatNumber]", "TM1.[WeldPart1HeatCert]", "TM1.[WeldPart1BatchNumber]", "TM1.[WeldPart2HeatNumber]", "TM1.[WeldPart2HeatCert]", "TM1.[WeldPart2BatchNumber]", "TM1.[WeldPart1ID]", "TM1.[WeldPart1Index]", "TM1.[WeldPart2ID]", "TM1.[WeldPart2Index]", "TM1.[WeldOrder]", "TM1.[WeldPart1Description]", "TM1.[WeldPart2Description]", "TM1.[WeldTypeID]"}
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         ' Order strings are rebuilt on every Open, so changes to Order made after construction
         ' take effect.
@@ -103,6 +105,7 @@ Public Class avwWeldsAllDataReader
     Public Property Transaction() As IDbTransaction
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
         Get
             Return daCurrentTransaction
@@ -152,12 +155,12 @@ Public Class avwWeldsAllDataReader
             ' The nested Finally blocks still close the connection and dispose the data store if
             ' closing the reader throws.
             Try
-                aWeldsSelect3.Close()
+                If Not aWeldsSelect3 Is Nothing Then aWeldsSelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
-                    Cleanup()
+                    If Not dsDefault Is Nothing Then Cleanup()
                 End Try
             End Try
         End If
@@ -251,10 +254,11 @@ Public Class avwWeldsAllDataReader
         m_Closed = False
         scmdbuf = ""
         m_WhereString = ""
-        If Transaction Is Nothing Then
-            ' The thread's named data slot is read only when the caller set no transaction. Once
-            ' picked up, that transaction stays set for later Opens.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
+            ' The thread's named data slot is read only when the caller set no transaction, and
+            ' then again on every Open.
             Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

@@ -25,6 +25,7 @@ Public Class avwWeldsDataAdapter
 
 	' Current transaction
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	Public Property Transaction() As System.Data.IDbTransaction
 		Get
@@ -32,6 +33,7 @@ Public Class avwWeldsDataAdapter
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction) 
 			 daCurrentTransaction = Value 
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -206,15 +208,15 @@ Public Class avwWeldsDataAdapter
 	End Function
 
 	''' <summary>
-	''' The parameter-less Fill and FillPage overloads later read the spool ID and flag back from
-	''' these parameters.
+	''' The parameter-less Fill and FillPage overloads later read the last spool ID and flag back
+	''' from these parameters.
 	''' </summary>
 	Private Sub SetFillParameters(ByVal lngSpoolID As Integer, ByVal blnIsActive As Boolean)
 		If fillDataParameters is Nothing then
 			GetFillParameters
-			fillDataParameters(0).Value =  lngSpoolID
-			fillDataParameters(1).Value =  blnIsActive
 		End If
+		fillDataParameters(0).Value =  lngSpoolID
+		fillDataParameters(1).Value =  blnIsActive
 	End Sub
 
 	Public Overridable Function Fill(ByVal dataSet As avwWeldsDataSet, ByVal lngSpoolID As Integer, ByVal blnIsActive As Boolean) As Integer Implements IavwWeldsDataAdapter.Fill
@@ -272,9 +274,9 @@ Public Class avwWeldsDataAdapter
 
 	Private Function GetInternalRecordCount(ByVal lngSpoolID As Integer, ByVal blnIsActive As Boolean) As Integer
 		connDefault = ds.GetReadWriteConnection(daCurrentTransaction)
-		' The count uses only the spool and active flag; the Filter condition is not applied here.
-		Dim strWhere As String =  " WHERE ([SpoolID] = @lngSpoolID) AND ([WeldIsActive] = @blnIsActive)"
-		scmdbuf =  "SELECT COUNT(*) FROM [aWelds]" & strWhere & "  " 
+		' The count uses the spool and active flag and the Filter condition, as the fill does.
+		Dim strWhere As String =  " WHERE " & filterString & "  (TM1.[SpoolID] = @lngSpoolID) AND (TM1.[WeldIsActive] = @blnIsActive)"
+		scmdbuf =  "SELECT COUNT(*) FROM [aWelds] TM1" & strWhere & "  " 
 		cmaWeldsSelect1 = connDefault.GetCommand(scmdbuf, false)
 		If cmaWeldsSelect1.IDbCommand.Parameters.Count = 0 Then
 			cmaWeldsSelect1.IDbCommand.Parameters.Add(ds.GetDbParameter("@lngSpoolID", DbType.Int32))
@@ -337,7 +339,7 @@ Public Class avwWeldsDataAdapter
 		' These overloads need the fill parameters to exist already, either from GetFillParameters
 		' or from an earlier call with a spool ID, and they read the spool and flag back from
 		' those parameters.
-		If (Not fillDataParameters is Nothing) Then
+		If (Not fillDataParameters is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing) Then
 			Return Fill(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString()), Boolean.Parse(fillDataParameters(1).Value.ToString()))
 		Else
 			Throw New ArgumentException()
@@ -345,7 +347,7 @@ Public Class avwWeldsDataAdapter
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As avwWeldsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWeldsDataAdapter.FillPage
-		If (Not fillDataParameters is Nothing) Then
+		If (Not fillDataParameters is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing) Then
 			Return FillPage(dataSet, Integer.Parse(fillDataParameters(0).Value.ToString()), Boolean.Parse(fillDataParameters(1).Value.ToString()), startRow, maxRows)
 		Else
 			Throw New ArgumentException()
@@ -529,10 +531,11 @@ Public Class avwWeldsDataAdapter
 		m_WeldOrder =  0
 		m__WeldIsActiveIsNull = false 
 		m_WeldIsActive =  false
-		if Me.Transaction is nothing then
-			' With no transaction set, the one stored in the thread's named slot is used, under
-			' the same slot name the DataStore was built with.
+		if Me.Transaction is nothing OrElse m_TransactionFromSlot then
+			' With no transaction set, the one stored in the thread's named slot is used, read
+			' again on each call, under the same slot name the DataStore was built with.
 			Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+			m_TransactionFromSlot = True
 		end if
 	End Sub
 

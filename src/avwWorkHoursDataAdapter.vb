@@ -24,12 +24,14 @@ Public Class avwWorkHoursDataAdapter
 
 	Private avwWorkHoursSet As avwWorkHoursDataSet
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Property Transaction() As System.Data.IDbTransaction
 		Get
 			Return daCurrentTransaction
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -198,8 +200,8 @@ Public Class avwWorkHoursDataAdapter
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim tables(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 	End Function
 
@@ -342,11 +344,11 @@ Public Class avwWorkHoursDataAdapter
 
    ''' <summary>
    ''' Needs fillDataParameters, which GetFillParameters or any call taking a job id creates.
-   ''' Otherwise it throws ArgumentException. The stored value goes through ToString and
-   ''' Long.Parse.
+   ''' Otherwise, or when its value was never set, it throws ArgumentException. The stored value
+   ''' goes through ToString and Long.Parse.
    ''' </summary>
    Public Overridable Function Fill(ByVal dataSet As avwWorkHoursDataSet) As Integer Implements IavwWorkHoursDataAdapter.Fill
-     If Not fillDataParameters Is Nothing Then
+     If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
        Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
      Else
        Throw New ArgumentException()
@@ -357,7 +359,7 @@ Public Class avwWorkHoursDataAdapter
    End Function
 
    Public Overridable Function FillPage(ByVal dataSet As avwWorkHoursDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwWorkHoursDataAdapter.FillPage
-     If Not fillDataParameters Is Nothing Then
+     If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
        FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), startRow, maxRows)
      Else
        Throw New ArgumentException()
@@ -497,9 +499,10 @@ Public Class avwWorkHoursDataAdapter
      m_JobID = 0
 
      ' An explicitly set Transaction wins. Otherwise the one in the thread's named data slot is
-     ' used, and it stays set for later calls.
-     If Transaction Is Nothing Then
+     ' used, read again on each call.
+     If Transaction Is Nothing OrElse m_TransactionFromSlot Then
        Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+       m_TransactionFromSlot = True
      End If
    End Sub
  End Class

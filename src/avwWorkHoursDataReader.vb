@@ -14,6 +14,7 @@ Public Class avwWorkHoursDataReader
 
 #Region " Table fields "
        Private daCurrentTransaction As System.Data.IDbTransaction
+       Private m_TransactionFromSlot As Boolean
        Property Transaction() As System.Data.IDbTransaction
 
            Get
@@ -21,6 +22,7 @@ Public Class avwWorkHoursDataReader
            End Get
            Set(ByVal Value As System.Data.IDbTransaction)
                daCurrentTransaction = Value
+               m_TransactionFromSlot = False
            End Set
        End Property
 
@@ -56,6 +58,7 @@ Public Class avwWorkHoursDataReader
 	''' can be opened again after Close.
 	''' </summary>
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 
      orderString = GetOrderString(Order, True)
@@ -110,12 +113,12 @@ Public Class avwWorkHoursDataReader
                m_Disposed = True
                Try
 
-                   aWorkHoursSelect3.Close()
+                   If Not aWorkHoursSelect3 Is Nothing Then aWorkHoursSelect3.Close()
                Finally
                    Try
 
 
-                       connDefault.Close()
+                       If Not connDefault Is Nothing Then connDefault.Close()
                    Finally
                        Cleanup()
                    End Try
@@ -206,7 +209,7 @@ Public Class avwWorkHoursDataReader
 #End Region
 
        Protected Sub Cleanup()
-           dsDefault.Dispose()
+           If Not dsDefault Is Nothing Then dsDefault.Dispose()
        End Sub
 
        Private Sub Initialize()
@@ -215,9 +218,10 @@ Public Class avwWorkHoursDataReader
            scmdbuf = ""
            sWhereString = ""
            ' An explicitly set Transaction wins. Otherwise the one in the thread's named data
-           ' slot is used, and it stays set for later calls.
-           If Transaction Is Nothing Then
+           ' slot is used, read again on each Open.
+           If Transaction Is Nothing OrElse m_TransactionFromSlot Then
                Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+               m_TransactionFromSlot = True
            End If
        End Sub
    End Class

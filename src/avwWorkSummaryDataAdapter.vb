@@ -67,6 +67,7 @@ Public Class avwWorkSummaryDataAdapter
 
     Private avwWorkSummarySet As avwWorkSummaryDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     ' Filter clauses
     Private filterCondition As String
@@ -136,6 +137,7 @@ Public Class avwWorkSummaryDataAdapter
 
         Set(ByVal value As IDbTransaction)
             daCurrentTransaction = value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -248,8 +250,8 @@ Public Class avwWorkSummaryDataAdapter
         Implements IDataAdapter.FillSchema
 
         Dim a As DataTable()
-        ReDim a(dataSet.Tables.Count)
-        dataSet.Tables.CopyTo(a, dataSet.Tables.Count)
+        ReDim a(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(a, 0)
         Return a
     End Function
 
@@ -288,9 +290,9 @@ Public Class avwWorkSummaryDataAdapter
 
             Me.GetFillParameters()
 
-            fillDataParameters(0).Value = lngJobID
-
         End If
+
+        fillDataParameters(0).Value = lngJobID
     End Sub
 
     Public Overridable Function Fill(ByVal dataSet As avwWorkSummaryDataSet, _
@@ -446,8 +448,8 @@ Public Class avwWorkSummaryDataAdapter
         Implements IavwWorkSummaryDataAdapter.Fill
 
         ' These overloads take the job ID from the fill parameter. If no parameter has been
-        ' created yet, they throw ArgumentException.
-        If fillDataParameters IsNot Nothing Then
+        ' created or given a value yet, they throw ArgumentException.
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
             ' The value is parsed from its string form, so it must format as a whole number within
             ' Long range.
             Fill(dataSet, _
@@ -464,7 +466,7 @@ Public Class avwWorkSummaryDataAdapter
             ByVal maxRows As Integer) As Integer _
     Implements IavwWorkSummaryDataAdapter.FillPage
 
-        If fillDataParameters IsNot Nothing Then
+        If fillDataParameters IsNot Nothing AndAlso fillDataParameters(0).Value IsNot Nothing Then
             FillPage(dataSet, _
               Long.Parse(fillDataParameters(0).Value.ToString()), _
               startRow, maxRows)
@@ -668,10 +670,12 @@ Public Class avwWorkSummaryDataAdapter
         m_JobID = CLng(0)
 
         ' An explicitly set Transaction wins. Otherwise the one stored in the thread's named data
-        ' slot is used, which joins the caller's transaction when one exists.
-        If Transaction Is Nothing Then
+        ' slot is used, read again on each call, which joins the caller's transaction when one
+        ' exists.
+        If Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Transaction = CType(System.Threading.Thread.GetData( _
                 System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

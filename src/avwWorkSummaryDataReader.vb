@@ -48,6 +48,7 @@ Public Class avwWorkSummaryDataReader
         End Sub
     End Class
     Private daCurrentTransaction	As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Public Sub New()
         Init_order_Aworksummary
@@ -80,6 +81,7 @@ Public Class avwWorkSummaryDataReader
     Private aWorkSummarySelect3	As IDataReader
 
         Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         orderString = GetOrderString(Order, True)
         reverseOrderString = GetOrderString(Order, False)
@@ -94,6 +96,7 @@ Public Class avwWorkSummaryDataReader
         End Get
         Set (Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -157,10 +160,10 @@ Public Class avwWorkSummaryDataReader
             ' The nested Finally blocks still close the connection and dispose the data store if
             ' closing the reader throws.
             Try
-                aWorkSummarySelect3.Close()
+                If Not aWorkSummarySelect3 Is Nothing Then aWorkSummarySelect3.Close()
             Finally
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -218,7 +221,7 @@ Public Class avwWorkSummaryDataReader
 
     Protected Sub Cleanup()
         '$BeginReadWriteCleanupDefinition
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
         '$EndReadWriteCleanupDefinition
     End Sub
 
@@ -228,7 +231,10 @@ Public Class avwWorkSummaryDataReader
         scmdbuf	 = ""
         sWhereString = ""
         ' If no transaction was set, the one stored in the thread's named data slot is joined, if
-        ' any.
-        If (Me.Transaction Is Nothing) Then Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+        ' any; it is read again on each Open.
+        If (Me.Transaction Is Nothing OrElse m_TransactionFromSlot) Then
+            Me.Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
+        End If
     End Sub
 End Class

@@ -22,6 +22,7 @@ Public Class avwWorkSummaryGetIDDataAdapter
     Dim resourceManagerTables As ResourceManager
     Dim avwWorkSummaryGetIDSet As avwWorkSummaryGetIDDataSet
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Dim filterCondition As String
     Dim filterString As String
@@ -142,6 +143,7 @@ Public Class avwWorkSummaryGetIDDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 #End Region
@@ -231,8 +233,8 @@ Public Class avwWorkSummaryGetIDDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim DTArray(dataSet.Tables.Count + 1 - 1) As DataTable
-        dataSet.Tables.CopyTo(DTArray, dataSet.Tables.Count)
+        Dim DTArray(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(DTArray, 0)
         Return DTArray
     End Function
 
@@ -271,9 +273,9 @@ Public Class avwWorkSummaryGetIDDataAdapter
 
         If fillDataParameters Is Nothing Then
             GetFillParameters()
-            fillDataParameters(0).Value = lngJobID
-            fillDataParameters(1).Value = lngTypeID
         End If
+        fillDataParameters(0).Value = lngJobID
+        fillDataParameters(1).Value = lngTypeID
 
     End Sub
 
@@ -347,7 +349,7 @@ Public Class avwWorkSummaryGetIDDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts only on job and type. Filter and Order do not affect the count.
+    ''' Counts on job, type and Filter, as Fill does. Order does not affect the count.
     ''' </summary>
     Public Overridable Function GetRecordCount( _
         ByVal lngJobID As Int64, _
@@ -373,9 +375,9 @@ Public Class avwWorkSummaryGetIDDataAdapter
 
         Dim sWhere As String
         sWhere = _
-         " WHERE ([ChargeTypeID] = @lngTypeID) AND ([JobID] = @lngJobID)"
+         " WHERE " + filterString + "  (TM1.[ChargeTypeID] = @lngTypeID) AND (TM1.[JobID] = @lngJobID)"
 
-        scmdbuf = "SELECT COUNT(*) FROM [aWorkSummary]" + sWhere + "  "
+        scmdbuf = "SELECT COUNT(*) FROM [aWorkSummary] TM1" + sWhere + "  "
         cmaWorkSummarySelect1 = connDefault.GetCommand(scmdbuf, False)
         ' Parameters are added only when the command has none, so they are never added twice.
         If cmaWorkSummarySelect1.IDbCommand.Parameters.Count = 0 Then
@@ -440,7 +442,7 @@ Public Class avwWorkSummaryGetIDDataAdapter
          As Integer Implements IavwWorkSummaryGetIDDataAdapter.Fill
 
         ' check SetFillParameters was used
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             Fill(dataSet, _
                  Int64.Parse(fillDataParameters(0).Value.ToString()), _
                  Int64.Parse(fillDataParameters(1).Value.ToString()))
@@ -456,7 +458,7 @@ Public Class avwWorkSummaryGetIDDataAdapter
             Implements IavwWorkSummaryGetIDDataAdapter.FillPage
 
         ' check SetFillParameters was used
-        If Not fillDataParameters Is Nothing Then
+        If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing Then
             FillPage(dataSet, _
                  Int64.Parse(fillDataParameters(0).Value.ToString()), _
                  Int64.Parse(fillDataParameters(1).Value.ToString()), _
@@ -634,11 +636,12 @@ Public Class avwWorkSummaryGetIDDataAdapter
         m_JobID = CType(0, Long)
 
         ' An explicitly set Transaction takes precedence. Otherwise the transaction stored in the
-        ' named thread slot, if any, is used.
-        If Me.Transaction Is Nothing Then
+        ' named thread slot, if any, is used, read again on each call.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType( _
                 Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), _
                 IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

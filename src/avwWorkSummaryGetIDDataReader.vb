@@ -15,6 +15,7 @@ Imports Deklarit.Security
 Public Class avwWorkSummaryGetIDDataReader
     Implements IDisposable
     Private daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
     Dim filterCondition As String
     Dim filterString As String
@@ -88,6 +89,7 @@ Public Class avwWorkSummaryGetIDDataReader
     ''' release.
     ''' </summary>
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         initialize()
         Me.orderString = GetOrderString(Me.Order, True)
         Me.reverseOrderString = GetOrderString(Me.Order, False)
@@ -109,6 +111,7 @@ Public Class avwWorkSummaryGetIDDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             Me.daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 #End Region
@@ -175,13 +178,13 @@ Public Class avwWorkSummaryGetIDDataReader
             m_Disposed = True
             Try
 
-                aWorkSummarySelect3.Close()
+                If Not aWorkSummarySelect3 Is Nothing Then aWorkSummarySelect3.Close()
 
             Finally
                 ' The nested Finally blocks close the connection and dispose the data store even
                 ' if closing the reader or the connection throws.
                 Try
-                    connDefault.Close()
+                    If Not connDefault Is Nothing Then connDefault.Close()
                 Finally
                     Cleanup()
                 End Try
@@ -270,7 +273,7 @@ Public Class avwWorkSummaryGetIDDataReader
     Protected Sub Cleanup()
         ' dispose the data store
 
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
     End Sub
 
 #Region "Initialize"
@@ -286,11 +289,12 @@ Public Class avwWorkSummaryGetIDDataReader
 
 
         ' An explicitly set Transaction takes precedence over the one stored in the named thread
-        ' slot.
-        If Me.Transaction Is Nothing Then
+        ' slot, which is read again on each Open.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType( _
                 Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), _
                 IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

@@ -9,6 +9,7 @@ Public Class avwc1EmployeeProceduresDataAdapter
 
 	Private avwc1EmployeeProceduresSet As avwc1EmployeeProceduresDataSet
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -73,6 +74,7 @@ Public Class avwc1EmployeeProceduresDataAdapter
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -146,8 +148,8 @@ Public Class avwc1EmployeeProceduresDataAdapter
 		End Get
 	End Property
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim tables(dataSet.Tables.Count) As System.Data.DataTable
-		dataSet.Tables.CopyTo(tables, dataSet.Tables.Count)
+		Dim tables(dataSet.Tables.Count - 1) As System.Data.DataTable
+		dataSet.Tables.CopyTo(tables, 0)
 		Return tables
 	End Function
 	Public Overridable Function Update(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update
@@ -172,8 +174,8 @@ Public Class avwc1EmployeeProceduresDataAdapter
 	Private Sub SetFillParameters(ByVal lngID As Long)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = lngID
 		End If
+		fillDataParameters(0).Value = lngID
 	End Sub
 
 	''' <summary>
@@ -227,16 +229,15 @@ Public Class avwc1EmployeeProceduresDataAdapter
 	End Function
 
 	''' <summary>
-	''' Counts over the same inner join and key as the fills, but Filter is not part of this
-	''' query.
+	''' Counts over the same inner join, key and Filter as the fills.
 	''' </summary>
 	Private Function GetInternalRecordCount(ByVal lngID As Long) As Integer
 		Dim SelectWhere As String
 
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
-		SelectWhere = " WHERE T1.[EmployeeProcedureID] = @lngID"
-		scmdbuf = "SELECT COUNT(*) FROM ([aEmployeeProcedures] T1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = T1.[ContactID])" + SelectWhere + "  "
+		SelectWhere = " WHERE " + filterString + "  TM1.[EmployeeProcedureID] = @lngID"
+		scmdbuf = "SELECT COUNT(*) FROM ([aEmployeeProcedures] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" + SelectWhere + "  "
 
 		cmaEmployeeProceduresSelect1 = connDefault.GetCommand(scmdbuf, False)
 		' The parameter is added only when the command has none. Its value is set in either
@@ -286,11 +287,11 @@ Public Class avwc1EmployeeProceduresDataAdapter
 	End Function
 
 	''' <summary>
-	''' The fill parameters must exist, otherwise ArgumentException is thrown. Their Value must
-	''' print as a whole number for Long.Parse.
+	''' The fill parameters must exist and have a Value, otherwise ArgumentException is thrown.
+	''' Their Value must print as a whole number for Long.Parse.
 	''' </summary>
 	Public Overridable Function Fill(ByVal dataSet As avwc1EmployeeProceduresDataSet) As Integer Implements Iavwc1EmployeeProceduresDataAdapter.Fill
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString))
 		Else
 			Throw New System.ArgumentException
@@ -299,7 +300,7 @@ Public Class avwc1EmployeeProceduresDataAdapter
 	End Function
 
 	Public Overridable Function FillPage(ByVal dataSet As avwc1EmployeeProceduresDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements Iavwc1EmployeeProceduresDataAdapter.FillPage
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), startRow, maxRows)
 		Else
 			Throw New System.ArgumentException
@@ -460,10 +461,11 @@ Public Class avwc1EmployeeProceduresDataAdapter
 		m__ContactIDIsNull = False
 		m_ContactID = 0
 		' An explicitly set Transaction wins. Otherwise the one in the named thread slot is
-		' taken, and it then stays set for later calls. The slot must hold an IDbTransaction
-		' or Nothing, or the cast throws.
-		If Transaction Is Nothing Then
+		' taken, and taken again from the slot on each later call. The slot must hold an
+		' IDbTransaction or Nothing, or the cast throws.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(RalroLix.DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 

@@ -7,6 +7,7 @@ Public Class avwc1EmployeeProceduresDataReader
 	Implements System.IDisposable
 
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -38,6 +39,7 @@ Public Class avwc1EmployeeProceduresDataReader
 	End Sub
 
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 		Me.orderString = Me.GetOrderString(Me.Order, True)
 		Me.reverseOrderString = Me.GetOrderString(Me.Order, False)
@@ -53,6 +55,7 @@ Public Class avwc1EmployeeProceduresDataReader
 		End Get
 		Set(ByVal Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -89,10 +92,10 @@ Public Class avwc1EmployeeProceduresDataReader
 		If Not m_Disposed Then
 			m_Disposed = True
 			Try
-				aEmployeeProceduresSelect3.Close()
+				If Not aEmployeeProceduresSelect3 Is Nothing Then aEmployeeProceduresSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -184,7 +187,7 @@ Public Class avwc1EmployeeProceduresDataReader
 	End Function
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub
 
 	Private Sub Initialize()
@@ -193,9 +196,10 @@ Public Class avwc1EmployeeProceduresDataReader
 		scmdbuf = ""
 		m_WhereString = ""
 		' An explicitly set Transaction wins. Otherwise the one in the named thread slot is
-		' taken and then kept for later calls.
-		If Transaction Is Nothing Then
+		' taken, and taken again from the slot on each later call.
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(RalroLix.DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+			m_TransactionFromSlot = True
 		End If
 	End Sub
 

@@ -42,6 +42,7 @@ Public Class avwcEmployeeProceduresDataAdapter
 		End Get
 		Set(ByVal Value As IDbTransaction)
 			Me.daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -119,8 +120,8 @@ Public Class avwcEmployeeProceduresDataAdapter
 	Public Overridable Function FillSchema(ByVal sourceDataSet As DataSet, ByVal schemaKind As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
 		' Deze implementatie voldoet om tabellen te hebben die door Fill 
 		' gevuld kunnen worden of, met VS.NET 7.1 een WSDL voor te doen.
-		Dim tables(sourceDataSet.Tables.Count) As DataTable
-		sourceDataSet.Tables.CopyTo(tables, sourceDataSet.Tables.Count)
+		Dim tables(sourceDataSet.Tables.Count - 1) As DataTable
+		sourceDataSet.Tables.CopyTo(tables, 0)
 		Return tables
 	End Function
 
@@ -157,9 +158,9 @@ Public Class avwcEmployeeProceduresDataAdapter
 	Private Sub SetFillParameters(ByVal intContactID As Int32, ByVal intProcedureID As Int32)
 		If Me.fillDataParameters Is Nothing Then
 			Me.GetFillParameters()
-				Me.fillDataParameters(0).Value = intContactID
-				Me.fillDataParameters(1).Value = intProcedureID
 		End If
+		Me.fillDataParameters(0).Value = intContactID
+		Me.fillDataParameters(1).Value = intProcedureID
 	End Sub
 
 	Public Overridable Overloads Function Fill(ByVal dataSet As avwcEmployeeProceduresDataSet, ByVal intContactID As Int32, ByVal intProcedureID As Int32) As Integer Implements IavwcEmployeeProceduresDataAdapter.Fill
@@ -291,11 +292,11 @@ Public Class avwcEmployeeProceduresDataAdapter
 
 	''' <summary>
 	''' This reuses values already held in fillDataParameters. It throws ArgumentException if
-	''' the parameters were never created. A parameter Value left as Nothing throws
-	''' NullReferenceException, and a non-numeric Value makes Int32.Parse throw FormatException.
+	''' the parameters were never created or a parameter Value was left as Nothing. A
+	''' non-numeric Value makes Int32.Parse throw FormatException.
 	''' </summary>
 	Public Overridable Overloads Function Fill(ByVal dataSet As avwcEmployeeProceduresDataSet) As Integer Implements IavwcEmployeeProceduresDataAdapter.Fill
-		If Me.fillDataParameters IsNot Nothing Then
+		If Me.fillDataParameters IsNot Nothing AndAlso Me.fillDataParameters(0).Value IsNot Nothing AndAlso Me.fillDataParameters(1).Value IsNot Nothing Then
 			Me.Fill(dataSet, Int32.Parse(Me.fillDataParameters(0).Value.ToString()), Int32.Parse(Me.fillDataParameters(1).Value.ToString()))
 		Else
 			Throw New ArgumentException
@@ -305,7 +306,7 @@ Public Class avwcEmployeeProceduresDataAdapter
 
 	Public Overridable Overloads Function FillPage(ByVal dataSet As avwcEmployeeProceduresDataSet, _
 		ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwcEmployeeProceduresDataAdapter.FillPage
-		If Me.fillDataParameters IsNot Nothing Then
+		If Me.fillDataParameters IsNot Nothing AndAlso Me.fillDataParameters(0).Value IsNot Nothing AndAlso Me.fillDataParameters(1).Value IsNot Nothing Then
 			Me.FillPage(dataSet, Int32.Parse(Me.fillDataParameters(0).Value.ToString()), Int32.Parse(Me.fillDataParameters(1).Value.ToString()), startRow, maxRows)
 		Else
 			Throw New ArgumentException
@@ -444,6 +445,7 @@ End Sub
 
 	Private avwcEmployeeProceduresSet As avwcEmployeeProceduresDataSet
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 	Private filterCondition As String
 	Private filterString As String
 	Private filterStringCond As String
@@ -507,10 +509,11 @@ End Sub
 		Me.m_ProcedureID = 0
 		Me.m__ContactIDIsNull = False
 		Me.m_ContactID = 0
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 				' An explicit Transaction takes precedence. The thread slot is consulted only
 				' when none has been set.
 				Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
+				m_TransactionFromSlot = True
 		End If
 
 	End Sub

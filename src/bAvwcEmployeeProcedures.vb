@@ -12,6 +12,7 @@ Imports SteelManufacturingSystemBusinessFramework.Configuration
 Public Class avwcEmployeeProceduresDataReader : Implements IDisposable
 
     Dim daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
 
 	Dim filterCondition As String
 	Dim filterString As String
@@ -49,6 +50,7 @@ Dim aEmployeeProceduresSelect3 As System.Data.IDataReader
     End Sub
 
     Private Sub init_reader()
+        If Not dsDefault Is Nothing Then Dispose()
         Initialize()
         
         orderString = GetOrderString(Order, True)
@@ -65,6 +67,7 @@ Dim aEmployeeProceduresSelect3 As System.Data.IDataReader
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -121,11 +124,11 @@ Dim aEmployeeProceduresSelect3 As System.Data.IDataReader
         ' The nested Finally blocks still close the connection and dispose the data store if
         ' closing the reader throws.
         Try
-            aEmployeeProceduresSelect3.Close()
+            If Not aEmployeeProceduresSelect3 Is Nothing Then aEmployeeProceduresSelect3.Close()
 
         Finally
             Try
-                connDefault.Close()
+                If Not connDefault Is Nothing Then connDefault.Close()
             Finally
                 Cleanup()
 
@@ -206,7 +209,7 @@ End Class
     End Function
      Protected Sub Cleanup()
 
-        dsDefault.Dispose()
+        If Not dsDefault Is Nothing Then dsDefault.Dispose()
 
     End Sub
 
@@ -220,9 +223,10 @@ End Class
         ' Where string
         sWhereString = ""
         ' An explicitly set transaction wins. Otherwise the one stored in the thread's named data
-        ' slot is used, and it is kept for later Opens.
-        If Me.Transaction Is Nothing Then
+        ' slot is used, read again on each Open.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType( System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
 
     End Sub

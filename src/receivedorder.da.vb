@@ -10,6 +10,7 @@ Public Class aReceivedOrderDataAdapter
 
     Dim aReceivedOrderSet As aReceivedOrderDataSet
     Dim daCurrentTransaction As IDbTransaction
+    Private m_TransactionFromSlot As Boolean
     Dim rowaReceivedOrder As aReceivedOrderDataSet.aReceivedOrderRow
     Dim fillDataParameters() As DbParameter
     ''' <summary>
@@ -68,6 +69,7 @@ Public Class aReceivedOrderDataAdapter
         End Get
         Set(ByVal Value As IDbTransaction)
             daCurrentTransaction = Value
+            m_TransactionFromSlot = False
         End Set
     End Property
 
@@ -97,8 +99,8 @@ Public Class aReceivedOrderDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim myDataTable(dataSet.Tables.Count) As DataTable
-        dataSet.Tables.CopyTo(myDataTable, dataSet.Tables.Count)
+        Dim myDataTable(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(myDataTable, 0)
         Return myDataTable
     End Function
 
@@ -118,10 +120,10 @@ Public Class aReceivedOrderDataAdapter
         Return 0
     End Function
     Public Overridable Overloads Function Fill(ByVal dataSet As aReceivedOrderDataSet) As Integer Implements IaReceivedOrderDataAdapter.Fill
-    ' Once GetFillParameters has created the parameter, this overload loads the single record
-    ' whose key is in its Value. That value must be set and must parse as Int64, and a missing
+    ' Once GetFillParameters has created the parameter and its Value is set, this overload loads
+    ' the single record whose key is in it. That value must parse as Int64, and a missing
     ' record throws aReceivedOrderNotFoundException.
-    If Not (fillDataParameters Is Nothing) Then
+    If Not (fillDataParameters Is Nothing) AndAlso Not (fillDataParameters(0).Value Is Nothing) Then
         Return Fill(dataSet, Int64.Parse(fillDataParameters(0).Value.ToString))
     Else
         Try
@@ -311,8 +313,8 @@ Public Class aReceivedOrderDataAdapter
                         End If
                     End If
                 Next
-                dataSet.AcceptChanges()
                 connDefault.Commit()
+                dataSet.AcceptChanges()
             Catch e As Exception
                 connDefault.Rollback()
                 Throw e
@@ -320,6 +322,7 @@ Public Class aReceivedOrderDataAdapter
                 Cleanup()
             End Try
         Else
+            Cleanup()
             Throw New ArgumentException(resourceManager.GetString("nulldset"))
         End If
 
@@ -481,6 +484,7 @@ Public Class aReceivedOrderDataAdapter
             ' raised only for inserts that went through.
             CheckIntegrityErrorsAreceivedorder()
         End If
+        If cmdInsert.DupKey Then Throw New System.Data.ConstraintException(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aReceivedOrder")))
         OnaReceivedOrderUpdated(New aReceivedOrderEventArgs(rowaReceivedOrder, StatementType.Insert))
         EndLevelAreceivedorder()
     End Sub
@@ -527,6 +531,7 @@ Public Class aReceivedOrderDataAdapter
         cmdDelete.ErrorMask = cmdDelete.ErrorMask Or Deklarit.Data.ErrorMask.ForeignKeyError
         cmdDelete.SetParameter(0, rowaReceivedOrder("ReceivedOrderID"))
         cmdDelete.ExecuteStmt()
+        If cmdDelete.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
         ' Handlers receive the copy holding the original values, since the deleted row's current
         ' values cannot be read.
         OnaReceivedOrderUpdated(New aReceivedOrderEventArgs(rowaReceivedOrder, StatementType.Delete))
@@ -845,9 +850,10 @@ Public Class aReceivedOrderDataAdapter
         m_WhereString = ""
         ' A transaction set on the property takes precedence. Otherwise the one stored in the
         ' thread's named data slot is used, so this adapter joins a transaction begun elsewhere on
-        ' the same thread.
-        If Me.Transaction Is Nothing Then
+        ' the same thread. It is read again on each call.
+        If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
             Me.Transaction = CType(Threading.Thread.GetData(Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+            m_TransactionFromSlot = True
         End If
     End Sub
 End Class

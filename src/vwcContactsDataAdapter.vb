@@ -18,6 +18,7 @@ Public Class vwcContactsDataAdapter
 #Region "Member Variables"
 	Private vwcContactsSet As vwcContactsDataSet
 	Private daCurrentTransaction As IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	Private filterCondition As String 
 	Private filterString As String 
@@ -97,6 +98,7 @@ Public Class vwcContactsDataAdapter
 		End Get
 		Set(Value As IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -174,8 +176,8 @@ Public Class vwcContactsDataAdapter
 #Region "Public Methods"
 
 	Public Overridable Function FillSchema(dataSet As DataSet, schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-		Dim dt(dataSet.Tables.Count) As DataTable
-		dataSet.Tables.CopyTo(dt, dataSet.Tables.Count)
+		Dim dt(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(dt, 0)
 		Return dt
 	End Function
 
@@ -203,14 +205,13 @@ Public Class vwcContactsDataAdapter
 	End Function
 
 	''' <summary>
-	''' The company ID is stored only on the first call, while no parameter exists yet. Later calls
-	''' leave the cached value as it is.
+	''' The company ID is stored on every call, so the cached value is the last one given.
 	''' </summary>
 	Private Sub SetFillParameters(intCompanyID As Int64)
 		If fillDataParameters Is Nothing Then
 			GetFillParameters()
-			fillDataParameters(0).Value = intCompanyID
 		End If
+		fillDataParameters(0).Value = intCompanyID
 	End Sub
 
 	''' <summary>
@@ -326,7 +327,7 @@ Public Class vwcContactsDataAdapter
 	''' cached.
 	''' </summary>
 	Public Overridable Function Fill(dataSet As vwcContactsDataSet) As Integer
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()))
 		Else
 			Throw New ArgumentException()
@@ -336,7 +337,7 @@ Public Class vwcContactsDataAdapter
 
 	Public Overridable Function FillPage(dataSet As vwcContactsDataSet, startRow As Integer,
 	maxRows As Integer) As Integer 
-		If Not fillDataParameters Is Nothing Then
+		If Not fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing Then
 			FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString()), startRow, maxRows)
 		Else
 			Throw New ArgumentException()
@@ -508,10 +509,11 @@ Public Class vwcContactsDataAdapter
 		m_DepartmentID = 0
 		m__CompanyIDIsNull = False
 		m_CompanyID = 0
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			' A transaction set on this instance beforehand is kept and is not replaced by the
-			' thread slot.
+			' thread slot; one taken from the slot is read again on each call.
 			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If	
 	End Sub
 

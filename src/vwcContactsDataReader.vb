@@ -14,6 +14,7 @@ Public Class vwcContactsDataReader
 
 #Region "Member Variables"
 	Private daCurrentTransaction As System.Data.IDbTransaction
+	Private m_TransactionFromSlot As Boolean
 
 	Private filterCondition As String 
 	Private filterString As String 
@@ -50,6 +51,7 @@ Public Class vwcContactsDataReader
 	''' Each Open builds a new DataStore, and Cleanup disposes it.
 	''' </summary>
 	Private Sub init_reader()
+		If Not dsDefault Is Nothing Then Dispose()
 		Initialize()
 		orderString = GetOrderString(Me.Order, True)
 		reverseOrderString = GetOrderString(Me.Order, False)
@@ -68,6 +70,7 @@ Public Class vwcContactsDataReader
 		End Get
 		Set(Value As System.Data.IDbTransaction)
 			daCurrentTransaction = Value
+			m_TransactionFromSlot = False
 		End Set
 	End Property
 
@@ -110,10 +113,10 @@ Public Class vwcContactsDataReader
 		If Not m_Disposed Then 
 			m_Disposed = True
 			Try
-				xContactsSelect3.Close()
+				If Not xContactsSelect3 Is Nothing Then xContactsSelect3.Close()
 			Finally
 				Try
-					connDefault.Close()
+					If Not connDefault Is Nothing Then connDefault.Close()
 				Finally
 					Cleanup()
 				End Try
@@ -193,20 +196,21 @@ Public Class vwcContactsDataReader
 #End Region
 
 	Protected Sub Cleanup()
-		dsDefault.Dispose()
+		If Not dsDefault Is Nothing Then dsDefault.Dispose()
 	End Sub
 
 	''' <summary>
-	''' If no transaction is set, it takes the one stored in the thread slot. A transaction set
-	''' beforehand is kept.
+	''' If no transaction is set, it takes the one stored in the thread slot, again on each Open. A
+	''' transaction set beforehand is kept.
 	''' </summary>
 	Private Sub Initialize()
 		m_Disposed = False
 		m_Closed = False
 		scmdbuf = ""
 		sWhereString = ""
-		If Transaction Is Nothing Then
+		If Transaction Is Nothing OrElse m_TransactionFromSlot Then
 			Transaction = CType(Thread.GetData(Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), IDbTransaction)
+			m_TransactionFromSlot = True
 		End If	
 	End Sub
 
