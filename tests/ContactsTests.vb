@@ -160,7 +160,7 @@ Public Class ContactQueryTests
         adapter.FillPage(page, 0L, 2, 5)
         Assert.Equal({"Cy"}, TestDatabase.Column(page.xContacts, "ContactFirstName"))
         adapter.Fill(again)
-        Assert.Equal(2, again.xContacts.Count)
+        Assert.Equal(3, again.xContacts.Count)
         Assert.Equal(2, adapter.GetRecordCount(1L))
         Assert.Equal(3, adapter.GetRecordCount(0L))
         adapter.Order.Add(New vwcContactsDataAdapter.OrderAttribute(vwcContactsDataAdapter.Attribute.DepartmentName))

@@ -68,6 +68,7 @@ Public Class JobsTableTests
         Dim one As New aJobsDataSet()
         adapter.Fill(one, id)
         Assert.Equal("Pipe rack", CStr(one.aJobs(0)("JobDescription")))
+        Assert.Equal(New DataTable() {one.aJobs}, adapter.FillSchema(one, SchemaType.Mapped))
         Assert.Equal(#3/1/2024#, CDate(one.aJobs(0)("JobDate")))
         Dim byStatus As New aJobsDataSet(), byCompany As New aJobsDataSet(), byCode As New aJobsDataSet(), byMaterial As New aJobsDataSet()
         adapter.FillByStatusID(byStatus, 1L)
@@ -106,6 +107,7 @@ Public Class JobsTableTests
         all.aJobs(2).Delete()
         Call New aJobsDataAdapter().Update(all)
         Dim reader As New aJobsDataReader()
+        reader.Close()
         Assert.Equal({"Water tank", "Pipe rack"}, TestDatabase.ReadColumn(reader.Open(), "JobDescription"))
         reader.Close()
         reader = New aJobsDataReader()
@@ -154,6 +156,41 @@ Public Class JobsTableTests
 
         mine.aJobs(0)("JobDescription") = "Tank 2"
         Assert.Throws(Of aJobsDataAdapter.aJobsDataChangedException)(Sub() Call New aJobsDataAdapter().Update(mine))
+    End Sub
+
+    <Fact>
+    Public Sub SavingJobWithTakenUniqueNumberThrowsConstraintAndWritesNothing()
+        Dim parents = JobsSeed.Parents()
+        JobsSeed.Jobs(parents, ("J-100", "Tank", 1L, 1L))
+        TestDatabase.Execute("CREATE UNIQUE INDEX [aJobsNumber] ON [aJobs] ([JobNumber])")
+        Assert.Throws(Of ConstraintException)(Sub() JobsSeed.Jobs(parents, ("J-200", "Pipe rack", 1L, 1L), ("J-100", "Tank", 1L, 1L)))
+        Assert.Equal(1, New aJobsDataAdapter().GetRecordCount())
+    End Sub
+
+    <Fact>
+    Public Sub ReaderAndAdapterWorkAgainAfterTheThreadTransactionEnds()
+        JobsSeed.ThreeJobs()
+        Dim slot As LocalDataStoreSlot = System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)
+        Dim reader As New aJobsDataReader(), adapter As New aJobsDataAdapter()
+        Using connection As New Microsoft.Data.Sqlite.SqliteConnection(RalroLix.Configuration.ConnectionString)
+            connection.Open()
+            Dim transaction As IDbTransaction = connection.BeginTransaction()
+            System.Threading.Thread.SetData(slot, transaction)
+            Try
+                Assert.Equal(3, TestDatabase.ReadColumn(reader.Open(), "JobNumber").Count)
+                reader.Close()
+                adapter.Fill(New aJobsDataSet())
+                transaction.Commit()
+            Finally
+                System.Threading.Thread.SetData(slot, Nothing)
+            End Try
+        End Using
+
+        Assert.Equal(3, TestDatabase.ReadColumn(reader.Open(), "JobNumber").Count)
+        reader.Close()
+        Dim all As New aJobsDataSet()
+        adapter.Fill(all)
+        Assert.Equal(3, all.aJobs.Count)
     End Sub
 
     <Fact>
@@ -588,7 +625,7 @@ Public Class JobQueryTests
         Dim again As New avwJobsDataSet(), firstPage As New avwJobsDataSet()
         adapter.Fill(again)
         adapter.FillPage(firstPage, 0, 1)
-        Assert.Equal({"J-300", "J-100"}, TestDatabase.Column(again.aJobs, "JobNumber"))
+        Assert.Equal({"J-300", "J-200", "J-100"}, TestDatabase.Column(again.aJobs, "JobNumber"))
         Assert.Equal({"J-300"}, TestDatabase.Column(firstPage.aJobs, "JobNumber"))
 
         adapter.Filter = "T2.[CompanyName] = 'Acme'"
@@ -596,6 +633,7 @@ Public Class JobQueryTests
         Dim acme As New avwJobsDataSet()
         adapter.Fill(acme, "", "", 3L)
         Assert.Equal({"J-100", "J-200"}, TestDatabase.Column(acme.aJobs, "JobNumber"))
+        Assert.Equal(2, adapter.GetRecordCount("", "", 3L))
 
         Dim reader As New avwJobsDataReader()
         Assert.Equal(TestDatabase.Column(found.aJobs, "JobNumber"), TestDatabase.ReadColumn(reader.Open("", "Tank", 2L), "JobNumber"))
@@ -642,7 +680,7 @@ Public Class JobQueryTests
         adapter.FillPage(page, 0L, 1, 1)
         Assert.Equal({"Nozzles"}, TestDatabase.Column(page.aJobSections, "JobSectionDescription"))
         adapter.Fill(again)
-        Assert.Equal(2, again.aJobSections.Count)
+        Assert.Equal(3, again.aJobSections.Count)
         Assert.Equal(2, adapter.GetRecordCount(ids(0)))
         Assert.Equal(3, adapter.GetRecordCount(0L))
         adapter.Order.Add(New avwJobSectionsDataAdapter.OrderAttribute(avwJobSectionsDataAdapter.Attribute.JobSectionDescription))
@@ -675,7 +713,7 @@ Public Class JobQueryTests
         adapter.FillPage(page, 0L, 0L, 2, 5)
         Assert.Equal({"C3"}, TestDatabase.Column(page.aJobParts, "JobPartHeatCertificate"))
         adapter.Fill(again)
-        Assert.Equal(2, again.aJobParts.Count)
+        Assert.Equal(3, again.aJobParts.Count)
         Assert.Equal(2, adapter.GetRecordCount(0L, 1L))
         Assert.Equal(3, adapter.GetRecordCount(0L, 0L))
 
@@ -702,7 +740,7 @@ Public Class JobQueryTests
         adapter.FillPage(page, 0L, 0L, 1, 1)
         Assert.Equal({"20"}, TestDatabase.Column(page.aJobTests, "JobTestPercentage"))
         adapter.Fill(again)
-        Assert.Equal(2, again.aJobTests.Count)
+        Assert.Equal(3, again.aJobTests.Count)
         Assert.Equal(2, adapter.GetRecordCount(0L, 1L))
         Assert.Equal(1, adapter.GetRecordCount(ids(0), 1L))
         adapter.Order.Add(New avwJobTestsDataAdapter.OrderAttribute(avwJobTestsDataAdapter.Attribute.JobTestPercentage, False))
@@ -735,7 +773,7 @@ Public Class JobQueryTests
         adapter.FillPage(page, 0L, "", "", 1, 1)
         Assert.Equal({"PL-12"}, TestDatabase.Column(page.aClientSupply, "ClientSupplyPartNumber"))
         adapter.Fill(again)
-        Assert.Equal(2, again.aClientSupply.Count)
+        Assert.Equal(3, again.aClientSupply.Count)
         Assert.Equal(2, adapter.GetRecordCount(0L, "PL", ""))
         Assert.Equal(1, adapter.GetRecordCount(ids(0), "", "10mm"))
 

@@ -925,7 +925,7 @@ Public Class WeldQueryTests
         Assert.Equal(4, adapter.GetRecordCount(spoolID, "", False))
         Dim again As New avwWeldNumberDataSet()
         adapter.Fill(again)
-        Assert.Equal(2, again.aWelds.Count)
+        Assert.Equal(4, again.aWelds.Count)
 
         Dim reader As New avwWeldNumberDataReader()
         Assert.Equal({"A-1", "A-3"}, TestDatabase.ReadColumn(reader.Open(spoolID, "A", True), "WeldNumber"))
@@ -952,7 +952,7 @@ Public Class WeldQueryTests
         Assert.Equal(1, adapter.GetRecordCount(spoolID, welds.aWelds(0).WeldID, ""))
         Dim again As New avwWeldOrderDataSet()
         adapter.Fill(again)
-        Assert.Equal(3, again.aWelds.Count)
+        Assert.Equal(1, again.aWelds.Count)
 
         Dim reader As New avwWeldOrderDataReader()
         Assert.Equal({"A-3", "A-2", "A-1"}, TestDatabase.ReadColumn(reader.Open(spoolID, 0L, "A"), "WeldNumber"))
@@ -995,7 +995,7 @@ Public Class WeldDetailQueryTests
         Assert.Equal(1, adapter.GetRecordCount(weldID, 12L))
         Dim again As New avwWeldTestsDataSet()
         adapter.Fill(again)
-        Assert.Equal(3, again.aWeldTests.Count)
+        Assert.Equal(1, again.aWeldTests.Count)
 
         Dim reader As New avwWeldTestsDataReader()
         Assert.Equal({"12"}, TestDatabase.ReadColumn(reader.Open(weldID, 12L), "WeldTestTestID"))

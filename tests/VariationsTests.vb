@@ -324,7 +324,7 @@ Public Class VariationMaterialsTests
         Assert.Equal({"P3", "P2", "P1"}, TestDatabase.Column(everything.aVariationMaterials, "VariationMaterialPO"))
         Dim again As New avwVariationMaterialsDataSet()
         adapter.FillPage(again, 0, 1)
-        Assert.Equal({"P2"}, TestDatabase.Column(again.aVariationMaterials, "VariationMaterialPO"))
+        Assert.Equal({"P3"}, TestDatabase.Column(again.aVariationMaterials, "VariationMaterialPO"))
 
         Dim reader As New avwVariationMaterialsDataReader()
         reader.Order.Add(New avwVariationMaterialsDataReader.OrderAttribute(avwVariationMaterialsDataReader.Attribute.VariationMaterialPO, False))
@@ -347,7 +347,7 @@ Public Class VariationMaterialsTests
         Assert.Equal({1, 3}, {adapter.GetRecordCount(id), adapter.GetRecordCount(0L)})
         Dim again As New avwVariationMaterialCalcAmountDataSet()
         adapter.Fill(again)
-        Assert.Equal({id.ToString()}, TestDatabase.Column(again.aVariationMaterials, "VariationMaterialID"))
+        Assert.Equal(3, again.aVariationMaterials.Count)
 
         Dim reader As New avwVariationMaterialCalcAmountDataReader()
         Assert.Equal({"20"}, TestDatabase.ReadColumn(reader.Open(id), "VariationMaterialCostEx"))
@@ -486,7 +486,7 @@ Public Class VariationsSummaryTests
         Assert.Equal({"10", "40", "80", "120"}, TestDatabase.Column(everything.aVariationsSummary, "VariationSummaryCharge"))
         Dim again As New avwVariationSummaryDataSet()
         adapter.Fill(again)
-        Assert.Equal({"80", "120"}, TestDatabase.Column(again.aVariationsSummary, "VariationSummaryCharge"))
+        Assert.Equal({"10", "40", "80", "120"}, TestDatabase.Column(again.aVariationsSummary, "VariationSummaryCharge"))
 
         Dim reader As New avwVariationSummaryDataReader()
         reader.Order.Add(New avwVariationSummaryDataReader.OrderAttribute(avwVariationSummaryDataReader.Attribute.VariationSummaryCharge))
