@@ -231,8 +231,10 @@ Public Class avwWeldsAllDataReader
 
 	Private Sub Init_order_Awelds()
 		    Order = New ArrayList()
-			' Open returns rows for a single SpoolID, so all rows tie on this key.
+			' Open returns rows for a single SpoolID, so WeldOrder and then WeldID rank them.
 			Order.Add(New OrderAttribute(Attribute.SpoolID, True))
+			Order.Add(New OrderAttribute(Attribute.WeldOrder, True))
+			Order.Add(New OrderAttribute(Attribute.WeldID, True))
 	End Sub
 
     #End Region
