@@ -552,7 +552,7 @@ Public Class aTestTypesDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString28 + "  FROM [aTestTypes] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[TestTypeID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString28 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestTypeID] ) AS DK_PAGENUM   FROM [aTestTypes] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString28 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestTypeID] ) AS DK_PAGENUM   FROM [aTestTypes] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString28 + " FROM [aTestTypes] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[TestTypeID] "
@@ -578,7 +578,7 @@ Public Class aTestTypesDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString28 + "  FROM [aTestTypes] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[TestTypeID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString28 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestTypeID] ) AS DK_PAGENUM   FROM [aTestTypes] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString28 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestTypeID] ) AS DK_PAGENUM   FROM [aTestTypes] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString28 + " FROM [aTestTypes] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[TestTypeID] "

@@ -866,7 +866,7 @@ Public Class aVariationsDataAdapter
                 ' Rows are numbered by VariationID, and the BETWEEN bounds are one-based. For
                 ' example, startRow 20 and maxRows 10 select DK_PAGENUM 21 to 30, which are
                 ' the 21st to 30th rows.
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString())
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()) + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString44 + " FROM [aVariations] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[VariationID] "
@@ -892,7 +892,7 @@ Public Class aVariationsDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString44 + "  FROM [aVariations] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[VariationID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString())
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()) + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString44 + " FROM [aVariations] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[VariationID] "
@@ -918,7 +918,7 @@ Public Class aVariationsDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString44 + "  FROM [aVariations] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[VariationID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString())
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()) + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString44 + " FROM [aVariations] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[VariationID] "
@@ -944,7 +944,7 @@ Public Class aVariationsDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString44 + "  FROM [aVariations] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[VariationID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString())
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()) + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString44 + " FROM [aVariations] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[VariationID] "
@@ -970,7 +970,7 @@ Public Class aVariationsDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString44 + "  FROM [aVariations] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[VariationID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString())
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString44 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationID] ) AS DK_PAGENUM   FROM [aVariations] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + ((startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()) + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString44 + " FROM [aVariations] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[VariationID] "

@@ -596,7 +596,7 @@ Public Class aChargeTypeDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " + maxRows.ToString + "  " + m_SelectString37 + "  FROM [aChargeType] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[ChargeTypeID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString37 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ChargeTypeID] ) AS DK_PAGENUM   FROM [aChargeType] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString37 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ChargeTypeID] ) AS DK_PAGENUM   FROM [aChargeType] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString37 + " FROM [aChargeType] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[ChargeTypeID] "
@@ -624,7 +624,7 @@ Public Class aChargeTypeDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " + maxRows.ToString + "  " + m_SelectString37 + "  FROM [aChargeType] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[ChargeTypeID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString37 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ChargeTypeID] ) AS DK_PAGENUM   FROM [aChargeType] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString37 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ChargeTypeID] ) AS DK_PAGENUM   FROM [aChargeType] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString37 + " FROM [aChargeType] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[ChargeTypeID] "

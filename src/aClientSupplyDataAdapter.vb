@@ -896,7 +896,7 @@ Public Class aClientSupplyDataAdapter
                 ' startRow is zero-based. For example, startRow 20 with maxRows 10 gives
                 ' DK_PAGENUM 21 to 30. The result carries an extra DK_PAGENUM column after
                 ' JobID.
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString36 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ClientSupplyID] ) AS DK_PAGENUM   FROM [aClientSupply] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString36 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ClientSupplyID] ) AS DK_PAGENUM   FROM [aClientSupply] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & m_SelectString36 & " FROM [aClientSupply] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ClientSupplyID] "
@@ -921,7 +921,7 @@ Public Class aClientSupplyDataAdapter
                 ' The paging rules are the same as in ScanByClientSupplyID, filtered by JobID.
                 Me.scmdbuf = "SELECT TOP " & maxRows.ToString & "  " & m_SelectString36 & "  FROM [aClientSupply] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ClientSupplyID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString36 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ClientSupplyID] ) AS DK_PAGENUM   FROM [aClientSupply] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString36 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ClientSupplyID] ) AS DK_PAGENUM   FROM [aClientSupply] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & m_SelectString36 & " FROM [aClientSupply] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ClientSupplyID] "
@@ -947,7 +947,7 @@ Public Class aClientSupplyDataAdapter
                 ' table.
                 Me.scmdbuf = "SELECT TOP " & maxRows.ToString & "  " & m_SelectString36 & "  FROM [aClientSupply] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ClientSupplyID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString36 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ClientSupplyID] ) AS DK_PAGENUM   FROM [aClientSupply] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString36 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ClientSupplyID] ) AS DK_PAGENUM   FROM [aClientSupply] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & m_SelectString36 & " FROM [aClientSupply] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ClientSupplyID] "

@@ -769,7 +769,7 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
             If (startRow = 0) Then
                 scmdbuf = (((((((("SELECT TOP " & maxRows.ToString()) & "  ") & Me.m_SelectString73) & "  FROM [aContactUserLnk] TM1 WITH (NOLOCK)") & Me.m_WhereString) & " ORDER BY TM1.[ContactUserID]")))
             Else
-                scmdbuf = (((((" SELECT * FROM ( SELECT  " & Me.m_SelectString73) & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ContactUserID] ) AS DK_PAGENUM   FROM [aContactUserLnk] TM1 WITH (NOLOCK) ") & Me.m_WhereString) & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString))
+                scmdbuf = (((((" SELECT * FROM ( SELECT  " & Me.m_SelectString73) & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ContactUserID] ) AS DK_PAGENUM   FROM [aContactUserLnk] TM1 WITH (NOLOCK) ") & Me.m_WhereString) & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString)) & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = (("SELECT " & Me.m_SelectString73) & " FROM [aContactUserLnk] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[ContactUserID] ")
@@ -792,7 +792,7 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
             If (startRow = 0) Then
                 scmdbuf = (((((((("SELECT TOP " & maxRows.ToString()) & "  ") & Me.m_SelectString73) & "  FROM [aContactUserLnk] TM1 WITH (NOLOCK)") & Me.m_WhereString) & " ORDER BY TM1.[ContactUserID]")))
             Else
-                scmdbuf = (((((" SELECT * FROM ( SELECT  " & Me.m_SelectString73) & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ContactUserID] ) AS DK_PAGENUM   FROM [aContactUserLnk] TM1 WITH (NOLOCK) ") & Me.m_WhereString) & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString))
+                scmdbuf = (((((" SELECT * FROM ( SELECT  " & Me.m_SelectString73) & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ContactUserID] ) AS DK_PAGENUM   FROM [aContactUserLnk] TM1 WITH (NOLOCK) ") & Me.m_WhereString) & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString)) & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = (("SELECT " & Me.m_SelectString73) & " FROM [aContactUserLnk] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[ContactUserID] ")
@@ -815,7 +815,7 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
             If (startRow = 0) Then
                 scmdbuf = (((((((("SELECT TOP " & maxRows.ToString()) & "  ") & Me.m_SelectString73) & "  FROM [aContactUserLnk] TM1 WITH (NOLOCK)") & Me.m_WhereString) & " ORDER BY TM1.[ContactUserID]")))
             Else
-                scmdbuf = (((((" SELECT * FROM ( SELECT  " & Me.m_SelectString73) & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ContactUserID] ) AS DK_PAGENUM   FROM [aContactUserLnk] TM1 WITH (NOLOCK) ") & Me.m_WhereString) & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString))
+                scmdbuf = (((((" SELECT * FROM ( SELECT  " & Me.m_SelectString73) & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ContactUserID] ) AS DK_PAGENUM   FROM [aContactUserLnk] TM1 WITH (NOLOCK) ") & Me.m_WhereString) & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString)) & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = (("SELECT " & Me.m_SelectString73) & " FROM [aContactUserLnk] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[ContactUserID] ")
@@ -838,7 +838,7 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
             If (startRow = 0) Then
                 scmdbuf = (((((((("SELECT TOP " & maxRows.ToString()) & "  ") & Me.m_SelectString73) & "  FROM [aContactUserLnk] TM1 WITH (NOLOCK)") & Me.m_WhereString) & " ORDER BY TM1.[ContactUserID]")))
             Else
-                scmdbuf = (((((" SELECT * FROM ( SELECT  " & Me.m_SelectString73) & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ContactUserID] ) AS DK_PAGENUM   FROM [aContactUserLnk] TM1 WITH (NOLOCK) ") & Me.m_WhereString) & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString))
+                scmdbuf = (((((" SELECT * FROM ( SELECT  " & Me.m_SelectString73) & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ContactUserID] ) AS DK_PAGENUM   FROM [aContactUserLnk] TM1 WITH (NOLOCK) ") & Me.m_WhereString) & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString)) & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = (("SELECT " & Me.m_SelectString73) & " FROM [aContactUserLnk] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[ContactUserID] ")

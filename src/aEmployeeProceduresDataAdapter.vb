@@ -599,7 +599,7 @@ Public Class aEmployeeProceduresDataAdapter
 				' Page numbering is 1-based while startRow is 0-based. Example: startRow 20
 				' and maxRows 10 give DK_PAGENUM BETWEEN 21 AND 30, the 21st to 30th rows by
 				' EmployeeProcedureID.
-				scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString31 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EmployeeProcedureID] ) AS DK_PAGENUM   FROM [aEmployeeProcedures] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+				scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString31 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EmployeeProcedureID] ) AS DK_PAGENUM   FROM [aEmployeeProcedures] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			' A negative maxRows, such as the -1 passed by the Fill methods, means no limit:
@@ -620,7 +620,7 @@ Public Class aEmployeeProceduresDataAdapter
 			If startRow = 0 Then
 				scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString31 + "  FROM [aEmployeeProcedures] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[EmployeeProcedureID]"
 			Else
-				scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString31 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EmployeeProcedureID] ) AS DK_PAGENUM   FROM [aEmployeeProcedures] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+				scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString31 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EmployeeProcedureID] ) AS DK_PAGENUM   FROM [aEmployeeProcedures] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf = "SELECT " + m_SelectString31 + " FROM [aEmployeeProcedures] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[EmployeeProcedureID] "
@@ -639,7 +639,7 @@ Public Class aEmployeeProceduresDataAdapter
 			If startRow = 0 Then
 				scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString31 + "  FROM [aEmployeeProcedures] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[EmployeeProcedureID]"
 			Else
-				scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString31 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EmployeeProcedureID] ) AS DK_PAGENUM   FROM [aEmployeeProcedures] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+				scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString31 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EmployeeProcedureID] ) AS DK_PAGENUM   FROM [aEmployeeProcedures] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf = "SELECT " + m_SelectString31 + " FROM [aEmployeeProcedures] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[EmployeeProcedureID] "
@@ -658,7 +658,7 @@ Public Class aEmployeeProceduresDataAdapter
 			If startRow = 0 Then
 				scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString31 + "  FROM [aEmployeeProcedures] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[EmployeeProcedureID]"
 			Else
-				scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString31 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EmployeeProcedureID] ) AS DK_PAGENUM   FROM [aEmployeeProcedures] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+				scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString31 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EmployeeProcedureID] ) AS DK_PAGENUM   FROM [aEmployeeProcedures] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf = "SELECT " + m_SelectString31 + " FROM [aEmployeeProcedures] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[EmployeeProcedureID] "

@@ -469,7 +469,7 @@ End Function
             Else
                 ' This uses the same paging rules as ScanStartAequipment, with the result
                 ' limited to the single EquipmentID taken from rowaEquipment.
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString34 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EquipmentID] ) AS DK_PAGENUM   FROM [aEquipment] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString34 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EquipmentID] ) AS DK_PAGENUM   FROM [aEquipment] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString34 + " FROM [aEquipment] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[EquipmentID] "
@@ -495,7 +495,7 @@ End Function
             Else
                 ' ROW_NUMBER is 1-based while startRow is 0-based. For example, startRow 20
                 ' and maxRows 10 select rows 21 through 30 in EquipmentID order.
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString34 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EquipmentID] ) AS DK_PAGENUM   FROM [aEquipment] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString34 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[EquipmentID] ) AS DK_PAGENUM   FROM [aEquipment] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             ' A negative maxRows means no limit, and every row is returned.

@@ -702,7 +702,7 @@ Public Class aHydroHoursDataAdapter
       Else
         ' Both numbers are Integers put into the SQL text, so only digits and a possible minus
         ' sign can appear.
-        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString38 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroHourID] ) AS DK_PAGENUM   FROM [aHydroHours] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString38 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroHourID] ) AS DK_PAGENUM   FROM [aHydroHours] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString38 + " FROM [aHydroHours] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[HydroHourID] "
@@ -725,7 +725,7 @@ Public Class aHydroHoursDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString38 + "  FROM [aHydroHours] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[HydroHourID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString38 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroHourID] ) AS DK_PAGENUM   FROM [aHydroHours] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString38 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroHourID] ) AS DK_PAGENUM   FROM [aHydroHours] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString38 + " FROM [aHydroHours] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[HydroHourID] "
@@ -748,7 +748,7 @@ Public Class aHydroHoursDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString38 + "  FROM [aHydroHours] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[HydroHourID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString38 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroHourID] ) AS DK_PAGENUM   FROM [aHydroHours] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString38 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroHourID] ) AS DK_PAGENUM   FROM [aHydroHours] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString38 + " FROM [aHydroHours] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[HydroHourID] "
@@ -771,7 +771,7 @@ Public Class aHydroHoursDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString38 + "  FROM [aHydroHours] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[HydroHourID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString38 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroHourID] ) AS DK_PAGENUM   FROM [aHydroHours] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString38 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroHourID] ) AS DK_PAGENUM   FROM [aHydroHours] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString38 + " FROM [aHydroHours] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[HydroHourID] "

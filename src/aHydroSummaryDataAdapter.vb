@@ -884,7 +884,7 @@ Public Class aHydroSummaryDataAdapter
                 ' call to the next.
                 scmdbuf = "SELECT TOP " & maxRows.ToString & "  " & m_SelectString41 & "  FROM [aHydroSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[HydroSummaryID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString41 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroSummaryID] ) AS DK_PAGENUM   FROM [aHydroSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString41 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroSummaryID] ) AS DK_PAGENUM   FROM [aHydroSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If   ' startRow = 0
         Else
             scmdbuf = "SELECT " & m_SelectString41 & " FROM [aHydroSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[HydroSummaryID] "
@@ -913,7 +913,7 @@ Public Class aHydroSummaryDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString & "  " & m_SelectString41 & "  FROM [aHydroSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[HydroSummaryID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString41 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroSummaryID] ) AS DK_PAGENUM   FROM [aHydroSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString41 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroSummaryID] ) AS DK_PAGENUM   FROM [aHydroSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If   ' startRow = 0
         Else
             scmdbuf = "SELECT " & m_SelectString41 & " FROM [aHydroSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[HydroSummaryID] "
@@ -940,7 +940,7 @@ Public Class aHydroSummaryDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString & "  " & m_SelectString41 & "  FROM [aHydroSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[HydroSummaryID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString41 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroSummaryID] ) AS DK_PAGENUM   FROM [aHydroSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString41 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroSummaryID] ) AS DK_PAGENUM   FROM [aHydroSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If   ' startRow = 0
         Else
             scmdbuf = "SELECT " & m_SelectString41 & " FROM [aHydroSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[HydroSummaryID] "
@@ -972,7 +972,7 @@ Public Class aHydroSummaryDataAdapter
                 ' startRow 20 and maxRows 10 give rows 21 to 30. Integer arithmetic is
                 ' overflow-checked, so startRow + maxRows above Integer.MaxValue throws
                 ' OverflowException.
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString41 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroSummaryID] ) AS DK_PAGENUM   FROM [aHydroSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString41 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[HydroSummaryID] ) AS DK_PAGENUM   FROM [aHydroSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If   ' startRow = 0
         Else
             scmdbuf = "SELECT " & m_SelectString41 & " FROM [aHydroSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[HydroSummaryID] "

@@ -736,7 +736,7 @@ Public Class aInventoryDataAdapter
             Else
                 ' DK_PAGENUM is appended after the eleven selected columns, so the ordinals 0 to
                 ' 10 read by ScanLoadAinventory are unchanged.
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString53 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[InventoryID] ) " & "AS DK_PAGENUM  " & " FROM [aInventory] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString53 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[InventoryID] ) " & "AS DK_PAGENUM  " & " FROM [aInventory] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString53 & " FROM [aInventory] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[InventoryID] "
@@ -760,7 +760,7 @@ Public Class aInventoryDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " + m_SelectString53 & "  FROM [aInventory] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[InventoryID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString53 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[InventoryID] ) " & "AS DK_PAGENUM  " & " FROM [aInventory] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString53 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[InventoryID] ) " & "AS DK_PAGENUM  " & " FROM [aInventory] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString53 & " FROM [aInventory] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[InventoryID] "
@@ -784,7 +784,7 @@ Public Class aInventoryDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " + m_SelectString53 & "  FROM [aInventory] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[InventoryID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString53 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[InventoryID] ) " & "AS DK_PAGENUM  " & " FROM [aInventory] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString53 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[InventoryID] ) " & "AS DK_PAGENUM  " & " FROM [aInventory] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString53 & " FROM [aInventory] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[InventoryID] "
@@ -812,7 +812,7 @@ Public Class aInventoryDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " + m_SelectString53 & "  FROM [aInventory] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[InventoryID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString53 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[InventoryID] ) " & "AS DK_PAGENUM  " & " FROM [aInventory] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString53 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[InventoryID] ) " & "AS DK_PAGENUM  " & " FROM [aInventory] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString53 & " FROM [aInventory] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[InventoryID] "

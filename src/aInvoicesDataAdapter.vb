@@ -440,7 +440,7 @@ Public Class aInvoicesDataAdapter
                 ' Later pages are numbered with ROW_NUMBER by InvoiceID; for example startRow
                 ' 20 and maxRows 10 give rows 21 to 30. A large startRow plus maxRows can
                 ' overflow Integer, which raises OverflowException in Visual Basic.
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString57 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[InvoiceID] ) AS DK_PAGENUM  " & " FROM [aInvoices] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString57 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[InvoiceID] ) AS DK_PAGENUM  " & " FROM [aInvoices] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             ' A negative maxRows reads every matching row with no paging.
@@ -465,7 +465,7 @@ Public Class aInvoicesDataAdapter
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString57 & "  FROM [aInvoices] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[InvoiceID]"
             Else
                 ' Same paging rules as ScanByInvoiceID, without the key filter.
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString57 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[InvoiceID] ) AS DK_PAGENUM  " & " FROM [aInvoices] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString57 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[InvoiceID] ) AS DK_PAGENUM  " & " FROM [aInvoices] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString57 & " FROM [aInvoices] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[InvoiceID] "

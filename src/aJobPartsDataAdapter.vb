@@ -970,7 +970,7 @@ Public Class aJobPartsDataAdapter
                                 " ORDER BY TM1.[JobPartID] ) AS DK_PAGENUM  " + _
                                 " FROM [aJobParts] TM1 WITH (NOLOCK) " + m_WhereString + _
                                 " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + _
-                                " AND " + (startRow + maxRows).ToString()
+                                " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString55 + " FROM [aJobParts] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobPartID] "
@@ -1011,7 +1011,7 @@ Public Class aJobPartsDataAdapter
                                 " ORDER BY TM1.[JobPartID] ) AS DK_PAGENUM  " + _
                                 " FROM [aJobParts] TM1 WITH (NOLOCK) " + m_WhereString + _
                                 " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + _
-                                " AND " + (startRow + maxRows).ToString()
+                                " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString55 + " FROM [aJobParts] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobPartID] "
@@ -1049,7 +1049,7 @@ Public Class aJobPartsDataAdapter
                                 " ORDER BY TM1.[JobPartID] ) AS DK_PAGENUM  " + _
                                 " FROM [aJobParts] TM1 WITH (NOLOCK) " + m_WhereString + _
                                 " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + _
-                                " AND " + (startRow + maxRows).ToString()
+                                " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString55 + " FROM [aJobParts] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobPartID] "
@@ -1087,7 +1087,7 @@ Public Class aJobPartsDataAdapter
                                 " ORDER BY TM1.[JobPartID] ) AS DK_PAGENUM  " + _
                                 " FROM [aJobParts] TM1 WITH (NOLOCK) " + m_WhereString + _
                                 " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + _
-                                " AND " + (startRow + maxRows).ToString()
+                                " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString55 + " FROM [aJobParts] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobPartID] "

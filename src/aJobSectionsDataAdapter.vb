@@ -697,7 +697,7 @@ Public Class aJobSectionsDataAdapter
                 ' Pages after the first are numbered with ROW_NUMBER in JobSectionID order.
                 ' With startRow 20 and maxRows 10, rows 21 to 30 are returned. The extra
                 ' DK_PAGENUM column is ignored because rows are read by ordinal 0 to 3.
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString72 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobSectionID] ) AS DK_PAGENUM   FROM [aJobSections] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString72 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobSectionID] ) AS DK_PAGENUM   FROM [aJobSections] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             ' A negative maxRows, as passed by the Fill methods with -1, loads every matching
@@ -728,7 +728,7 @@ Public Class aJobSectionsDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString72 + "  FROM [aJobSections] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobSectionID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString72 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobSectionID] ) AS DK_PAGENUM   FROM [aJobSections] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString72 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobSectionID] ) AS DK_PAGENUM   FROM [aJobSections] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString72 + " FROM [aJobSections] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobSectionID] "
@@ -757,7 +757,7 @@ Public Class aJobSectionsDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString72 + "  FROM [aJobSections] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobSectionID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString72 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobSectionID] ) AS DK_PAGENUM   FROM [aJobSections] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString72 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobSectionID] ) AS DK_PAGENUM   FROM [aJobSections] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString72 + " FROM [aJobSections] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobSectionID] "

@@ -950,7 +950,7 @@ Public Class aJobTestsDataAdapter
 				scmdbuf = " SELECT * FROM ( SELECT  " + _
 				m_SelectString35 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobTestID] ) AS DK_PAGENUM " + _
 				"  FROM [aJobTests] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + _
-				(startRow + maxRows).ToString()
+				(startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 				
 			End If
 		Else
@@ -985,7 +985,7 @@ Public Class aJobTestsDataAdapter
 				scmdbuf = " SELECT * FROM ( SELECT  " + _
 				m_SelectString35 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobTestID] ) AS DK_PAGENUM " + _
 				"  FROM [aJobTests] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + _
-				(startRow + maxRows).ToString()
+				(startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 				
 			End If
 		Else
@@ -1018,7 +1018,7 @@ Public Class aJobTestsDataAdapter
 				scmdbuf = " SELECT * FROM ( SELECT  " + _
 				m_SelectString35 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobTestID] ) AS DK_PAGENUM " + _
 				"  FROM [aJobTests] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + _
-				(startRow + maxRows).ToString()
+				(startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 				
 			End If
 		Else
@@ -1050,7 +1050,7 @@ Public Class aJobTestsDataAdapter
 				scmdbuf = " SELECT * FROM ( SELECT  " + _
 				m_SelectString35 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[JobTestID] ) AS DK_PAGENUM " + _
 				"  FROM [aJobTests] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + _
-				(startRow + maxRows).ToString()
+				(startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 				
 			End If
 		Else

@@ -1304,7 +1304,7 @@ Public Class aJobsDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString24 + ", ROW_NUMBER() OVER " _
                     & " (  ORDER BY TM1.[JobID] ) AS DK_PAGENUM  " _
                     & " FROM [aJobs] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " _
-                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString24 + " FROM [aJobs] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobID] "
@@ -1335,7 +1335,7 @@ Public Class aJobsDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString24 + ", ROW_NUMBER() OVER " _
                     & " (  ORDER BY TM1.[JobID] ) AS DK_PAGENUM  " _
                     & " FROM [aJobs] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " _
-                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString24 + " FROM [aJobs] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobID] "
@@ -1365,7 +1365,7 @@ Public Class aJobsDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString24 + ", ROW_NUMBER() OVER " _
                     & " (  ORDER BY TM1.[JobID] ) AS DK_PAGENUM  " _
                     & " FROM [aJobs] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " _
-                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString24 + " FROM [aJobs] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobID] "
@@ -1395,7 +1395,7 @@ Public Class aJobsDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString24 + ", ROW_NUMBER() OVER " _
                     & " (  ORDER BY TM1.[JobID] ) AS DK_PAGENUM  " _
                     & " FROM [aJobs] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " _
-                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString24 + " FROM [aJobs] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobID] "
@@ -1425,7 +1425,7 @@ Public Class aJobsDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString24 + ", ROW_NUMBER() OVER " _
                     & " (  ORDER BY TM1.[JobID] ) AS DK_PAGENUM  " _
                     & " FROM [aJobs] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " _
-                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString24 + " FROM [aJobs] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobID] "
@@ -1454,7 +1454,7 @@ Public Class aJobsDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString24 + ", ROW_NUMBER() OVER " _
                     & " (  ORDER BY TM1.[JobID] ) AS DK_PAGENUM  " _
                     & " FROM [aJobs] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " _
-                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString24 + " FROM [aJobs] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[JobID] "

@@ -530,7 +530,7 @@ Public Class aLocationsDataAdapter
                 Me.scmdbuf = "SELECT TOP " & maxRows.ToString & "  " & Me.m_SelectString54 & "  FROM [aLocations] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[LocationID]"
             Else
                 ' Same paging as in ScanStartAlocations, limited to the requested key.
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString54 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[LocationID] ) AS DK_PAGENUM  " & " FROM [aLocations] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString54 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[LocationID] ) AS DK_PAGENUM  " & " FROM [aLocations] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & Me.m_SelectString54 & " FROM [aLocations] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[LocationID] "
@@ -558,7 +558,7 @@ Public Class aLocationsDataAdapter
                 ' Rows are numbered by LocationID starting at 1. Example: startRow = 20, maxRows =
                 ' 10 reads rows 21 to 30. startRow + maxRows can overflow Integer for very large
                 ' values.
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString54 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[LocationID] ) AS DK_PAGENUM  " & " FROM [aLocations] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString54 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[LocationID] ) AS DK_PAGENUM  " & " FROM [aLocations] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & Me.m_SelectString54 & " FROM [aLocations] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[LocationID] "

@@ -510,7 +510,7 @@ Public Class aMaterialsDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString25 & ", ROW_NUMBER() OVER " & _
                 " (  ORDER BY TM1.[MaterialID] ) AS DK_PAGENUM  " & _
                 " FROM [aMaterials] TM1 WITH (NOLOCK) " & m_WhereString & "" & _
-                " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString25 & " FROM [aMaterials] TM1 WITH (NOLOCK)" & m_WhereString & "" & _
@@ -548,7 +548,7 @@ Public Class aMaterialsDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString25 & ", ROW_NUMBER() OVER " & _
                 " (  ORDER BY TM1.[MaterialID] ) AS DK_PAGENUM  " & _
                 " FROM [aMaterials] TM1 WITH (NOLOCK) " & m_WhereString & "" & _
-                " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString25 & " FROM [aMaterials] TM1 WITH (NOLOCK)" & m_WhereString & "" & _

@@ -474,7 +474,7 @@ Public Class aMeasureUnitsDataAdapter
                 m_SelectString65 + _
                 ", ROW_NUMBER() OVER  (  ORDER BY TM1.[MeasureUnitID] ) AS DK_PAGENUM  " + _
                 " FROM [aMeasureUnits] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE " + _
-                "WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                "WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString65 + " FROM [aMeasureUnits] TM1 WITH (NOLOCK)" + _
@@ -507,7 +507,7 @@ Public Class aMeasureUnitsDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString65 + _
                 ", ROW_NUMBER() OVER  (  ORDER BY TM1.[MeasureUnitID] ) AS DK_PAGENUM  " + _
                 " FROM [aMeasureUnits] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE " + _
-                "WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                "WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString65 + _

@@ -1004,7 +1004,7 @@ Public Class aNDTRequestDataAdapter
 			Else
 				' Only the two integers are concatenated into the SQL text. The key value itself
 				' is passed as a parameter.
-				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString69 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[NDTRequestID] ) AS DK_PAGENUM   FROM [aNDTRequest] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows ).ToString() 
+				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString69 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[NDTRequestID] ) AS DK_PAGENUM   FROM [aNDTRequest] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows ).ToString() & " ORDER BY DK_PAGENUM" 
 			End If
 		Else
 			scmdbuf = "SELECT " & m_SelectString69 & " FROM [aNDTRequest] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[NDTRequestID] "
@@ -1034,7 +1034,7 @@ Public Class aNDTRequestDataAdapter
 			If startRow = 0  Then
 				scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString69 & "  FROM [aNDTRequest] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[NDTRequestID]"
 			Else
-				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString69 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[NDTRequestID] ) AS DK_PAGENUM   FROM [aNDTRequest] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows ).ToString() 
+				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString69 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[NDTRequestID] ) AS DK_PAGENUM   FROM [aNDTRequest] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows ).ToString() & " ORDER BY DK_PAGENUM" 
 			End If
 		Else
 			scmdbuf = "SELECT " & m_SelectString69 & " FROM [aNDTRequest] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[NDTRequestID] "
@@ -1063,7 +1063,7 @@ Public Class aNDTRequestDataAdapter
 			If startRow = 0  Then
 				scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString69 & "  FROM [aNDTRequest] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[NDTRequestID]"
 			Else
-				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString69 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[NDTRequestID] ) AS DK_PAGENUM   FROM [aNDTRequest] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows ).ToString() 
+				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString69 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[NDTRequestID] ) AS DK_PAGENUM   FROM [aNDTRequest] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows ).ToString() & " ORDER BY DK_PAGENUM" 
 			End If
 		Else
 			scmdbuf = "SELECT " & m_SelectString69 & " FROM [aNDTRequest] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[NDTRequestID] "

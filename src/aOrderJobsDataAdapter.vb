@@ -887,7 +887,7 @@ Public Class aOrderJobsDataAdapter
       Else
 
         ' Using pagination.
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString67 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderJobsID] ) AS DK_PAGENUM  " & " FROM [aOrderJobs] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString67 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderJobsID] ) AS DK_PAGENUM  " & " FROM [aOrderJobs] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 
       End If
     Else
@@ -929,7 +929,7 @@ Public Class aOrderJobsDataAdapter
       Else
 
         ' Using pagination.
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString67 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderJobsID] ) AS DK_PAGENUM  " & " FROM [aOrderJobs] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString67 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderJobsID] ) AS DK_PAGENUM  " & " FROM [aOrderJobs] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 
       End If
     Else
@@ -969,7 +969,7 @@ Public Class aOrderJobsDataAdapter
       Else
 
         ' Using pagination.
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString67 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderJobsID] ) AS DK_PAGENUM  " & " FROM [aOrderJobs] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString67 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderJobsID] ) AS DK_PAGENUM  " & " FROM [aOrderJobs] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 
       End If
     Else
@@ -1011,7 +1011,7 @@ Public Class aOrderJobsDataAdapter
       Else
 
         ' Using pagination.
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString67 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderJobsID] ) AS DK_PAGENUM  " & " FROM [aOrderJobs] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString67 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderJobsID] ) AS DK_PAGENUM  " & " FROM [aOrderJobs] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 
       End If
     Else

@@ -1000,7 +1000,7 @@ Public Class aOrderPartsDataAdapter
             Else
                 ' For startRow above 0 the page is cut from ROW_NUMBER over OrderPartID. For
                 ' example, startRow 20 and maxRows 10 keep the rows numbered 21 to 30.
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString66 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderPartID] ) AS DK_PAGENUM   FROM [aOrderParts] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString66 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderPartID] ) AS DK_PAGENUM   FROM [aOrderParts] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString66 & " FROM [aOrderParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[OrderPartID] "
@@ -1039,7 +1039,7 @@ Public Class aOrderPartsDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString66 & "  FROM [aOrderParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[OrderPartID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString66 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderPartID] ) AS DK_PAGENUM   FROM [aOrderParts] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString66 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderPartID] ) AS DK_PAGENUM   FROM [aOrderParts] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString66 & " FROM [aOrderParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[OrderPartID] "
@@ -1074,7 +1074,7 @@ Public Class aOrderPartsDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString66 & "  FROM [aOrderParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[OrderPartID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString66 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderPartID] ) AS DK_PAGENUM   FROM [aOrderParts] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString66 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderPartID] ) AS DK_PAGENUM   FROM [aOrderParts] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString66 & " FROM [aOrderParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[OrderPartID] "
@@ -1114,7 +1114,7 @@ Public Class aOrderPartsDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString66 & "  FROM [aOrderParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[OrderPartID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString66 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderPartID] ) AS DK_PAGENUM   FROM [aOrderParts] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString66 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[OrderPartID] ) AS DK_PAGENUM   FROM [aOrderParts] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString66 & " FROM [aOrderParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[OrderPartID] "

@@ -651,7 +651,7 @@ Public Class aOrderSuppliersDataAdapter
             If startRow = 0 Then
                 Me.scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString70 + "  FROM [aOrderSuppliers] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[OrderSuppliersID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( " + "SELECT  " + m_SelectString70 + ", ROW_NUMBER() OVER " + " (" + " ORDER BY TM1.[OrderSuppliersID] )" + " AS DK_PAGENUM  " + " FROM [aOrderSuppliers] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE" + " WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( " + "SELECT  " + m_SelectString70 + ", ROW_NUMBER() OVER " + " (" + " ORDER BY TM1.[OrderSuppliersID] )" + " AS DK_PAGENUM  " + " FROM [aOrderSuppliers] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE" + " WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " + m_SelectString70 + " FROM [aOrderSuppliers] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[OrderSuppliersID] "
@@ -678,7 +678,7 @@ Public Class aOrderSuppliersDataAdapter
             If startRow = 0 Then
                 Me.scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString70 + "  FROM [aOrderSuppliers] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[OrderSuppliersID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( " + "SELECT  " + m_SelectString70 + ", ROW_NUMBER() OVER " + " (" + " ORDER BY TM1.[OrderSuppliersID] )" + " AS DK_PAGENUM  " + " FROM [aOrderSuppliers] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE" + " WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( " + "SELECT  " + m_SelectString70 + ", ROW_NUMBER() OVER " + " (" + " ORDER BY TM1.[OrderSuppliersID] )" + " AS DK_PAGENUM  " + " FROM [aOrderSuppliers] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE" + " WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " + m_SelectString70 + " FROM [aOrderSuppliers] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[OrderSuppliersID] "
@@ -703,7 +703,7 @@ Public Class aOrderSuppliersDataAdapter
             If startRow = 0 Then
                 Me.scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString70 + "  FROM [aOrderSuppliers] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[OrderSuppliersID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( " + "SELECT  " + m_SelectString70 + ", ROW_NUMBER() OVER " + " (" + " ORDER BY TM1.[OrderSuppliersID] )" + " AS DK_PAGENUM  " + " FROM [aOrderSuppliers] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE" + " WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( " + "SELECT  " + m_SelectString70 + ", ROW_NUMBER() OVER " + " (" + " ORDER BY TM1.[OrderSuppliersID] )" + " AS DK_PAGENUM  " + " FROM [aOrderSuppliers] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE" + " WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " + m_SelectString70 + " FROM [aOrderSuppliers] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[OrderSuppliersID] "

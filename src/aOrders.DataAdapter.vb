@@ -640,7 +640,7 @@ Public Class aOrdersDataAdapter
             Else
                 ' ROW_NUMBER is 1-based, so startRow 20 with maxRows 10 selects DK_PAGENUM 21 to
                 ' 30. Both values are integers formatted into the text.
-                scmdbuf = " SELECT * FROM ( SELECT " & " " & m_SelectString56 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[OrderID] " & ") AS DK_PAGENUM  " & " FROM [aOrders] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT " & " " & m_SelectString56 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[OrderID] " & ") AS DK_PAGENUM  " & " FROM [aOrders] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             ' A negative maxRows means no limit: every matching row is returned in OrderID order.
@@ -665,7 +665,7 @@ Public Class aOrdersDataAdapter
             Else
                 ' Same paging scheme as ScanByOrderID, without a WHERE clause: startRow 0 and
                 ' maxRows 25 take TOP 25, and startRow 50 takes rows 51 to 75.
-                scmdbuf = " SELECT * FROM ( SELECT " & " " & m_SelectString56 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[OrderID] " & ") AS DK_PAGENUM  " & " FROM [aOrders] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT " & " " & m_SelectString56 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[OrderID] " & ") AS DK_PAGENUM  " & " FROM [aOrders] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString56 & " FROM [aOrders] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[OrderID] "

@@ -460,7 +460,7 @@ Public Class aPartCategoriesDataAdapter
       Else
         ' ROW_NUMBER starts at 1 while startRow counts from 0. For startRow 20 and maxRows 10 this
         ' selects rows 21 to 30 in key order.
-        Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString32 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[PartCategoryID] ) AS DK_PAGENUM   FROM [aPartCategories] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString32 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[PartCategoryID] ) AS DK_PAGENUM   FROM [aPartCategories] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       Me.scmdbuf = "SELECT " & Me.m_SelectString32 & " FROM [aPartCategories] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[PartCategoryID] "
@@ -483,7 +483,7 @@ Public Class aPartCategoriesDataAdapter
         Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & Me.m_SelectString32 & "  FROM [aPartCategories] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[PartCategoryID]"
       Else
 
-        Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString32 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[PartCategoryID] ) AS DK_PAGENUM   FROM [aPartCategories] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString32 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[PartCategoryID] ) AS DK_PAGENUM   FROM [aPartCategories] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       Me.scmdbuf = "SELECT " & Me.m_SelectString32 & " FROM [aPartCategories] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[PartCategoryID] "

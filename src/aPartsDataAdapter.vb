@@ -1201,7 +1201,7 @@ Public Class aPartsDataAdapter
         ' OverflowException is raised before any SQL is sent.
         scmdbuf = " SELECT * FROM ( " + _
                 "SELECT  " + m_SelectString33 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[PartID] ) AS DK_PAGENUM  " + _
-                " FROM [aParts] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                " FROM [aParts] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString33 + " FROM [aParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[PartID] "
@@ -1231,7 +1231,7 @@ Public Class aPartsDataAdapter
       Else
         scmdbuf = " SELECT * FROM ( " + _
                 "SELECT  " + m_SelectString33 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[PartID] ) AS DK_PAGENUM  " + _
-                " FROM [aParts] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                " FROM [aParts] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString33 + " FROM [aParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[PartID] "
@@ -1259,7 +1259,7 @@ Public Class aPartsDataAdapter
       Else
         scmdbuf = " SELECT * FROM ( " + _
                 "SELECT  " + m_SelectString33 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[PartID] ) AS DK_PAGENUM  " + _
-                " FROM [aParts] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                " FROM [aParts] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString33 + " FROM [aParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[PartID] "
@@ -1287,7 +1287,7 @@ Public Class aPartsDataAdapter
       Else
         scmdbuf = " SELECT * FROM ( " + _
                 "SELECT  " + m_SelectString33 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[PartID] ) AS DK_PAGENUM  " + _
-                " FROM [aParts] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                " FROM [aParts] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString33 + " FROM [aParts] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[PartID] "

@@ -566,7 +566,7 @@ Public Class aPassesDataAdapter
             Else
                 pageStartRow = startRow + 1
                 pageEndRow = startRow + maxRows
-                Me.scmdbuf = " SELECT * FROM (" & " SELECT  " & Me.m_SelectString61 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[PassID] ) AS DK_PAGENUM  " & " FROM [aPasses] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & pageStartRow.ToString() & " AND " & pageEndRow.ToString()
+                Me.scmdbuf = " SELECT * FROM (" & " SELECT  " & Me.m_SelectString61 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[PassID] ) AS DK_PAGENUM  " & " FROM [aPasses] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & pageStartRow.ToString() & " AND " & pageEndRow.ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & Me.m_SelectString61 & " FROM [aPasses] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[PassID] "
@@ -600,7 +600,7 @@ Public Class aPassesDataAdapter
             Else
                 pageStartRow = startRow + 1
                 pageEndRow = startRow + maxRows
-                Me.scmdbuf = " SELECT * FROM (" & " SELECT  " & Me.m_SelectString61 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[PassID] ) AS DK_PAGENUM  " & " FROM [aPasses] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & pageStartRow.ToString() & " AND " & pageEndRow.ToString()
+                Me.scmdbuf = " SELECT * FROM (" & " SELECT  " & Me.m_SelectString61 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[PassID] ) AS DK_PAGENUM  " & " FROM [aPasses] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & pageStartRow.ToString() & " AND " & pageEndRow.ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & Me.m_SelectString61 & " FROM [aPasses] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[PassID] "

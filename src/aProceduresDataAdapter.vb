@@ -672,7 +672,7 @@ Public Class aProceduresDataAdapter
         m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & _
         (startRow + 1).ToString() & _
         " AND " & _
-        (startRow + maxRows).ToString()
+        (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
       End If
     Else
@@ -714,7 +714,7 @@ Public Class aProceduresDataAdapter
         m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & _
         (startRow + 1).ToString() & _
         " AND " & _
-        (startRow + maxRows).ToString()
+        (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
       End If
     Else

@@ -712,7 +712,7 @@ Public Class aProcessesDataAdapter
             Else
                 ' ROW_NUMBER is 1-based and startRow is 0-based. For example, startRow 20 with
                 ' maxRows 10 selects DK_PAGENUM 21 to 30.
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString30 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ProcessID] ) AS DK_PAGENUM   FROM [aProcesses] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString + " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString30 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ProcessID] ) AS DK_PAGENUM   FROM [aProcesses] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString + " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString30 + " FROM [aProcesses] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ProcessID] "
@@ -742,7 +742,7 @@ Public Class aProcessesDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString + "  " + m_SelectString30 + "  FROM [aProcesses] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ProcessID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString30 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ProcessID] ) AS DK_PAGENUM   FROM [aProcesses] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString + " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString30 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ProcessID] ) AS DK_PAGENUM   FROM [aProcesses] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString + " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " + m_SelectString30 + " FROM [aProcesses] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ProcessID] "

@@ -936,7 +936,7 @@ Public Class aQuoteMaterialsDataAdapter
 			Else
 				' Only the integers startRow and maxRows are concatenated into this SQL. The
 				' filter value is passed as a parameter.
-				Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString51 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteMaterialID] ) AS DK_PAGENUM   FROM [aQuoteMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+				Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString51 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteMaterialID] ) AS DK_PAGENUM   FROM [aQuoteMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			Me.scmdbuf = "SELECT " & m_SelectString51 & " FROM [aQuoteMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[QuoteMaterialID] "
@@ -963,7 +963,7 @@ Public Class aQuoteMaterialsDataAdapter
 			If (startRow = 0) Then
 				Me.scmdbuf = "SELECT TOP " & maxRows.ToString & "  " & m_SelectString51 & "  FROM [aQuoteMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[QuoteMaterialID]"
 			Else
-				Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString51 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteMaterialID] ) AS DK_PAGENUM   FROM [aQuoteMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+				Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString51 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteMaterialID] ) AS DK_PAGENUM   FROM [aQuoteMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			Me.scmdbuf = "SELECT " & m_SelectString51 & " FROM [aQuoteMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[QuoteMaterialID] "
@@ -990,7 +990,7 @@ Public Class aQuoteMaterialsDataAdapter
 			If (startRow = 0) Then
 				Me.scmdbuf = "SELECT TOP " & maxRows.ToString & "  " & m_SelectString51 & "  FROM [aQuoteMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[QuoteMaterialID]"
 			Else
-				Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString51 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteMaterialID] ) AS DK_PAGENUM   FROM [aQuoteMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+				Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString51 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteMaterialID] ) AS DK_PAGENUM   FROM [aQuoteMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			Me.scmdbuf = "SELECT " & m_SelectString51 & " FROM [aQuoteMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[QuoteMaterialID] "
@@ -1017,7 +1017,7 @@ Public Class aQuoteMaterialsDataAdapter
 			If (startRow = 0) Then
 				Me.scmdbuf = "SELECT TOP " & maxRows.ToString & "  " & m_SelectString51 & "  FROM [aQuoteMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[QuoteMaterialID]"
 			Else
-				Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString51 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteMaterialID] ) AS DK_PAGENUM   FROM [aQuoteMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+				Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString51 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteMaterialID] ) AS DK_PAGENUM   FROM [aQuoteMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			Me.scmdbuf = "SELECT " & m_SelectString51 & " FROM [aQuoteMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[QuoteMaterialID] "

@@ -862,7 +862,7 @@ Public Class aQuotePricesDataAdapter
 				  scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString48 _
 		  & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuotePriceID] ) AS DK_PAGENUM " _
 		  & "  FROM [aQuotePrices] TM1 WITH (NOLOCK) " & m_WhereString _
-		  & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+		  & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			   End If
 			Else
 			   scmdbuf = "SELECT " & m_SelectString48 _
@@ -906,7 +906,7 @@ Public Class aQuotePricesDataAdapter
 				  scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString48 _
 		  & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuotePriceID] ) AS DK_PAGENUM " _
 		  & "  FROM [aQuotePrices] TM1 WITH (NOLOCK) " & m_WhereString _
-		  & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+		  & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			   End If
 			Else
 			   scmdbuf = "SELECT " & m_SelectString48 _
@@ -950,7 +950,7 @@ Public Class aQuotePricesDataAdapter
 						  scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString48 _
 				  & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuotePriceID] ) AS DK_PAGENUM " _
 				  & "  FROM [aQuotePrices] TM1 WITH (NOLOCK) " & m_WhereString _
-				  & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+				  & " ) AS DK_PAGE" & " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 					End If
 				Else
 					scmdbuf = "SELECT " & m_SelectString48 _

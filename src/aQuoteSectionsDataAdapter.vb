@@ -666,7 +666,7 @@ Public Class aQuoteSectionsDataAdapter
 			If startRow = 0 Then
 				scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString47 & "  FROM [aQuoteSections] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[QuoteSectionID]"
 			Else
-				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString47 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSectionID] ) AS DK_PAGENUM   FROM [aQuoteSections] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString47 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSectionID] ) AS DK_PAGENUM   FROM [aQuoteSections] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 						
 		Else
@@ -698,7 +698,7 @@ Public Class aQuoteSectionsDataAdapter
 			If startRow = 0 Then
 				scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString47 & "  FROM [aQuoteSections] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[QuoteSectionID]"
 			Else
-				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString47 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSectionID] ) AS DK_PAGENUM   FROM [aQuoteSections] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+				scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString47 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSectionID] ) AS DK_PAGENUM   FROM [aQuoteSections] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 						
 		Else

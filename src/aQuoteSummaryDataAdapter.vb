@@ -924,7 +924,7 @@ Public Class aQuoteSummaryDataAdapter
       Else
         ' The paged form adds DK_PAGENUM as a sixteenth column, and the loader never reads it.
         ' Only integers are concatenated into the SQL.
-        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString50 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSummaryID] ) AS DK_PAGENUM " + "  FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + " " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString50 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSummaryID] ) AS DK_PAGENUM " + "  FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + " " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString50 + " FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + m_WhereString + " ORDER BY TM1.[QuoteSummaryID] "
@@ -952,7 +952,7 @@ Public Class aQuoteSummaryDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " + maxRows.ToString + "  " + m_SelectString50 + "  FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + m_WhereString + " ORDER BY TM1.[QuoteSummaryID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString50 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSummaryID] ) AS DK_PAGENUM " + "  FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + " " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString50 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSummaryID] ) AS DK_PAGENUM " + "  FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + " " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString50 + " FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + m_WhereString + " ORDER BY TM1.[QuoteSummaryID] "
@@ -979,7 +979,7 @@ Public Class aQuoteSummaryDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " + maxRows.ToString + "  " + m_SelectString50 + "  FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + m_WhereString + " ORDER BY TM1.[QuoteSummaryID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString50 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSummaryID] ) AS DK_PAGENUM " + "  FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + " " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+        scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString50 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteSummaryID] ) AS DK_PAGENUM " + "  FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + " " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " + m_SelectString50 + " FROM ([aQuoteSummary] TM1 WITH (NOLOCK) LEFT JOIN [aJobSections] T2 WITH (NOLOCK) ON T2.[JobSectionID] = TM1.[JobSectionID])" + m_WhereString + " ORDER BY TM1.[QuoteSummaryID] "

@@ -660,7 +660,7 @@ Private Sub ScanByQuoteTemplateID(ByVal startRow As Integer, ByVal maxRows As In
         Else
             ' Paging works the same way as in ScanStartAquotetemplates, but restricted to the
             ' one id.
-            scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString49 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteTemplateID] ) AS DK_PAGENUM   FROM [aQuoteTemplates] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+            scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString49 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteTemplateID] ) AS DK_PAGENUM   FROM [aQuoteTemplates] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
         End If
     Else
         scmdbuf = "SELECT " & m_SelectString49 & " FROM [aQuoteTemplates] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[QuoteTemplateID] "
@@ -685,7 +685,7 @@ Private Sub ScanStartAquotetemplates(ByVal startRow As Integer, ByVal maxRows As
         Else
             ' Rows are numbered from 1, so startRow is zero-based. For example, startRow = 20
             ' and maxRows = 10 selects rows 21 to 30 in QuoteTemplateID order.
-            scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString49 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteTemplateID] ) AS DK_PAGENUM   FROM [aQuoteTemplates] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+            scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString49 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteTemplateID] ) AS DK_PAGENUM   FROM [aQuoteTemplates] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
         End If
     Else
         scmdbuf = "SELECT " & m_SelectString49 & " FROM [aQuoteTemplates] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[QuoteTemplateID] "

@@ -1097,7 +1097,7 @@ Public Class aQuotesDataAdapter
       Else
         ' startRow is zero-based and ROW_NUMBER is one-based, so startRow 20 with maxRows 10
         ' selects rows 21 to 30 in QuoteID order.
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString46 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteID] ) AS DK_PAGENUM   FROM [aQuotes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString46 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteID] ) AS DK_PAGENUM   FROM [aQuotes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " & m_SelectString46 & " FROM [aQuotes] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[QuoteID] "
@@ -1124,7 +1124,7 @@ Public Class aQuotesDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString46 & "  FROM [aQuotes] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[QuoteID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString46 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteID] ) AS DK_PAGENUM   FROM [aQuotes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString46 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteID] ) AS DK_PAGENUM   FROM [aQuotes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " & m_SelectString46 & " FROM [aQuotes] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[QuoteID] "
@@ -1151,7 +1151,7 @@ Public Class aQuotesDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString46 & "  FROM [aQuotes] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[QuoteID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString46 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteID] ) AS DK_PAGENUM   FROM [aQuotes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString46 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteID] ) AS DK_PAGENUM   FROM [aQuotes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " & m_SelectString46 & " FROM [aQuotes] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[QuoteID] "
@@ -1178,7 +1178,7 @@ Public Class aQuotesDataAdapter
       If startRow = 0 Then
         scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString46 & "  FROM [aQuotes] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[QuoteID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString46 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteID] ) AS DK_PAGENUM   FROM [aQuotes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString46 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[QuoteID] ) AS DK_PAGENUM   FROM [aQuotes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " & m_SelectString46 & " FROM [aQuotes] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[QuoteID] "

@@ -873,7 +873,7 @@ Public Class aSpoolTestsDataAdapter
                 Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString58 + ", ROW_NUMBER() OVER " & _
                     " (  ORDER BY TM1.[SpoolTestID] ) AS DK_PAGENUM  " & _
                     " FROM [aSpoolTests] TM1 WITH (NOLOCK) " + _
-                    m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                    m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " + m_SelectString58 + " FROM [aSpoolTests] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[SpoolTestID] "
@@ -900,7 +900,7 @@ Public Class aSpoolTestsDataAdapter
                 Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString58 + ", ROW_NUMBER() OVER " & _
                     " (  ORDER BY TM1.[SpoolTestID] ) AS DK_PAGENUM  " & _
                     " FROM [aSpoolTests] TM1 WITH (NOLOCK) " + _
-                    m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                    m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " + m_SelectString58 + " FROM [aSpoolTests] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[SpoolTestID] "
@@ -927,7 +927,7 @@ Public Class aSpoolTestsDataAdapter
                 Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString58 + ", ROW_NUMBER() OVER " & _
                     " (  ORDER BY TM1.[SpoolTestID] ) AS DK_PAGENUM  " & _
                     " FROM [aSpoolTests] TM1 WITH (NOLOCK) " + _
-                    m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                    m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " + m_SelectString58 + " FROM [aSpoolTests] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[SpoolTestID] "
@@ -954,7 +954,7 @@ Public Class aSpoolTestsDataAdapter
                 Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString58 + ", ROW_NUMBER() OVER " & _
                     " (  ORDER BY TM1.[SpoolTestID] ) AS DK_PAGENUM  " & _
                     " FROM [aSpoolTests] TM1 WITH (NOLOCK) " + _
-                    m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                    m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " + m_SelectString58 + " FROM [aSpoolTests] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[SpoolTestID] "

@@ -775,7 +775,7 @@ Public Class aSpoolsDataAdapter
             If startRow = 0 Then
                 Me.scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString52 + "  FROM [aSpools] TM1 WITH (NOLOCK)" + Me.m_WhereString + " ORDER BY TM1.[SpoolID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString52 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[SpoolID] ) AS DK_PAGENUM   FROM [aSpools] TM1 WITH (NOLOCK) " + Me.m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString52 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[SpoolID] ) AS DK_PAGENUM   FROM [aSpools] TM1 WITH (NOLOCK) " + Me.m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " + m_SelectString52 + " FROM [aSpools] TM1 WITH (NOLOCK)" + Me.m_WhereString + " ORDER BY TM1.[SpoolID] "
@@ -799,7 +799,7 @@ Public Class aSpoolsDataAdapter
             If startRow = 0 Then
                 Me.scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString52 + "  FROM [aSpools] TM1 WITH (NOLOCK)" + Me.m_WhereString + " ORDER BY TM1.[SpoolID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString52 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[SpoolID] ) AS DK_PAGENUM   FROM [aSpools] TM1 WITH (NOLOCK) " + Me.m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString52 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[SpoolID] ) AS DK_PAGENUM   FROM [aSpools] TM1 WITH (NOLOCK) " + Me.m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " + m_SelectString52 + " FROM [aSpools] TM1 WITH (NOLOCK)" + Me.m_WhereString + " ORDER BY TM1.[SpoolID] "
@@ -823,7 +823,7 @@ Public Class aSpoolsDataAdapter
 			If startRow = 0 Then
 				Me.scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString52 + "  FROM [aSpools] TM1 WITH (NOLOCK)" + Me.m_WhereString + " ORDER BY TM1.[SpoolID]"
 			Else
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString52 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[SpoolID] ) AS DK_PAGENUM   FROM [aSpools] TM1 WITH (NOLOCK) " + Me.m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString52 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[SpoolID] ) AS DK_PAGENUM   FROM [aSpools] TM1 WITH (NOLOCK) " + Me.m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
 		Else
             Me.scmdbuf = "SELECT " + m_SelectString52 + " FROM [aSpools] TM1 WITH (NOLOCK)" + Me.m_WhereString + " ORDER BY TM1.[SpoolID] "

@@ -601,7 +601,7 @@ Public Class aTestsDataAdapter
                 ' Paging uses a 1-based ROW_NUMBER over TestID. With startRow = 20 and maxRows
                 ' = 10 this returns rows 21 to 30. startRow is a zero-based count of rows to
                 ' skip.
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString27 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestID] ) AS DK_PAGENUM   FROM [aTests] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString27 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestID] ) AS DK_PAGENUM   FROM [aTests] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString27 & " FROM [aTests] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TestID] "
@@ -622,7 +622,7 @@ Public Class aTestsDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString27 & "  FROM [aTests] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TestID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString27 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestID] ) AS DK_PAGENUM   FROM [aTests] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString27 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestID] ) AS DK_PAGENUM   FROM [aTests] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString27 & " FROM [aTests] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TestID] "
@@ -643,7 +643,7 @@ Public Class aTestsDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString27 & "  FROM [aTests] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TestID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString27 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestID] ) AS DK_PAGENUM   FROM [aTests] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString27 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TestID] ) AS DK_PAGENUM   FROM [aTests] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString27 & " FROM [aTests] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TestID] "

@@ -990,7 +990,7 @@ Public Class aTraceabilityDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT " & "TOP " & maxRows.ToString & "  " & m_SelectString68 & "  FROM [aTraceability] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TraceabilityID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString68 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TraceabilityID] ) AS DK_PAGENUM   FROM [aTraceability] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString68 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TraceabilityID] ) AS DK_PAGENUM   FROM [aTraceability] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString68 & " FROM [aTraceability] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TraceabilityID] "
@@ -1014,7 +1014,7 @@ Public Class aTraceabilityDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT " & "TOP " & maxRows.ToString & "  " & m_SelectString68 & "  FROM [aTraceability] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TraceabilityID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString68 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TraceabilityID] ) AS DK_PAGENUM   FROM [aTraceability] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString68 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TraceabilityID] ) AS DK_PAGENUM   FROM [aTraceability] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString68 & " FROM [aTraceability] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TraceabilityID] "
@@ -1039,7 +1039,7 @@ Public Class aTraceabilityDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT " & "TOP " & maxRows.ToString & "  " & m_SelectString68 & "  FROM [aTraceability] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TraceabilityID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString68 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TraceabilityID] ) AS DK_PAGENUM   FROM [aTraceability] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString68 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[TraceabilityID] ) AS DK_PAGENUM   FROM [aTraceability] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString68 & " FROM [aTraceability] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[TraceabilityID] "

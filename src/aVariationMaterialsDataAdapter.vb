@@ -695,7 +695,7 @@ Public Class aVariationMaterialsDataAdapter
                 ' ROW_NUMBER counts from 1, so the zero-based startRow maps to startRow + 1. For
                 ' example, startRow 20 and maxRows 10 fetch numbers 21 to 30. Only formatted
                 ' integers are joined into the text.
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString40 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationMaterialID] ) AS DK_PAGENUM   FROM [aVariationMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString40 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationMaterialID] ) AS DK_PAGENUM   FROM [aVariationMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & Me.m_SelectString40 & " FROM [aVariationMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[VariationMaterialID] "
@@ -717,7 +717,7 @@ Public Class aVariationMaterialsDataAdapter
             If startRow = 0 Then
                 Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & Me.m_SelectString40 & "  FROM [aVariationMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[VariationMaterialID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString40 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationMaterialID] ) AS DK_PAGENUM   FROM [aVariationMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString40 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationMaterialID] ) AS DK_PAGENUM   FROM [aVariationMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & Me.m_SelectString40 & " FROM [aVariationMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[VariationMaterialID] "
@@ -743,7 +743,7 @@ Public Class aVariationMaterialsDataAdapter
             If startRow = 0 Then
                 Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & Me.m_SelectString40 & "  FROM [aVariationMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[VariationMaterialID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString40 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationMaterialID] ) AS DK_PAGENUM   FROM [aVariationMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString40 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationMaterialID] ) AS DK_PAGENUM   FROM [aVariationMaterials] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT " & Me.m_SelectString40 & " FROM [aVariationMaterials] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[VariationMaterialID] "

@@ -695,7 +695,7 @@ Public Class aVariationsSummaryDataAdapter
                 ' Later pages number the rows by VariationSummaryID and keep a 1-based window.
                 ' Example: startRow 20 and maxRows 10 give DK_PAGENUM BETWEEN 21 AND 30. Only
                 ' integers are concatenated into the SQL; the key travels as a parameter.
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString45 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationSummaryID] ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString45 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationSummaryID] ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
 
         Else
@@ -719,7 +719,7 @@ Public Class aVariationsSummaryDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString45 & "  FROM [aVariationsSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[VariationSummaryID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString45 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationSummaryID] ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString45 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationSummaryID] ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
 
         Else
@@ -742,7 +742,7 @@ Public Class aVariationsSummaryDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString45 & "  FROM [aVariationsSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[VariationSummaryID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString45 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationSummaryID] ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString45 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationSummaryID] ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
 
         Else
@@ -766,7 +766,7 @@ Public Class aVariationsSummaryDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString45 & "  FROM [aVariationsSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[VariationSummaryID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString45 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationSummaryID] ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString45 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[VariationSummaryID] ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString45 & " FROM [aVariationsSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[VariationSummaryID] "

@@ -571,7 +571,7 @@ Public Class aWeldEmployeeLinkDataAdapter
                 ' ROW_NUMBER starts at 1, so startRow is a zero-based offset. With startRow 20
                 ' and maxRows 10, rows 21 through 30 are selected. The extra DK_PAGENUM column
                 ' is ignored because only columns 0 to 4 are read.
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString63 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldEmployeeLinkID] ) AS DK_PAGENUM   FROM [aWeldEmployeeLink] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString63 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldEmployeeLinkID] ) AS DK_PAGENUM   FROM [aWeldEmployeeLink] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
 
         Else
@@ -596,7 +596,7 @@ Public Class aWeldEmployeeLinkDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString63 + "  FROM [aWeldEmployeeLink] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[WeldEmployeeLinkID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString63 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldEmployeeLinkID] ) AS DK_PAGENUM   FROM [aWeldEmployeeLink] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString63 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldEmployeeLinkID] ) AS DK_PAGENUM   FROM [aWeldEmployeeLink] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
 
         Else
@@ -625,7 +625,7 @@ Public Class aWeldEmployeeLinkDataAdapter
             If (startRow = 0) Then
                 scmdbuf = "SELECT TOP " + maxRows.ToString() + "  " + m_SelectString63 + "  FROM [aWeldEmployeeLink] TM1 WITH (NOLOCK)" + m_WhereString + " ORDER BY TM1.[WeldEmployeeLinkID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString63 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldEmployeeLinkID] ) AS DK_PAGENUM   FROM [aWeldEmployeeLink] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " + m_SelectString63 + ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldEmployeeLinkID] ) AS DK_PAGENUM   FROM [aWeldEmployeeLink] TM1 WITH (NOLOCK) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
 
         Else

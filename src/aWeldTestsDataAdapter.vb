@@ -631,7 +631,7 @@ Public Class aWeldTestsDataAdapter
 					") AS DK_PAGENUM " & _
 					"  FROM [aWeldTests] TM1 WITH (NOLOCK) " & m_WhereString & _
 					" ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & _
-					(startRow + maxRows).ToString
+					(startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 
@@ -671,7 +671,7 @@ Public Class aWeldTestsDataAdapter
 					") AS DK_PAGENUM " & _
 					"  FROM [aWeldTests] TM1 WITH (NOLOCK) " & m_WhereString & _
 					" ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & _
-					(startRow + maxRows).ToString
+					(startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 
@@ -712,7 +712,7 @@ Public Class aWeldTestsDataAdapter
 					") AS DK_PAGENUM " & _
 					"  FROM [aWeldTests] TM1 WITH (NOLOCK) " & m_WhereString & _
 					" ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & _
-					(startRow + maxRows).ToString
+					(startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 

@@ -631,7 +631,7 @@ Public Class aWeldTypesDataAdapter
                 ' ROW_NUMBER counts from 1 while startRow counts from 0, so startRow 20 and
                 ' maxRows 10 select rows 21 through 30 in WeldTypeID order. Both numbers are
                 ' formatted into the SQL text, not bound as parameters.
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString60 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[WeldTypeID] ) AS DK_PAGENUM  " & " FROM [aWeldTypes] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString60 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[WeldTypeID] ) AS DK_PAGENUM  " & " FROM [aWeldTypes] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
 
@@ -662,7 +662,7 @@ Public Class aWeldTypesDataAdapter
             If startRow = 0 Then
                 Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString60 & "  FROM [aWeldTypes] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[WeldTypeID]"
             Else
-                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString60 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[WeldTypeID] ) AS DK_PAGENUM  " & " FROM [aWeldTypes] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                Me.scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString60 & ", ROW_NUMBER() OVER " & " (  ORDER BY TM1.[WeldTypeID] ) AS DK_PAGENUM  " & " FROM [aWeldTypes] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
 

@@ -1185,7 +1185,7 @@ End Sub
         ' Pages after the first use ROW_NUMBER ordered by WeldID. DK_PAGENUM starts at 1, so
         ' startRow 40 with maxRows 20 gives rows 41 to 60. Only the integers startRow and maxRows
         ' enter the SQL text; the WeldID filter is passed as a parameter.
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString59 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldID] ) AS DK_PAGENUM   FROM [aWelds] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString59 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldID] ) AS DK_PAGENUM   FROM [aWelds] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       ' Any negative maxRows loads every matching row and ignores startRow.
@@ -1216,7 +1216,7 @@ End Sub
       Else
         ' Later pages use the same ROW_NUMBER window. For example, startRow 10 with maxRows 5
         ' gives rows 11 to 15.
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString59 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldID] ) AS DK_PAGENUM   FROM [aWelds] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString59 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldID] ) AS DK_PAGENUM   FROM [aWelds] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " & m_SelectString59 & " FROM [aWelds] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WeldID] "
@@ -1247,7 +1247,7 @@ End Sub
       Else
         ' Later pages use the same ROW_NUMBER window as the other scans. For example, startRow 30
         ' with maxRows 10 gives rows 31 to 40.
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString59 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldID] ) AS DK_PAGENUM   FROM [aWelds] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString59 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldID] ) AS DK_PAGENUM   FROM [aWelds] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " & m_SelectString59 & " FROM [aWelds] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WeldID] "
@@ -1277,7 +1277,7 @@ End Sub
       If (startRow = 0) Then
         scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString59 & "  FROM [aWelds] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WeldID]"
       Else
-        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString59 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldID] ) AS DK_PAGENUM   FROM [aWelds] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+        scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString59 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WeldID] ) AS DK_PAGENUM   FROM [aWelds] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
       End If
     Else
       scmdbuf = "SELECT " & m_SelectString59 & " FROM [aWelds] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WeldID] "

@@ -1118,7 +1118,7 @@ Public Class aWorkHoursDataAdapter
                 ' For example, startRow 20 and maxRows 10 gives DK_PAGENUM BETWEEN 21 AND 30. The
                 ' first page instead uses TOP with the same ORDER BY, so both branches return rows
                 ' in the same order.
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString42 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[WorkHourID] ) AS DK_PAGENUM  " & " FROM [aWorkHours] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString42 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[WorkHourID] ) AS DK_PAGENUM  " & " FROM [aWorkHours] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
             End If
         Else
@@ -1154,7 +1154,7 @@ Public Class aWorkHoursDataAdapter
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " + m_SelectString42 & "  FROM [aWorkHours] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WorkHourID]"
 
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString42 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[WorkHourID] ) AS DK_PAGENUM  " & " FROM [aWorkHours] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString42 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[WorkHourID] ) AS DK_PAGENUM  " & " FROM [aWorkHours] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
             End If
         Else
@@ -1188,7 +1188,7 @@ Public Class aWorkHoursDataAdapter
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " + m_SelectString42 & "  FROM [aWorkHours] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WorkHourID]"
 
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString42 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[WorkHourID] ) AS DK_PAGENUM  " & " FROM [aWorkHours] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString42 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[WorkHourID] ) AS DK_PAGENUM  " & " FROM [aWorkHours] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
             End If
         Else
@@ -1225,7 +1225,7 @@ Public Class aWorkHoursDataAdapter
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " + m_SelectString42 & "  FROM [aWorkHours] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WorkHourID]"
 
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString42 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[WorkHourID] ) AS DK_PAGENUM  " & " FROM [aWorkHours] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString42 & ", ROW_NUMBER() OVER " & " ( " & " ORDER BY TM1.[WorkHourID] ) AS DK_PAGENUM  " & " FROM [aWorkHours] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
             End If
         Else

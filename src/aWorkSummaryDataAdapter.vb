@@ -825,7 +825,7 @@ Public Class aWorkSummaryDataAdapter
 				Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & Me.m_SelectString43 & "  FROM [aWorkSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WorkSummaryID]"
 			Else
 				' Return only records between startRow and maxRows
-				Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString43 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WorkSummaryID] ) AS DK_PAGENUM " & "  FROM [aWorkSummary] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+				Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString43 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WorkSummaryID] ) AS DK_PAGENUM " & "  FROM [aWorkSummary] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			Me.scmdbuf = "SELECT " & Me.m_SelectString43 & " FROM [aWorkSummary] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[WorkSummaryID] "
@@ -854,7 +854,7 @@ Public Class aWorkSummaryDataAdapter
 				Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & Me.m_SelectString43 & "  FROM [aWorkSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WorkSummaryID]"
 			Else
 				' Return only records between startRow and maxRows
-				Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString43 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WorkSummaryID] ) AS DK_PAGENUM " & "  FROM [aWorkSummary] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+				Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString43 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WorkSummaryID] ) AS DK_PAGENUM " & "  FROM [aWorkSummary] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			Me.scmdbuf = "SELECT " & Me.m_SelectString43 & " FROM [aWorkSummary] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[WorkSummaryID] "
@@ -881,7 +881,7 @@ Public Class aWorkSummaryDataAdapter
 				Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & Me.m_SelectString43 & "  FROM [aWorkSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WorkSummaryID]"
 			Else
 				' Return only records between startRow and maxRows
-				Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString43 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WorkSummaryID] ) AS DK_PAGENUM " & "  FROM [aWorkSummary] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+				Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString43 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WorkSummaryID] ) AS DK_PAGENUM " & "  FROM [aWorkSummary] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			Me.scmdbuf = "SELECT " & Me.m_SelectString43 & " FROM [aWorkSummary] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[WorkSummaryID] "
@@ -908,7 +908,7 @@ Public Class aWorkSummaryDataAdapter
 				Me.scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & Me.m_SelectString43 & "  FROM [aWorkSummary] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[WorkSummaryID]"
 			Else
 				' Return only records between startRow and maxRows
-				Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString43 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WorkSummaryID] ) AS DK_PAGENUM " & "  FROM [aWorkSummary] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+				Me.scmdbuf = " SELECT * FROM ( SELECT  " & Me.m_SelectString43 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[WorkSummaryID] ) AS DK_PAGENUM " & "  FROM [aWorkSummary] TM1 WITH (NOLOCK) " & Me.m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			Me.scmdbuf = "SELECT " & Me.m_SelectString43 & " FROM [aWorkSummary] TM1 WITH (NOLOCK)" & Me.m_WhereString & " ORDER BY TM1.[WorkSummaryID] "

@@ -364,7 +364,7 @@ Public Class avwClientSupplyDataAdapter
                 scmdbuf = " SELECT * FROM ( " & _
                "SELECT  TM1.[ClientSupplyID], TM1.[ClientSupplyDate], TM1.[ClientSupplySupplier], TM1.[ClientSupplyDeliveryDocket], TM1.[ClientSupplyInvoiceNo], TM1.[ClientSupplyQuantity], TM1.[ClientSupplyPartNumber], TM1.[ClientSupplyPartDescription], TM1.[ClientSupplyHeatNumber], TM1.[ClientSupplyQuantityUsed], TM1.[ClientSupplyIsReturn], TM1.[JobID], " & _
                  "ROW_NUMBER() OVER  ( " & CStr(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[ClientSupplyID] ", sDynOrderString)) & " ) AS DK_PAGENUM   " & _
-                 "FROM [aClientSupply] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                 "FROM [aClientSupply] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             ' A negative maxRows (Fill passes -1) loads every row. With Order empty no ORDER

@@ -304,7 +304,7 @@ Public Class avwContactUserDataAdapter
                     ", ROW_NUMBER() OVER " + _
                     " ( " + orderString + " ) AS DK_PAGENUM " + _
                     "  FROM ([aContactUserLnk] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID]) " + m_WhereString + _
-                    " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                    " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[ContactUserID], TM1.[ContactID], T2.[ContactFirstName], T2.[ContactLastName], T2.[ContactEmail], T2.[ContactPhone1], T2.[ContactFax], T2.[ContactPosition], TM1.[UserID] FROM ([aContactUserLnk] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" + m_WhereString + "" + orderString + " "

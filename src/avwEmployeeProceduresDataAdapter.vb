@@ -449,7 +449,7 @@ Public Class avwEmployeeProceduresDataAdapter
                       " INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" & _
                       " INNER JOIN [aProcedures] T3 ON T3.[ProcedureID] = TM1.[ProcedureID]) " & _
                       m_WhereString & _
-                      " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                      " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             ' A negative maxRows means no row limit. It also adds no default ORDER BY, so with an

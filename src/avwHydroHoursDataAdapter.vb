@@ -426,7 +426,7 @@ Public Class avwHydroHoursDataAdapter
 			Else
 				' ROW_NUMBER needs an ORDER BY inside OVER, so HydroHourID is used when no
 				' Order is set.
-				scmdbuf = " SELECT * FROM ( SELECT  TM1.[HydroHourID], TM1.[HydroHourDate], TM1.[HydroHourTask], T2.[ChargeTypeDescription], TM1.[HydroHourQuantity], TM1.[HydroName], TM1.[ChargeTypeID], TM1.[JobID], ROW_NUMBER() OVER  ( " & CStr(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[HydroHourID] ", sDynOrderString)) & " ) AS DK_PAGENUM   FROM ([aHydroHours] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1.[ChargeTypeID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+				scmdbuf = " SELECT * FROM ( SELECT  TM1.[HydroHourID], TM1.[HydroHourDate], TM1.[HydroHourTask], T2.[ChargeTypeDescription], TM1.[HydroHourQuantity], TM1.[HydroName], TM1.[ChargeTypeID], TM1.[JobID], ROW_NUMBER() OVER  ( " & CStr(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[HydroHourID] ", sDynOrderString)) & " ) AS DK_PAGENUM   FROM ([aHydroHours] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1.[ChargeTypeID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 

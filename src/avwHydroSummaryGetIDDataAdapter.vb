@@ -403,7 +403,7 @@ Public Class avwHydroSummaryGetIDDataAdapter
                       " ( " & orderString & " ) AS DK_PAGENUM" &
                       "   FROM [aHydroSummary] TM1" & " " & m_WhereString &
                       " ) AS DK_PAGE" &
-                      " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                      " WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 
 
             End If

@@ -357,7 +357,7 @@ Public Class avwInventoryDataAdapter
                  "  FROM ([aInventory] TM1 INNER JOIN [aParts] T2 ON T2.[PartID] = TM1.[PartID]) " & _
                                m_WhereString & " " & _
                                ") AS DK_PAGE " & _
-                               "WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                               "WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             ' Without an order list this query has no ORDER BY, so the server decides the row

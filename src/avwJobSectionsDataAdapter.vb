@@ -416,7 +416,7 @@ End Enum
 						"ROW_NUMBER() OVER " + _
 						" ( " + CStr(IIf(sDynOrderString.Length=0, " ORDER BY TM1.[JobSectionID] ", sDynOrderString)) + " ) AS DK_PAGENUM  " + _
 						" FROM [aJobSections] TM1 " + m_WhereString + " ) AS DK_PAGE " + _
-						"WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+						"WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf = "SELECT " + "TM1.[JobSectionID], TM1.[JobSectionDescription], TM1.[JobSectionSelect], TM1.[JobID]" + " FROM [aJobSections] TM1" + _

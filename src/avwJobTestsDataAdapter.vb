@@ -426,7 +426,7 @@ Public Class avwJobTestsDataAdapter
 			Else
 			    ' Later pages number the rows with ROW_NUMBER. Example: startRow 20 and maxRows 10
 			    ' keep DK_PAGENUM 21 to 30.
-			    scmdbuf = " SELECT * FROM ( SELECT  TM1.[JobTestID], TM1.[JobTestPercentage], TM1.[TestID], TM1.[JobID], ROW_NUMBER() OVER  ( " & CStr(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[JobTestID] ", sDynOrderString)) & " ) AS DK_PAGENUM   FROM [aJobTests] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+			    scmdbuf = " SELECT * FROM ( SELECT  TM1.[JobTestID], TM1.[JobTestPercentage], TM1.[TestID], TM1.[JobID], ROW_NUMBER() OVER  ( " & CStr(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[JobTestID] ", sDynOrderString)) & " ) AS DK_PAGENUM   FROM [aJobTests] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[JobTestID], TM1.[JobTestPercentage], TM1.[TestID], TM1.[JobID] FROM [aJobTests] TM1" & m_WhereString & sDynOrderString

@@ -363,7 +363,7 @@ Public Class avwJobsDataAdapter
                     orderString + " ) AS DK_PAGENUM " + _
                     "  FROM (([aJobs] TM1 INNER JOIN [xCompanies] T2 ON T2.[CompanyID] = TM1.[CompanyID]) INNER JOIN [xStatus] T3 ON T3.[StatusID] = TM1.[StatusID]) " + _
                     m_WhereString + " " + _
-                    ") AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                    ") AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[JobID], TM1.[JobNumber], TM1.[JobRevision], TM1.[JobDescription], TM1.[JobDate], T2.[CompanyName], T3.[StatusName], TM1.[CompanyID], TM1.[StatusID]" + " FROM (([aJobs] TM1 INNER JOIN [xCompanies] T2 ON T2.[CompanyID] = TM1.[CompanyID]) INNER JOIN [xStatus] T3 ON T3.[StatusID] = TM1.[StatusID])" + m_WhereString + "" + orderString + " "

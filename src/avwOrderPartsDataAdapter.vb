@@ -496,7 +496,7 @@ Public Class avwOrderPartsDataAdapter
                 & " TM1.[OrderPartID], T2.[PartDescription], T2.[PartNumber], TM1.[OrderPartQuantity], TM1.[OrderID], TM1.[PartID], TM1.[OrderPartReceiveQuantity], TM1.[OrderPartBackOrderQuantity], ROW_NUMBER() OVER " _
                 & " ( " & IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[OrderPartID] ", sDynOrderString) & " ) AS DK_PAGENUM " _
                 & "  FROM ([aOrderParts] TM1 INNER JOIN [aParts] T2 ON T2.[PartID] = TM1.[PartID]) " _
-                & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
 
         Else

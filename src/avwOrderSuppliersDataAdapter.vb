@@ -435,7 +435,7 @@ Public Class avwOrderSuppliersDataAdapter
                     " ( " + orderString + " ) AS DK_PAGENUM  " + _
                     " FROM [aOrderSuppliers] TM1 " + _
                     m_WhereString + " ) AS DK_PAGE" + _
-                    " WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                    " WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[OrderSuppliersID], TM1.[OrderSuppliersSupplierID], TM1.[OrderID] FROM [aOrderSuppliers] TM1" + m_WhereString + "" + orderString + " "

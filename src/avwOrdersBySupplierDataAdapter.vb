@@ -370,7 +370,7 @@ Public Class avwOrdersBySupplierDataAdapter
 				' ROW_NUMBER requires an ORDER BY in its OVER clause, so OrderID is the
 				' default. Row numbers start at 1, so startRow 20 with maxRows 10 selects rows
 				' 21 to 30.
-				scmdbuf = " SELECT * FROM ( SELECT  TM1.[OrderID], TM1.[OrderDescription], TM1.[OrderNumber], TM1.[OrderDate], TM1.[OrderSupplierID], TM1.[OrderComplete], ROW_NUMBER() OVER " & " ( " & CType(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[OrderID] ", sDynOrderString), String) & " ) AS DK_PAGENUM  " & " FROM [aOrders] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+				scmdbuf = " SELECT * FROM ( SELECT  TM1.[OrderID], TM1.[OrderDescription], TM1.[OrderNumber], TM1.[OrderDate], TM1.[OrderSupplierID], TM1.[OrderComplete], ROW_NUMBER() OVER " & " ( " & CType(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[OrderID] ", sDynOrderString), String) & " ) AS DK_PAGENUM  " & " FROM [aOrders] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[OrderID], TM1.[OrderDescription], TM1.[OrderNumber], TM1.[OrderDate], TM1.[OrderSupplierID], TM1.[OrderComplete] FROM [aOrders] TM1" & m_WhereString & sDynOrderString

@@ -426,7 +426,7 @@ Public Class avwOrdersDataAdapter
                 ' ROW_NUMBER is 1-based, so startRow is shifted by one. For example, startRow 20
                 ' and maxRows 10 give DK_PAGENUM BETWEEN 21 AND 30. OVER needs an ORDER BY, so
                 ' this branch requires Order to hold at least one item.
-                Me.scmdbuf = " SELECT * FROM ( SELECT  TM1.[OrderID], TM1.[OrderNumber], TM1.[OrderDescription], TM1.[OrderSupplierID], TM1.[OrderDate], TM1.[OrderComplete], ROW_NUMBER() OVER  ( " + Me.orderString + " ) AS DK_PAGENUM   FROM [aOrders] TM1 " + Me.m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                Me.scmdbuf = " SELECT * FROM ( SELECT  TM1.[OrderID], TM1.[OrderNumber], TM1.[OrderDescription], TM1.[OrderSupplierID], TM1.[OrderDate], TM1.[OrderComplete], ROW_NUMBER() OVER  ( " + Me.orderString + " ) AS DK_PAGENUM   FROM [aOrders] TM1 " + Me.m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
 
         Else

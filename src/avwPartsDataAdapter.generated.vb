@@ -431,7 +431,7 @@ Public Class avwPartsDataAdapter
 				' Row numbers start at 1, so startRow 20 with maxRows 10 selects DK_PAGENUM 21
 				' through 30. DK_PAGENUM comes after the seven columns read below and is
 				' ignored.
-				scmdbuf = " SELECT * FROM ( SELECT  TM1.[PartID], TM1.[PartNumber], TM1.[PartDescription], T2.[PartCategoryDescription], TM1.[PartSubCategory1], TM1.[PartSubCategory2], TM1.[PartCategoryID], ROW_NUMBER() OVER  ( " & IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[PartID] ", sDynOrderString) & " ) AS DK_PAGENUM   FROM ([aParts] TM1 INNER JOIN [aPartCategories] T2 ON T2.[PartCategoryID] = TM1.[PartCategoryID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+				scmdbuf = " SELECT * FROM ( SELECT  TM1.[PartID], TM1.[PartNumber], TM1.[PartDescription], T2.[PartCategoryDescription], TM1.[PartSubCategory1], TM1.[PartSubCategory2], TM1.[PartCategoryID], ROW_NUMBER() OVER  ( " & IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[PartID] ", sDynOrderString) & " ) AS DK_PAGENUM   FROM ([aParts] TM1 INNER JOIN [aPartCategories] T2 ON T2.[PartCategoryID] = TM1.[PartCategoryID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[PartID], TM1.[PartNumber], TM1.[PartDescription], T2.[PartCategoryDescription], TM1.[PartSubCategory1], TM1.[PartSubCategory2], TM1.[PartCategoryID] FROM ([aParts] TM1 INNER JOIN [aPartCategories] T2 ON T2.[PartCategoryID] = TM1.[PartCategoryID])" & m_WhereString & sDynOrderString

@@ -416,7 +416,7 @@ Public Class avwQuoteCheckDataAdapter
                           " ( " + CType(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[QuoteID] ", sDynOrderString), String) + _
                           " ) AS DK_PAGENUM   FROM [aQuotes] TM1 " + _
                           m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + _
-                          " AND " + (startRow + maxRows).ToString
+                          " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[QuoteID], TM1.[JobSectionID] FROM [aQuotes] TM1" + m_WhereString + _

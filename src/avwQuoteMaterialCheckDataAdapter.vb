@@ -452,7 +452,7 @@ Public Class avwQuoteMaterialCheckDataAdapter
                                 " ROW_NUMBER() OVER  ( " + CType(IIf((sDynOrderString.Length = 0), " ORDER BY TM1.[QuoteMaterialID] ", sDynOrderString), String) + " ) AS DK_PAGENUM " +
                             "  FROM [aQuoteMaterials] TM1 " +
                             m_WhereString +
-                            " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                            " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[QuoteMaterialID], " &

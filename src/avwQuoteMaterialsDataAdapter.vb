@@ -239,7 +239,7 @@ Public Class avwQuoteMaterialsDataAdapter
                 "SELECT  TM1.[QuoteMaterialID], T2.[PartNumber], TM1.[QuoteMaterialUnit], TM1.[QuoteMaterialUnitCost], TM1.[QuoteMaterialMarkup], TM1.[QuoteMaterialTotalCost], TM1.[QuoteMaterialSqm], TM1.[QuoteMaterialTotalSqm], TM1.[QuoteMaterialNotes], TM1.[PartID], TM1.[JobSectionID], " & _
                 "ROW_NUMBER() OVER " & _
                 " ( " & CStr(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[QuoteMaterialID] ", sDynOrderString)) & " ) AS DK_PAGENUM  " & _
-                " FROM ([aQuoteMaterials] TM1 INNER JOIN [aParts] T2 ON T2.[PartID] = TM1.[PartID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                " FROM ([aQuoteMaterials] TM1 INNER JOIN [aParts] T2 ON T2.[PartID] = TM1.[PartID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
             End If
         Else

@@ -462,7 +462,7 @@ Public Class avwSpoolTestsDataAdapter
                                              " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + _
                                              (startRow + 1).ToString + _
                                              " AND " + _
-                                             (startRow + maxRows).ToString
+                                             (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             'No pagination. Original select statement

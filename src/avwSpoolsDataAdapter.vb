@@ -427,7 +427,7 @@ Public Class avwSpoolsDataAdapter
                     " ( " & orderString & _
                     " ) AS DK_PAGENUM  " & _
                     " FROM [aSpools] TM1 " + m_WhereString & _
-                    " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                    " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[SpoolID], TM1.[SpoolDrawing], TM1.[SpoolNumber], TM1.[SpoolDate], TM1.[SpoolRevision], TM1.[SpoolStatusID], TM1.[JobID]" & _

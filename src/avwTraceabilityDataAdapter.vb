@@ -465,7 +465,7 @@ Public Class avwTraceabilityDataAdapter
 					" ROW_NUMBER() OVER  ( " & orderString & " ) AS DK_PAGENUM " &
 					"  FROM [aTraceability] TM1 " & m_WhereString & " ) AS DK_PAGE " &
 					"WHERE DK_PAGENUM BETWEEN " &
-					(startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+					(startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[TraceabilityWeldNumber], " &

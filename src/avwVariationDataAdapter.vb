@@ -470,7 +470,7 @@ Public Class avwVariationDataAdapter
                         " ) AS DK_PAGENUM   FROM ([aVariations] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1.[ChargeTypeID]) " & _
                          m_WhereString & _
                           " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & _
-                         " AND " & (startRow + maxRows).ToString()
+                         " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[VariationID], TM1.[VariationNumber], TM1.[VariationDate], TM1.[VariationDescription], TM1.[VariationQuantity], TM1.[VariationName], T2.[ChargeTypeDescription], TM1.[ChargeTypeID], TM1.[JobID] FROM ([aVariations] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1.[ChargeTypeID])" & m_WhereString & sDynOrderString

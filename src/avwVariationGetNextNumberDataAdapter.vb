@@ -440,7 +440,7 @@ Public Class avwVariationGetNextNumberDataAdapter
                    "ROW_NUMBER() OVER  ( " & IIf(Me.sDynOrderString.Length = 0, " ORDER BY TM1.[VariationID] ", Me.sDynOrderString) & _
                    " ) AS DK_PAGENUM  " & " FROM [aVariations] TM1 " & Me.m_WhereString & _
                    " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + _
-                   " AND " + ((startRow + maxRows).ToString)
+                   " AND " + ((startRow + maxRows).ToString) + " ORDER BY DK_PAGENUM"
                End If
            Else
                ' When we do not retrieve only an initial set of records but ALL the records

@@ -423,7 +423,7 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
                           " ) AS DK_PAGENUM   FROM [aVariationMaterials] TM1 " & _
                           m_WhereString & _
                           " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & _
-                          " AND " & (startRow + maxRows).ToString()
+                          " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
             End If
         Else

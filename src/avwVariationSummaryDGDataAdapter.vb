@@ -502,7 +502,7 @@ Public Class avwVariationSummaryDGDataAdapter : Implements System.Data.IDataAdap
 				 " FROM ([aVariationsSummary] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1.[ChargeTypeID]) " & _
 				m_WhereString & _
 				" ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & _
-				" AND " & (startRow + maxRows).ToString()
+				" AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			' Unpaged reads add ORDER BY only when Order is not empty.

@@ -492,7 +492,7 @@ Public Class avwVariationSummaryDataAdapter
                     & " ) AS DK_PAGENUM   FROM ([aVariationsSummary] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1.[ChargeTypeID]) " _
                     & m_WhereString _
                     & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " _
-                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                    & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
             End If
 

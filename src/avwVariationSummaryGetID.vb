@@ -354,7 +354,7 @@ Public Class avwVariationSummaryGetIDDataAdapter
                 ' startRow 20 with maxRows 10 keeps DK_PAGENUM 21 to 30. Order must hold at least
                 ' one attribute on this path, because SQL Server requires an ORDER BY inside OVER
                 ' and an empty list makes orderString empty.
-                scmdbuf = " SELECT * FROM ( SELECT  TM1.[VariationSummaryID], TM1.[VariationSummaryCharge], TM1.[VariationSummaryNumber], TM1.[ChargeTypeID], TM1.[JobID], ROW_NUMBER() OVER  ( " & orderString & " ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString
+                scmdbuf = " SELECT * FROM ( SELECT  TM1.[VariationSummaryID], TM1.[VariationSummaryCharge], TM1.[VariationSummaryNumber], TM1.[ChargeTypeID], TM1.[JobID], ROW_NUMBER() OVER  ( " & orderString & " ) AS DK_PAGENUM   FROM [aVariationsSummary] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString & " AND " & (startRow + maxRows).ToString & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[VariationSummaryID], TM1.[VariationSummaryCharge], TM1.[VariationSummaryNumber], TM1.[ChargeTypeID], TM1.[JobID] FROM [aVariationsSummary] TM1" & m_WhereString & "" & orderString & " "

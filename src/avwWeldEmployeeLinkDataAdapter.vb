@@ -430,7 +430,7 @@ Public Class avwWeldEmployeeLinkDataAdapter
                 scmdbuf = " SELECT * FROM ( SELECT " & _
                     " TM1.[WeldEmployeeLinkID], TM1.[WeldEmployeeLinkEmployeeID], TM1.[WeldEmployeeLinkProcessID], TM1.[WeldEmployeeLinkPassID], TM1.[WeldID], " & _
                     "ROW_NUMBER() OVER  ( " & orderString & " ) AS DK_PAGENUM  " & _
-                    " FROM [aWeldEmployeeLink] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                    " FROM [aWeldEmployeeLink] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 
             End If
         Else

@@ -326,7 +326,7 @@ Public Class avwWeldIDDataAdapter
                 Me.scmdbuf = " SELECT * FROM ( SELECT  TM1.[WeldID], TM1.[WeldNumber], TM1.[SpoolID], ROW_NUMBER() OVER " _
                 & " ( " + Me.orderString + " ) AS DK_PAGENUM " _
                 & "  FROM [aWelds] TM1 " + m_WhereString _
-                & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT TM1.[WeldID], TM1.[WeldNumber], TM1.[SpoolID] FROM [aWelds] TM1" + m_WhereString + "" + orderString + " "

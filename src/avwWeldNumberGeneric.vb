@@ -471,7 +471,7 @@ Public Class avwWeldNumberDataAdapter
                     " ( " + CType(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[WeldID] ", sDynOrderString), String) + " )" + _
                     " AS DK_PAGENUM " + _
                     "  FROM [aWelds] TM1 " + m_WhereString + _
-                    " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+                    " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
             End If
         Else
             ' With an empty Order this query has no ORDER BY, and rows come back in whatever

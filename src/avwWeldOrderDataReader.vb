@@ -668,7 +668,7 @@ Public Class avwWeldOrderDataAdapter
                 ' example, startRow 20 and maxRows 10 gives DK_PAGENUM BETWEEN 21 AND 30. The
                 ' extra DK_PAGENUM column comes fifth, so reading columns 0 to 3 is not affected
                 ' by it.
-                scmdbuf = String.Concat(" SELECT * FROM ( ", "SELECT " & " TM1.[WeldID], TM1.[WeldOrder], TM1.[WeldNumber], TM1.[SpoolID], ", "ROW_NUMBER() OVER ", " ( ", CType(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[WeldID] ", sDynOrderString), String), " ) AS DK_PAGENUM  ", " FROM [aWelds] TM1 " & m_WhereString, " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN ", (startRow + 1).ToString(), " AND ", (startRow + maxRows).ToString())
+                scmdbuf = String.Concat(" SELECT * FROM ( ", "SELECT " & " TM1.[WeldID], TM1.[WeldOrder], TM1.[WeldNumber], TM1.[SpoolID], ", "ROW_NUMBER() OVER ", " ( ", CType(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[WeldID] ", sDynOrderString), String), " ) AS DK_PAGENUM  ", " FROM [aWelds] TM1 " & m_WhereString, " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN ", (startRow + 1).ToString(), " AND ", (startRow + maxRows).ToString()) & " ORDER BY DK_PAGENUM"
             End If
 		Else
             scmdbuf = "SELECT TM1.[WeldID], TM1.[WeldOrder], TM1.[WeldNumber], TM1.[SpoolID] " & _

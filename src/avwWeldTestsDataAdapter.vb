@@ -430,7 +430,7 @@ Public Class avwWeldTestsDataAdapter
                     + " ( " + IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[WeldTestID] ", sDynOrderString) + " ) AS DK_PAGENUM " _
                     + "  FROM [aWeldTests] TM1 " _
                     + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() _
-                    + " AND " + (startRow + maxRows).ToString()
+                    + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
 
         Else

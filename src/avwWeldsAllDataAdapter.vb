@@ -339,7 +339,7 @@ Public Class avwWeldsAllDataAdapter
                 ", ROW_NUMBER() OVER  ( " + _
                     orderString + " ) AS DK_PAGENUM " + _
                 "  FROM [aWelds] TM1 " + _
-                m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             Me.scmdbuf = "SELECT TM1.[WeldID], TM1.[WeldNumber], TM1.[SpoolID], TM1.[WeldDate], TM1.[WeldNote], TM1.[WeldStatus], TM1.[WeldHasHistory], TM1.[WeldIsActive], TM1.[WeldCompleteDate], TM1.[WeldIsInspected], TM1.[WeldInspectedDate], TM1.[WeldIsNDTRequired], TM1.[WeldNDTID], TM1.[WeldNDTReportLocation], TM1.[WeldNDTReportName], TM1.[WeldNDTResultPass], TM1.[WeldNDTResultDNC], TM1.[WeldDrawing], TM1.[WeldProcessID], TM1.[WeldProcedureID], TM1.[WeldPart1HeatNumber], TM1.[WeldPart1HeatCert], TM1.[WeldPart1BatchNumber], TM1.[WeldPart2HeatNumber], TM1.[WeldPart2HeatCert], TM1.[WeldPart2BatchNumber], TM1.[WeldPart1ID], TM1.[WeldPart1Index], TM1.[WeldPart2ID], TM1.[WeldPart2Index], TM1.[WeldOrder], TM1.[WeldPart1Description], TM1.[WeldPart2Description], TM1.[WeldTypeID] FROM [aWelds] TM1" + _

@@ -373,7 +373,7 @@ Public Class avwWeldsDataAdapter
 				' Rows startRow+1 through startRow+maxRows by ROW_NUMBER, so startRow 20 and
 				' maxRows 10 return rows 21 to 30. ROW_NUMBER needs an ORDER BY, so Order must not
 				' be empty when paging past the first row.
-				scmdbuf = " SELECT * FROM ( SELECT  TM1.[WeldID], TM1.[WeldNumber], TM1.[WeldDate], TM1.[WeldPart1ID], TM1.[WeldPart1Description], TM1.[WeldPart2ID], TM1.[WeldPart2Description], TM1.[WeldProcedureID], TM1.[WeldTypeID], TM1.[SpoolID], TM1.[WeldOrder], TM1.[WeldIsActive], ROW_NUMBER() OVER " & " ( " & orderString & " ) AS DK_PAGENUM " & "  FROM [aWelds] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow+1).ToString() & " AND " & (startRow+maxRows).ToString()
+				scmdbuf = " SELECT * FROM ( SELECT  TM1.[WeldID], TM1.[WeldNumber], TM1.[WeldDate], TM1.[WeldPart1ID], TM1.[WeldPart1Description], TM1.[WeldPart2ID], TM1.[WeldPart2Description], TM1.[WeldProcedureID], TM1.[WeldTypeID], TM1.[SpoolID], TM1.[WeldOrder], TM1.[WeldIsActive], ROW_NUMBER() OVER " & " ( " & orderString & " ) AS DK_PAGENUM " & "  FROM [aWelds] TM1 " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow+1).ToString() & " AND " & (startRow+maxRows).ToString() & " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf =  "SELECT TM1.[WeldID], TM1.[WeldNumber], TM1.[WeldDate], TM1.[WeldPart1ID], TM1.[WeldPart1Description], TM1.[WeldPart2ID], TM1.[WeldPart2Description], TM1.[WeldProcedureID], TM1.[WeldTypeID], TM1.[SpoolID], TM1.[WeldOrder], TM1.[WeldIsActive] FROM [aWelds] TM1" & m_WhereString & "" & orderString & " "

@@ -413,7 +413,7 @@ Public Class avwWorkHoursDataAdapter
        Else
          ' SELECT * also returns DK_PAGENUM as a ninth column. The loop reads columns 0 to 7 by
          ' position, so the column order here must match the other two queries.
-         scmdbuf = " SELECT * FROM ( SELECT  TM1.[WorkHourID], TM1.[WorkHourDate], TM1.[WorkHourTask], T2.[ChargeTypeDescription], TM1.[WorkHourQuantity], TM1.[WorkHourName], TM1.[ChargeTypeID], TM1.[JobID], ROW_NUMBER() OVER  ( " + CType(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[WorkHourID] ", sDynOrderString), String) + " ) AS DK_PAGENUM  " + " FROM ([aWorkHours] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1.[ChargeTypeID]) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+         scmdbuf = " SELECT * FROM ( SELECT  TM1.[WorkHourID], TM1.[WorkHourDate], TM1.[WorkHourTask], T2.[ChargeTypeDescription], TM1.[WorkHourQuantity], TM1.[WorkHourName], TM1.[ChargeTypeID], TM1.[JobID], ROW_NUMBER() OVER  ( " + CType(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[WorkHourID] ", sDynOrderString), String) + " ) AS DK_PAGENUM  " + " FROM ([aWorkHours] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1.[ChargeTypeID]) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
        End If
      Else
        scmdbuf = "SELECT TM1.[WorkHourID], TM1.[WorkHourDate], TM1.[WorkHourTask], T2.[ChargeTypeDescription], TM1.[WorkHourQuantity], TM1.[WorkHourName], TM1.[ChargeTypeID], TM1.[JobID] FROM ([aWorkHours] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1.[ChargeTypeID])" + m_WhereString + sDynOrderString

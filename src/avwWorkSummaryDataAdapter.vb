@@ -546,7 +546,7 @@ Public Class avwWorkSummaryDataAdapter
                   "TM1.[JobID], " & _
                   "ROW_NUMBER() OVER  ( " & CStr(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[WorkSummaryID] ", sDynOrderString)) & " ) AS DK_PAGENUM  " & _
                   " FROM ([aWorkSummary] TM1 INNER JOIN [aChargeType] T2 ON T2.[ChargeTypeID] = TM1" & _
-                  ".[ChargeTypeID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                  ".[ChargeTypeID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             ' Unlike the paged forms, this query carries no ORDER BY when Order is empty, so row

@@ -506,7 +506,7 @@ Public Class avwWorkSummaryGetIDDataAdapter
                     " SELECT * FROM ( SELECT" + "  TM1.[WorkSummaryID], TM1.[WorkSummaryCharge], TM1.[ChargeTypeID], TM1.[JobID], ROW_NUMBER() OVER " + _
                     " ( " + orderString + " ) AS DK_PAGENUM  " + _
                     " FROM [aWorkSummary] TM1 " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + _
-                    (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString()
+                    (startRow + 1).ToString() + " AND " + (startRow + maxRows).ToString() + " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = _

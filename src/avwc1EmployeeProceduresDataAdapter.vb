@@ -330,7 +330,7 @@ Public Class avwc1EmployeeProceduresDataAdapter
 				End If
 				' ROW_NUMBER needs an ORDER BY inside OVER, so Order must not be empty here.
 				' DK_PAGENUM is 1-based, so startRow 20 and maxRows 10 give BETWEEN 21 AND 30.
-				scmdbuf = " SELECT * FROM ( SELECT  TM1.[EmployeeProcedureID], T2.[ContactFirstName], T2.[ContactLastName], TM1.[ProcedureID], TM1.[EmployeeProcedureExpireDate], TM1.[ContactID], ROW_NUMBER() OVER  ( " + orderString + " ) AS DK_PAGENUM   FROM ([aEmployeeProcedures] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID]) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString
+				scmdbuf = " SELECT * FROM ( SELECT  TM1.[EmployeeProcedureID], T2.[ContactFirstName], T2.[ContactLastName], TM1.[ProcedureID], TM1.[EmployeeProcedureExpireDate], TM1.[ContactID], ROW_NUMBER() OVER  ( " + orderString + " ) AS DK_PAGENUM   FROM ([aEmployeeProcedures] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID]) " + m_WhereString + " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " + (startRow + 1).ToString + " AND " + (startRow + maxRows).ToString + " ORDER BY DK_PAGENUM"
 			End If
 		Else
 			scmdbuf = "SELECT TM1.[EmployeeProcedureID], T2.[ContactFirstName], T2.[ContactLastName], TM1.[ProcedureID], TM1.[EmployeeProcedureExpireDate], TM1.[ContactID] FROM ([aEmployeeProcedures] TM1 INNER JOIN [xContacts] T2 ON T2.[ContactID] = TM1.[ContactID])" + m_WhereString + "" + orderString + " "

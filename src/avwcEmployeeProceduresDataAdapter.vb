@@ -366,7 +366,7 @@ Public Class avwcEmployeeProceduresDataAdapter
 					Else
 					' startRow is zero-based and DK_PAGENUM is one-based. For example,
 					' startRow 20 and maxRows 10 select rows 21 to 30.
-					scmdbuf = " SELECT * FROM ( SELECT  " & "TM1.[EmployeeProcedureID], T2.[ProcedureDescription], TM1.[EmployeeProcedureExpireDate], TM1.[ProcedureID], TM1.[ContactID], " & "ROW_NUMBER() OVER  ( " & CStr(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[EmployeeProcedureID] ", sDynOrderString)) & " ) AS DK_PAGENUM  " & " FROM ([aEmployeeProcedures] TM1 INNER JOIN [aProcedures] T2 ON T2.[ProcedureID] = TM1.[ProcedureID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+					scmdbuf = " SELECT * FROM ( SELECT  " & "TM1.[EmployeeProcedureID], T2.[ProcedureDescription], TM1.[EmployeeProcedureExpireDate], TM1.[ProcedureID], TM1.[ContactID], " & "ROW_NUMBER() OVER  ( " & CStr(IIf(sDynOrderString.Length = 0, " ORDER BY TM1.[EmployeeProcedureID] ", sDynOrderString)) & " ) AS DK_PAGENUM  " & " FROM ([aEmployeeProcedures] TM1 INNER JOIN [aProcedures] T2 ON T2.[ProcedureID] = TM1.[ProcedureID]) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
 					End If
 		
         Else

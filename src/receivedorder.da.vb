@@ -555,7 +555,7 @@ Public Class aReceivedOrderDataAdapter
             Else
                 ' ROW_NUMBER is 1-based, so startRow counts rows to skip. For example, startRow 20
                 ' with maxRows 10 returns rows 21 to 30 in ReceivedOrderID order.
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString71 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ReceivedOrderID] ) AS DK_PAGENUM   FROM [aReceivedOrder] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString71 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ReceivedOrderID] ) AS DK_PAGENUM   FROM [aReceivedOrder] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString71 & " FROM [aReceivedOrder] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ReceivedOrderID] "
@@ -577,7 +577,7 @@ Public Class aReceivedOrderDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString71 & "  FROM [aReceivedOrder] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ReceivedOrderID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString71 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ReceivedOrderID] ) AS DK_PAGENUM   FROM [aReceivedOrder] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString71 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ReceivedOrderID] ) AS DK_PAGENUM   FROM [aReceivedOrder] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString71 & " FROM [aReceivedOrder] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ReceivedOrderID] "
@@ -598,7 +598,7 @@ Public Class aReceivedOrderDataAdapter
             If startRow = 0 Then
                 scmdbuf = "SELECT TOP " & maxRows.ToString() & "  " & m_SelectString71 & "  FROM [aReceivedOrder] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ReceivedOrderID]"
             Else
-                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString71 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ReceivedOrderID] ) AS DK_PAGENUM   FROM [aReceivedOrder] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString()
+                scmdbuf = " SELECT * FROM ( SELECT  " & m_SelectString71 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ReceivedOrderID] ) AS DK_PAGENUM   FROM [aReceivedOrder] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString71 & " FROM [aReceivedOrder] TM1 WITH (NOLOCK)" & m_WhereString & " ORDER BY TM1.[ReceivedOrderID] "
