@@ -438,11 +438,12 @@ Public Class avwOrderJobsDataAdapter
 
 
     ''' <summary>
-    ''' The default sort is OrderID ascending.
+    ''' The default sort is OrderID ascending, then OrderJobsID ascending.
     ''' </summary>
     Private Sub Init_order_Aorderjobs()
         Order = New ArrayList()
         Order.Add(New OrderAttribute(Attribute.OrderID, True))
+        Order.Add(New OrderAttribute(Attribute.OrderJobsID, True))
     End Sub
 
     Public Shared Function GetAttributeName(ByVal attribute As Attribute) As String

@@ -161,6 +161,7 @@ Public Class avwOrderJobsDataReader
     Private Sub Init_order_Aorderjobs()
         Order = New ArrayList()
         Order.Add(New OrderAttribute(Attribute.OrderID, True))
+        Order.Add(New OrderAttribute(Attribute.OrderJobsID, True))
     End Sub
 
     Public Shared Function GetAttributeName(ByVal attribute As Attribute) As String

@@ -574,8 +574,9 @@ Public Class avwSpoolTestsDataAdapter
     ' ------------------------------------------------------
     Private Sub Init_order_Aspooltests()
         Order = New ArrayList()
-        ' Default sort is TestID ascending.
+        ' Default sort is TestID ascending, then SpoolTestID ascending.
         Order.Add(New OrderAttribute(Attribute.TestID, True))
+        Order.Add(New OrderAttribute(Attribute.SpoolTestID, True))
     End Sub
 
 #End Region

@@ -235,8 +235,9 @@ Public Class avwSpoolTestsDataReader
     ' ------------------------------------------------------
     Private Sub Init_order_Aspooltests()
         Order = New ArrayList()
-        ' Default sort is TestID ascending.
+        ' Default sort is TestID ascending, then SpoolTestID ascending.
         Order.Add(New OrderAttribute(Attribute.TestID, True))
+        Order.Add(New OrderAttribute(Attribute.SpoolTestID, True))
     End Sub
 
 #End Region

@@ -528,12 +528,13 @@ Public Class avwSpoolsDataAdapter
     End Property
 
     ''' <summary>
-    ''' The default sort is JobID ascending, which the constructor turns into the initial order
-    ''' strings.
+    ''' The default sort is JobID ascending, then SpoolID ascending, which the constructor turns
+    ''' into the initial order strings.
     ''' </summary>
     Private Sub Init_order_Aspools()
         Order = New System.Collections.ArrayList()
         Order.Add(New OrderAttribute(Attribute.JobID, True))
+        Order.Add(New OrderAttribute(Attribute.SpoolID, True))
     End Sub
 
     Public Shared Function GetAttributeName(ByVal attribute As Attribute) As String

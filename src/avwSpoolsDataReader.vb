@@ -233,9 +233,10 @@ Public Class avwSpoolsDataReader : Implements IDisposable
     End Property
 
     Private Sub Init_order_Aspools()
-        ' The default sort is ascending by JobID.
+        ' The default sort is ascending by JobID, then by SpoolID.
         Order = New ArrayList
         Order.Add(New OrderAttribute(Attribute.JobID, True))
+        Order.Add(New OrderAttribute(Attribute.SpoolID, True))
     End Sub
 
     Public Shared Function GetAttributeName(ByVal attribute As Attribute) As String

@@ -536,11 +536,12 @@ Public Class avwWeldEmployeeLinkDataAdapter
 #Region " Orders definitions "
 
     ''' <summary>
-    ''' By default, rows are ordered by WeldID ascending.
+    ''' By default, rows are ordered by WeldID and then WeldEmployeeLinkID ascending.
     ''' </summary>
     Private Sub Init_order_Aweldemployeelink()
         Order = New ArrayList()
         Order.Add(New OrderAttribute(Attribute.WeldID, True))
+        Order.Add(New OrderAttribute(Attribute.WeldEmployeeLinkID, True))
     End Sub
 
 #End Region

@@ -208,6 +208,7 @@ Public Class avwWeldEmployeeLinkDataReader
     Private Sub Init_order_Aweldemployeelink()
         Order = New ArrayList()
         Order.Add(New OrderAttribute(Attribute.WeldID, True))
+        Order.Add(New OrderAttribute(Attribute.WeldEmployeeLinkID, True))
     End Sub
 
 #Region " Attributes "

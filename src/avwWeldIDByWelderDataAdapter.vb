@@ -54,8 +54,8 @@ Public Class avwWeldIDDataAdapter
 
     Private aWeldsSelect2 As System.Data.IDataReader
    ''' <summary>
-   ''' Sets up the default order, SpoolID ascending, and caches both order strings. Fill and
-   ''' FillPage rebuild them, so later changes to Order take effect there.
+   ''' Sets up the default order, SpoolID then WeldID ascending, and caches both order strings.
+   ''' Fill and FillPage rebuild them, so later changes to Order take effect there.
    ''' </summary>
    Public Sub New()
         Init_order_Awelds()
@@ -86,8 +86,8 @@ Public Class avwWeldIDDataAdapter
     ''' <summary>
     ''' Builds the ORDER BY text from the order list. Items whose direction matches AscendingOrder
     ''' are written plainly and the others get DESC. The default list gives " ORDER BY
-    ''' TM1.[SpoolID]" for True and the same text with " DESC" appended for False. An empty list
-    ''' gives "".
+    ''' TM1.[SpoolID],  TM1.[WeldID]" for True and the same text with " DESC" after each key for
+    ''' False. An empty list gives "".
     ''' </summary>
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
     	Dim attributeItem As avwWeldIDDataAdapter.OrderAttribute
@@ -406,6 +406,7 @@ Public Class avwWeldIDDataAdapter
     Private Sub Init_order_Awelds()
         Order = New ArrayList()
         Order.Add(New OrderAttribute(Attribute.SpoolID, True)) 
+        Order.Add(New OrderAttribute(Attribute.WeldID, True))
  End Sub
 
   Public Shared Function GetAttributeName(ByVal attributeValue As Attribute) As String
@@ -624,6 +625,7 @@ Public Class avwWeldIDDataReader
   Private Sub Init_order_Awelds()
     Order = New ArrayList()
     Order.Add(New OrderAttribute(Attribute.SpoolID, True)) 
+    Order.Add(New OrderAttribute(Attribute.WeldID, True))
   End Sub
 
   Public Shared Function GetAttributeName(ByVal attributeValue As Attribute) As String

@@ -73,7 +73,8 @@ Public Class avwWeldNumberDataAdapter
         dsDefault = New DataStore(New SqlServer2005Handler, _
             "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
 
-        ' The default sort is SpoolID ascending. Assign Order to sort by other columns.
+        ' The default sort is SpoolID, WeldOrder and WeldID ascending. Assign Order to sort by
+        ' other columns.
         Init_order_Awelds()
         '***Begin Initializing public variables***
         orderString = GetOrderString(Order, True)
@@ -123,9 +124,9 @@ Public Class avwWeldNumberDataAdapter
 
     ''' <summary>
     ''' Builds " ORDER BY " followed by the attributes joined with ", ". Passing False flips
-    ''' every attribute's direction to give the reverse string. For the default SpoolID
-    ''' ascending, the two results end in "TM1.[SpoolID]" and "TM1.[SpoolID] DESC". An empty
-    ''' list yields an empty string.
+    ''' every attribute's direction to give the reverse string. For the default SpoolID,
+    ''' WeldOrder, WeldID ascending, the two results end in "TM1.[WeldID]" and "TM1.[WeldID] DESC".
+    ''' An empty list yields an empty string.
     ''' </summary>
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim s As String = ""
@@ -525,6 +526,8 @@ Public Class avwWeldNumberDataAdapter
     Private Sub Init_order_Awelds()
         Order = New ArrayList
         Order.Add(New OrderAttribute(Attribute.SpoolID, True))
+        Order.Add(New OrderAttribute(Attribute.WeldOrder, True))
+        Order.Add(New OrderAttribute(Attribute.WeldID, True))
     End Sub
 
     ''' <summary>
@@ -752,6 +755,8 @@ Public Class avwWeldNumberDataReader
     Private Sub Init_order_Awelds()
         Order = New ArrayList
         Order.Add(New OrderAttribute(Attribute.SpoolID, True))
+        Order.Add(New OrderAttribute(Attribute.WeldOrder, True))
+        Order.Add(New OrderAttribute(Attribute.WeldID, True))
     End Sub
 
     Public Enum Attribute

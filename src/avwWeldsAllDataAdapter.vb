@@ -492,6 +492,8 @@ Public Class avwWeldsAllDataAdapter
     Private Sub Init_order_Awelds()
         Order = New ArrayList
         Order.Add(New OrderAttribute(Attribute.SpoolID, True))
+        Order.Add(New OrderAttribute(Attribute.WeldOrder, True))
+        Order.Add(New OrderAttribute(Attribute.WeldID, True))
     End Sub
 
     Public Shared Function GetAttributeName(ByVal attribute As Attribute) As String
