@@ -843,6 +843,12 @@ Public Class WeldQueryTests
         Dim reader As New avwWeldsAllDataReader()
         Assert.Equal({"W1", "W2", "W3"}, TestDatabase.ReadColumn(reader.Open(spoolID), "WeldNumber"))
         reader.Close()
+        Dim edit As New aWeldsDataSet()
+        Call New aWeldsDataAdapter().Fill(edit, welds.aWelds(0).WeldID)
+        edit.aWelds(0)("WeldOrder") = 4
+        Call New aWeldsDataAdapter().Update(edit)
+        Assert.Equal({"W2", "W3", "W1"}, TestDatabase.ReadColumn(reader.Open(spoolID), "WeldNumber"))
+        reader.Close()
     End Sub
 
     <Fact>
