@@ -74,7 +74,7 @@ Public Class xCompaniesDataReader
         If cmxCompaniesSelect6.IDbCommand.Parameters.Count = 0 Then
 	    cmxCompaniesSelect6.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@CompanyID", DbType.Int64))
 	End If
-	cmxCompaniesSelect6.SetParameter(0, CType(companyID, Long))       
+	cmxCompaniesSelect6.SetParameter(0, companyID)       
         xCompaniesSelect6 = cmxCompaniesSelect6.ExecuteReader(CType(IIf(daCurrentTransaction Is Nothing, Configuration.ReaderCommandBehavior, CommandBehavior.Default), System.Data.CommandBehavior)) 
         Return xCompaniesSelect6
     End Function
@@ -87,7 +87,7 @@ Public Class xCompaniesDataReader
         If cmxCompaniesSelect6.IDbCommand.Parameters.Count = 0 Then
 	    cmxCompaniesSelect6.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@CompanyTypeID", DbType.Int64))
 	End If
-	cmxCompaniesSelect6.SetParameter(0, CType(companyTypeID, Long))       
+	cmxCompaniesSelect6.SetParameter(0, companyTypeID)       
         xCompaniesSelect6 = cmxCompaniesSelect6.ExecuteReader(CType(IIf(daCurrentTransaction Is Nothing, Configuration.ReaderCommandBehavior, CommandBehavior.Default), System.Data.CommandBehavior)) 
         Return xCompaniesSelect6
     End Function
@@ -100,7 +100,7 @@ Public Class xCompaniesDataReader
         If cmxCompaniesDelete2.IDbCommand.Parameters.Count = 0 Then
 	    cmxCompaniesDelete2.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@CompanyTypeID", DbType.Int64))
 	End If
-	cmxCompaniesDelete2.SetParameter(0, CType(companyTypeID, Long))       
+	cmxCompaniesDelete2.SetParameter(0, companyTypeID)       
         ' The count reported for the delete is returned unchanged, and is 0 when no company has
         ' that type.
         AffectedRows = cmxCompaniesDelete2.ExecuteStmt()

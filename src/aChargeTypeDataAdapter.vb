@@ -342,7 +342,7 @@ Public Class aChargeTypeDataAdapter
   End Sub
 
   Private Sub GetByPrimaryKey()
-    Dim isDataFound As IDataReader
+    Dim reader As IDataReader
     Dim cmd As ReadWriteCommand
     cmd = connDefault.GetCommand("SELECT [ChargeTypeID], [ChargeTypeDescription], [ChargeTypeRate], [ChargeTypeHyRate], [ChargeTypeGroup], [ChargeTypeOrder], [ChargeTypeCategory] FROM [aChargeType] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
     ' Parameters are added only when the command has none, so a command that already carries them
@@ -351,27 +351,27 @@ Public Class aChargeTypeDataAdapter
       cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
     End If
     cmd.SetParameter(0, rowaChargeType.Item("ChargeTypeID"))
-    isDataFound = cmd.FetchData()
+    reader = cmd.FetchData()
     If cmd.HasMoreRows Then
       RcdFound37 = 1
-      rowaChargeType.Item("ChargeTypeID") = dsDefault.Db.GetInt64(isDataFound, 0)
-      rowaChargeType.Item("ChargeTypeDescription") = dsDefault.Db.GetString(isDataFound, 1)
-      rowaChargeType.Item("ChargeTypeRate") = dsDefault.Db.GetDecimal(isDataFound, 2)
-      rowaChargeType.Item("ChargeTypeHyRate") = dsDefault.Db.GetDecimal(isDataFound, 3)
-      rowaChargeType.Item("ChargeTypeGroup") = dsDefault.Db.GetString(isDataFound, 4)
-      rowaChargeType.Item("ChargeTypeOrder") = dsDefault.Db.GetInt32(isDataFound, 5)
-      rowaChargeType.Item("ChargeTypeCategory") = dsDefault.Db.GetString(isDataFound, 6)
+      rowaChargeType.Item("ChargeTypeID") = dsDefault.Db.GetInt64(reader, 0)
+      rowaChargeType.Item("ChargeTypeDescription") = dsDefault.Db.GetString(reader, 1)
+      rowaChargeType.Item("ChargeTypeRate") = dsDefault.Db.GetDecimal(reader, 2)
+      rowaChargeType.Item("ChargeTypeHyRate") = dsDefault.Db.GetDecimal(reader, 3)
+      rowaChargeType.Item("ChargeTypeGroup") = dsDefault.Db.GetString(reader, 4)
+      rowaChargeType.Item("ChargeTypeOrder") = dsDefault.Db.GetInt32(reader, 5)
+      rowaChargeType.Item("ChargeTypeCategory") = dsDefault.Db.GetString(reader, 6)
       sMode37 = Gx_mode
       Gx_mode = StatementType.Select
       Gx_mode = sMode37
     Else
       RcdFound37 = 0
     End If
-    isDataFound.Close()
+    reader.Close()
   End Sub
 
   Private Sub CheckOptimisticConcurrencyAchargetype()
-    Dim isDataFound As IDataReader
+    Dim reader As IDataReader
     ' Only rows that already exist in the database are checked; for an insert there is no stored
     ' row to compare against.
     If Gx_mode <> StatementType.Insert Then
@@ -383,11 +383,11 @@ Public Class aChargeTypeDataAdapter
         cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
       End If
       cmd.SetParameter(0, rowaChargeType.Item("ChargeTypeID"))
-      isDataFound = cmd.FetchData()
+      reader = cmd.FetchData()
       ' The reader is closed before throwing so the failed lock does not leave it open on the
       ' shared connection.
       If cmd.Locked Then
-        isDataFound.Close()
+        reader.Close()
         Throw New aChargeTypeDataLockedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("lock"), resourceManagerTables.GetString("aChargeType")))
       End If
       _Condition = False
@@ -395,22 +395,22 @@ Public Class aChargeTypeDataAdapter
       ' The first six columns are compared here and the category in the next test; any mismatch
       ' with the values captured in ReadRowAchargetype throws aChargeTypeDataChangedException
       ' before anything is written.
-      If (Not cmd.HasMoreRows) OrElse (Not StringUtil.ObjectStringEquals(m__ChargeTypeDescriptionOriginal, dsDefault.Db.GetString(isDataFound, 1))) OrElse (Not m__ChargeTypeRateOriginal.Equals(dsDefault.Db.GetDecimal(isDataFound, 2))) OrElse (Not m__ChargeTypeHyRateOriginal.Equals(dsDefault.Db.GetDecimal(isDataFound, 3))) OrElse (Not StringUtil.ObjectStringEquals(m__ChargeTypeGroupOriginal, dsDefault.Db.GetString(isDataFound, 4))) OrElse (Not m__ChargeTypeOrderOriginal.Equals(dsDefault.Db.GetInt32(isDataFound, 5))) Then
+      If (Not cmd.HasMoreRows) OrElse (Not StringUtil.ObjectStringEquals(m__ChargeTypeDescriptionOriginal, dsDefault.Db.GetString(reader, 1))) OrElse (Not m__ChargeTypeRateOriginal.Equals(dsDefault.Db.GetDecimal(reader, 2))) OrElse (Not m__ChargeTypeHyRateOriginal.Equals(dsDefault.Db.GetDecimal(reader, 3))) OrElse (Not StringUtil.ObjectStringEquals(m__ChargeTypeGroupOriginal, dsDefault.Db.GetString(reader, 4))) OrElse (Not m__ChargeTypeOrderOriginal.Equals(dsDefault.Db.GetInt32(reader, 5))) Then
         _Condition = True
       End If
-      If (Not _Condition) AndAlso StringUtil.ObjectStringEquals(m__ChargeTypeCategoryOriginal, dsDefault.Db.GetString(isDataFound, 6)) Then
+      If (Not _Condition) AndAlso StringUtil.ObjectStringEquals(m__ChargeTypeCategoryOriginal, dsDefault.Db.GetString(reader, 6)) Then
       Else
-        isDataFound.Close()
+        reader.Close()
         Throw New aChargeTypeDataChangedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("waschg"), resourceManagerTables.GetString("aChargeType")))
       End If
-      isDataFound.Close()
+      reader.Close()
     End If
   End Sub
 
   Private Sub InsertAchargetype()
     CheckOptimisticConcurrencyAchargetype()
     AfterConfirmAchargetype()
-    Dim isDataFound As IDataReader
+    Dim reader As IDataReader
     Dim cmd As ReadWriteCommand
     ' The key is generated by the database. SCOPE_IDENTITY returns a numeric value, which is why
     ' it is read with GetDecimal and converted to Long below.
@@ -432,11 +432,11 @@ Public Class aChargeTypeDataAdapter
     cmd.SetParameter(3, rowaChargeType.Item("ChargeTypeGroup"))
     cmd.SetParameter(4, rowaChargeType.Item("ChargeTypeOrder"))
     cmd.SetParameter(5, rowaChargeType.Item("ChargeTypeCategory"))
-    isDataFound = cmd.FetchData()
+    reader = cmd.FetchData()
     ' The new identity overwrites the row's key, so the Updated event and later Fill calls see the
     ' stored ID.
-    rowaChargeType.ChargeTypeID = CType(isDataFound.GetDecimal(0), Long)
-    isDataFound.Close()
+    rowaChargeType.ChargeTypeID = CType(reader.GetDecimal(0), Long)
+    reader.Close()
     ' Updated is raised while the transaction is still open; a handler exception here also rolls
     ' back the whole Update.
     OnaChargeTypeUpdated(New aChargeTypeEventArgs(rowaChargeType, StatementType.Insert))
@@ -503,79 +503,79 @@ Public Class aChargeTypeDataAdapter
   ''' thrown: variations summary, variations, work summary, work hours, hydro summary, hydro hours.
   ''' </summary>
   Private Sub CheckDeleteErrorsAchargetype()
-    Dim IsDataFound As IDataReader
+    Dim reader As IDataReader
     Dim cmd As ReadWriteCommand
     cmd = connDefault.GetCommand("SELECT TOP 1 [VariationSummaryID] FROM [aVariationsSummary] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
     If cmd.IDbCommand.Parameters.Count = 0 Then
       cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
     End If
     cmd.SetParameter(0, rowaChargeType.Item("ChargeTypeID"))
-    IsDataFound = cmd.FetchData()
+    reader = cmd.FetchData()
     If cmd.HasMoreRows Then
-      IsDataFound.Close()
+      reader.Close()
       Throw New aVariationsSummaryInvalidDeleteException((String.Format(resourceManager.GetString("del"), "aVariationsSummary")))
     End If
-    IsDataFound.Close()
+    reader.Close()
     Dim cmd1 As ReadWriteCommand
     cmd1 = connDefault.GetCommand("SELECT TOP 1 [VariationID] FROM [aVariations] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
     If cmd1.IDbCommand.Parameters.Count = 0 Then
       cmd1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
     End If
     cmd1.SetParameter(0, rowaChargeType.Item("ChargeTypeID"))
-    IsDataFound = cmd1.FetchData()
+    reader = cmd1.FetchData()
     If cmd1.HasMoreRows Then
-      IsDataFound.Close()
+      reader.Close()
       Throw New aVariationsInvalidDeleteException((String.Format(resourceManager.GetString("del"), "aVariations")))
     End If
-    IsDataFound.Close()
+    reader.Close()
     Dim cmd2 As ReadWriteCommand
     cmd2 = connDefault.GetCommand("SELECT TOP 1 [WorkSummaryID] FROM [aWorkSummary] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
     If cmd2.IDbCommand.Parameters.Count = 0 Then
       cmd2.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
     End If
     cmd2.SetParameter(0, rowaChargeType.Item("ChargeTypeID"))
-    IsDataFound = cmd2.FetchData()
+    reader = cmd2.FetchData()
     If cmd2.HasMoreRows Then
-      IsDataFound.Close()
+      reader.Close()
       Throw New aWorkSummaryInvalidDeleteException((String.Format(resourceManager.GetString("del"), "aWorkSummary")))
     End If
-    IsDataFound.Close()
+    reader.Close()
     Dim cmd3 As ReadWriteCommand
     cmd3 = connDefault.GetCommand("SELECT TOP 1 [WorkHourID] FROM [aWorkHours] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
     If cmd3.IDbCommand.Parameters.Count = 0 Then
       cmd3.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
     End If
     cmd3.SetParameter(0, rowaChargeType.Item("ChargeTypeID"))
-    IsDataFound = cmd3.FetchData()
+    reader = cmd3.FetchData()
     If cmd3.HasMoreRows Then
-      IsDataFound.Close()
+      reader.Close()
       Throw New aWorkHoursInvalidDeleteException((String.Format(resourceManager.GetString("del"), "aWorkHours")))
     End If
-    IsDataFound.Close()
+    reader.Close()
     Dim cmd4 As ReadWriteCommand
     cmd4 = connDefault.GetCommand("SELECT TOP 1 [HydroSummaryID] FROM [aHydroSummary] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
     If cmd4.IDbCommand.Parameters.Count = 0 Then
       cmd4.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
     End If
     cmd4.SetParameter(0, rowaChargeType.Item("ChargeTypeID"))
-    IsDataFound = cmd4.FetchData()
+    reader = cmd4.FetchData()
     If cmd4.HasMoreRows Then
-      IsDataFound.Close()
+      reader.Close()
       Throw New aHydroSummaryInvalidDeleteException((String.Format(resourceManager.GetString("del"), "aHydroSummary")))
     End If
-    IsDataFound.Close()
+    reader.Close()
     Dim cmd5 As ReadWriteCommand
     cmd5 = connDefault.GetCommand("SELECT TOP 1 [HydroHourID] FROM [aHydroHours] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
     If cmd5.IDbCommand.Parameters.Count = 0 Then
       cmd5.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
     End If
     cmd5.SetParameter(0, rowaChargeType.Item("ChargeTypeID"))
-    IsDataFound = cmd5.FetchData()
+    reader = cmd5.FetchData()
     If cmd5.HasMoreRows Then
-      IsDataFound.Close()
+      reader.Close()
       Throw New aHydroHoursInvalidDeleteException((String.Format(resourceManager.GetString("del"), "aHydroHours")))
     End If
-    IsDataFound.Close()
+    reader.Close()
   End Sub
 
   Private Sub EndLevelAchargetype()

@@ -360,7 +360,7 @@ Public Class aClientSupplyDataAdapter
         If (Me.cmaClientSupplySelect1.IDbCommand.Parameters.Count = 0) Then
             Me.cmaClientSupplySelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
         End If
-        Me.cmaClientSupplySelect1.SetParameter(0, CType(jobID, Int64))
+        Me.cmaClientSupplySelect1.SetParameter(0, jobID)
 
         Me.aClientSupplySelect1 = Me.cmaClientSupplySelect1.FetchData()
         ' A DBNull result is counted as zero.

@@ -107,8 +107,8 @@ Public Class aConstructionCodesDataAdapter
 
     Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
         Get
-            Dim c As New DataTableMappingCollection
-            Return c
+            Dim mappings As New DataTableMappingCollection
+            Return mappings
         End Get
     End Property
 
@@ -640,7 +640,7 @@ Public Class aConstructionCodesDataAdapter
                 scmdbuf = " SELECT * " & _
                     "FROM ( SELECT  " & m_SelectString26 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ConstructionCodeID] ) AS DK_PAGENUM  " & _
                     " FROM [aConstructionCodes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & _
-                    (startRow + 1).ToString() & " AND " & CInt(startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
+                    (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString26 & " FROM [aConstructionCodes] TM1 WITH (NOLOCK)" & _
@@ -683,7 +683,7 @@ Public Class aConstructionCodesDataAdapter
                 scmdbuf = " SELECT * " & _
                     "FROM ( SELECT  " & m_SelectString26 & ", ROW_NUMBER() OVER  (  ORDER BY TM1.[ConstructionCodeID] ) AS DK_PAGENUM  " & _
                     " FROM [aConstructionCodes] TM1 WITH (NOLOCK) " & m_WhereString & " ) AS DK_PAGE WHERE DK_PAGENUM BETWEEN " & _
-                    (startRow + 1).ToString() & " AND " & CInt(startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
+                    (startRow + 1).ToString() & " AND " & (startRow + maxRows).ToString() & " ORDER BY DK_PAGENUM"
             End If
         Else
             scmdbuf = "SELECT " & m_SelectString26 & " FROM [aConstructionCodes] TM1 WITH (NOLOCK)" & _

@@ -241,10 +241,10 @@ Private cmaContactUserLnkSelect6   As Deklarit.Data.ReadWriteCommand
     Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
         Get
             ' A new empty collection is returned on every call, so mappings added to it are lost.
-            Dim Value As New System.Data.Common.DataTableMappingCollection
+            Dim mappings As New System.Data.Common.DataTableMappingCollection
             ' This adapter uses strongly (static) typed structures, this property is not implemented
             ' to avoid runtime bugs
-            Return Value
+            Return mappings
         End Get
     End Property
 

@@ -413,26 +413,26 @@ Public Class aEmployeeProceduresDataAdapter
 	''' that is missing.
 	''' </summary>
 	Private Sub CheckIntegrityErrorsAemployeeprocedures()
-		Dim tmp02 As ReadWriteCommand = connDefault.GetCommand("SELECT [ContactID] FROM [xContacts] WITH (NOLOCK) WHERE [ContactID] = @ContactID ", False)
-		If (tmp02.IDbCommand.Parameters.Count = 0) Then tmp02.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ContactID", System.Data.DbType.Int64))
-           tmp02.SetParameter(0, rowaEmployeeProcedures("ContactID"))
-           Dim tmp02_reader As IDataReader = tmp02.FetchData()
-           If Not tmp02.HasMoreRows() Then
-               tmp02_reader.Close()
+		Dim cmdxContacts As ReadWriteCommand = connDefault.GetCommand("SELECT [ContactID] FROM [xContacts] WITH (NOLOCK) WHERE [ContactID] = @ContactID ", False)
+		If (cmdxContacts.IDbCommand.Parameters.Count = 0) Then cmdxContacts.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ContactID", System.Data.DbType.Int64))
+           cmdxContacts.SetParameter(0, rowaEmployeeProcedures("ContactID"))
+           Dim xContactsReader As IDataReader = cmdxContacts.FetchData()
+           If Not cmdxContacts.HasMoreRows() Then
+               xContactsReader.Close()
                Throw New xContactsForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("xContacts")))
            End If
-           tmp02_reader.Close()
+           xContactsReader.Close()
 
 
-		Dim tmp01 As ReadWriteCommand = connDefault.GetCommand("SELECT [ProcedureID] FROM [aProcedures] WITH (NOLOCK) WHERE [ProcedureID] = @ProcedureID ", False)
-		If (tmp01.IDbCommand.Parameters.Count = 0) Then tmp01.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ProcedureID", System.Data.DbType.Int64))
-           tmp01.SetParameter(0, rowaEmployeeProcedures("ProcedureID"))
-           Dim tmp01_reader As IDataReader = tmp01.FetchData()
-           If Not tmp01.HasMoreRows() Then
-               tmp01_reader.Close()
+		Dim cmdaProcedures As ReadWriteCommand = connDefault.GetCommand("SELECT [ProcedureID] FROM [aProcedures] WITH (NOLOCK) WHERE [ProcedureID] = @ProcedureID ", False)
+		If (cmdaProcedures.IDbCommand.Parameters.Count = 0) Then cmdaProcedures.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ProcedureID", System.Data.DbType.Int64))
+           cmdaProcedures.SetParameter(0, rowaEmployeeProcedures("ProcedureID"))
+           Dim aProceduresReader As IDataReader = cmdaProcedures.FetchData()
+           If Not cmdaProcedures.HasMoreRows() Then
+               aProceduresReader.Close()
                Throw New aProceduresForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("aProcedures")))
            End If
-           tmp01_reader.Close()
+           aProceduresReader.Close()
 
 
            ' This line is reached only after a statement reported a foreign key error and both
@@ -471,11 +471,11 @@ Public Class aEmployeeProceduresDataAdapter
                ' UPDLOCK keeps an update lock on the row until the transaction opened in Update
                ' ends. Other writers therefore cannot change it between this check and the write
                ' that follows.
-               Dim tmp10 As ReadWriteCommand = connDefault.GetCommand("SELECT [EmployeeProcedureID], [EmployeeProcedureExpireDate], [EmployeeProcedureIsExpired], [ContactID], [ProcedureID] FROM [aEmployeeProcedures] WITH (UPDLOCK) WHERE [EmployeeProcedureID] = @EmployeeProcedureID ", False)
-               If (tmp10.IDbCommand.Parameters.Count = 0) Then tmp10.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureID", System.Data.DbType.Int64))
-               tmp10.SetParameter(0, rowaEmployeeProcedures("EmployeeProcedureID"))
-               Dim reader As IDataReader = tmp10.FetchData()
-               If tmp10.Locked Then
+               Dim cmd As ReadWriteCommand = connDefault.GetCommand("SELECT [EmployeeProcedureID], [EmployeeProcedureExpireDate], [EmployeeProcedureIsExpired], [ContactID], [ProcedureID] FROM [aEmployeeProcedures] WITH (UPDLOCK) WHERE [EmployeeProcedureID] = @EmployeeProcedureID ", False)
+               If (cmd.IDbCommand.Parameters.Count = 0) Then cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureID", System.Data.DbType.Int64))
+               cmd.SetParameter(0, rowaEmployeeProcedures("EmployeeProcedureID"))
+               Dim reader As IDataReader = cmd.FetchData()
+               If cmd.Locked Then
                    reader.Close()
                    Throw New aEmployeeProceduresDataLockedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("lock"), resourceManagerTables.GetString("aEmployeeProcedures")))
                End If
@@ -483,7 +483,7 @@ Public Class aEmployeeProceduresDataAdapter
                ' captured when the row was read, raises aEmployeeProceduresDataChangedException.
                ' The key itself is not compared because the query selects by it. Dates are
                ' compared with ObjectDateEquals rather than Equals.
-               If Not tmp10.HasMoreRows() OrElse Not (DateTimeUtil.ObjectDateEquals(m__EmployeeProcedureExpireDateOriginal, dsDefault.Db.GetDateTime(reader, 1))) _
+               If Not cmd.HasMoreRows() OrElse Not (DateTimeUtil.ObjectDateEquals(m__EmployeeProcedureExpireDateOriginal, dsDefault.Db.GetDateTime(reader, 1))) _
                    OrElse Not (m__EmployeeProcedureIsExpiredOriginal.Equals(dsDefault.Db.GetBoolean(reader, 2))) _
                    OrElse Not (m__ContactIDOriginal.Equals(dsDefault.Db.GetInt64(reader, 3))) _
                    OrElse Not (m__ProcedureIDOriginal.Equals(dsDefault.Db.GetInt64(reader, 4))) Then
@@ -499,33 +499,33 @@ Public Class aEmployeeProceduresDataAdapter
 		CheckOptimisticConcurrencyAemployeeprocedures()
 		' The Updating event fires after the concurrency check and before the INSERT.
 		AfterConfirmAemployeeprocedures()
-           Dim tmp23 As ReadWriteCommand = connDefault.GetCommand("INSERT INTO [aEmployeeProcedures] ([EmployeeProcedureExpireDate], [EmployeeProcedureIsExpired], [ContactID], [ProcedureID]) VALUES (@EmployeeProcedureExpireDate, @EmployeeProcedureIsExpired, @ContactID, @ProcedureID); SELECT SCOPE_IDENTITY()", False)
-           If (tmp23.IDbCommand.Parameters.Count = 0) Then
-               tmp23.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureExpireDate", System.Data.DbType.Date))
-               tmp23.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureIsExpired", System.Data.DbType.Boolean))
-               tmp23.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ContactID", System.Data.DbType.Int64))
-               tmp23.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ProcedureID", System.Data.DbType.Int64))
+           Dim cmd As ReadWriteCommand = connDefault.GetCommand("INSERT INTO [aEmployeeProcedures] ([EmployeeProcedureExpireDate], [EmployeeProcedureIsExpired], [ContactID], [ProcedureID]) VALUES (@EmployeeProcedureExpireDate, @EmployeeProcedureIsExpired, @ContactID, @ProcedureID); SELECT SCOPE_IDENTITY()", False)
+           If (cmd.IDbCommand.Parameters.Count = 0) Then
+               cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureExpireDate", System.Data.DbType.Date))
+               cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureIsExpired", System.Data.DbType.Boolean))
+               cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ContactID", System.Data.DbType.Int64))
+               cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ProcedureID", System.Data.DbType.Int64))
            End If
-           tmp23.ErrorMask = tmp23.ErrorMask Or ErrorMask.SetNull
-           tmp23.ErrorMask = tmp23.ErrorMask Or ErrorMask.NonUpdated
-           tmp23.SetParameterDateObject(0, rowaEmployeeProcedures("EmployeeProcedureExpireDate"))
-           tmp23.SetParameter(1, rowaEmployeeProcedures("EmployeeProcedureIsExpired"))
-           tmp23.SetParameter(2, rowaEmployeeProcedures("ContactID"))
-           tmp23.SetParameter(3, rowaEmployeeProcedures("ProcedureID"))
-           Dim aemployeeproceduresInsertDR As IDataReader = tmp23.FetchData()
+           cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.SetNull
+           cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.NonUpdated
+           cmd.SetParameterDateObject(0, rowaEmployeeProcedures("EmployeeProcedureExpireDate"))
+           cmd.SetParameter(1, rowaEmployeeProcedures("EmployeeProcedureIsExpired"))
+           cmd.SetParameter(2, rowaEmployeeProcedures("ContactID"))
+           cmd.SetParameter(3, rowaEmployeeProcedures("ProcedureID"))
+           Dim aemployeeproceduresInsertDR As IDataReader = cmd.FetchData()
            ' The identity is read only when the insert reported neither a foreign key error nor a
            ' duplicate key.
-           If Not (tmp23.ForeignKeyError OrElse tmp23.DupKey) Then
+           If Not (cmd.ForeignKeyError OrElse cmd.DupKey) Then
                ' SCOPE_IDENTITY() comes back as a SQL numeric, which the reader exposes as
                ' Decimal. It is converted to Int64 and written back into the row, so callers see
                ' the new key after Update. Example: a returned 4711D becomes 4711L.
                rowaEmployeeProcedures.EmployeeProcedureID = Convert.ToInt64(aemployeeproceduresInsertDR.GetDecimal(0))
                aemployeeproceduresInsertDR.Close()
            End If
-           If tmp23.ForeignKeyError Then
+           If cmd.ForeignKeyError Then
                CheckIntegrityErrorsAemployeeprocedures()
            End If
-           If tmp23.DupKey Then Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aEmployeeProcedures")))
+           If cmd.DupKey Then Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aEmployeeProcedures")))
            OnaEmployeeProceduresUpdated(New aEmployeeProceduresEventArgs(rowaEmployeeProcedures, System.Data.StatementType.Insert))
            ' Resets IsModified once the row has been written.
            EndLevelAemployeeprocedures()
@@ -535,22 +535,22 @@ Public Class aEmployeeProceduresDataAdapter
        Private Sub UpdateAemployeeprocedures()
            CheckOptimisticConcurrencyAemployeeprocedures()
            AfterConfirmAemployeeprocedures()
-           Dim tmp31 As ReadWriteCommand = connDefault.GetCommand("UPDATE [aEmployeeProcedures] SET [EmployeeProcedureExpireDate]=@EmployeeProcedureExpireDate, [EmployeeProcedureIsExpired]=@EmployeeProcedureIsExpired, [ContactID]=@ContactID, [ProcedureID]=@ProcedureID  WHERE [EmployeeProcedureID] = @EmployeeProcedureID", False)
-           If (tmp31.IDbCommand.Parameters.Count = 0) Then
-               tmp31.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureExpireDate", System.Data.DbType.Date))
-               tmp31.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureIsExpired", System.Data.DbType.Boolean))
-               tmp31.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ContactID", System.Data.DbType.Int64))
-               tmp31.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ProcedureID", System.Data.DbType.Int64))
-               tmp31.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureID", System.Data.DbType.Int64))
+           Dim cmd As ReadWriteCommand = connDefault.GetCommand("UPDATE [aEmployeeProcedures] SET [EmployeeProcedureExpireDate]=@EmployeeProcedureExpireDate, [EmployeeProcedureIsExpired]=@EmployeeProcedureIsExpired, [ContactID]=@ContactID, [ProcedureID]=@ProcedureID  WHERE [EmployeeProcedureID] = @EmployeeProcedureID", False)
+           If (cmd.IDbCommand.Parameters.Count = 0) Then
+               cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureExpireDate", System.Data.DbType.Date))
+               cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureIsExpired", System.Data.DbType.Boolean))
+               cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ContactID", System.Data.DbType.Int64))
+               cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ProcedureID", System.Data.DbType.Int64))
+               cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureID", System.Data.DbType.Int64))
            End If
-           tmp31.ErrorMask = tmp31.ErrorMask Or ErrorMask.SetNull
-           tmp31.SetParameterDateObject(0, rowaEmployeeProcedures("EmployeeProcedureExpireDate"))
-           tmp31.SetParameter(1, rowaEmployeeProcedures("EmployeeProcedureIsExpired"))
-           tmp31.SetParameter(2, rowaEmployeeProcedures("ContactID"))
-           tmp31.SetParameter(3, rowaEmployeeProcedures("ProcedureID"))
-           tmp31.SetParameter(4, rowaEmployeeProcedures("EmployeeProcedureID"))
-           tmp31.ExecuteStmt()
-           If tmp31.ForeignKeyError Then
+           cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.SetNull
+           cmd.SetParameterDateObject(0, rowaEmployeeProcedures("EmployeeProcedureExpireDate"))
+           cmd.SetParameter(1, rowaEmployeeProcedures("EmployeeProcedureIsExpired"))
+           cmd.SetParameter(2, rowaEmployeeProcedures("ContactID"))
+           cmd.SetParameter(3, rowaEmployeeProcedures("ProcedureID"))
+           cmd.SetParameter(4, rowaEmployeeProcedures("EmployeeProcedureID"))
+           cmd.ExecuteStmt()
+           If cmd.ForeignKeyError Then
                CheckIntegrityErrorsAemployeeprocedures()
            End If
            OnaEmployeeProceduresUpdated(New aEmployeeProceduresEventArgs(rowaEmployeeProcedures, System.Data.StatementType.Update))
@@ -564,11 +564,11 @@ Public Class aEmployeeProceduresDataAdapter
            Gx_mode = System.Data.StatementType.Delete
            CheckOptimisticConcurrencyAemployeeprocedures()
            AfterConfirmAemployeeprocedures()
-           Dim tmp32 As ReadWriteCommand = connDefault.GetCommand("DELETE FROM [aEmployeeProcedures]  WHERE [EmployeeProcedureID] = @EmployeeProcedureID", False)
-           If (tmp32.IDbCommand.Parameters.Count = 0) Then tmp32.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureID", System.Data.DbType.Int64))
-           tmp32.ErrorMask = tmp32.ErrorMask Or ErrorMask.SetNull
-           tmp32.SetParameter(0, rowaEmployeeProcedures("EmployeeProcedureID"))
-           tmp32.ExecuteStmt()
+           Dim cmd As ReadWriteCommand = connDefault.GetCommand("DELETE FROM [aEmployeeProcedures]  WHERE [EmployeeProcedureID] = @EmployeeProcedureID", False)
+           If (cmd.IDbCommand.Parameters.Count = 0) Then cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@EmployeeProcedureID", System.Data.DbType.Int64))
+           cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.SetNull
+           cmd.SetParameter(0, rowaEmployeeProcedures("EmployeeProcedureID"))
+           cmd.ExecuteStmt()
            ' The Updated event is raised before the row copy is marked deleted, so handlers can
            ' still read its values.
            OnaEmployeeProceduresUpdated(New aEmployeeProceduresEventArgs(rowaEmployeeProcedures, Deklarit.Utils.Mode.Delete))

@@ -222,10 +222,10 @@ Public Overridable Function GetFillParameters() As IDataParameter() Implements S
             ' The parameter is created once and cached, and later Fill(dataSet) calls read its
             ' Value.
             Dim dbfactory As DbProviderFactory = DbProviderFactories.GetFactory("System.Data.SqlClient")
-            Dim accountIDParam As DbParameter = dbfactory.CreateParameter
-            accountIDParam.ParameterName = "EquipmentID"
-            accountIDParam.DbType = DbType.Int64
-            fillDataParameters = New DbParameter() {accountIDParam}
+            Dim equipmentIDParam As DbParameter = dbfactory.CreateParameter
+            equipmentIDParam.ParameterName = "EquipmentID"
+            equipmentIDParam.DbType = DbType.Int64
+            fillDataParameters = New DbParameter() {equipmentIDParam}
         End If
         Return fillDataParameters
 End Function

@@ -127,9 +127,9 @@ Public Class aHydroHoursDataAdapter
   End Property
 
   Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-    Dim dataTable(dataSet.Tables.Count - 1) As DataTable
-    dataSet.Tables.CopyTo(dataTable, 0)
-    Return dataTable
+    Dim tables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(tables, 0)
+    Return tables
   End Function
 
   Public Overridable Overloads Function Fill(ByVal dataSet As aHydroHoursDataSet, ByVal dataRecord As IDataRecord) As Integer
@@ -485,8 +485,8 @@ Public Class aHydroHoursDataAdapter
   ''' ForeignKeyNotFoundException, so every call ends in an exception.
   ''' </summary>
   Private Sub CheckIntegrityErrorsAhydrohours()
-    Dim moreRows() As IDataReader
-    moreRows = New IDataReader(1) {}
+    Dim readers() As IDataReader
+    readers = New IDataReader(1) {}
 
     Dim cmaChargeType As ReadWriteCommand = connDefault.GetCommand("SELECT [ChargeTypeID] FROM [aChargeType] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
     If (cmaChargeType.IDbCommand.Parameters.Count = 0) Then
@@ -494,13 +494,13 @@ Public Class aHydroHoursDataAdapter
     End If
     cmaChargeType.SetParameter(0, rowaHydroHours("ChargeTypeID"))
 
-    moreRows(0) = cmaChargeType.FetchData()
+    readers(0) = cmaChargeType.FetchData()
     If Not cmaChargeType.HasMoreRows Then
-      moreRows(0).Close()
+      readers(0).Close()
       Throw New aChargeTypeForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), CObj(resourceManagerTables.GetString("aChargeType"))))
     End If
 
-    moreRows(0).Close()
+    readers(0).Close()
 
     Dim cmaJobs As ReadWriteCommand = connDefault.GetCommand("SELECT [JobID] FROM [aJobs] WITH (NOLOCK) WHERE [JobID] = @JobID ", False)
     If (cmaJobs.IDbCommand.Parameters.Count = 0) Then
@@ -508,59 +508,59 @@ Public Class aHydroHoursDataAdapter
     End If
     cmaJobs.SetParameter(0, rowaHydroHours("JobID"))
 
-    moreRows(1) = cmaJobs.FetchData()
+    readers(1) = cmaJobs.FetchData()
     If Not cmaJobs.HasMoreRows Then
-      moreRows(1).Close()
+      readers(1).Close()
       Throw New aJobsForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), CObj(resourceManagerTables.GetString("aJobs"))))
     End If
 
-    moreRows(1).Close()
+    readers(1).Close()
     Throw New ForeignKeyNotFoundException(resourceManager.GetString("refinterror"))
   End Sub
 
   Private Sub GetByPrimaryKey()
-    Dim moreRows As IDataReader
+    Dim reader As IDataReader
     Dim cmaHydroHours As ReadWriteCommand = connDefault.GetCommand("SELECT [HydroHourID], [HydroHourDate], [HydroHourTask], [HydroHourQuantity], [HydroName], [JobID], [ChargeTypeID] FROM [aHydroHours] WITH (NOLOCK) WHERE [HydroHourID] = @HydroHourID ", False)
     If (cmaHydroHours.IDbCommand.Parameters.Count = 0) Then
       cmaHydroHours.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroHourID", DbType.Int64))
     End If
     cmaHydroHours.SetParameter(0, rowaHydroHours("HydroHourID"))
-    moreRows = cmaHydroHours.FetchData()
+    reader = cmaHydroHours.FetchData()
 
     If cmaHydroHours.HasMoreRows Then
       RcdFound38 = 1
-      rowaHydroHours("HydroHourID") = dsDefault.Db.GetInt64(moreRows, 0)
-      rowaHydroHours("HydroHourDate") = dsDefault.Db.GetDateTime(moreRows, 1)
-      rowaHydroHours("HydroHourTask") = dsDefault.Db.GetString(moreRows, 2)
-      rowaHydroHours("HydroHourQuantity") = dsDefault.Db.GetDecimal(moreRows, 3)
-      rowaHydroHours("HydroName") = dsDefault.Db.GetString(moreRows, 4)
-      rowaHydroHours("JobID") = dsDefault.Db.GetInt64(moreRows, 5)
-      rowaHydroHours("ChargeTypeID") = dsDefault.Db.GetInt64(moreRows, 6)
+      rowaHydroHours("HydroHourID") = dsDefault.Db.GetInt64(reader, 0)
+      rowaHydroHours("HydroHourDate") = dsDefault.Db.GetDateTime(reader, 1)
+      rowaHydroHours("HydroHourTask") = dsDefault.Db.GetString(reader, 2)
+      rowaHydroHours("HydroHourQuantity") = dsDefault.Db.GetDecimal(reader, 3)
+      rowaHydroHours("HydroName") = dsDefault.Db.GetString(reader, 4)
+      rowaHydroHours("JobID") = dsDefault.Db.GetInt64(reader, 5)
+      rowaHydroHours("ChargeTypeID") = dsDefault.Db.GetInt64(reader, 6)
       sMode38 = Gx_mode
       Gx_mode = System.Data.StatementType.Select
       Gx_mode = sMode38
     Else
       RcdFound38 = 0
     End If
-    moreRows.Close()
+    reader.Close()
   End Sub
 
   Private Sub CheckOptimisticConcurrencyAhydrohours()
     ' An insert has no stored row to compare against, so the check is skipped. InsertAhydrohours
     ' still calls this method, and because Gx_mode is Insert there, it returns at once.
     If (Gx_mode <> System.Data.StatementType.Insert) Then
-      Dim moreRows As IDataReader
+      Dim reader As IDataReader
 
       Dim cmaHydroHours As ReadWriteCommand = connDefault.GetCommand("SELECT [HydroHourID], [HydroHourDate], [HydroHourTask], [HydroHourQuantity], [HydroName], [JobID], [ChargeTypeID] FROM [aHydroHours] WITH (UPDLOCK) WHERE [HydroHourID] = @HydroHourID ", False)
       If (cmaHydroHours.IDbCommand.Parameters.Count = 0) Then
         cmaHydroHours.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroHourID", DbType.Int64))
       End If
       cmaHydroHours.SetParameter(0, rowaHydroHours("HydroHourID"))
-      moreRows = cmaHydroHours.FetchData()
+      reader = cmaHydroHours.FetchData()
       ' A lock held by another session raises aHydroHoursDataLockedException before any values
       ' are compared.
       If cmaHydroHours.Locked Then
-        moreRows.Close()
+        reader.Close()
         Throw New aHydroHoursDataLockedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("lock"), CObj(resourceManagerTables.GetString("aHydroHours"))))
       Else
         _Condition = False
@@ -568,14 +568,14 @@ Public Class aHydroHoursDataAdapter
         ' so the row stays as checked until the write that follows. A missing row or any column
         ' that differs from the original values raises aHydroHoursDataChangedException. Because
         ' OrElse short-circuits, the column reads never run when HasMoreRows is false.
-        If ((cmaHydroHours.HasMoreRows() = False) OrElse (DateTimeUtil.ObjectDateEquals(m__HydroHourDateOriginal, dsDefault.Db.GetDateTime(moreRows, 1)) = False)) OrElse (StringUtil.ObjectStringEquals(m__HydroHourTaskOriginal, dsDefault.Db.GetString(moreRows, 2)) = False) OrElse (m__HydroHourQuantityOriginal.Equals(dsDefault.Db.GetDecimal(moreRows, 3)) = False) OrElse (StringUtil.ObjectStringEquals(m__HydroNameOriginal, dsDefault.Db.GetString(moreRows, 4)) = False) OrElse (m__JobIDOriginal.Equals(dsDefault.Db.GetInt64(moreRows, 5)) = False) Then
+        If ((cmaHydroHours.HasMoreRows() = False) OrElse (DateTimeUtil.ObjectDateEquals(m__HydroHourDateOriginal, dsDefault.Db.GetDateTime(reader, 1)) = False)) OrElse (StringUtil.ObjectStringEquals(m__HydroHourTaskOriginal, dsDefault.Db.GetString(reader, 2)) = False) OrElse (m__HydroHourQuantityOriginal.Equals(dsDefault.Db.GetDecimal(reader, 3)) = False) OrElse (StringUtil.ObjectStringEquals(m__HydroNameOriginal, dsDefault.Db.GetString(reader, 4)) = False) OrElse (m__JobIDOriginal.Equals(dsDefault.Db.GetInt64(reader, 5)) = False) Then
           _Condition = True
         End If
-        If (_Condition) OrElse (m__ChargeTypeIDOriginal.Equals(dsDefault.Db.GetInt64(moreRows, 6)) = False) Then
-          moreRows.Close()
+        If (_Condition) OrElse (m__ChargeTypeIDOriginal.Equals(dsDefault.Db.GetInt64(reader, 6)) = False) Then
+          reader.Close()
           Throw New aHydroHoursDataChangedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("waschg"), CObj(resourceManagerTables.GetString("aHydroHours"))))
         End If
-        moreRows.Close()
+        reader.Close()
       End If
     End If
   End Sub
@@ -583,7 +583,7 @@ Public Class aHydroHoursDataAdapter
   Private Sub InsertAhydrohours()
     CheckOptimisticConcurrencyAhydrohours()
     AfterConfirmAhydrohours()
-    Dim moreRows As IDataReader
+    Dim reader As IDataReader
 
 
     Dim cmaHydroHours As ReadWriteCommand = connDefault.GetCommand("INSERT INTO [aHydroHours] ([HydroHourDate], [HydroHourTask], [HydroHourQuantity], [HydroName], [JobID], [ChargeTypeID]) VALUES (@HydroHourDate, @HydroHourTask, @HydroHourQuantity, @HydroName, @JobID, @ChargeTypeID); SELECT SCOPE_IDENTITY()", False)
@@ -606,14 +606,14 @@ Public Class aHydroHoursDataAdapter
     cmaHydroHours.SetParameter(4, rowaHydroHours("JobID"))
     cmaHydroHours.SetParameter(5, rowaHydroHours("ChargeTypeID"))
 
-    moreRows = cmaHydroHours.FetchData()
+    reader = cmaHydroHours.FetchData()
     ' When a foreign key or duplicate key error is flagged, the identity is not read. Otherwise
     ' SCOPE_IDENTITY() arrives as a decimal (numeric in SQL Server) and is converted to Int64.
     ' For example, 1042D becomes 1042L.
     If ((cmaHydroHours.ForeignKeyError OrElse cmaHydroHours.DupKey)) Then
     Else
-      rowaHydroHours.HydroHourID = System.Convert.ToInt64(moreRows.GetDecimal(0))
-      moreRows.Close()
+      rowaHydroHours.HydroHourID = System.Convert.ToInt64(reader.GetDecimal(0))
+      reader.Close()
     End If
 
     ' A flagged foreign key error is turned into a specific exception by checking the referenced
@@ -828,13 +828,13 @@ Public Class aHydroHoursDataAdapter
 
     ' BeginLoadData suspends notifications, index upkeep and constraints while rows load.
     ' EnforceConstraints is saved and put back after EndLoadData.
-    Dim forEachEnforceConstraints As Boolean = aHydroHoursSet.EnforceConstraints
+    Dim enforceConstraints As Boolean = aHydroHoursSet.EnforceConstraints
     aHydroHoursSet.aHydroHours.BeginLoadData()
 
     ScanStartAhydrohours(startRow, maxRows)
 
     aHydroHoursSet.aHydroHours.EndLoadData()
-    aHydroHoursSet.EnforceConstraints = forEachEnforceConstraints
+    aHydroHoursSet.EnforceConstraints = enforceConstraints
   End Sub
 
   Private Sub LoadDataAhydrohours(ByVal maxRows As Integer)
@@ -864,33 +864,33 @@ Public Class aHydroHoursDataAdapter
   End Sub
 
   Private Sub LoadByHydroHourID(ByVal startRow As Integer, ByVal maxRows As Integer)
-    Dim forEachEnforceConstraints As Boolean = aHydroHoursSet.EnforceConstraints
+    Dim enforceConstraints As Boolean = aHydroHoursSet.EnforceConstraints
     aHydroHoursSet.aHydroHours.BeginLoadData()
     ScanByHydroHourID(startRow, maxRows)
     aHydroHoursSet.aHydroHours.EndLoadData()
-    aHydroHoursSet.EnforceConstraints = forEachEnforceConstraints
+    aHydroHoursSet.EnforceConstraints = enforceConstraints
     If (aHydroHoursSet.aHydroHours.Count > 0) Then
       rowaHydroHours = aHydroHoursSet.aHydroHours(aHydroHoursSet.aHydroHours.Count - 1)
     End If
   End Sub
 
   Private Sub LoadByChargeTypeID(ByVal startRow As Integer, ByVal maxRows As Integer)
-    Dim forEachEnforceConstraints As Boolean = aHydroHoursSet.EnforceConstraints
+    Dim enforceConstraints As Boolean = aHydroHoursSet.EnforceConstraints
     aHydroHoursSet.aHydroHours.BeginLoadData()
     ScanByChargeTypeID(startRow, maxRows)
     aHydroHoursSet.aHydroHours.EndLoadData()
-    aHydroHoursSet.EnforceConstraints = forEachEnforceConstraints
+    aHydroHoursSet.EnforceConstraints = enforceConstraints
     If (aHydroHoursSet.aHydroHours.Count > 0) Then
       rowaHydroHours = aHydroHoursSet.aHydroHours(aHydroHoursSet.aHydroHours.Count - 1)
     End If
   End Sub
 
   Private Sub LoadByJobID(ByVal startRow As Integer, ByVal maxRows As Integer)
-    Dim forEachEnforceConstraints As Boolean = aHydroHoursSet.EnforceConstraints
+    Dim enforceConstraints As Boolean = aHydroHoursSet.EnforceConstraints
     aHydroHoursSet.aHydroHours.BeginLoadData()
     ScanByJobID(startRow, maxRows)
     aHydroHoursSet.aHydroHours.EndLoadData()
-    aHydroHoursSet.EnforceConstraints = forEachEnforceConstraints
+    aHydroHoursSet.EnforceConstraints = enforceConstraints
     If (aHydroHoursSet.aHydroHours.Count > 0) Then
       rowaHydroHours = aHydroHoursSet.aHydroHours(aHydroHoursSet.aHydroHours.Count - 1)
     End If

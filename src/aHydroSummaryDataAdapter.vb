@@ -598,42 +598,42 @@ Public Class aHydroSummaryDataAdapter
     ''' aChargeType.
     ''' </summary>
     Private Sub CheckIntegrityErrorsAhydrosummary()
-        Dim cmaDBC As ReadWriteCommand
+        Dim cmd As ReadWriteCommand
 
-        Dim aDBC As IDataReader
+        Dim reader As IDataReader
 
-        cmaDBC = connDefault.GetCommand("SELECT [JobID] FROM [aJobs] WITH (NOLOCK) WHERE [JobID] = @JobID ", False)
+        cmd = connDefault.GetCommand("SELECT [JobID] FROM [aJobs] WITH (NOLOCK) WHERE [JobID] = @JobID ", False)
 
-        If cmaDBC.IDbCommand.Parameters.Count = 0 Then
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
+        If cmd.IDbCommand.Parameters.Count = 0 Then
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
         End If
 
-        cmaDBC.SetParameter(0, rowaHydroSummary("JobID"))
+        cmd.SetParameter(0, rowaHydroSummary("JobID"))
 
-        aDBC = cmaDBC.FetchData()
+        reader = cmd.FetchData()
 
-        If Not cmaDBC.HasMoreRows Then
-            aDBC.Close()
+        If Not cmd.HasMoreRows Then
+            reader.Close()
             Throw New aJobsForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("aJobs")))
         End If
 
-        aDBC.Close()
-        cmaDBC = connDefault.GetCommand("SELECT [ChargeTypeID] FROM [aChargeType] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
+        reader.Close()
+        cmd = connDefault.GetCommand("SELECT [ChargeTypeID] FROM [aChargeType] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
 
-        If cmaDBC.IDbCommand.Parameters.Count = 0 Then
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
+        If cmd.IDbCommand.Parameters.Count = 0 Then
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
         End If
 
-        cmaDBC.SetParameter(0, rowaHydroSummary("ChargeTypeID"))
+        cmd.SetParameter(0, rowaHydroSummary("ChargeTypeID"))
 
-        aDBC = cmaDBC.FetchData()
+        reader = cmd.FetchData()
 
-        If Not cmaDBC.HasMoreRows Then
-            aDBC.Close()
+        If Not cmd.HasMoreRows Then
+            reader.Close()
             Throw New aChargeTypeForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("aChargeType")))
         End If
 
-        aDBC.Close()
+        reader.Close()
 
         ' Both parents exist, yet the write still reported a foreign-key error, so a general
         ' ForeignKeyNotFoundException is raised.
@@ -641,32 +641,32 @@ Public Class aHydroSummaryDataAdapter
     End Sub
 
     Private Sub GetByPrimaryKey()
-        Dim cmaDBC As ReadWriteCommand
+        Dim cmd As ReadWriteCommand
 
-        Dim aDBC As IDataReader
+        Dim reader As IDataReader
 
-        cmaDBC = connDefault.GetCommand("SELECT [HydroSummaryID], [HydroSummaryCharge], [HydroSummaryQuantity], [HydroSummaryQuoteUnit], [HydroSummaryVariance], [HydroSummaryTotal], [HydroSummaryVarianceTotal], [JobID], [ChargeTypeID] FROM [aHydroSummary] WITH (NOLOCK) WHERE [HydroSummaryID] = @HydroSummaryID ", False)
+        cmd = connDefault.GetCommand("SELECT [HydroSummaryID], [HydroSummaryCharge], [HydroSummaryQuantity], [HydroSummaryQuoteUnit], [HydroSummaryVariance], [HydroSummaryTotal], [HydroSummaryVarianceTotal], [JobID], [ChargeTypeID] FROM [aHydroSummary] WITH (NOLOCK) WHERE [HydroSummaryID] = @HydroSummaryID ", False)
 
-        If cmaDBC.IDbCommand.Parameters.Count = 0 Then
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryID", DbType.Int64))
+        If cmd.IDbCommand.Parameters.Count = 0 Then
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryID", DbType.Int64))
         End If
 
-        cmaDBC.SetParameter(0, rowaHydroSummary("HydroSummaryID"))
+        cmd.SetParameter(0, rowaHydroSummary("HydroSummaryID"))
 
-        aDBC = cmaDBC.FetchData()
+        reader = cmd.FetchData()
 
-        If cmaDBC.HasMoreRows Then
+        If cmd.HasMoreRows Then
 
             RcdFound41 = 1
-            rowaHydroSummary("HydroSummaryID") = dsDefault.Db.GetInt64(aDBC, 0)
-            rowaHydroSummary("HydroSummaryCharge") = dsDefault.Db.GetDecimal(aDBC, 1)
-            rowaHydroSummary("HydroSummaryQuantity") = dsDefault.Db.GetDecimal(aDBC, 2)
-            rowaHydroSummary("HydroSummaryQuoteUnit") = dsDefault.Db.GetDecimal(aDBC, 3)
-            rowaHydroSummary("HydroSummaryVariance") = dsDefault.Db.GetDecimal(aDBC, 4)
-            rowaHydroSummary("HydroSummaryTotal") = dsDefault.Db.GetDecimal(aDBC, 5)
-            rowaHydroSummary("HydroSummaryVarianceTotal") = dsDefault.Db.GetDecimal(aDBC, 6)
-            rowaHydroSummary("JobID") = dsDefault.Db.GetInt64(aDBC, 7)
-            rowaHydroSummary("ChargeTypeID") = dsDefault.Db.GetInt64(aDBC, 8)
+            rowaHydroSummary("HydroSummaryID") = dsDefault.Db.GetInt64(reader, 0)
+            rowaHydroSummary("HydroSummaryCharge") = dsDefault.Db.GetDecimal(reader, 1)
+            rowaHydroSummary("HydroSummaryQuantity") = dsDefault.Db.GetDecimal(reader, 2)
+            rowaHydroSummary("HydroSummaryQuoteUnit") = dsDefault.Db.GetDecimal(reader, 3)
+            rowaHydroSummary("HydroSummaryVariance") = dsDefault.Db.GetDecimal(reader, 4)
+            rowaHydroSummary("HydroSummaryTotal") = dsDefault.Db.GetDecimal(reader, 5)
+            rowaHydroSummary("HydroSummaryVarianceTotal") = dsDefault.Db.GetDecimal(reader, 6)
+            rowaHydroSummary("JobID") = dsDefault.Db.GetInt64(reader, 7)
+            rowaHydroSummary("ChargeTypeID") = dsDefault.Db.GetInt64(reader, 8)
             sMode41 = Gx_mode
             Gx_mode = StatementType.Select
 
@@ -676,33 +676,33 @@ Public Class aHydroSummaryDataAdapter
             RcdFound41 = 0
         End If
 
-        aDBC.Close()
+        reader.Close()
     End Sub
 
     Private Sub CheckOptimisticConcurrencyAhydrosummary()
-        Dim aDBC As IDataReader
+        Dim reader As IDataReader
 
         ' Inserts have no stored row to compare against, so the check only queries when
         ' Gx_mode is not Insert.
         If Not Gx_mode = StatementType.Insert Then
 
-            Dim cmaDBC As ReadWriteCommand
+            Dim cmd As ReadWriteCommand
 
             ' UPDLOCK keeps the row locked until the surrounding transaction ends. Another
             ' writer therefore cannot change it between this comparison and the UPDATE or
             ' DELETE that follows.
-            cmaDBC = connDefault.GetCommand("SELECT [HydroSummaryID], [HydroSummaryCharge], [HydroSummaryQuantity], [HydroSummaryQuoteUnit], [HydroSummaryVariance], [HydroSummaryTotal], [HydroSummaryVarianceTotal], [JobID], [ChargeTypeID] FROM [aHydroSummary] WITH (UPDLOCK) WHERE [HydroSummaryID] = @HydroSummaryID ", False)
+            cmd = connDefault.GetCommand("SELECT [HydroSummaryID], [HydroSummaryCharge], [HydroSummaryQuantity], [HydroSummaryQuoteUnit], [HydroSummaryVariance], [HydroSummaryTotal], [HydroSummaryVarianceTotal], [JobID], [ChargeTypeID] FROM [aHydroSummary] WITH (UPDLOCK) WHERE [HydroSummaryID] = @HydroSummaryID ", False)
 
-            If cmaDBC.IDbCommand.Parameters.Count = 0 Then
-                cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryID", DbType.Int64))
+            If cmd.IDbCommand.Parameters.Count = 0 Then
+                cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryID", DbType.Int64))
             End If
 
-            cmaDBC.SetParameter(0, rowaHydroSummary("HydroSummaryID"))
+            cmd.SetParameter(0, rowaHydroSummary("HydroSummaryID"))
 
-            aDBC = cmaDBC.FetchData()
+            reader = cmd.FetchData()
 
-            If cmaDBC.Locked Then
-                aDBC.Close()
+            If cmd.Locked Then
+                reader.Close()
                 Throw New aHydroSummaryDataLockedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("lock"), resourceManagerTables.GetString("aHydroSummary")))
             End If
 
@@ -710,7 +710,7 @@ Public Class aHydroSummaryDataAdapter
 
             ' The row is missing or differs from the values captured when it was loaded. The
             ' missing-row test comes first so that no column is read from an empty reader.
-            If Not cmaDBC.HasMoreRows OrElse Not m__HydroSummaryChargeOriginal.Equals(dsDefault.Db.GetDecimal(aDBC, 1)) OrElse Not m__HydroSummaryQuantityOriginal.Equals(dsDefault.Db.GetDecimal(aDBC, 2)) OrElse Not m__HydroSummaryQuoteUnitOriginal.Equals(dsDefault.Db.GetDecimal(aDBC, 3)) OrElse Not m__HydroSummaryVarianceOriginal.Equals(dsDefault.Db.GetDecimal(aDBC, 4)) OrElse Not m__HydroSummaryTotalOriginal.Equals(dsDefault.Db.GetDecimal(aDBC, 5)) Then
+            If Not cmd.HasMoreRows OrElse Not m__HydroSummaryChargeOriginal.Equals(dsDefault.Db.GetDecimal(reader, 1)) OrElse Not m__HydroSummaryQuantityOriginal.Equals(dsDefault.Db.GetDecimal(reader, 2)) OrElse Not m__HydroSummaryQuoteUnitOriginal.Equals(dsDefault.Db.GetDecimal(reader, 3)) OrElse Not m__HydroSummaryVarianceOriginal.Equals(dsDefault.Db.GetDecimal(reader, 4)) OrElse Not m__HydroSummaryTotalOriginal.Equals(dsDefault.Db.GetDecimal(reader, 5)) Then
                 _Condition = True
             End If
 
@@ -718,17 +718,17 @@ Public Class aHydroSummaryDataAdapter
             ' OrElse stops here, so columns 6 to 8 are never read from a reader that has no
             ' row. Any mismatch throws aHydroSummaryDataChangedException, which rolls back the
             ' whole Update batch.
-            If _Condition OrElse Not m__HydroSummaryVarianceTotalOriginal.Equals(dsDefault.Db.GetDecimal(aDBC, 6)) OrElse Not m__JobIDOriginal.Equals(dsDefault.Db.GetInt64(aDBC, 7)) OrElse Not m__ChargeTypeIDOriginal.Equals(dsDefault.Db.GetInt64(aDBC, 8)) Then
-                aDBC.Close()
+            If _Condition OrElse Not m__HydroSummaryVarianceTotalOriginal.Equals(dsDefault.Db.GetDecimal(reader, 6)) OrElse Not m__JobIDOriginal.Equals(dsDefault.Db.GetInt64(reader, 7)) OrElse Not m__ChargeTypeIDOriginal.Equals(dsDefault.Db.GetInt64(reader, 8)) Then
+                reader.Close()
                 Throw New aHydroSummaryDataChangedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("waschg"), resourceManagerTables.GetString("aHydroSummary")))
             End If
 
-            aDBC.Close()
+            reader.Close()
         End If
     End Sub
 
     Private Sub InsertAhydrosummary()
-        Dim aDBC As IDataReader
+        Dim reader As IDataReader
 
         CheckOptimisticConcurrencyAhydrosummary()
         ' The Updating event is raised after the concurrency check and before the statement
@@ -736,53 +736,53 @@ Public Class aHydroSummaryDataAdapter
         ' back the batch.
         AfterConfirmAhydrosummary()
 
-        Dim cmaDBC As ReadWriteCommand
+        Dim cmd As ReadWriteCommand
 
-        cmaDBC = connDefault.GetCommand("INSERT INTO [aHydroSummary] ([HydroSummaryCharge], [HydroSummaryQuantity], [HydroSummaryQuoteUnit], [HydroSummaryVariance], [HydroSummaryTotal], [HydroSummaryVarianceTotal], [JobID], [ChargeTypeID]) VALUES (@HydroSummaryCharge, @HydroSummaryQuantity, @HydroSummaryQuoteUnit, @HydroSummaryVariance, @HydroSummaryTotal, @HydroSummaryVarianceTotal, @JobID, @ChargeTypeID); SELECT SCOPE_IDENTITY()", False)
+        cmd = connDefault.GetCommand("INSERT INTO [aHydroSummary] ([HydroSummaryCharge], [HydroSummaryQuantity], [HydroSummaryQuoteUnit], [HydroSummaryVariance], [HydroSummaryTotal], [HydroSummaryVarianceTotal], [JobID], [ChargeTypeID]) VALUES (@HydroSummaryCharge, @HydroSummaryQuantity, @HydroSummaryQuoteUnit, @HydroSummaryVariance, @HydroSummaryTotal, @HydroSummaryVarianceTotal, @JobID, @ChargeTypeID); SELECT SCOPE_IDENTITY()", False)
 
-        If cmaDBC.IDbCommand.Parameters.Count = 0 Then
+        If cmd.IDbCommand.Parameters.Count = 0 Then
             ' Charge and total columns are sent as Currency, while quantity, quote unit and
             ' variance are sent as Decimal. The same types are used by the UPDATE.
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryCharge", DbType.Currency))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryQuantity", DbType.Decimal))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryQuoteUnit", DbType.Decimal))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryVariance", DbType.Decimal))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryTotal", DbType.Currency))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryVarianceTotal", DbType.Currency))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryCharge", DbType.Currency))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryQuantity", DbType.Decimal))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryQuoteUnit", DbType.Decimal))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryVariance", DbType.Decimal))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryTotal", DbType.Currency))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryVarianceTotal", DbType.Currency))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
         End If
 
         ' With these mask bits set, foreign-key and duplicate-key failures of the INSERT are
         ' examined through ForeignKeyError and DupKey below.
-        cmaDBC.ErrorMask = cmaDBC.ErrorMask Or ErrorMask.MaskForeignKey
-        cmaDBC.ErrorMask = cmaDBC.ErrorMask Or ErrorMask.MaskDupKey
-        cmaDBC.SetParameter(0, rowaHydroSummary("HydroSummaryCharge"))
-        cmaDBC.SetParameter(1, rowaHydroSummary("HydroSummaryQuantity"))
-        cmaDBC.SetParameter(2, rowaHydroSummary("HydroSummaryQuoteUnit"))
-        cmaDBC.SetParameter(3, rowaHydroSummary("HydroSummaryVariance"))
-        cmaDBC.SetParameter(4, rowaHydroSummary("HydroSummaryTotal"))
-        cmaDBC.SetParameter(5, rowaHydroSummary("HydroSummaryVarianceTotal"))
-        cmaDBC.SetParameter(6, rowaHydroSummary("JobID"))
-        cmaDBC.SetParameter(7, rowaHydroSummary("ChargeTypeID"))
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.MaskForeignKey
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.MaskDupKey
+        cmd.SetParameter(0, rowaHydroSummary("HydroSummaryCharge"))
+        cmd.SetParameter(1, rowaHydroSummary("HydroSummaryQuantity"))
+        cmd.SetParameter(2, rowaHydroSummary("HydroSummaryQuoteUnit"))
+        cmd.SetParameter(3, rowaHydroSummary("HydroSummaryVariance"))
+        cmd.SetParameter(4, rowaHydroSummary("HydroSummaryTotal"))
+        cmd.SetParameter(5, rowaHydroSummary("HydroSummaryVarianceTotal"))
+        cmd.SetParameter(6, rowaHydroSummary("JobID"))
+        cmd.SetParameter(7, rowaHydroSummary("ChargeTypeID"))
 
-        aDBC = cmaDBC.FetchData()
+        reader = cmd.FetchData()
 
-        If Not cmaDBC.ForeignKeyError AndAlso Not cmaDBC.DupKey Then
+        If Not cmd.ForeignKeyError AndAlso Not cmd.DupKey Then
             ' SCOPE_IDENTITY() returns a numeric value, so it is read as Decimal and narrowed
             ' to Int64. The new key is written back into the row only when neither the
             ' foreign-key flag nor the duplicate-key flag is set.
-            rowaHydroSummary.HydroSummaryID = System.Convert.ToInt64(aDBC.GetDecimal(0))
-            aDBC.Close()
+            rowaHydroSummary.HydroSummaryID = System.Convert.ToInt64(reader.GetDecimal(0))
+            reader.Close()
         End If
 
-        If cmaDBC.ForeignKeyError Then
+        If cmd.ForeignKeyError Then
             ' CheckIntegrityErrorsAhydrosummary always throws, so the Updated event and
             ' EndLevel are reached only when no foreign-key error was reported.
             CheckIntegrityErrorsAhydrosummary()
         End If
 
-        If cmaDBC.DupKey Then
+        If cmd.DupKey Then
             Throw New ConstraintException()
         End If
 
@@ -795,38 +795,38 @@ Public Class aHydroSummaryDataAdapter
         CheckOptimisticConcurrencyAhydrosummary()
         AfterConfirmAhydrosummary()
 
-        Dim cmaDBC As ReadWriteCommand
+        Dim cmd As ReadWriteCommand
 
-        cmaDBC = connDefault.GetCommand("UPDATE [aHydroSummary] SET [HydroSummaryCharge]=@HydroSummaryCharge, [HydroSummaryQuantity]=@HydroSummaryQuantity, [HydroSummaryQuoteUnit]=@HydroSummaryQuoteUnit, [HydroSummaryVariance]=@HydroSummaryVariance, [HydroSummaryTotal]=@HydroSummaryTotal, [HydroSummaryVarianceTotal]=@HydroSummaryVarianceTotal, [JobID]=@JobID, [ChargeTypeID]=@ChargeTypeID  WHERE [HydroSummaryID] = @HydroSummaryID", False)
+        cmd = connDefault.GetCommand("UPDATE [aHydroSummary] SET [HydroSummaryCharge]=@HydroSummaryCharge, [HydroSummaryQuantity]=@HydroSummaryQuantity, [HydroSummaryQuoteUnit]=@HydroSummaryQuoteUnit, [HydroSummaryVariance]=@HydroSummaryVariance, [HydroSummaryTotal]=@HydroSummaryTotal, [HydroSummaryVarianceTotal]=@HydroSummaryVarianceTotal, [JobID]=@JobID, [ChargeTypeID]=@ChargeTypeID  WHERE [HydroSummaryID] = @HydroSummaryID", False)
 
-        If cmaDBC.IDbCommand.Parameters.Count = 0 Then
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryCharge", DbType.Currency))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryQuantity", DbType.Decimal))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryQuoteUnit", DbType.Decimal))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryVariance", DbType.Decimal))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryTotal", DbType.Currency))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryVarianceTotal", DbType.Currency))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
+        If cmd.IDbCommand.Parameters.Count = 0 Then
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryCharge", DbType.Currency))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryQuantity", DbType.Decimal))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryQuoteUnit", DbType.Decimal))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryVariance", DbType.Decimal))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryTotal", DbType.Currency))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryVarianceTotal", DbType.Currency))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", DbType.Int64))
             ' The key is added last so that it matches SetParameter(8) and the WHERE clause.
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryID", DbType.Int64))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryID", DbType.Int64))
         End If
 
         ' Only foreign-key failures are flagged for the UPDATE, so a changed JobID or
         ' ChargeTypeID pointing at a missing parent is reported by name.
-        cmaDBC.ErrorMask = cmaDBC.ErrorMask Or ErrorMask.MaskForeignKey
-        cmaDBC.SetParameter(0, rowaHydroSummary("HydroSummaryCharge"))
-        cmaDBC.SetParameter(1, rowaHydroSummary("HydroSummaryQuantity"))
-        cmaDBC.SetParameter(2, rowaHydroSummary("HydroSummaryQuoteUnit"))
-        cmaDBC.SetParameter(3, rowaHydroSummary("HydroSummaryVariance"))
-        cmaDBC.SetParameter(4, rowaHydroSummary("HydroSummaryTotal"))
-        cmaDBC.SetParameter(5, rowaHydroSummary("HydroSummaryVarianceTotal"))
-        cmaDBC.SetParameter(6, rowaHydroSummary("JobID"))
-        cmaDBC.SetParameter(7, rowaHydroSummary("ChargeTypeID"))
-        cmaDBC.SetParameter(8, rowaHydroSummary("HydroSummaryID"))
-        cmaDBC.ExecuteStmt()
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.MaskForeignKey
+        cmd.SetParameter(0, rowaHydroSummary("HydroSummaryCharge"))
+        cmd.SetParameter(1, rowaHydroSummary("HydroSummaryQuantity"))
+        cmd.SetParameter(2, rowaHydroSummary("HydroSummaryQuoteUnit"))
+        cmd.SetParameter(3, rowaHydroSummary("HydroSummaryVariance"))
+        cmd.SetParameter(4, rowaHydroSummary("HydroSummaryTotal"))
+        cmd.SetParameter(5, rowaHydroSummary("HydroSummaryVarianceTotal"))
+        cmd.SetParameter(6, rowaHydroSummary("JobID"))
+        cmd.SetParameter(7, rowaHydroSummary("ChargeTypeID"))
+        cmd.SetParameter(8, rowaHydroSummary("HydroSummaryID"))
+        cmd.ExecuteStmt()
 
-        If cmaDBC.ForeignKeyError Then
+        If cmd.ForeignKeyError Then
             CheckIntegrityErrorsAhydrosummary()
         End If
 
@@ -843,18 +843,18 @@ Public Class aHydroSummaryDataAdapter
         CheckOptimisticConcurrencyAhydrosummary()
         AfterConfirmAhydrosummary()
 
-        Dim cmaDBC As ReadWriteCommand
+        Dim cmd As ReadWriteCommand
 
-        cmaDBC = connDefault.GetCommand("DELETE FROM [aHydroSummary]  WHERE [HydroSummaryID] = @HydroSummaryID", False)
+        cmd = connDefault.GetCommand("DELETE FROM [aHydroSummary]  WHERE [HydroSummaryID] = @HydroSummaryID", False)
 
-        If cmaDBC.IDbCommand.Parameters.Count = 0 Then
-            cmaDBC.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryID", DbType.Int64))
+        If cmd.IDbCommand.Parameters.Count = 0 Then
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@HydroSummaryID", DbType.Int64))
         End If
 
-        cmaDBC.ErrorMask = cmaDBC.ErrorMask Or ErrorMask.MaskForeignKey
-        cmaDBC.SetParameter(0, rowaHydroSummary("HydroSummaryID"))
-        cmaDBC.ExecuteStmt()
-        If cmaDBC.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.MaskForeignKey
+        cmd.SetParameter(0, rowaHydroSummary("HydroSummaryID"))
+        cmd.ExecuteStmt()
+        If cmd.ForeignKeyError Then Throw New Deklarit.InvalidDeleteException()
 
         OnaHydroSummaryUpdated(New aHydroSummaryEventArgs(rowaHydroSummary, StatementType.Delete))
 

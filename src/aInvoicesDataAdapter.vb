@@ -120,8 +120,7 @@ Public Class aInvoicesDataAdapter
         Return Fill(dataSet, CLng(dataRecord("InvoiceID")))
     End Function
     Public Overridable Overloads Function Fill(ByVal dataSet As aInvoicesDataSet, ByVal invoiceID As Long) As Integer Implements IaInvoicesDataAdapter.Fill
-        Dim ret As Boolean = FillByInvoiceID(dataSet, invoiceID)
-        If (ret = False) Then
+        If (FillByInvoiceID(dataSet, invoiceID) = False) Then
             Throw New aInvoicesNotFoundException(String.Format(Global.System.Globalization.CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("aInvoices")))
         End If
         Return 0

@@ -105,8 +105,8 @@ Public Class aJobPartsDataAdapter
         Get
             ' A new empty collection is returned on every call, so mappings added to it are not
             ' kept between calls.
-            Dim col As DataTableMappingCollection = New System.Data.Common.DataTableMappingCollection()
-            Return col
+            Dim mappings As DataTableMappingCollection = New System.Data.Common.DataTableMappingCollection()
+            Return mappings
         End Get
     End Property
 

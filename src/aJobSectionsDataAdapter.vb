@@ -163,10 +163,10 @@ Public Class aJobSectionsDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As SchemaType) As System.Data.DataTable() Implements IDataAdapter.FillSchema
-        Dim tArr As DataTable()
-        ReDim tArr(dataSet.Tables.Count - 1)
-        dataSet.Tables.CopyTo(tArr, 0)
-        Return tArr
+        Dim tables As DataTable()
+        ReDim tables(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     Public Overridable Function Fill(ByVal dataSet As aJobSectionsDataSet, ByVal dataRecord As IDataRecord) As Int32
@@ -437,24 +437,24 @@ Public Class aJobSectionsDataAdapter
 
 
     Private Sub CheckIntegrityErrorsAjobsections()
-        Dim cssegindc As ReadWriteCommand
-        Dim ssegindc As IDataReader
-        cssegindc = connDefault.GetCommand("SELECT [JobID] FROM [aJobs] WITH (NOLOCK) WHERE [JobID] = @JobID ", False)
+        Dim cmd As ReadWriteCommand
+        Dim reader As IDataReader
+        cmd = connDefault.GetCommand("SELECT [JobID] FROM [aJobs] WITH (NOLOCK) WHERE [JobID] = @JobID ", False)
 
-        If cssegindc.IDbCommand.Parameters.Count = 0 Then
-            cssegindc.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
+        If cmd.IDbCommand.Parameters.Count = 0 Then
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
         End If
 
-        cssegindc.SetParameter(0, rowaJobSections("JobID"))
+        cmd.SetParameter(0, rowaJobSections("JobID"))
 
-        ssegindc = cssegindc.FetchData
+        reader = cmd.FetchData
         ' No matching row in aJobs means the JobID on the section has no parent job.
-        If Not cssegindc.HasMoreRows Then
-            ssegindc.Close()
+        If Not cmd.HasMoreRows Then
+            reader.Close()
             Throw New aJobsForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("aJobs")))
         End If
 
-        ssegindc.Close()
+        reader.Close()
 
         ' This method always throws. If the parent job exists, the violation is not explained
         ' by a missing job and a general foreign key exception is raised.
@@ -462,24 +462,24 @@ Public Class aJobSectionsDataAdapter
     End Sub
 
     Private Sub GetByPrimaryKey()
-        Dim cs1c0 As ReadWriteCommand
+        Dim cmd As ReadWriteCommand
 
-        cs1c0 = connDefault.GetCommand("SELECT [JobSectionID], [JobSectionDescription], [JobSectionSelect], [JobID] FROM [aJobSections] WITH (NOLOCK) WHERE [JobSectionID] = @JobSectionID ", False)
+        cmd = connDefault.GetCommand("SELECT [JobSectionID], [JobSectionDescription], [JobSectionSelect], [JobID] FROM [aJobSections] WITH (NOLOCK) WHERE [JobSectionID] = @JobSectionID ", False)
 
-        If cs1c0.IDbCommand.Parameters.Count = 0 Then
-            cs1c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
+        If cmd.IDbCommand.Parameters.Count = 0 Then
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
         End If
 
-        cs1c0.SetParameter(0, rowaJobSections("JobSectionID"))
+        cmd.SetParameter(0, rowaJobSections("JobSectionID"))
 
-        Dim s1c0 As IDataReader
-        s1c0 = cs1c0.FetchData
-        If cs1c0.HasMoreRows Then
+        Dim reader As IDataReader
+        reader = cmd.FetchData
+        If cmd.HasMoreRows Then
             RcdFound72 = 1
-            rowaJobSections("JobSectionID") = dsDefault.Db.GetInt64(s1c0, 0)
-            rowaJobSections("JobSectionDescription") = dsDefault.Db.GetString(s1c0, 1)
-            rowaJobSections("JobSectionSelect") = dsDefault.Db.GetBoolean(s1c0, 2)
-            rowaJobSections("JobID") = dsDefault.Db.GetInt64(s1c0, 3)
+            rowaJobSections("JobSectionID") = dsDefault.Db.GetInt64(reader, 0)
+            rowaJobSections("JobSectionDescription") = dsDefault.Db.GetString(reader, 1)
+            rowaJobSections("JobSectionSelect") = dsDefault.Db.GetBoolean(reader, 2)
+            rowaJobSections("JobID") = dsDefault.Db.GetInt64(reader, 3)
             ' The mode is saved and put back, so reading by key leaves Gx_mode unchanged.
             sMode72 = Gx_mode
             Gx_mode = StatementType.Select
@@ -487,40 +487,40 @@ Public Class aJobSectionsDataAdapter
         Else
             RcdFound72 = 0
         End If
-        s1c0.Close()
+        reader.Close()
     End Sub
 
     Private Sub CheckOptimisticConcurrencyAjobsections()
         ' Inserts skip the check because there is no stored row yet to compare against.
         If (Gx_mode <> StatementType.Insert) Then
-            Dim pcs1c0 As ReadWriteCommand
+            Dim cmd As ReadWriteCommand
             ' UPDLOCK keeps the row locked until the transaction opened in Update ends, so
             ' nothing else can change it between this check and the write that follows.
-            pcs1c0 = connDefault.GetCommand("SELECT [JobSectionID], [JobSectionDescription], [JobSectionSelect], [JobID] FROM [aJobSections] WITH (UPDLOCK) WHERE [JobSectionID] = @JobSectionID ", False)
+            cmd = connDefault.GetCommand("SELECT [JobSectionID], [JobSectionDescription], [JobSectionSelect], [JobID] FROM [aJobSections] WITH (UPDLOCK) WHERE [JobSectionID] = @JobSectionID ", False)
 
-            If (pcs1c0.IDbCommand.Parameters.Count = 0) Then
-                pcs1c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
+            If (cmd.IDbCommand.Parameters.Count = 0) Then
+                cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
             End If
 
-            pcs1c0.SetParameter(0, rowaJobSections("JobSectionID"))
+            cmd.SetParameter(0, rowaJobSections("JobSectionID"))
 
-            Dim ps1c0 As IDataReader
-            ps1c0 = pcs1c0.FetchData
+            Dim reader As IDataReader
+            reader = cmd.FetchData
             ' A lock held by another session is reported as locked before any values are
             ' compared.
-            If pcs1c0.Locked Then
-                ps1c0.Close()
+            If cmd.Locked Then
+                reader.Close()
                 Throw New aJobSectionsDataLockedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("lock"), resourceManagerTables.GetString("aJobSections")))
             End If
 
             ' A missing row counts as changed. The description is compared as text, while the
             ' flag and job are compared with Equals on the boxed originals, so a DBNull
             ' original never matches a stored value and also raises the changed exception.
-            If Not (pcs1c0.HasMoreRows) OrElse Not (StringUtil.ObjectStringEquals(Me.m__JobSectionDescriptionOriginal, dsDefault.Db.GetString(ps1c0, 1))) OrElse Not (Me.m__JobSectionSelectOriginal.Equals(dsDefault.Db.GetBoolean(ps1c0, 2))) OrElse Not (Me.m__JobIDOriginal.Equals(dsDefault.Db.GetInt64(ps1c0, 3))) Then
-                ps1c0.Close()
+            If Not (cmd.HasMoreRows) OrElse Not (StringUtil.ObjectStringEquals(Me.m__JobSectionDescriptionOriginal, dsDefault.Db.GetString(reader, 1))) OrElse Not (Me.m__JobSectionSelectOriginal.Equals(dsDefault.Db.GetBoolean(reader, 2))) OrElse Not (Me.m__JobIDOriginal.Equals(dsDefault.Db.GetInt64(reader, 3))) Then
+                reader.Close()
                 Throw New aJobSectionsDataChangedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("waschg"), resourceManagerTables.GetString("aJobSections")))
             End If
-            ps1c0.Close()
+            reader.Close()
         End If
     End Sub
 
@@ -530,43 +530,43 @@ Public Class aJobSectionsDataAdapter
         ' The Updating event fires after the concurrency check and before the row values are
         ' bound. Changes a handler makes to Row are therefore the values that get written.
         AfterConfirmAjobsections()
-        Dim cs4c0 As ReadWriteCommand
-        Dim s4c0 As IDataReader
-        cs4c0 = connDefault.GetCommand("INSERT INTO [aJobSections] ([JobSectionDescription], [JobSectionSelect], [JobID]) VALUES (@JobSectionDescription, @JobSectionSelect, @JobID); SELECT SCOPE_IDENTITY()", False)
+        Dim cmd As ReadWriteCommand
+        Dim reader As IDataReader
+        cmd = connDefault.GetCommand("INSERT INTO [aJobSections] ([JobSectionDescription], [JobSectionSelect], [JobID]) VALUES (@JobSectionDescription, @JobSectionSelect, @JobID); SELECT SCOPE_IDENTITY()", False)
 
-        If cs4c0.IDbCommand.Parameters.Count = 0 Then
+        If cmd.IDbCommand.Parameters.Count = 0 Then
             ' The description is sent as a 250-character ANSI string.
-            cs4c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionDescription", DbType.AnsiString, 250))
-            cs4c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionSelect", DbType.Boolean))
-            cs4c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionDescription", DbType.AnsiString, 250))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionSelect", DbType.Boolean))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
         End If
 
         ' These flags make a foreign key or duplicate key failure come back as a flag on the
         ' command rather than an exception, so the checks below can turn it into a specific
         ' exception.
-        cs4c0.ErrorMask = cs4c0.ErrorMask Or ErrorMask.AllowForeignKeyViolation
-        cs4c0.ErrorMask = cs4c0.ErrorMask Or ErrorMask.AllowDupKey
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.AllowForeignKeyViolation
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.AllowDupKey
 
 
-        cs4c0.SetParameter(0, rowaJobSections("JobSectionDescription"))
-        cs4c0.SetParameter(1, rowaJobSections("JobSectionSelect"))
-        cs4c0.SetParameter(2, rowaJobSections("JobID"))
+        cmd.SetParameter(0, rowaJobSections("JobSectionDescription"))
+        cmd.SetParameter(1, rowaJobSections("JobSectionSelect"))
+        cmd.SetParameter(2, rowaJobSections("JobID"))
 
-        s4c0 = cs4c0.FetchData()
+        reader = cmd.FetchData()
 
         ' The new identity is read only on success. On a duplicate key nothing is read and the
         ' check below throws.
-        If Not cs4c0.ForeignKeyError AndAlso Not cs4c0.DupKey Then
+        If Not cmd.ForeignKeyError AndAlso Not cmd.DupKey Then
             ' SCOPE_IDENTITY returns numeric(38,0), so it is read as Decimal and narrowed. For
             ' example, 42.0 becomes 42.
-            rowaJobSections.JobSectionID = Convert.ToInt64(s4c0.GetDecimal(0))
-            s4c0.Close()
+            rowaJobSections.JobSectionID = Convert.ToInt64(reader.GetDecimal(0))
+            reader.Close()
         End If
 
-        If cs4c0.ForeignKeyError Then
+        If cmd.ForeignKeyError Then
             CheckIntegrityErrorsAjobsections()
         End If
-        If cs4c0.DupKey Then
+        If cmd.DupKey Then
             Throw New ConstraintException(String.Format(CultureInfo.InvariantCulture, "Duplicate key in {0}.", resourceManagerTables.GetString("aJobSections")))
         End If
 
@@ -580,26 +580,26 @@ Public Class aJobSectionsDataAdapter
     Private Sub UpdateAjobsections()
         CheckOptimisticConcurrencyAjobsections()
         AfterConfirmAjobsections()
-        Dim cu1c0 As ReadWriteCommand
-        cu1c0 = connDefault.GetCommand("UPDATE [aJobSections] SET [JobSectionDescription]=@JobSectionDescription, [JobSectionSelect]=@JobSectionSelect, [JobID]=@JobID  WHERE [JobSectionID] = @JobSectionID", False)
+        Dim cmd As ReadWriteCommand
+        cmd = connDefault.GetCommand("UPDATE [aJobSections] SET [JobSectionDescription]=@JobSectionDescription, [JobSectionSelect]=@JobSectionSelect, [JobID]=@JobID  WHERE [JobSectionID] = @JobSectionID", False)
 
-        If cu1c0.IDbCommand.Parameters.Count = 0 Then
-            cu1c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionDescription", DbType.AnsiString, 250))
-            cu1c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionSelect", DbType.Boolean))
-            cu1c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
-            cu1c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
+        If cmd.IDbCommand.Parameters.Count = 0 Then
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionDescription", DbType.AnsiString, 250))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionSelect", DbType.Boolean))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
         End If
 
-        cu1c0.ErrorMask = cu1c0.ErrorMask Or ErrorMask.AllowForeignKeyViolation
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.AllowForeignKeyViolation
 
-        cu1c0.SetParameter(0, rowaJobSections("JobSectionDescription"))
-        cu1c0.SetParameter(1, rowaJobSections("JobSectionSelect"))
-        cu1c0.SetParameter(2, rowaJobSections("JobID"))
-        cu1c0.SetParameter(3, rowaJobSections("JobSectionID"))
+        cmd.SetParameter(0, rowaJobSections("JobSectionDescription"))
+        cmd.SetParameter(1, rowaJobSections("JobSectionSelect"))
+        cmd.SetParameter(2, rowaJobSections("JobID"))
+        cmd.SetParameter(3, rowaJobSections("JobSectionID"))
 
-        cu1c0.ExecuteStmt()
+        cmd.ExecuteStmt()
 
-        If cu1c0.ForeignKeyError Then
+        If cmd.ForeignKeyError Then
             CheckIntegrityErrorsAjobsections()
         End If
 
@@ -614,19 +614,19 @@ Public Class aJobSectionsDataAdapter
         Gx_mode = StatementType.Delete
         CheckOptimisticConcurrencyAjobsections()
         AfterConfirmAjobsections()
-        Dim cd1c0 As ReadWriteCommand
-        cd1c0 = connDefault.GetCommand("DELETE FROM [aJobSections]  WHERE [JobSectionID] = @JobSectionID", False)
+        Dim cmd As ReadWriteCommand
+        cmd = connDefault.GetCommand("DELETE FROM [aJobSections]  WHERE [JobSectionID] = @JobSectionID", False)
 
-        If cd1c0.IDbCommand.Parameters.Count = 0 Then
-            cd1c0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
+        If cmd.IDbCommand.Parameters.Count = 0 Then
+            cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
         End If
 
-        cd1c0.ErrorMask = cd1c0.ErrorMask Or ErrorMask.AllowForeignKeyViolation
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.AllowForeignKeyViolation
 
-        cd1c0.SetParameter(0, rowaJobSections("JobSectionID"))
+        cmd.SetParameter(0, rowaJobSections("JobSectionID"))
 
-        cd1c0.ExecuteStmt()
-        If cd1c0.ForeignKeyError Then
+        cmd.ExecuteStmt()
+        If cmd.ForeignKeyError Then
             CheckDeleteErrorsAjobsections()
         End If
 
@@ -649,38 +649,38 @@ Public Class aJobSectionsDataAdapter
     ''' exception.
     ''' </summary>
     Private Sub CheckDeleteErrorsAjobsections()
-        Dim cspadc, csvadc As ReadWriteCommand
-        Dim spadc, svadc As IDataReader
-        cspadc = connDefault.GetCommand("SELECT TOP 1 [QuoteMaterialID] FROM [aQuoteMaterials] WITH (NOLOCK) WHERE [JobSectionID] = @JobSectionID ", False)
+        Dim cmaQuoteMaterials, cmaQuotes As ReadWriteCommand
+        Dim quoteMaterialsReader, quotesReader As IDataReader
+        cmaQuoteMaterials = connDefault.GetCommand("SELECT TOP 1 [QuoteMaterialID] FROM [aQuoteMaterials] WITH (NOLOCK) WHERE [JobSectionID] = @JobSectionID ", False)
 
-        If cspadc.IDbCommand.Parameters.Count = 0 Then
-            cspadc.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
+        If cmaQuoteMaterials.IDbCommand.Parameters.Count = 0 Then
+            cmaQuoteMaterials.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
         End If
 
-        cspadc.SetParameter(0, rowaJobSections("JobSectionID"))
+        cmaQuoteMaterials.SetParameter(0, rowaJobSections("JobSectionID"))
 
-        spadc = cspadc.FetchData
-        If cspadc.HasMoreRows Then
-            spadc.Close()
+        quoteMaterialsReader = cmaQuoteMaterials.FetchData
+        If cmaQuoteMaterials.HasMoreRows Then
+            quoteMaterialsReader.Close()
             Throw New aQuoteMaterialsInvalidDeleteException(String.Format(resourceManager.GetString("del"), "aQuoteMaterials"))
         End If
 
-        spadc.Close()
-        csvadc = connDefault.GetCommand("SELECT TOP 1 [QuoteID] FROM [aQuotes] WITH (NOLOCK) WHERE [JobSectionID] = @JobSectionID ", False)
+        quoteMaterialsReader.Close()
+        cmaQuotes = connDefault.GetCommand("SELECT TOP 1 [QuoteID] FROM [aQuotes] WITH (NOLOCK) WHERE [JobSectionID] = @JobSectionID ", False)
 
-        If csvadc.IDbCommand.Parameters.Count = 0 Then
-            csvadc.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
+        If cmaQuotes.IDbCommand.Parameters.Count = 0 Then
+            cmaQuotes.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobSectionID", DbType.Int64))
         End If
 
-        csvadc.SetParameter(0, rowaJobSections("JobSectionID"))
+        cmaQuotes.SetParameter(0, rowaJobSections("JobSectionID"))
 
-        svadc = csvadc.FetchData
-        If csvadc.HasMoreRows Then
-            svadc.Close()
+        quotesReader = cmaQuotes.FetchData
+        If cmaQuotes.HasMoreRows Then
+            quotesReader.Close()
             Throw New aQuotesInvalidDeleteException(String.Format(resourceManager.GetString("del"), "aQuotes"))
         End If
 
-        svadc.Close()
+        quotesReader.Close()
     End Sub
 
     Private Sub EndLevelAjobsections()
