@@ -29,8 +29,7 @@ Public Class aJobSectionsDataReader
             connDefault = Nothing
         End If
         Initialize()
-        Dim strConnectionString As String = Configuration.ConnectionString
-        dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", strConnectionString, DeklaritTransaction.TransactionSlotName)
+        dsDefault = New Deklarit.Data.DataStore(New Deklarit.Data.SqlServer2005Handler, "System.Data.SqlClient", Configuration.ConnectionString, DeklaritTransaction.TransactionSlotName)
         m_Disposed = False
         ' This stays True until an Open method sets it False, so Dispose closes a reader only
         ' after one was opened.

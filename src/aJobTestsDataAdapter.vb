@@ -294,8 +294,8 @@ Public Class aJobTestsDataAdapter
 	''' </summary>
 	Public ReadOnly Property TableMappings() As ITableMappingCollection Implements IDataAdapter.TableMappings
 		Get
-			Dim dm As DataTableMappingCollection = New DataTableMappingCollection
-			Return dm
+			Dim mappings As DataTableMappingCollection = New DataTableMappingCollection
+			Return mappings
 		End Get
 	End Property
 
@@ -1107,17 +1107,17 @@ Public Class aJobTestsDataAdapter
 	''' Loads every row, or one page, with no filter.
 	''' </summary>
 	Private Sub LoadChildAjobtests(ByVal startRow As Integer, ByVal maxRows As Integer)
-		Dim ec As Boolean
+		Dim enforceConstraints As Boolean
 		CreateNewRowAjobtests()
 		' BeginLoadData suspends notifications, index upkeep and constraints during the bulk load.
 		' EnforceConstraints is saved and restored around it.
-		ec = aJobTestsSet.EnforceConstraints
+		enforceConstraints = aJobTestsSet.EnforceConstraints
 		aJobTestsSet.aJobTests.BeginLoadData()
 		
 		ScanStartAjobtests(startRow, maxRows)
 		
 		aJobTestsSet.aJobTests.EndLoadData()
-        aJobTestsSet.EnforceConstraints = ec
+        aJobTestsSet.EnforceConstraints = enforceConstraints
 
     End Sub
 
@@ -1155,15 +1155,15 @@ Public Class aJobTestsDataAdapter
 
   	
   	Private Sub LoadByJobTestID(ByVal startRow As Integer, ByVal maxRows As Integer)
-		Dim ec As Boolean
+		Dim enforceConstraints As Boolean
 		
-		ec = aJobTestsSet.EnforceConstraints
+		enforceConstraints = aJobTestsSet.EnforceConstraints
 		aJobTestsSet.aJobTests.BeginLoadData()
 		
        	ScanByJobTestID(startRow, maxRows)
 		
 		aJobTestsSet.aJobTests.EndLoadData()
-        aJobTestsSet.EnforceConstraints = ec
+        aJobTestsSet.EnforceConstraints = enforceConstraints
 
 		If (aJobTestsSet.aJobTests.Count > 0) Then
             rowaJobTests = aJobTestsSet.aJobTests.Item(aJobTestsSet.aJobTests.Count - 1)
@@ -1171,15 +1171,15 @@ Public Class aJobTestsDataAdapter
 	End Sub
   	
   	Private Sub LoadByTestID(ByVal startRow As Integer, ByVal maxRows As Integer)
-		Dim ec As Boolean
+		Dim enforceConstraints As Boolean
 		
-		ec = aJobTestsSet.EnforceConstraints
+		enforceConstraints = aJobTestsSet.EnforceConstraints
 		aJobTestsSet.aJobTests.BeginLoadData()
 		
        	ScanByTestID(startRow, maxRows)
 		
 		aJobTestsSet.aJobTests.EndLoadData()
-        aJobTestsSet.EnforceConstraints = ec
+        aJobTestsSet.EnforceConstraints = enforceConstraints
 
 		If (aJobTestsSet.aJobTests.Count > 0) Then
             rowaJobTests = aJobTestsSet.aJobTests.Item(aJobTestsSet.aJobTests.Count - 1)
@@ -1187,15 +1187,15 @@ Public Class aJobTestsDataAdapter
 	End Sub
   	
   	Private Sub LoadByJobID(ByVal startRow As Integer, ByVal maxRows As Integer)
-		Dim ec As Boolean
+		Dim enforceConstraints As Boolean
 		
-		ec = aJobTestsSet.EnforceConstraints
+		enforceConstraints = aJobTestsSet.EnforceConstraints
 		aJobTestsSet.aJobTests.BeginLoadData()
 		
        	ScanByJobID(startRow, maxRows)
 		
 		aJobTestsSet.aJobTests.EndLoadData()
-        aJobTestsSet.EnforceConstraints = ec
+        aJobTestsSet.EnforceConstraints = enforceConstraints
 
 		If (aJobTestsSet.aJobTests.Count > 0) Then
             rowaJobTests = aJobTestsSet.aJobTests.Item(aJobTestsSet.aJobTests.Count - 1)

@@ -637,7 +637,7 @@ Public Class aMaterialsDataAdapter
         Me.ScanEndAmaterials()
         ' Leaves rowaMaterials on the last row in the table rather than on the unused fresh row.
         If Not (aMaterialsSet.aMaterials.Count <= 0) Then
-            rowaMaterials = CType(aMaterialsSet.aMaterials(aMaterialsSet.aMaterials.Count - 1), aMaterialsDataSet.aMaterialsRow)
+            rowaMaterials = aMaterialsSet.aMaterials(aMaterialsSet.aMaterials.Count - 1)
         End If
     End Sub
 
@@ -651,7 +651,7 @@ Public Class aMaterialsDataAdapter
 
 
         If Not (aMaterialsSet.aMaterials.Count <= 0) Then
-            rowaMaterials = CType(aMaterialsSet.aMaterials(aMaterialsSet.aMaterials.Count - 1), aMaterialsDataSet.aMaterialsRow)
+            rowaMaterials = aMaterialsSet.aMaterials(aMaterialsSet.aMaterials.Count - 1)
         End If
     End Sub
 

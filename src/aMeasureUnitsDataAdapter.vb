@@ -198,15 +198,15 @@ Public Class aMeasureUnitsDataAdapter
 
 
     Public Overridable Function GetRecordCount() As Integer Implements IaMeasureUnitsDataAdapter.GetRecordCount
-        Dim innerVariable As Integer
+        Dim result As Integer
         Try
             InitializeMembers()
-            innerVariable = GetInternalRecordCount()
+            result = GetInternalRecordCount()
         Finally
             Cleanup()
         End Try
 
-        Return innerVariable
+        Return result
     End Function
 
     Private Function GetInternalRecordCount() As Integer

@@ -648,7 +648,7 @@ Public Class aNDTRequestDataAdapter
 			m__WeldIDOriginal = rowaNDTRequest("WeldID")
 		End If
 		
-		_Gxremove = CType(rowaNDTRequest.RowState = DataRowState.Deleted, Boolean)
+		_Gxremove = (rowaNDTRequest.RowState = DataRowState.Deleted)
 		' Current values of a deleted DataRow cannot be read. Later steps read NDTRequestID and
 		' raise events with the row, so they work on a copy built from the original values.
 		If _Gxremove = True Then

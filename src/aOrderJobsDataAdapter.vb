@@ -520,7 +520,7 @@ Public Class aOrderJobsDataAdapter
     Return 0
   End Function
 
-  Private Function Updateded(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update
+  Private Function UpdateDataSet(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update
     Return Update(dataSet)
   End Function
 
@@ -580,51 +580,47 @@ Public Class aOrderJobsDataAdapter
 
   Private Sub CheckIntegrityErrorsAorderjobs()
 
-    Dim daPrivOrders1 As ReadWriteCommand
-    Dim daPrivOrders1aux As Boolean
-    Dim daPrivOrders1read As IDataReader
+    Dim cmdCheckaOrders As ReadWriteCommand
+    Dim aOrdersReader As IDataReader
 
 
     ' Read with NOLOCK, so a parent inserted but not yet committed by another session counts as
     ' existing.
-    daPrivOrders1 = Me.connDefault.GetCommand("SELECT [OrderID] FROM [aOrders] WITH (NOLOCK) WHERE [OrderID] = @OrderID " _
+    cmdCheckaOrders = Me.connDefault.GetCommand("SELECT [OrderID] FROM [aOrders] WITH (NOLOCK) WHERE [OrderID] = @OrderID " _
     , False)
 
-    If daPrivOrders1.IDbCommand.Parameters.Count = 0 Then
-      daPrivOrders1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@OrderID", DbType.Int64))
+    If cmdCheckaOrders.IDbCommand.Parameters.Count = 0 Then
+      cmdCheckaOrders.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@OrderID", DbType.Int64))
     End If
-    daPrivOrders1.SetParameter(0, rowaOrderJobs("OrderID"))
+    cmdCheckaOrders.SetParameter(0, rowaOrderJobs("OrderID"))
 
-    daPrivOrders1read = daPrivOrders1.FetchData()
-    daPrivOrders1aux = daPrivOrders1.HasMoreRows
-    If Not daPrivOrders1aux Then
-      daPrivOrders1read.Close()
+    aOrdersReader = cmdCheckaOrders.FetchData()
+    If Not cmdCheckaOrders.HasMoreRows Then
+      aOrdersReader.Close()
       Throw New aOrdersForeignKeyNotFoundException(String.Format(System.Globalization.CultureInfo.InvariantCulture, _
       resourceManager.GetString("inex"), New Object() {resourceManagerTables.GetString("aOrders")}))
     End If
-    daPrivOrders1read.Close()
+    aOrdersReader.Close()
 
-    Dim daPrivOrders2 As ReadWriteCommand
-    Dim daPrivOrders2aux As Boolean
-    Dim daPrivOrders2read As IDataReader
+    Dim cmdCheckaJobs As ReadWriteCommand
+    Dim aJobsReader As IDataReader
 
 
-    daPrivOrders2 = Me.connDefault.GetCommand("SELECT [JobID] FROM [aJobs] WITH (NOLOCK) WHERE [JobID] = @JobID " _
+    cmdCheckaJobs = Me.connDefault.GetCommand("SELECT [JobID] FROM [aJobs] WITH (NOLOCK) WHERE [JobID] = @JobID " _
     , False)
 
-    If daPrivOrders2.IDbCommand.Parameters.Count = 0 Then
-      daPrivOrders2.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
+    If cmdCheckaJobs.IDbCommand.Parameters.Count = 0 Then
+      cmdCheckaJobs.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", DbType.Int64))
     End If
-    daPrivOrders2.SetParameter(0, rowaOrderJobs("JobID"))
+    cmdCheckaJobs.SetParameter(0, rowaOrderJobs("JobID"))
 
-    daPrivOrders2read = daPrivOrders2.FetchData()
-    daPrivOrders2aux = daPrivOrders2.HasMoreRows
-    If Not daPrivOrders2aux Then
-      daPrivOrders2read.Close()
+    aJobsReader = cmdCheckaJobs.FetchData()
+    If Not cmdCheckaJobs.HasMoreRows Then
+      aJobsReader.Close()
       Throw New aJobsForeignKeyNotFoundException(String.Format(System.Globalization.CultureInfo.InvariantCulture, _
       resourceManager.GetString("inex"), New Object() {resourceManagerTables.GetString("aJobs")}))
     End If
-    daPrivOrders2read.Close()
+    aJobsReader.Close()
 
 
     ' Never should get here
@@ -646,8 +642,7 @@ Public Class aOrderJobsDataAdapter
     cmaOrderJobsSelect.SetParameter(0, Me.rowaOrderJobs("OrderJobsID"))
     Dim rcdread As IDataReader = cmaOrderJobsSelect.FetchData()
 
-    Dim RecordExists As Boolean = cmaOrderJobsSelect.HasMoreRows
-    If RecordExists Then
+    If cmaOrderJobsSelect.HasMoreRows Then
 
       RcdFound67 = 1
 

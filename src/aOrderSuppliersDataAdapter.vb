@@ -793,7 +793,7 @@ Public Class aOrderSuppliersDataAdapter
         If Me.aOrderSuppliersSet.aOrderSuppliers.Count > 0 Then
             ' The current row ends as the table's last row, which can be a row already in the
             ' DataSet when nothing new was loaded.
-            Me.rowaOrderSuppliers = Me.aOrderSuppliersSet.aOrderSuppliers(Convert.ToInt32(Me.aOrderSuppliersSet.aOrderSuppliers.Count - 1))
+            Me.rowaOrderSuppliers = Me.aOrderSuppliersSet.aOrderSuppliers(Me.aOrderSuppliersSet.aOrderSuppliers.Count - 1)
         End If
     End Sub
 
@@ -805,7 +805,7 @@ Public Class aOrderSuppliersDataAdapter
         Me.aOrderSuppliersSet.aOrderSuppliers.EndLoadData()
         Me.aOrderSuppliersSet.EnforceConstraints = enforceConstraints
         If Me.aOrderSuppliersSet.aOrderSuppliers.Count > 0 Then
-            Me.rowaOrderSuppliers = Me.aOrderSuppliersSet.aOrderSuppliers(Convert.ToInt32(Me.aOrderSuppliersSet.aOrderSuppliers.Count - 1))
+            Me.rowaOrderSuppliers = Me.aOrderSuppliersSet.aOrderSuppliers(Me.aOrderSuppliersSet.aOrderSuppliers.Count - 1)
         End If
     End Sub 'LoadByOrderSuppliersID()
 
@@ -817,7 +817,7 @@ Public Class aOrderSuppliersDataAdapter
         Me.aOrderSuppliersSet.aOrderSuppliers.EndLoadData()
         Me.aOrderSuppliersSet.EnforceConstraints = enforceConstraints
         If Me.aOrderSuppliersSet.aOrderSuppliers.Count > 0 Then
-            Me.rowaOrderSuppliers = Me.aOrderSuppliersSet.aOrderSuppliers(Convert.ToInt32(Me.aOrderSuppliersSet.aOrderSuppliers.Count - 1))
+            Me.rowaOrderSuppliers = Me.aOrderSuppliersSet.aOrderSuppliers(Me.aOrderSuppliersSet.aOrderSuppliers.Count - 1)
         End If
 
     End Sub 'LoadByOrderID()

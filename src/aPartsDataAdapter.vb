@@ -286,9 +286,7 @@ Public Class aPartsDataAdapter
   ''' The result is always 0, not a row count.
   ''' </summary>
   Public Overridable Overloads Function Fill(ByVal dataSet As aPartsDataSet, ByVal partID As Int64) As Integer Implements IaPartsDataAdapter.Fill
-    Dim found As Boolean = FillByPartID(dataSet, partID)
-
-    If Not found Then
+    If Not FillByPartID(dataSet, partID) Then
       Throw New aPartsNotFoundException(String.Format(System.Globalization.CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("aParts")))
     End If
 

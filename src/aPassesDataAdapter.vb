@@ -310,11 +310,11 @@ Public Class aPassesDataAdapter
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
         If (Not Me.aPassesSet Is Nothing) Then
-            Dim del As aPassesDataSet.aPassesRow
+            Dim row As aPassesDataSet.aPassesRow
             Try
                 connDefault.BeginTransaction()
-                For Each del In Me.aPassesSet.aPasses
-                    Me.rowaPasses = del
+                For Each row In Me.aPassesSet.aPasses
+                    Me.rowaPasses = row
                     ' Unchanged rows cause no database work.
                     If Helpers.IsRowChanged(rowaPasses) Then
                         ReadRowApasses()
@@ -461,7 +461,7 @@ Public Class aPassesDataAdapter
 
         ' Descriptions are sent as non-Unicode text of at most 250 characters.
         If cmd.IDbCommand.Parameters.Count = 0 Then cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@PassDescription", Data.DbType.AnsiString, 250))
-        cmd.ErrorMask = CType(cmd.ErrorMask Or ErrorMask.UniqueIndex, ErrorMask)
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.UniqueIndex
 
         cmd.SetParameter(0, rowaPasses("PassDescription"))
 
@@ -522,7 +522,7 @@ Public Class aPassesDataAdapter
         If cmd.IDbCommand.Parameters.Count = 0 Then
             cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@PassID", Data.DbType.Int64))
         End If
-        cmd.ErrorMask = CType(cmd.ErrorMask Or ErrorMask.ForeignKey, ErrorMask)
+        cmd.ErrorMask = cmd.ErrorMask Or ErrorMask.ForeignKey
 
         cmd.SetParameter(0, rowaPasses("PassID"))
 
