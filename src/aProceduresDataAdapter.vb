@@ -101,10 +101,10 @@ Public Class aProceduresDataAdapter
 
   Public ReadOnly Property TableMappings() As ITableMappingCollection Implements IDataAdapter.TableMappings
     Get
-      Dim itmcT As New DataTableMappingCollection()
+      Dim mappings As New DataTableMappingCollection()
 
 
-      Return itmcT
+      Return mappings
     End Get
   End Property
 
@@ -115,10 +115,10 @@ Public Class aProceduresDataAdapter
 
   Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-    Dim a(dataSet.Tables.Count - 1) As DataTable
-    dataSet.Tables.CopyTo(a, 0)
+    Dim tables(dataSet.Tables.Count - 1) As DataTable
+    dataSet.Tables.CopyTo(tables, 0)
 
-    Return a
+    Return tables
   End Function
 
 #End Region
@@ -783,12 +783,12 @@ Public Class aProceduresDataAdapter
 
     ' BeginLoadData suspends notifications and constraint checks during the bulk load. The
     ' EnforceConstraints setting is then restored to the caller's value.
-    Dim origETValue As Boolean = aProceduresSet.EnforceConstraints
+    Dim enforceConstraints As Boolean = aProceduresSet.EnforceConstraints
     aProceduresSet.aProcedures.BeginLoadData()
 
     Me.ScanStartAprocedures(startRow, maxRows)
     aProceduresSet.aProcedures.EndLoadData()
-    aProceduresSet.EnforceConstraints = origETValue
+    aProceduresSet.EnforceConstraints = enforceConstraints
 
   End Sub
 
@@ -835,11 +835,11 @@ Public Class aProceduresDataAdapter
   Private Sub LoadByProcedureID(ByVal startRow As Integer, ByVal maxRows As Integer)
     ' BeginLoadData suspends notifications and constraint checks during the bulk load. The
     ' EnforceConstraints setting is then restored to the caller's value.
-    Dim origETValue As Boolean = aProceduresSet.EnforceConstraints
+    Dim enforceConstraints As Boolean = aProceduresSet.EnforceConstraints
     aProceduresSet.aProcedures.BeginLoadData()
     Me.ScanByProcedureID(startRow, maxRows)
     aProceduresSet.aProcedures.EndLoadData()
-    aProceduresSet.EnforceConstraints = origETValue
+    aProceduresSet.EnforceConstraints = enforceConstraints
 
     If aProceduresSet.aProcedures.Count > 0 Then
       rowaProcedures = aProceduresSet.aProcedures.Item(aProceduresSet.aProcedures.Count - 1)

@@ -230,9 +230,7 @@ Public Class aProcessesDataAdapter
 
     Public Overridable Function Fill(ByVal dataSet As aProcessesDataSet, ByVal processID As Long) As Integer Implements IaProcessesDataAdapter.Fill
 
-        Dim retVal As Boolean
-        retVal = FillByProcessID(dataSet, processID)
-        If Not retVal Then
+        If Not FillByProcessID(dataSet, processID) Then
             ' Loading by key never returns an empty result; an unknown ProcessID always
             ' throws.
             Throw New aProcessesNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), New String() {resourceManagerTables.GetString("aProcesses")}))
@@ -376,7 +374,7 @@ Public Class aProcessesDataAdapter
         If aProcessesSelect1.IsDBNull(0) Then
             recordCount = 0
         Else
-            recordCount = CInt(aProcessesSelect1.GetInt32(0))
+            recordCount = aProcessesSelect1.GetInt32(0)
         End If
         aProcessesSelect1.Close()
 

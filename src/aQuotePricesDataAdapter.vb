@@ -215,8 +215,8 @@ Public Class aQuotePricesDataAdapter
 		ITableMappingCollection Implements IDataAdapter.TableMappings
 			Get
 				' Each call returns a new empty collection, so mappings added to it are not kept.
-				Dim t As New DataTableMappingCollection()
-				Return t
+				Dim mappings As New DataTableMappingCollection()
+				Return mappings
 			End Get
 		End Property
 		#End Region ' Properties

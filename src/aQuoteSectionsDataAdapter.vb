@@ -255,9 +255,9 @@ Public Class aQuoteSectionsDataAdapter
 	''' </summary>
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
 		
-		Dim searchTables(dataSet.Tables.Count - 1) As DataTable
-		dataSet.Tables.CopyTo(searchTables, 0)
-		Return searchTables
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
+		Return tables
 	End Function
 
 

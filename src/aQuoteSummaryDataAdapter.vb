@@ -98,8 +98,8 @@ Public Class aQuoteSummaryDataAdapter
   ''' </summary>
   Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
     Get
-      Dim ddtm As New System.Data.Common.DataTableMappingCollection
-      Return ddtm
+      Dim mappings As New System.Data.Common.DataTableMappingCollection
+      Return mappings
     End Get
   End Property
 
@@ -1060,16 +1060,16 @@ Public Class aQuoteSummaryDataAdapter
     ''' </summary>
     Private Sub LoadChildAquotesummary(ByVal startRow As Integer, ByVal maxRows As Integer)
 
-    Dim refAconstraint As Boolean
+    Dim enforceConstraints As Boolean
 
     CreateNewRowAquotesummary()
     
-    refAconstraint = aQuoteSummarySet.EnforceConstraints
+    enforceConstraints = aQuoteSummarySet.EnforceConstraints
     aQuoteSummarySet.aQuoteSummary.BeginLoadData()
     ScanStartAquotesummary(startRow, maxRows)
 
     aQuoteSummarySet.aQuoteSummary.EndLoadData()
-    aQuoteSummarySet.EnforceConstraints = refAconstraint
+    aQuoteSummarySet.EnforceConstraints = enforceConstraints
 
 
   End Sub
@@ -1114,14 +1114,14 @@ Public Class aQuoteSummaryDataAdapter
 
     Private Sub LoadByQuoteSummaryID(ByVal startRow As Integer, ByVal maxRows As Integer)
 
-        Dim refAconstraint As Boolean
+        Dim enforceConstraints As Boolean
 
-        refAconstraint = aQuoteSummarySet.EnforceConstraints
+        enforceConstraints = aQuoteSummarySet.EnforceConstraints
         aQuoteSummarySet.aQuoteSummary.BeginLoadData()
         ScanByQuoteSummaryID(startRow, maxRows)
 
         aQuoteSummarySet.aQuoteSummary.EndLoadData()
-        aQuoteSummarySet.EnforceConstraints = refAconstraint
+        aQuoteSummarySet.EnforceConstraints = enforceConstraints
 
         If (aQuoteSummarySet.aQuoteSummary.Count > 0) Then
             rowaQuoteSummary = aQuoteSummarySet.aQuoteSummary.Item(aQuoteSummarySet.aQuoteSummary.Count - 1)
@@ -1130,14 +1130,14 @@ Public Class aQuoteSummaryDataAdapter
 
     Private Sub LoadByJobSectionID(ByVal startRow As Integer, ByVal maxRows As Integer)
 
-        Dim refAconstraint As Boolean
+        Dim enforceConstraints As Boolean
 
-        refAconstraint = aQuoteSummarySet.EnforceConstraints
+        enforceConstraints = aQuoteSummarySet.EnforceConstraints
         aQuoteSummarySet.aQuoteSummary.BeginLoadData()
         ScanByJobSectionID(startRow, maxRows)
 
         aQuoteSummarySet.aQuoteSummary.EndLoadData()
-        aQuoteSummarySet.EnforceConstraints = refAconstraint
+        aQuoteSummarySet.EnforceConstraints = enforceConstraints
 
         If (aQuoteSummarySet.aQuoteSummary.Count > 0) Then
             rowaQuoteSummary = aQuoteSummarySet.aQuoteSummary.Item(aQuoteSummarySet.aQuoteSummary.Count - 1)

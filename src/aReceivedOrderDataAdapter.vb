@@ -93,15 +93,15 @@ Public Class aReceivedOrderDataAdapter
         Get
             ' A new empty collection is returned on every call, so mappings added to it are not
             ' kept.
-            Dim tM As New System.Data.Common.DataTableMappingCollection
-            Return tM
+            Dim mappings As New System.Data.Common.DataTableMappingCollection
+            Return mappings
         End Get
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim myDataTable(dataSet.Tables.Count - 1) As DataTable
-        dataSet.Tables.CopyTo(myDataTable, 0)
-        Return myDataTable
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     Public Overridable Overloads Function Fill(ByVal dataSet As aReceivedOrderDataSet, ByVal dataRecord As IDataRecord) As Integer
@@ -663,7 +663,7 @@ Public Class aReceivedOrderDataAdapter
             ' A negative maxRows never equals loadCount, so it means no limit. With maxRows 0 the
             ' loop does not run at all.
             Do While (Not (RcdFound71 = 0)) AndAlso (Not (loadCount = maxRows))
-                loadCount = CType(loadCount + 1, Integer)
+                loadCount = loadCount + 1
                 LoadRowAreceivedorder()
                 ' A fresh row is created after each add, so the one made after the final row is
                 ' never added to the table.

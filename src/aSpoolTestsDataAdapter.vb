@@ -396,16 +396,16 @@ Public Class aSpoolTestsDataAdapter
     End Function
 
     Public Overridable Overloads Function GetRecordCountByTestID(ByVal testID As Long) As Integer Implements IaSpoolTestsDataAdapter.GetRecordCountByTestID
-        Dim tmpReturnValue As Integer
+        Dim returnValue As Integer
 
         Try
             Me.InitializeMembers()
-            tmpReturnValue = Me.GetInternalRecordCountByTestID(testID)
+            returnValue = Me.GetInternalRecordCountByTestID(testID)
 
         Finally
             Me.Cleanup()
         End Try
-        Return tmpReturnValue
+        Return returnValue
     End Function
 
     Private Overloads Function GetInternalRecordCountByTestID(ByVal testID As Long) As Integer
@@ -472,16 +472,16 @@ Public Class aSpoolTestsDataAdapter
     End Function
 
     Public Overridable Overloads Function GetRecordCountBySpoolID(ByVal spoolID As Long) As Integer Implements IaSpoolTestsDataAdapter.GetRecordCountBySpoolID
-        Dim tmpReturnValue As Integer
+        Dim returnValue As Integer
 
         Try
             Me.InitializeMembers()
-            tmpReturnValue = Me.GetInternalRecordCountBySpoolID(spoolID)
+            returnValue = Me.GetInternalRecordCountBySpoolID(spoolID)
 
         Finally
             Me.Cleanup()
         End Try
-        Return tmpReturnValue
+        Return returnValue
     End Function
 
     Private Overloads Function GetInternalRecordCountBySpoolID(ByVal spoolID As Long) As Integer
@@ -535,16 +535,16 @@ Public Class aSpoolTestsDataAdapter
         Return 0
     End Function
     Public Overridable Overloads Function GetRecordCount() As Integer Implements IaSpoolTestsDataAdapter.GetRecordCount
-        Dim tmpReturnValue As Integer
+        Dim returnValue As Integer
 
         Try
             Me.InitializeMembers()
-            tmpReturnValue = Me.GetInternalRecordCount()
+            returnValue = Me.GetInternalRecordCount()
 
         Finally
             Me.Cleanup()
         End Try
-        Return tmpReturnValue
+        Return returnValue
     End Function
 
     Private Overloads Function GetInternalRecordCount() As Integer
@@ -568,8 +568,8 @@ Public Class aSpoolTestsDataAdapter
     ''' </summary>
     Public Overridable Function GetFillParameters() As IDataParameter() Implements System.Data.IDataAdapter.GetFillParameters
         If Me.fillDataParameters Is Nothing Then
-            Dim f As DbProviderFactory = DbProviderFactories.GetFactory("System.Data.SqlClient")
-            Dim p1 As DbParameter = f.CreateParameter
+            Dim factory As DbProviderFactory = DbProviderFactories.GetFactory("System.Data.SqlClient")
+            Dim p1 As DbParameter = factory.CreateParameter
             p1.ParameterName = "SpoolTestID"
             p1.DbType = DbType.Int64
             Me.fillDataParameters = New DbParameter() {p1}
@@ -1011,11 +1011,11 @@ Public Class aSpoolTestsDataAdapter
         ' BeginLoadData turns off constraints and index upkeep for the bulk load. EndLoadData
         ' turns them back on and can raise ConstraintException, and the caller's
         ' EnforceConstraints setting is then restored.
-        Dim ed As Boolean = aSpoolTestsSet.EnforceConstraints
+        Dim enforceConstraints As Boolean = aSpoolTestsSet.EnforceConstraints
         aSpoolTestsSet.aSpoolTests.BeginLoadData()
         ScanStartAspooltests(startRow, maxRows)
         aSpoolTestsSet.aSpoolTests.EndLoadData()
-        aSpoolTestsSet.EnforceConstraints = ed
+        aSpoolTestsSet.EnforceConstraints = enforceConstraints
 
     End Sub
 
@@ -1026,12 +1026,12 @@ Public Class aSpoolTestsDataAdapter
     ''' with maxRows -1 the counter never matches.
     ''' </summary>
     Private Sub LoadDataAspooltests(ByVal maxRows As Integer)
-        Dim nRc As Integer = 0
+        Dim loadedRows As Integer = 0
         If (Me.RcdFound58 <> 0) Then
             ScanLoadAspooltests()
 
-            While (Me.RcdFound58 <> 0 AndAlso nRc <> maxRows)
-                nRc = nRc + 1
+            While (Me.RcdFound58 <> 0 AndAlso loadedRows <> maxRows)
+                loadedRows = loadedRows + 1
                 LoadRowAspooltests()
                 CreateNewRowAspooltests()
 
@@ -1041,7 +1041,7 @@ Public Class aSpoolTestsDataAdapter
         ' The loop leaves RcdFound58 at 0 once the reader runs out. It is set back to 1 when
         ' any row was loaded, because FillBySpoolTestID reads it to decide whether the key was
         ' found.
-        If (nRc > 0) Then
+        If (loadedRows > 0) Then
             Me.RcdFound58 = 1
         End If
         ScanEndAspooltests()
@@ -1056,11 +1056,11 @@ Public Class aSpoolTestsDataAdapter
 
     Private Sub LoadBySpoolTestID(ByVal startRow As Integer, ByVal maxRows As Integer)
 
-        Dim ed As Boolean = aSpoolTestsSet.EnforceConstraints
+        Dim enforceConstraints As Boolean = aSpoolTestsSet.EnforceConstraints
         aSpoolTestsSet.aSpoolTests.BeginLoadData()
         ScanBySpoolTestID(startRow, maxRows)
         aSpoolTestsSet.aSpoolTests.EndLoadData()
-        aSpoolTestsSet.EnforceConstraints = ed
+        aSpoolTestsSet.EnforceConstraints = enforceConstraints
         If (aSpoolTestsSet.aSpoolTests.Count > 0) Then
             rowaSpoolTests = aSpoolTestsSet.aSpoolTests(aSpoolTestsSet.aSpoolTests.Count - 1)
         End If
@@ -1068,11 +1068,11 @@ Public Class aSpoolTestsDataAdapter
 
     Private Sub LoadByTestID(ByVal startRow As Integer, ByVal maxRows As Integer)
 
-        Dim ed As Boolean = aSpoolTestsSet.EnforceConstraints
+        Dim enforceConstraints As Boolean = aSpoolTestsSet.EnforceConstraints
         aSpoolTestsSet.aSpoolTests.BeginLoadData()
         ScanByTestID(startRow, maxRows)
         aSpoolTestsSet.aSpoolTests.EndLoadData()
-        aSpoolTestsSet.EnforceConstraints = ed
+        aSpoolTestsSet.EnforceConstraints = enforceConstraints
         If (aSpoolTestsSet.aSpoolTests.Count > 0) Then
             rowaSpoolTests = aSpoolTestsSet.aSpoolTests(aSpoolTestsSet.aSpoolTests.Count - 1)
         End If
@@ -1080,11 +1080,11 @@ Public Class aSpoolTestsDataAdapter
 
     Private Sub LoadBySpoolID(ByVal startRow As Integer, ByVal maxRows As Integer)
 
-        Dim ed As Boolean = aSpoolTestsSet.EnforceConstraints
+        Dim enforceConstraints As Boolean = aSpoolTestsSet.EnforceConstraints
         aSpoolTestsSet.aSpoolTests.BeginLoadData()
         ScanBySpoolID(startRow, maxRows)
         aSpoolTestsSet.aSpoolTests.EndLoadData()
-        aSpoolTestsSet.EnforceConstraints = ed
+        aSpoolTestsSet.EnforceConstraints = enforceConstraints
         If (aSpoolTestsSet.aSpoolTests.Count > 0) Then
             rowaSpoolTests = aSpoolTestsSet.aSpoolTests(aSpoolTestsSet.aSpoolTests.Count - 1)
         End If

@@ -495,13 +495,13 @@ Public Class aSpoolsDataAdapter
 	Private Sub GetByPrimaryKey()
         ' Reads the spool whose SpoolID is on the current row into that row. RcdFound52 becomes 1
         ' if the spool exists and 0 if not.
-        Dim cmdValidate As ReadWriteCommand = Me.connDefault.GetCommand("SELECT [SpoolID], [SpoolNumber], [SpoolDate], [SpoolNote], [SpoolStatusID], [SpoolRevision], [SpoolDrawing], [SpoolIsHydroRequired], [SpoolHydroType], [SpoolIsSurfaceRequired], [SpoolSurfaceType], [SpoolIsPWHTRequired], [SpoolPWHTType], [SpoolCompletedDate], [SpoolHasHistory], [SpoolIsVisualCheck], [JobID] FROM [aSpools] WITH (NOLOCK) WHERE [SpoolID] = @SpoolID ", False)
-		If (cmdValidate.IDbCommand.Parameters.Count = 0) Then
-			cmdValidate.IDbCommand.Parameters.Add(Me.dsDefault.GetDbParameter("@SpoolID", DbType.Int64))
+        Dim cmdPrimaryKey As ReadWriteCommand = Me.connDefault.GetCommand("SELECT [SpoolID], [SpoolNumber], [SpoolDate], [SpoolNote], [SpoolStatusID], [SpoolRevision], [SpoolDrawing], [SpoolIsHydroRequired], [SpoolHydroType], [SpoolIsSurfaceRequired], [SpoolSurfaceType], [SpoolIsPWHTRequired], [SpoolPWHTType], [SpoolCompletedDate], [SpoolHasHistory], [SpoolIsVisualCheck], [JobID] FROM [aSpools] WITH (NOLOCK) WHERE [SpoolID] = @SpoolID ", False)
+		If (cmdPrimaryKey.IDbCommand.Parameters.Count = 0) Then
+			cmdPrimaryKey.IDbCommand.Parameters.Add(Me.dsDefault.GetDbParameter("@SpoolID", DbType.Int64))
         End If
-		cmdValidate.SetParameter(0, Me.rowaSpools("SpoolID"))
-		Dim reader As IDataReader = cmdValidate.FetchData()
-		If cmdValidate.HasMoreRows Then
+		cmdPrimaryKey.SetParameter(0, Me.rowaSpools("SpoolID"))
+		Dim reader As IDataReader = cmdPrimaryKey.FetchData()
+		If cmdPrimaryKey.HasMoreRows Then
             Me.RcdFound52 = CType(1, Short)
 			Me.rowaSpools("SpoolID") = Me.dsDefault.Db.GetInt64(reader, 0)
 			Me.rowaSpools("SpoolNumber") = Me.dsDefault.Db.GetString(reader, 1)

@@ -134,7 +134,7 @@ Public Class aSpoolsDataReader
     Public Function DeleteByJobID(ByVal jobID As Long) As Integer
         init_reader()
 
-        Dim k As Integer = 0
+        Dim rowsAffected As Integer = 0
 
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
         cmaSpoolsDelete2 = connDefault.GetCommand( _
@@ -148,9 +148,9 @@ Public Class aSpoolsDataReader
 
         cmaSpoolsDelete2.SetParameter(0, jobID)
 
-        k = cmaSpoolsDelete2.ExecuteStmt()
+        rowsAffected = cmaSpoolsDelete2.ExecuteStmt()
 
-        Return k
+        Return rowsAffected
 
     End Function
 

@@ -88,11 +88,11 @@ Public Class aTestsDataAdapter
     ''' </summary>
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-        Dim dataTable(dataSet.Tables.Count - 1) As Data.DataTable
+        Dim tables(dataSet.Tables.Count - 1) As Data.DataTable
 
-        dataSet.Tables.CopyTo(dataTable, 0)
+        dataSet.Tables.CopyTo(tables, 0)
 
-        Return dataTable
+        Return tables
 
     End Function
     ' This overload is used when reading single-record stored procedures (1x1 mode)
@@ -310,13 +310,13 @@ Public Class aTestsDataAdapter
 
         If (Not (aTestsSet) Is Nothing) Then
             Try
-                Dim ar As aTestsDataSet.aTestsRow
+                Dim row As aTestsDataSet.aTestsRow
 
                 ' All changed rows are written in one transaction. The first exception rolls
                 ' back every insert, update and delete already done in this call.
                 connDefault.BeginTransaction()
-                For Each ar In aTestsSet.aTests
-                    rowaTests = ar
+                For Each row In aTestsSet.aTests
+                    rowaTests = row
                     ' Unchanged rows are skipped, so no concurrency check or event fires for
                     ' them.
                     If Deklarit.Data.Helpers.IsRowChanged(rowaTests) Then

@@ -490,7 +490,7 @@ Public Class aTraceabilityDataAdapter
     ' Update section 
 
     Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Update, IaTraceabilityDataAdapter.Update
-        Dim iTr As aTraceabilityDataSet.aTraceabilityRow
+        Dim row As aTraceabilityDataSet.aTraceabilityRow
         InitializeMembers()
         aTraceabilitySet = CType(dataSet, aTraceabilityDataSet)
         connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
@@ -502,8 +502,8 @@ Public Class aTraceabilityDataAdapter
                 ' lock, concurrency or foreign key failure on a later row, rolls back the rows
                 ' already written and is rethrown. AcceptChanges is then skipped, so the DataSet
                 ' keeps its pending changes.
-                For Each iTr In aTraceabilitySet.aTraceability
-                    rowaTraceability = iTr
+                For Each row In aTraceabilitySet.aTraceability
+                    rowaTraceability = row
                     If Helpers.IsRowChanged(rowaTraceability) Then
                         ReadRowAtraceability()
                         If rowaTraceability.RowState = DataRowState.Added Then
@@ -1125,15 +1125,15 @@ Public Class aTraceabilityDataAdapter
 
     Private Sub LoadChildAtraceability(ByVal startRow As Integer, ByVal maxRows As Integer)
         CreateNewRowAtraceability()
-        Dim oln68 As Boolean
+        Dim enforceConstraints As Boolean
         ' BeginLoadData suspends constraint checks and index upkeep during the bulk load.
         ' EndLoadData checks the loaded rows again and can throw a ConstraintException.
         ' EnforceConstraints is saved and restored around the load.
-        oln68 = aTraceabilitySet.EnforceConstraints
+        enforceConstraints = aTraceabilitySet.EnforceConstraints
         aTraceabilitySet.aTraceability.BeginLoadData()
         ScanStartAtraceability(startRow, maxRows)
         aTraceabilitySet.aTraceability.EndLoadData()
-        aTraceabilitySet.EnforceConstraints = oln68
+        aTraceabilitySet.EnforceConstraints = enforceConstraints
     End Sub
 
     Private Sub LoadDataAtraceability(ByVal maxRows As Integer)
@@ -1171,12 +1171,12 @@ Public Class aTraceabilityDataAdapter
     ''' Attempt to load a row given keys.
     '''</summary>
     Private Sub LoadByTraceabilityID(ByVal startRow As Integer, ByVal maxRows As Integer)
-        Dim oln68 As Boolean
-        oln68 = aTraceabilitySet.EnforceConstraints
+        Dim enforceConstraints As Boolean
+        enforceConstraints = aTraceabilitySet.EnforceConstraints
         aTraceabilitySet.aTraceability.BeginLoadData()
         ScanByTraceabilityID(startRow, maxRows)
         aTraceabilitySet.aTraceability.EndLoadData()
-        aTraceabilitySet.EnforceConstraints = oln68
+        aTraceabilitySet.EnforceConstraints = enforceConstraints
         If aTraceabilitySet.aTraceability.Count > 0 Then
             rowaTraceability = aTraceabilitySet.aTraceability(aTraceabilitySet.aTraceability.Count - 1)
         End If
@@ -1186,12 +1186,12 @@ Public Class aTraceabilityDataAdapter
     ''' Attempt to load one or more rows, returns immediately.
     '''</summary>
     Private Sub LoadByJobID(ByVal startRow As Integer, ByVal maxRows As Integer)
-        Dim oln68 As Boolean
-        oln68 = aTraceabilitySet.EnforceConstraints
+        Dim enforceConstraints As Boolean
+        enforceConstraints = aTraceabilitySet.EnforceConstraints
         aTraceabilitySet.aTraceability.BeginLoadData()
         ScanByJobID(startRow, maxRows)
         aTraceabilitySet.aTraceability.EndLoadData()
-        aTraceabilitySet.EnforceConstraints = oln68
+        aTraceabilitySet.EnforceConstraints = enforceConstraints
         If aTraceabilitySet.aTraceability.Count > 0 Then
             rowaTraceability = aTraceabilitySet.aTraceability(aTraceabilitySet.aTraceability.Count - 1)
         End If
