@@ -68,9 +68,9 @@ Public Class aVariationMaterialsDataAdapter
     Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements Data.IDataAdapter.TableMappings
         Get
 
-            Dim ta As New System.Data.Common.DataTableMappingCollection
+            Dim mappings As New System.Data.Common.DataTableMappingCollection
 
-            Return ta
+            Return mappings
         End Get
     End Property
 

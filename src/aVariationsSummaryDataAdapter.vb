@@ -90,8 +90,8 @@ Public Class aVariationsSummaryDataAdapter
     ReadOnly Property TableMappings() As ITableMappingCollection Implements IDataAdapter.TableMappings
         Get
             ' A new empty collection is returned on each call, so mappings a caller adds are lost.
-            Dim dtm As New System.Data.Common.DataTableMappingCollection
-            Return dtm
+            Dim mappings As New System.Data.Common.DataTableMappingCollection
+            Return mappings
         End Get
     End Property
 
@@ -454,32 +454,32 @@ Public Class aVariationsSummaryDataAdapter
     End Sub
     Private Sub CheckIntegrityErrorsAvariationssummary()
         Dim cmd0, cmd as Deklarit.Data.ReadWriteCommand
-        Dim a,b As System.Data.IDataReader
+        Dim aChargeType,aJobs As System.Data.IDataReader
         cmd0 = connDefault.GetCommand("SELECT [JobID] FROM [aJobs] WITH (NOLOCK) WHERE [JobID] = @JobID ", False)
         If cmd0.IDbCommand.Parameters.Count = 0 Then
             cmd0.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@JobID", System.Data.dbType.Int64))
         End If
         cmd0.SetParameter(0, rowaVariationsSummary.Item("JobID"))
-        b = cmd0.FetchData()
+        aJobs = cmd0.FetchData()
         ' The job is checked before the charge type. When both are missing, the job exception is
         ' the one raised.
         If Not cmd0.HasMoreRows Then
-            b.Close()
+            aJobs.Close()
             Throw New aJobsForeignKeyNotFoundException(String.Format(System.Globalization.CultureInfo.InvariantCulture,resourceManager.GetString("inex"),resourceManagerTables.GetString("aJobs")))
         End If
-        b.Close()
+        aJobs.Close()
         
         cmd = connDefault.GetCommand("SELECT [ChargeTypeID] FROM [aChargeType] WITH (NOLOCK) WHERE [ChargeTypeID] = @ChargeTypeID ", False)
         If cmd.IDbCommand.Parameters.Count = 0 Then
             cmd.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@ChargeTypeID", System.Data.dbType.Int64))
         End If
         cmd.SetParameter(0, rowaVariationsSummary.Item("ChargeTypeID"))
-        a = cmd.FetchData()
+        aChargeType = cmd.FetchData()
         If Not cmd.HasMoreRows Then
-            a.Close()
+            aChargeType.Close()
             Throw New aChargeTypeForeignKeyNotFoundException(String.Format(System.Globalization.CultureInfo.InvariantCulture,resourceManager.GetString("inex"),resourceManagerTables.GetString("aChargeType")))
         End If
-        a.Close()
+        aChargeType.Close()
         ' Reached when both parents exist, so a reported foreign-key error still surfaces as the
         ' generic ForeignKeyNotFoundException.
         Throw New ForeignKeyNotFoundException(resourceManager.GetString("refinterror"))

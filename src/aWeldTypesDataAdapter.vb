@@ -120,12 +120,10 @@ Public Class aWeldTypesDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim table As DataTable()
-        Dim cnt As Integer
-        cnt = dataSet.Tables.Count
-        table = New DataTable(cnt - 1) {}
-        dataSet.Tables.CopyTo(table, 0)
-        Return table
+        Dim tables As DataTable()
+        tables = New DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
 
@@ -721,7 +719,7 @@ Public Class aWeldTypesDataAdapter
     Private Sub LoadChildAweldtypes(ByVal startRow As Integer, ByVal maxRows As Integer)
         Me.CreateNewRowAweldtypes()
         ' * Memorize Constraits State
-        Dim cstrValue As Boolean = aWeldTypesSet.EnforceConstraints
+        Dim enforceConstraints As Boolean = aWeldTypesSet.EnforceConstraints
         ' BeginLoadData turns off notifications, index upkeep and constraints while rows are
         ' added. EndLoadData turns them back on and throws ConstraintException if the loaded
         ' rows break a constraint. EnforceConstraints is saved and restored around the load.
@@ -731,7 +729,7 @@ Public Class aWeldTypesDataAdapter
         '* Load the dataset
         aWeldTypesSet.aWeldTypes.EndLoadData()
         '* Restore Constraints
-        aWeldTypesSet.EnforceConstraints = cstrValue
+        aWeldTypesSet.EnforceConstraints = enforceConstraints
     End Sub
 
     Private Sub LoadDataAweldtypes(ByVal maxRows As Integer)
@@ -763,14 +761,14 @@ Public Class aWeldTypesDataAdapter
 
     Private Sub LoadByWeldTypeID(ByVal startRow As Integer, ByVal maxRows As Integer)
         ' * Memorize Constraits State
-        Dim cstrValue As Boolean = aWeldTypesSet.EnforceConstraints
+        Dim enforceConstraints As Boolean = aWeldTypesSet.EnforceConstraints
         Me.aWeldTypesSet.aWeldTypes.BeginLoadData()
         ' * Select Call
         ScanByWeldTypeID(startRow, maxRows)
         '* Load the dataset
         Me.aWeldTypesSet.aWeldTypes.EndLoadData()
         '* Restore Constraints
-        aWeldTypesSet.EnforceConstraints = cstrValue
+        aWeldTypesSet.EnforceConstraints = enforceConstraints
 
         If Me.aWeldTypesSet.aWeldTypes.Count > 0 Then
             Me.rowaWeldTypes = Me.aWeldTypesSet.aWeldTypes.Item(Me.aWeldTypesSet.aWeldTypes.Count - 1)

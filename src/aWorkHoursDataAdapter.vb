@@ -155,13 +155,13 @@ Public Class aWorkHoursDataAdapter
     ''' No database call is made. The result is an array holding the DataSet's existing tables.
     ''' </summary>
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim schemaTypeArray As DataTable()
-        schemaTypeArray = New DataTable(dataSet.Tables.Count - 1) {}
+        Dim tables As DataTable()
+        tables = New DataTable(dataSet.Tables.Count - 1) {}
 
 
         'Return result
-        dataSet.Tables.CopyTo(schemaTypeArray, 0)
-        Return schemaTypeArray
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     ''' <summary>
@@ -936,7 +936,7 @@ Public Class aWorkHoursDataAdapter
         AfterConfirmAworkhours()
 
         Dim cmd As ReadWriteCommand
-        Dim DK_ID As IDataReader
+        Dim rdr As IDataReader
         cmd = connDefault.GetCommand( _
                 "INSERT INTO [aWorkHours] ([WorkHourDate], [WorkHourTask], [WorkHourQuantity], [WorkHourName], [ChargeTypeID], [JobID]) VALUES (@WorkHourDate, @WorkHourTask, @WorkHourQuantity, @WorkHourName, @ChargeTypeID, @JobID); SELECT SCOPE_IDENTITY()" _
                 , False)
@@ -967,15 +967,15 @@ Public Class aWorkHoursDataAdapter
 
         cmd.SetParameter(5, rowaWorkHours("JobID"))
 
-        DK_ID = cmd.FetchData()
+        rdr = cmd.FetchData()
 
         ' Check for foreign key errors
         If Not (cmd.ForeignKeyError OrElse cmd.DupKey) Then
             ' SCOPE_IDENTITY() returns a numeric value, which arrives as Decimal and is narrowed
             ' to Long. The new key is written back into the DataSet row so the caller sees the
             ' identity the server assigned.
-            rowaWorkHours.WorkHourID = CType(DK_ID.GetDecimal(0), Long)
-            DK_ID.Close()
+            rowaWorkHours.WorkHourID = CType(rdr.GetDecimal(0), Long)
+            rdr.Close()
 
         End If
 

@@ -387,8 +387,7 @@ Public Class aWorkSummaryDataSet
         End Sub
 
         Public Function NewaWorkSummaryRow() As aWorkSummaryRow
-            Dim x As aWorkSummaryRow = CType(Me.NewRow, aWorkSummaryRow)
-            Return x
+            Return CType(Me.NewRow, aWorkSummaryRow)
         End Function
 
         ''' <summary>
@@ -511,19 +510,19 @@ Public Class aWorkSummaryDataSet
         ''' here works them out from charge, quantity or unit price.
         ''' </summary>
         Public Function AddaWorkSummaryRow(ByVal jobID As Long, ByVal chargeTypeID As Long, ByVal workSummaryCharge As Decimal, ByVal workSummaryQuantity As Decimal, ByVal workSummaryQuotedUnit As Decimal, ByVal workSummaryVariance As Decimal, ByVal workSummaryTotal As Decimal, ByVal workSummaryVarianceTotal As Decimal) As aWorkSummaryRow
-            Dim aWorkSummaryRow As aWorkSummaryRow = CType(Me.NewRow, aWorkSummaryRow)
-            aWorkSummaryRow.Item("JobID") = jobID
-            aWorkSummaryRow.Item("ChargeTypeID") = chargeTypeID
-            aWorkSummaryRow.Item("WorkSummaryCharge") = workSummaryCharge
-            aWorkSummaryRow.Item("WorkSummaryQuantity") = workSummaryQuantity
-            aWorkSummaryRow.Item("WorkSummaryQuotedUnit") = workSummaryQuotedUnit
-            aWorkSummaryRow.Item("WorkSummaryVariance") = workSummaryVariance
-            aWorkSummaryRow.Item("WorkSummaryTotal") = workSummaryTotal
-            aWorkSummaryRow.Item("WorkSummaryVarianceTotal") = workSummaryVarianceTotal
+            Dim rowaWorkSummaryRow As aWorkSummaryRow = CType(Me.NewRow, aWorkSummaryRow)
+            rowaWorkSummaryRow.Item("JobID") = jobID
+            rowaWorkSummaryRow.Item("ChargeTypeID") = chargeTypeID
+            rowaWorkSummaryRow.Item("WorkSummaryCharge") = workSummaryCharge
+            rowaWorkSummaryRow.Item("WorkSummaryQuantity") = workSummaryQuantity
+            rowaWorkSummaryRow.Item("WorkSummaryQuotedUnit") = workSummaryQuotedUnit
+            rowaWorkSummaryRow.Item("WorkSummaryVariance") = workSummaryVariance
+            rowaWorkSummaryRow.Item("WorkSummaryTotal") = workSummaryTotal
+            rowaWorkSummaryRow.Item("WorkSummaryVarianceTotal") = workSummaryVarianceTotal
             ' This throws if any constraint of the table is broken, and no row is added in that
             ' case.
-            Me.Rows.Add(aWorkSummaryRow)
-            Return aWorkSummaryRow
+            Me.Rows.Add(rowaWorkSummaryRow)
+            Return rowaWorkSummaryRow
         End Function
 
         ''' <summary>

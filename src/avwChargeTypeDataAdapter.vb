@@ -328,9 +328,7 @@ Public Class avwChargeTypeDataAdapter
 			If (startRow = 0) Then
 				scmdbuf = "SELECT TOP " & maxRows.ToString & " " & " TM1.[ChargeTypeID], TM1.[ChargeTypeDescription], TM1.[ChargeTypeRate], TM1.[ChargeTypeHyRate], TM1.[ChargeTypeCategory] FROM [aChargeType] TM1" & m_WhereString & "" & pageOrder & ""
 			Else
-				Dim sTemp As String
-				sTemp = m_WhereString.TrimEnd(" "c)
-				If (String.Compare(sTemp, "".TrimEnd(" "c), False, System.Globalization.CultureInfo.CurrentCulture) = 0) Then
+				If (String.Compare(m_WhereString.TrimEnd(" "c), "".TrimEnd(" "c), False, System.Globalization.CultureInfo.CurrentCulture) = 0) Then
 					sWhereSep = " WHERE "
 				Else
 					sWhereSep = " AND "
@@ -364,10 +362,10 @@ Public Class avwChargeTypeDataAdapter
 		cmaChargeTypeSelect2.SetParameter(1, lV9strCate)
 		cmaChargeTypeSelect2.ErrorMask = cmaChargeTypeSelect2.ErrorMask Or ErrorMask.Lock
 		aChargeTypeSelect2 = cmaChargeTypeSelect2.FetchData()
-		Dim pageSize As Integer = 0
+		Dim rowCount As Integer = 0
 		' Stops after maxRows rows. With maxRows -1 the counter never matches, so every row is
 		' read.
-		Do While cmaChargeTypeSelect2.HasMoreRows AndAlso pageSize <> maxRows
+		Do While cmaChargeTypeSelect2.HasMoreRows AndAlso rowCount <> maxRows
 			m_ChargeTypeID = dsDefault.Db.GetInt64(aChargeTypeSelect2, 0, m__ChargeTypeIDIsNull)
 			m_ChargeTypeDescription = dsDefault.Db.GetString(aChargeTypeSelect2, 1, m__ChargeTypeDescriptionIsNull)
 			m_ChargeTypeRate = dsDefault.Db.GetDecimal(aChargeTypeSelect2, 2, m__ChargeTypeRateIsNull)
@@ -382,7 +380,7 @@ Public Class avwChargeTypeDataAdapter
 			rowaChargeType("ChargeTypeHyRate") = IIf(m__ChargeTypeHyRateIsNull, System.Convert.DBNull, m_ChargeTypeHyRate)
 			rowaChargeType("ChargeTypeCategory") = IIf(m__ChargeTypeCategoryIsNull, System.Convert.DBNull, m_ChargeTypeCategory)
 			AddRowAchargetype()
-			pageSize += 1
+			rowCount += 1
 			cmaChargeTypeSelect2.HasMoreRows = aChargeTypeSelect2.Read()
 		Loop
 		aChargeTypeSelect2.Close()

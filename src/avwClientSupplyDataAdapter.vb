@@ -132,8 +132,8 @@ Public Class avwClientSupplyDataAdapter
         Get
             ' A new empty collection is returned on every read, so mappings added to it are
             ' neither kept nor used.
-            Dim col As New System.Data.Common.DataTableMappingCollection
-            Return col
+            Dim mappings As New System.Data.Common.DataTableMappingCollection
+            Return mappings
         End Get
     End Property
 
@@ -401,17 +401,17 @@ Public Class avwClientSupplyDataAdapter
             m_ClientSupplyIsReturn = dsDefault.Db.GetBoolean(aClientSupplySelect2, 10, m__ClientSupplyIsReturnIsNull)
             m_JobID = dsDefault.Db.GetInt64(aClientSupplySelect2, 11, m__JobIDIsNull)
             rowaClientSupply = avwClientSupplySet.aClientSupply.NewaClientSupplyRow
-            rowaClientSupply.Item("ClientSupplyID") = IIf(m__ClientSupplyIDIsNull, CType(Convert.DBNull, Object), m_ClientSupplyID)
-            rowaClientSupply.Item("ClientSupplyDate") = IIf(m__ClientSupplyDateIsNull, CType(Convert.DBNull, Object), m_ClientSupplyDate)
-            rowaClientSupply.Item("ClientSupplySupplier") = IIf(m__ClientSupplySupplierIsNull, CType(Convert.DBNull, Object), m_ClientSupplySupplier)
-            rowaClientSupply.Item("ClientSupplyDeliveryDocket") = IIf(m__ClientSupplyDeliveryDocketIsNull, CType(Convert.DBNull, Object), m_ClientSupplyDeliveryDocket)
-            rowaClientSupply.Item("ClientSupplyInvoiceNo") = IIf(m__ClientSupplyInvoiceNoIsNull, CType(Convert.DBNull, Object), m_ClientSupplyInvoiceNo)
-            rowaClientSupply.Item("ClientSupplyQuantity") = IIf(m__ClientSupplyQuantityIsNull, CType(Convert.DBNull, Object), m_ClientSupplyQuantity)
-            rowaClientSupply.Item("ClientSupplyPartNumber") = IIf(m__ClientSupplyPartNumberIsNull, CType(Convert.DBNull, Object), m_ClientSupplyPartNumber)
-            rowaClientSupply.Item("ClientSupplyPartDescription") = IIf(m__ClientSupplyPartDescriptionIsNull, CType(Convert.DBNull, Object), m_ClientSupplyPartDescription)
-            rowaClientSupply.Item("ClientSupplyHeatNumber") = IIf(m__ClientSupplyHeatNumberIsNull, CType(Convert.DBNull, Object), m_ClientSupplyHeatNumber)
-            rowaClientSupply.Item("ClientSupplyQuantityUsed") = IIf(m__ClientSupplyQuantityUsedIsNull, CType(Convert.DBNull, Object), m_ClientSupplyQuantityUsed)
-            rowaClientSupply.Item("ClientSupplyIsReturn") = IIf(m__ClientSupplyIsReturnIsNull, CType(Convert.DBNull, Object), m_ClientSupplyIsReturn)
+            rowaClientSupply.Item("ClientSupplyID") = IIf(m__ClientSupplyIDIsNull, Convert.DBNull, m_ClientSupplyID)
+            rowaClientSupply.Item("ClientSupplyDate") = IIf(m__ClientSupplyDateIsNull, Convert.DBNull, m_ClientSupplyDate)
+            rowaClientSupply.Item("ClientSupplySupplier") = IIf(m__ClientSupplySupplierIsNull, Convert.DBNull, m_ClientSupplySupplier)
+            rowaClientSupply.Item("ClientSupplyDeliveryDocket") = IIf(m__ClientSupplyDeliveryDocketIsNull, Convert.DBNull, m_ClientSupplyDeliveryDocket)
+            rowaClientSupply.Item("ClientSupplyInvoiceNo") = IIf(m__ClientSupplyInvoiceNoIsNull, Convert.DBNull, m_ClientSupplyInvoiceNo)
+            rowaClientSupply.Item("ClientSupplyQuantity") = IIf(m__ClientSupplyQuantityIsNull, Convert.DBNull, m_ClientSupplyQuantity)
+            rowaClientSupply.Item("ClientSupplyPartNumber") = IIf(m__ClientSupplyPartNumberIsNull, Convert.DBNull, m_ClientSupplyPartNumber)
+            rowaClientSupply.Item("ClientSupplyPartDescription") = IIf(m__ClientSupplyPartDescriptionIsNull, Convert.DBNull, m_ClientSupplyPartDescription)
+            rowaClientSupply.Item("ClientSupplyHeatNumber") = IIf(m__ClientSupplyHeatNumberIsNull, Convert.DBNull, m_ClientSupplyHeatNumber)
+            rowaClientSupply.Item("ClientSupplyQuantityUsed") = IIf(m__ClientSupplyQuantityUsedIsNull, Convert.DBNull, m_ClientSupplyQuantityUsed)
+            rowaClientSupply.Item("ClientSupplyIsReturn") = IIf(m__ClientSupplyIsReturnIsNull, Convert.DBNull, m_ClientSupplyIsReturn)
 
             AddRowAclientsupply()
             iCount += 1

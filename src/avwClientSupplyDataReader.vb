@@ -186,7 +186,7 @@ Public Class avwClientSupplyDataReader
 
     Public Shared Function GetOrderString(ByVal ListOrder As System.Collections.ArrayList, ByVal AscendingOrder as Boolean) As String
         Dim orderAttrib As OrderAttribute
-        Dim s As String = ""
+        Dim strOrder As String = ""
         Dim sComma As String = ""
 
         ' ORDER BY is added only for a non-empty list, so an empty Order yields "" and Open
@@ -200,13 +200,13 @@ Public Class avwClientSupplyDataReader
 			' Date descending] this gives "ORDER BY PartNumber DESC, Date" instead of "ORDER BY
 			' PartNumber, Date DESC".
 			If (orderAttrib.OrderAttributeAscending = AscendingOrder) then
-				s = s & sComma & " " & orderAttrib.OrderAttributeString
+				strOrder = strOrder & sComma & " " & orderAttrib.OrderAttributeString
 			Else
-				s = s & sComma & " " & orderAttrib.OrderAttributeString & " DESC"
+				strOrder = strOrder & sComma & " " & orderAttrib.OrderAttributeString & " DESC"
 			End If
             sComma = ", "
         Next
-        Return s
+        Return strOrder
     End Function
 
     Private Sub Init_order_Aclientsupply()

@@ -320,7 +320,6 @@ Public Class avwConstructionCodesDataAdapter
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 
 		Dim lStrWhereString As String
-		Dim sTempString As String
 
 		' The count applies filterString and the description test, as the fills do.
 		lStrWhereString = " WHERE " & filterString + "  TM1.[ConstructionCodeDescription] like '%' + @strDescription + '%'"
@@ -331,13 +330,12 @@ Public Class avwConstructionCodesDataAdapter
 		If (cmaConstructionCodesSelect1.IDbCommand.Parameters.Count = 0) Then
 			cmaConstructionCodesSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strDescription", Data.DbType.AnsiString, 50))
 		End If
-		sTempString = Deklarit.Utils.StringUtil.RTrim(strDescription)
 		' The trimmed search text is padded with '%' up to 50 characters, the declared size of
 		' @strDescription. In LIKE a '%' matches any run of characters, so the padding does
 		' not narrow the match. "BEAM" becomes "BEAM" followed by 46 '%' and still finds every
 		' description containing BEAM. An empty or all-blank search text becomes 50 '%' and
 		' matches every non-null description.
-		lV8strDesc = Deklarit.Utils.StringUtil.PadRight(sTempString, 50, "%")
+		lV8strDesc = Deklarit.Utils.StringUtil.PadRight(Deklarit.Utils.StringUtil.RTrim(strDescription), 50, "%")
 		cmaConstructionCodesSelect1.SetParameter(0, lV8strDesc)
 		cmaConstructionCodesSelect1.ErrorMask = cmaConstructionCodesSelect1.ErrorMask Or ErrorMask.NoRowsFound
 		aConstructionCodesSelect1 = cmaConstructionCodesSelect1.FetchData()
@@ -479,10 +477,9 @@ Public Class avwConstructionCodesDataAdapter
 			cmaConstructionCodesSelect2.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strDescription", Data.DbType.AnsiString, 50))
 		End If
 
-		Dim sTempString As String = Deklarit.Utils.StringUtil.RTrim(AV8strDesc)
 		' This is the same padding as in the count query, so the paging count and the fetched
 		' rows use the same description test.
-		lV8strDesc = Deklarit.Utils.StringUtil.PadRight(sTempString, 50, "%")
+		lV8strDesc = Deklarit.Utils.StringUtil.PadRight(Deklarit.Utils.StringUtil.RTrim(AV8strDesc), 50, "%")
 		cmaConstructionCodesSelect2.SetParameter(0, lV8strDesc)
 		cmaConstructionCodesSelect2.ErrorMask = cmaConstructionCodesSelect2.ErrorMask Or ErrorMask.NoRowsFound
 		aConstructionCodesSelect2 = cmaConstructionCodesSelect2.FetchData()

@@ -354,8 +354,7 @@ Public Class avwConstructionCodesDataSet
         End Sub
         
         Public Function NewaConstructionCodesRow() As aConstructionCodesRow
-            Dim rowaConstructionCodesRow As aConstructionCodesRow = CType(Me.NewRow,aConstructionCodesRow)
-            Return rowaConstructionCodesRow
+            Return CType(Me.NewRow,aConstructionCodesRow)
         End Function
         
         Protected Overrides Function NewRowFromBuilder(ByVal builder As DataRowBuilder) As DataRow
