@@ -104,15 +104,15 @@ Public Class avwContactUserDataAdapter
 		Get
 			' A new empty collection is returned on every get, so mappings added to it are not
 			' kept.
-			Dim tcMap As New DataTableMappingCollection
-			Return tcMap
+			Dim mappings As New DataTableMappingCollection
+			Return mappings
 		End Get
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim tadbuf(dataSet.Tables.Count - 1) As DataTable
-		dataSet.Tables.CopyTo(tadbuf, 0)
-		Return tadbuf
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
+		Return tables
     End Function
 
     Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements System.Data.IDataAdapter.Update
@@ -156,7 +156,7 @@ Public Class avwContactUserDataAdapter
         Initialize()
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		' The typed data set receives the rows that executePrivate adds.
-		avwContactUserSet = CType(dataSet, avwContactUserDataSet)
+		avwContactUserSet = dataSet
 		SetFillParameters(lngUserID)
 		' Stored for executePrivate, which binds this value rather than the fill parameter.
 		AV8lngUser = lngUserID
@@ -177,7 +177,7 @@ Public Class avwContactUserDataAdapter
 	Public Overloads Overridable Function FillPage(ByVal dataSet As avwContactUserDataSet, ByVal lngUserID As Long, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwContactUserDataAdapter.FillPage
 		Initialize()
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
-		avwContactUserSet = CType(dataSet, avwContactUserDataSet)
+		avwContactUserSet = dataSet
 		SetFillParameters(lngUserID)
 		AV8lngUser = lngUserID
         orderString = GetOrderString(Order, True)

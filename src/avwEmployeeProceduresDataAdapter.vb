@@ -148,17 +148,17 @@ Public Class avwEmployeeProceduresDataAdapter
     ''' </summary>
     Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim strResult As String = ""
-        Dim sstr As String = ""
+        Dim sSep As String = ""
         If ListOrder.Count > 0 Then
-            sstr = " ORDER BY "
+            sSep = " ORDER BY "
         End If
         For Each oatr As avwEmployeeProceduresDataAdapter.OrderAttribute In ListOrder
             If (oatr.OrderAttributeAscending = AscendingOrder) Then
-                strResult = strResult & sstr & " " & oatr.OrderAttributeString
+                strResult = strResult & sSep & " " & oatr.OrderAttributeString
             Else
-                strResult = strResult & sstr & " " & oatr.OrderAttributeString & " DESC"
+                strResult = strResult & sSep & " " & oatr.OrderAttributeString & " DESC"
             End If
-            sstr = ", "
+            sSep = ", "
         Next
         Return strResult
     End Function

@@ -317,7 +317,7 @@ Public Class avwEquipmentDataAdapter
 			If startRow = 0 Then
 				scmdbuf = "SELECT TOP " & maxRows.ToString & "  TM1.[EquipmentID], TM1.[EquipmentCode], TM1.[EquipmentDescription], TM1.[EquipmentRate], TM1.[EquipmentIsActive] FROM [aEquipment] TM1" & m_WhereString & "" & pageOrder & ""
 			Else
-				Dim lTempStringPos As Integer
+				Dim recordCount As Integer
 				If String.Compare(m_WhereString.TrimEnd(" "c), "".TrimEnd(" "c), False, System.Globalization.CultureInfo.CurrentCulture) = 0 Then
 					sWhereSep = " WHERE "
 				Else
@@ -325,11 +325,11 @@ Public Class avwEquipmentDataAdapter
 					' with AND.
 					sWhereSep = " AND "
 				End If
-				lTempStringPos = GetInternalRecordCount(AV8strCode, AV9strDesc, AV10blnIsA)
+				recordCount = GetInternalRecordCount(AV8strCode, AV9strDesc, AV10blnIsA)
 				' m_TopRowCount is the number of rows left for this page. Example: with maxRows 10
 				' and startRow 20, a count of 40 gives 10, 25 gives 5, and 15 gives 0. When it is
 				' 0, the method exits without touching the dataset.
-				m_TopRowCount = CInt(IIf(lTempStringPos >= startRow + maxRows, maxRows, IIf(lTempStringPos >= startRow, lTempStringPos - startRow, 0)))
+				m_TopRowCount = CInt(IIf(recordCount >= startRow + maxRows, maxRows, IIf(recordCount >= startRow, recordCount - startRow, 0)))
 				If m_TopRowCount = 0 Then
 					Exit Sub
 				End If

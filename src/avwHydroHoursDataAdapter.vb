@@ -128,22 +128,22 @@ Public Class avwHydroHoursDataAdapter
 	''' </summary>
 	Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
 		Dim oneOrder As OrderAttribute
-		Dim sString As String = ""
+		Dim strOrder As String = ""
 		Dim sSep As String = ""
-		Dim Foreach51 As System.Collections.IEnumerator
+		Dim enumerator As System.Collections.IEnumerator
 		' An empty list returns "", which callers treat as no order given.
 		If (ListOrder.Count > 0) Then sSep = " ORDER BY "
-		Foreach51 = ListOrder.GetEnumerator()
-		Do While Foreach51.MoveNext()
-			oneOrder = CType(Foreach51.Current, OrderAttribute)
+		enumerator = ListOrder.GetEnumerator()
+		Do While enumerator.MoveNext()
+			oneOrder = CType(enumerator.Current, OrderAttribute)
 			If (oneOrder.OrderAttributeAscending = AscendingOrder) Then
-				sString = sString & sSep & " " & oneOrder.OrderAttributeString
+				strOrder = strOrder & sSep & " " & oneOrder.OrderAttributeString
 			Else
-				sString = sString & sSep & " " & oneOrder.OrderAttributeString & " DESC"
+				strOrder = strOrder & sSep & " " & oneOrder.OrderAttributeString & " DESC"
 			End If
 			sSep = ", "
 		Loop
-		Return sString
+		Return strOrder
 	End Function
 #End Region
 
@@ -756,21 +756,21 @@ Public Class avwHydroHoursDataReader
 	''' </summary>
 	Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
 		Dim oneOrder As OrderAttribute
-		Dim sString As String = ""
+		Dim strOrder As String = ""
 		Dim sSep As String = ""
-		Dim Foreach52 As System.Collections.IEnumerator
+		Dim enumerator As System.Collections.IEnumerator
 		If (ListOrder.Count > 0) Then sSep = " ORDER BY "
-		Foreach52 = ListOrder.GetEnumerator()
-		Do While Foreach52.MoveNext()
-			oneOrder = CType(Foreach52.Current, OrderAttribute)
+		enumerator = ListOrder.GetEnumerator()
+		Do While enumerator.MoveNext()
+			oneOrder = CType(enumerator.Current, OrderAttribute)
 			If (oneOrder.OrderAttributeAscending = AscendingOrder) Then
-				sString = sString & sSep & " " & oneOrder.OrderAttributeString
+				strOrder = strOrder & sSep & " " & oneOrder.OrderAttributeString
 			Else
-				sString = sString & sSep & " " & oneOrder.OrderAttributeString & " DESC"
+				strOrder = strOrder & sSep & " " & oneOrder.OrderAttributeString & " DESC"
 			End If
 			sSep = ", "
 		Loop
-		Return sString
+		Return strOrder
 	End Function
 #End Region
 

@@ -540,8 +540,7 @@ Public Class avwHydroHoursDataSet
     End Sub
 
     Public Function NewaHydroHoursRow() As aHydroHoursRow
-      Dim rowaHydroHoursRow As aHydroHoursRow = CType(Me.NewRow, aHydroHoursRow)
-      Return rowaHydroHoursRow
+      Return CType(Me.NewRow, aHydroHoursRow)
     End Function
 
     Protected Overrides Function NewRowFromBuilder(ByVal builder As System.Data.DataRowBuilder) As System.Data.DataRow

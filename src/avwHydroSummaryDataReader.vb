@@ -243,7 +243,7 @@ Public Class avwHydroSummaryDataReader
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, _
                                           ByVal AscendingOrder As Boolean) As String
         Dim loItem As OrderAttribute
-        Dim sx As String = ""
+        Dim strOrder As String = ""
         Dim sep As String = ""
 
         ' An empty list returns "", so no ORDER BY clause is added.
@@ -257,13 +257,13 @@ Public Class avwHydroSummaryDataReader
             ' TM1.[HydroSummaryTotal] DESC" and False gives " ORDER BY  T2.[ChargeTypeDescription]
             ' DESC,  TM1.[HydroSummaryTotal]".
             If loItem.OrderAttributeAscending = AscendingOrder Then
-                sx = sx & sep & " " & loItem.OrderAttributeString
+                strOrder = strOrder & sep & " " & loItem.OrderAttributeString
             Else
-                sx = sx & sep & " " & loItem.OrderAttributeString & " DESC"
+                strOrder = strOrder & sep & " " & loItem.OrderAttributeString & " DESC"
             End If
             sep = ", "
         Next
-        Return sx
+        Return strOrder
     End Function
 
 #Region " Secondary Keys "

@@ -148,12 +148,12 @@ Public Class avwHydroSummaryGetIDDataAdapter
         End Get
     End Property
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim res As DataTable()
+        Dim tables As DataTable()
 
-        ReDim res(dataSet.Tables.Count - 1)
-        dataSet.Tables.CopyTo(res, 0)
+        ReDim tables(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(tables, 0)
 
-        Return res
+        Return tables
 
     End Function
     ''' <summary>
@@ -385,9 +385,7 @@ Public Class avwHydroSummaryGetIDDataAdapter
             Else
 
 
-                Dim bWhere = m_WhereString.TrimEnd(" "c)
-
-                If String.Compare(bWhere, "".TrimEnd(" "c), False, System.Globalization.CultureInfo.CurrentCulture) = 0 Then
+                If String.Compare(m_WhereString.TrimEnd(" "c), "".TrimEnd(" "c), False, System.Globalization.CultureInfo.CurrentCulture) = 0 Then
                     sWhereSep = " WHERE "
                 Else
                     sWhereSep = " AND "

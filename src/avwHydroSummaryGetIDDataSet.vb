@@ -360,8 +360,7 @@ Public Class avwHydroSummaryGetIDDataSet
         End Function
         
         Public Function NewaHydroSummaryRow() As aHydroSummaryRow
-            Dim rowaHydroSummaryRow As aHydroSummaryRow = CType(Me.NewRow,aHydroSummaryRow)
-            Return rowaHydroSummaryRow
+            Return CType(Me.NewRow,aHydroSummaryRow)
         End Function
         
         Protected Overrides Function NewRowFromBuilder(ByVal builder As DataRowBuilder) As DataRow

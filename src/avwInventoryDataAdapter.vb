@@ -141,14 +141,14 @@ Public Class avwInventoryDataAdapter
     ''' </summary>
     Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
         Get
-            Dim dtc As New System.Data.Common.DataTableMappingCollection
-            Return dtc
+            Dim mappings As New System.Data.Common.DataTableMappingCollection
+            Return mappings
         End Get
     End Property
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim ds(dataSet.Tables.Count - 1) As DataTable
-        dataSet.Tables.CopyTo(ds, 0)
-        Return ds
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
     Public Overridable Function Update(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Update
         ' This adapter never writes back, and Update always throws.
@@ -288,8 +288,7 @@ Public Class avwInventoryDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwInventoryDataSet) As Integer Implements IavwInventoryDataAdapter.Fill
         If (fillDataParameters Is Nothing OrElse fillDataParameters(0).Value Is Nothing OrElse fillDataParameters(1).Value Is Nothing OrElse fillDataParameters(2).Value Is Nothing) Then
-            Dim ex As New System.ArgumentException
-            Throw ex
+            Throw New System.ArgumentException
         Else
             Fill(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString), fillDataParameters(2).Value.ToString)
         End If
@@ -297,8 +296,7 @@ Public Class avwInventoryDataAdapter
     End Function
     Public Overridable Function FillPage(ByVal dataSet As avwInventoryDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwInventoryDataAdapter.FillPage
         If (fillDataParameters Is Nothing OrElse fillDataParameters(0).Value Is Nothing OrElse fillDataParameters(1).Value Is Nothing OrElse fillDataParameters(2).Value Is Nothing) Then
-            Dim ex As New System.ArgumentException
-            Throw ex
+            Throw New System.ArgumentException
         Else
             FillPage(dataSet, Long.Parse(fillDataParameters(0).Value.ToString), Long.Parse(fillDataParameters(1).Value.ToString), fillDataParameters(2).Value.ToString, startRow, maxRows)
         End If

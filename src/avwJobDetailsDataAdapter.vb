@@ -148,9 +148,9 @@ Public Class avwJobDetailsDataAdapter
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
 		' do nothing
-		Dim ret(dataSet.Tables.Count - 1) As DataTable
-		dataSet.Tables.CopyTo(ret, 0)
-		Return ret
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
+		Return tables
 	End Function
 #End Region 'Dummy FillSchema
 

@@ -104,8 +104,8 @@ Public Class avwJobPartsDataAdapter
     ''' </summary>
     Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
         Get
-            Dim TempTable As New DataTableMappingCollection()
-            TableMappings = TempTable
+            Dim mappings As New DataTableMappingCollection()
+            TableMappings = mappings
         End Get
     End Property
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema

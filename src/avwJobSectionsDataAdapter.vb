@@ -95,7 +95,7 @@ End Enum
 	''' </summary>
 	Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim attribute As OrderAttribute
-        Dim STR_AUX As String = ""
+        Dim strOrder As String = ""
 		Dim STR_SEP As String = ""
 
 		If ListOrder.Count > 0 Then
@@ -106,14 +106,14 @@ End Enum
 		' InvalidCastException.
 		For Each attribute In ListOrder
 			If attribute.OrderAttributeAscending = AscendingOrder Then
-				STR_AUX += STR_SEP + " " + attribute.OrderAttributeString
+				strOrder += STR_SEP + " " + attribute.OrderAttributeString
 			Else
-				STR_AUX += STR_SEP + " " + attribute.OrderAttributeString + " DESC"
+				strOrder += STR_SEP + " " + attribute.OrderAttributeString + " DESC"
 			End If
 			STR_SEP = ", "
 		Next
 
-		Return STR_AUX
+		Return strOrder
 	End Function
 
     ''' <summary>
@@ -151,9 +151,9 @@ End Enum
 	End Property
 
 	Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim localTable As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
-        dataSet.Tables.CopyTo(localTable, 0)
-        Return localTable
+        Dim tables As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update

@@ -97,7 +97,7 @@ End Enum
 	''' </summary>
 	Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim attribute As OrderAttribute
-        Dim STR_AUX As String = ""
+        Dim strOrder As String = ""
 		Dim STR_SEP As String = ""
 
 		If ListOrder.Count > 0 Then
@@ -106,14 +106,14 @@ End Enum
 
 		For Each attribute In ListOrder
 			If attribute.OrderAttributeAscending = AscendingOrder Then
-				STR_AUX += STR_SEP + " " + attribute.OrderAttributeString
+				strOrder += STR_SEP + " " + attribute.OrderAttributeString
 			Else
-				STR_AUX += STR_SEP + " " + attribute.OrderAttributeString + " DESC"
+				strOrder += STR_SEP + " " + attribute.OrderAttributeString + " DESC"
 			End If
 			STR_SEP = ", "
 		Next
 
-		Return STR_AUX
+		Return strOrder
 	End Function
 
     ''' <summary>

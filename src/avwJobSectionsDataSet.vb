@@ -362,8 +362,7 @@ Option Explicit On
         End Sub
 
         Public Function NewaJobSectionsRow() As aJobSectionsRow
-            Dim rowaJobSectionsRow As aJobSectionsRow = CType(Me.NewRow(), aJobSectionsRow)
-            Return rowaJobSectionsRow
+            Return CType(Me.NewRow(), aJobSectionsRow)
         End Function
 
         ''' <summary>

@@ -116,9 +116,9 @@ Public Class avwJobTestsDataAdapter
 	''' </summary>
 	Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
 		Dim resultString As String = ""
-		Dim iteratorString As String = ""
+		Dim sSep As String = ""
 		' The keyword goes before the first item only; each item after it is preceded by ", ".
-		If ListOrder.Count > 0 Then iteratorString = " ORDER BY "
+		If ListOrder.Count > 0 Then sSep = " ORDER BY "
 		
 		
 		Dim iterator As System.Collections.IEnumerator = ListOrder.GetEnumerator()
@@ -129,11 +129,11 @@ Public Class avwJobTestsDataAdapter
 				' InvalidCastException.
 				a = CType(iterator.Current, avwJobTestsDataAdapter.OrderAttribute)
 				If a.OrderAttributeAscending = AscendingOrder Then
-					resultString = resultString & iteratorString & " " & a.OrderAttributeString
+					resultString = resultString & sSep & " " & a.OrderAttributeString
 				Else
-					resultString = resultString & iteratorString & " " & a.OrderAttributeString & " DESC"
+					resultString = resultString & sSep & " " & a.OrderAttributeString & " DESC"
 				End If
-				iteratorString = ", "
+				sSep = ", "
 			End While
 		Finally
 			If TypeOf iterator Is IDisposable Then

@@ -162,8 +162,8 @@ Public Class avwJobTestsDataReader
 	''' </summary>
 	Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
 		Dim resultString As String = ""
-		Dim iteratorString As String = ""
-		If ListOrder.Count > 0 Then iteratorString = " ORDER BY "
+		Dim sSep As String = ""
+		If ListOrder.Count > 0 Then sSep = " ORDER BY "
 		
 		
 		Dim iterator As System.Collections.IEnumerator = ListOrder.GetEnumerator()
@@ -172,11 +172,11 @@ Public Class avwJobTestsDataReader
 			While (iterator.MoveNext())
 				a = CType(iterator.Current, avwJobTestsDataReader.OrderAttribute)
 				If a.OrderAttributeAscending = AscendingOrder Then
-					resultString = resultString & iteratorString & " " & a.OrderAttributeString
+					resultString = resultString & sSep & " " & a.OrderAttributeString
 				Else
-					resultString = resultString & iteratorString & " " & a.OrderAttributeString & " DESC"
+					resultString = resultString & sSep & " " & a.OrderAttributeString & " DESC"
 				End If
-				iteratorString = ", "
+				sSep = ", "
 			End While
 		Finally
 			If TypeOf iterator Is IDisposable Then

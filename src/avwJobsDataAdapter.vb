@@ -275,12 +275,12 @@ Public Class avwJobsDataAdapter
         ' The DontRaiseException bit is added with Or so that bits already set in the mask are
         ' kept.
         cmaJobsSelect1.ErrorMask = cmaJobsSelect1.ErrorMask Or ErrorMask.DontRaiseException
-        aJobsSelect1 = CType(cmaJobsSelect1.FetchData, System.Data.IDataReader)
+        aJobsSelect1 = cmaJobsSelect1.FetchData
         ' A null count is read as 0.
         If aJobsSelect1.IsDBNull(0) Then
             m_RecordCount = 0
         Else
-            m_RecordCount = CType(aJobsSelect1.GetInt32(0), Integer)
+            m_RecordCount = aJobsSelect1.GetInt32(0)
         End If
         aJobsSelect1.Close()
         Return m_RecordCount
@@ -319,7 +319,7 @@ Public Class avwJobsDataAdapter
     ''' </summary>
     Public Overridable Function Fill(ByVal dataSet As avwJobsDataSet) As Integer Implements IavwJobsDataAdapter.Fill
         If Not Me.fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
-            Fill(dataSet, CType(fillDataParameters(0).Value.ToString, String), CType(fillDataParameters(1).Value.ToString, String), Long.Parse(fillDataParameters(2).Value.ToString))
+            Fill(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, Long.Parse(fillDataParameters(2).Value.ToString))
         Else
             Throw New ArgumentException
         End If
@@ -328,7 +328,7 @@ Public Class avwJobsDataAdapter
 
     Public Overridable Function FillPage(ByVal dataSet As avwJobsDataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements IavwJobsDataAdapter.FillPage
         If Not Me.fillDataParameters Is Nothing AndAlso Not fillDataParameters(0).Value Is Nothing AndAlso Not fillDataParameters(1).Value Is Nothing AndAlso Not fillDataParameters(2).Value Is Nothing Then
-            FillPage(dataSet, CType(fillDataParameters(0).Value.ToString, String), CType(fillDataParameters(1).Value.ToString, String), Long.Parse(fillDataParameters(2).Value.ToString), startRow, maxRows)
+            FillPage(dataSet, fillDataParameters(0).Value.ToString, fillDataParameters(1).Value.ToString, Long.Parse(fillDataParameters(2).Value.ToString), startRow, maxRows)
         Else
             Throw New ArgumentException
         End If
@@ -383,7 +383,7 @@ Public Class avwJobsDataAdapter
         cmaJobsSelect2.SetParameter(1, lV9strDesc)
         cmaJobsSelect2.SetParameter(2, AV10lngSta)
         cmaJobsSelect2.ErrorMask = cmaJobsSelect2.ErrorMask Or ErrorMask.DontRaiseException
-        aJobsSelect2 = CType(cmaJobsSelect2.FetchData, System.Data.IDataReader)
+        aJobsSelect2 = cmaJobsSelect2.FetchData
         Count = 0
         ' Count never equals a negative maxRows, so with -1 every row is read. With maxRows 0 the
         ' loop stops at once.

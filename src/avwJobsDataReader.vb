@@ -179,7 +179,6 @@ Public Class avwJobsDataReader
 		Dim CurrentOrderAttribute As OrderAttribute
 		Dim OrderText As String = ""
 		Dim OrderSeparator As String = ""
-		Dim tmpString As String()
 		If ListOrder.Count > 0 Then
 			OrderSeparator = " ORDER BY "
 		End If
@@ -190,8 +189,7 @@ Public Class avwJobsDataReader
 			If CurrentOrderAttribute.OrderAttributeAscending = AscendingOrder Then
 				OrderText = OrderText & OrderSeparator & " " & CurrentOrderAttribute.OrderAttributeString
 			Else
-				tmpString = New String() {OrderText, OrderSeparator, " ", CurrentOrderAttribute.OrderAttributeString, " DESC"}
-				OrderText = String.Concat(tmpString)
+				OrderText = String.Concat(New String() {OrderText, OrderSeparator, " ", CurrentOrderAttribute.OrderAttributeString, " DESC"})
 			End If
 			OrderSeparator = ", "
 		Next

@@ -50,19 +50,19 @@ Public Class avwLocationsDataAdapter
 
         Dim o As OrderAttribute
         Dim OrderString As String = ""
-        Dim sc As String = ""
+        Dim sSep As String = ""
 
-        If ListOrder.Count > 0 Then sc = " ORDER BY "
+        If ListOrder.Count > 0 Then sSep = " ORDER BY "
 
         For Each o In ListOrder
             If o.OrderAttributeAscending = AscendingOrder Then
-                OrderString = OrderString & sc & " " & o.OrderAttributeString
+                OrderString = OrderString & sSep & " " & o.OrderAttributeString
             Else
 
                 'change the sign of the order
-                OrderString = OrderString + sc + " " + o.OrderAttributeString + " DESC"
+                OrderString = OrderString + sSep + " " + o.OrderAttributeString + " DESC"
             End If
-            sc = ", "
+            sSep = ", "
         Next
 
         Return OrderString
@@ -727,19 +727,19 @@ End Function
 
         Dim o As OrderAttribute
         Dim OrderString As String = ""
-        Dim sc As String = ""
+        Dim sSep As String = ""
 
-        If ListOrder.Count > 0 Then sc = " ORDER BY "
+        If ListOrder.Count > 0 Then sSep = " ORDER BY "
 
         For Each o In ListOrder
             If o.OrderAttributeAscending = AscendingOrder Then
-                OrderString = OrderString & sc & " " & o.OrderAttributeString
+                OrderString = OrderString & sSep & " " & o.OrderAttributeString
             Else
 
                 'change the sign of the order
-                OrderString = OrderString + sc + " " + o.OrderAttributeString + " DESC"
+                OrderString = OrderString + sSep + " " + o.OrderAttributeString + " DESC"
             End If
-            sc = ", "
+            sSep = ", "
         Next
 
         Return OrderString

@@ -294,7 +294,6 @@ Public Class avwMaterialsDataAdapter
     Private Function GetInternalRecordCount(ByVal strMaterial As String) As Integer
         connDefault = dsDefault.GetReadWriteConnection(Me.Transaction)
 
-        Dim n1We0_Materials As Boolean
         Dim strWhereClause As String = " WHERE " & filterString & _
                 "  TM1.[MaterialDescription] like '%' + @strMaterial + '%'"
 
@@ -314,8 +313,7 @@ Public Class avwMaterialsDataAdapter
         ' execute reader aMaterialsSelect1
         aMaterialsSelect1 = cmaMaterialsSelect1.FetchData()
         ' A null COUNT result is read as 0.
-        n1We0_Materials = aMaterialsSelect1.IsDBNull(0)
-        If n1We0_Materials Then
+        If aMaterialsSelect1.IsDBNull(0) Then
             m_RecordCount = 0
         Else
             m_RecordCount = aMaterialsSelect1.GetInt32(0)

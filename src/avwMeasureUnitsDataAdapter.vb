@@ -196,9 +196,9 @@ Public Class avwMeasureUnitsDataAdapter
 	Private Function GetInternalRecordCount(ByVal strDescription As String) As Integer
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		' Rows are counted by description prefix and Filter, as in the page query.
-		Dim sWhereDespl As String = " WHERE " & filterString & "  TM1.[MeasureUnitDescription] like @strDescription + '%'"
+		Dim strWhere As String = " WHERE " & filterString & "  TM1.[MeasureUnitDescription] like @strDescription + '%'"
 		scmdbuf = "" _
-			& "SELECT COUNT(*) FROM [aMeasureUnits] TM1" & sWhereDespl & "  " 
+			& "SELECT COUNT(*) FROM [aMeasureUnits] TM1" & strWhere & "  " 
 		cmaMeasureUnitsSelect1 = connDefault.GetCommand(scmdbuf, False)
 		If cmaMeasureUnitsSelect1.IDbCommand.Parameters.Count = 0 Then
 			cmaMeasureUnitsSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@strDescription", DbType.AnsiString, 250))
@@ -289,7 +289,7 @@ Public Class avwMeasureUnitsDataAdapter
 			Else
 				' m_WhereString always starts with WHERE at this point, so the NOT IN condition is
 				' joined with AND.
-				If CStr(m_WhereString.TrimEnd(" "c)) = CStr("".TrimEnd(" "c)) Then
+				If m_WhereString.TrimEnd(" "c) = "".TrimEnd(" "c) Then
 					sWhereSep = " WHERE "
 				else
 					sWhereSep = " AND "

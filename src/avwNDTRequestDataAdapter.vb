@@ -131,18 +131,18 @@ Public Class avwNDTRequestDataAdapter
   Dim objOrder As OrderAttribute
   Dim sOrderString As String
   sOrderString = ""
-  Dim sTmp As String
-  sTmp = ""
+  Dim sSep As String
+  sSep = ""
   If ListOrder.Count > 0 Then
-   sTmp = " ORDER BY "
+   sSep = " ORDER BY "
   End If
   For Each objOrder In ListOrder
    If objOrder.OrderAttributeAscending = AscendingOrder Then
-    sOrderString = sOrderString + sTmp + " " + objOrder.OrderAttributeString
+    sOrderString = sOrderString + sSep + " " + objOrder.OrderAttributeString
    Else
-    sOrderString = sOrderString + sTmp + " " + objOrder.OrderAttributeString + " DESC"
+    sOrderString = sOrderString + sSep + " " + objOrder.OrderAttributeString + " DESC"
    End If
-   sTmp = ", "
+   sSep = ", "
   Next objOrder
   Return sOrderString
  End Function
@@ -179,9 +179,9 @@ Public Class avwNDTRequestDataAdapter
  End Property
 
  Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-  Dim tmp As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
-  dataSet.Tables.CopyTo(tmp, 0)
-  Return tmp
+  Dim tables As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+  dataSet.Tables.CopyTo(tables, 0)
+  Return tables
  End Function
 
  ''' <summary>
@@ -281,14 +281,14 @@ Public Class avwNDTRequestDataAdapter
  ''' it also stores the values as the fill parameters.
  ''' </summary>
  Public Overridable Function GetRecordCount(ByVal lngWeldID As Long, ByVal blnIsComplete As Boolean, ByVal blnIsCancelled As Boolean, ByVal lngJobID As Long) As Integer Implements IavwNDTRequestDataAdapter.GetRecordCount
-  Dim tmp As Integer
+  Dim recordCount As Integer
   Try
    SetFillParameters(lngWeldID, blnIsComplete, blnIsCancelled, lngJobID)
-   tmp = GetInternalRecordCount(lngWeldID, blnIsComplete, blnIsCancelled, lngJobID)
+   recordCount = GetInternalRecordCount(lngWeldID, blnIsComplete, blnIsCancelled, lngJobID)
   Finally
    Me.Cleanup()
   End Try
-  Return tmp
+  Return recordCount
  End Function
 
  Private Function GetInternalRecordCount(ByVal lngWeldID As Long, ByVal blnIsComplete As Boolean, ByVal blnIsCancelled As Boolean, ByVal lngJobID As Long) As Integer

@@ -153,22 +153,22 @@ Public Class avwNDTRequestDataReader
 	''' "[NDTRequestID] DESC,  TM1.[WeldID]". An empty list gives "", so no ORDER BY is emitted.
 	''' </summary>
 	Public Shared Function GetOrderString(ByVal ListOrder As System.Collections.ArrayList, ByVal AscendingOrder As Boolean) As String
-		Dim str As String
-		Dim s As String
-		str = ""
-        s = ""
+		Dim strOrder As String
+		Dim sSep As String
+		strOrder = ""
+        sSep = ""
         If ListOrder.Count > 0 Then
-            s = " ORDER BY "
+            sSep = " ORDER BY "
         End If
         For Each oa As OrderAttribute In ListOrder
             If oa.OrderAttributeAscending = AscendingOrder Then
-                str = str & s & " " & oa.OrderAttributeString
+                strOrder = strOrder & sSep & " " & oa.OrderAttributeString
             Else
-                str = str & s & " " & oa.OrderAttributeString & " DESC"
+                strOrder = strOrder & sSep & " " & oa.OrderAttributeString & " DESC"
             End If
-            s = ", "
+            sSep = ", "
         Next
-        Return str
+        Return strOrder
     End Function
 	
 	

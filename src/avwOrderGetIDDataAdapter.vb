@@ -97,15 +97,15 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
 
         Dim orderStmt As String
-        Dim childOrderString As String
+        Dim sSep As String
         Dim attrOrd As OrderAttribute
 
         orderStmt = ""
-        childOrderString = ""
+        sSep = ""
 
         ' An empty list yields "" so no ORDER BY is appended; a Nothing list throws on Count.
         If ListOrder.Count > 0 Then
-            childOrderString = " ORDER BY "
+            sSep = " ORDER BY "
         End If
 
         For Each attrOrd In ListOrder
@@ -113,12 +113,12 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
             ' DESC, so passing False flips every key. Example: one ascending OrderID key gives "
             ' ORDER BY  TM1.[OrderID]" for True and " ORDER BY  TM1.[OrderID] DESC" for False.
             If attrOrd.OrderAttributeAscending = AscendingOrder Then
-                orderStmt = orderStmt + childOrderString + " " + attrOrd.OrderAttributeString
+                orderStmt = orderStmt + sSep + " " + attrOrd.OrderAttributeString
             Else
-                orderStmt = orderStmt + childOrderString + " " + attrOrd.OrderAttributeString + " DESC"
+                orderStmt = orderStmt + sSep + " " + attrOrd.OrderAttributeString + " DESC"
             End If
             ' Every key after the first is joined with a comma instead of ORDER BY.
-            childOrderString = ", "
+            sSep = ", "
         Next
 
         Return orderStmt

@@ -189,25 +189,25 @@ Implements System.IDisposable
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
 
         Dim orderStmt As String
-        Dim childOrderString As String
+        Dim sSep As String
         Dim attrOrd As OrderAttribute
 
         orderStmt = ""
-        childOrderString = ""
+        sSep = ""
 
         ' Same rules as the adapter's GetOrderString: an empty list gives "", and keys whose
         ' direction differs from AscendingOrder get DESC.
         If ListOrder.Count > 0 Then
-            childOrderString = " ORDER BY "
+            sSep = " ORDER BY "
         End If
 
         For Each attrOrd In ListOrder
             If attrOrd.OrderAttributeAscending = AscendingOrder Then
-                orderStmt = orderStmt + childOrderString + " " + attrOrd.OrderAttributeString
+                orderStmt = orderStmt + sSep + " " + attrOrd.OrderAttributeString
             Else
-                orderStmt = orderStmt + childOrderString + " " + attrOrd.OrderAttributeString + " DESC"
+                orderStmt = orderStmt + sSep + " " + attrOrd.OrderAttributeString + " DESC"
             End If
-            childOrderString = ", "
+            sSep = ", "
         Next
 
         Return orderStmt

@@ -107,20 +107,20 @@ Public Class avwOrderJobsDataAdapter
     ''' BY  TM1.[OrderID] DESC". An empty list gives "", and Nothing throws.
     ''' </summary>
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
-        Dim Str As String = ""
+        Dim strOrder As String = ""
         Dim StrSep As String = ""
         If ListOrder.Count > 0 Then
             StrSep = " ORDER BY "
         End If
         For Each OrderAttribute As OrderAttribute In ListOrder
             If OrderAttribute.OrderAttributeAscending = AscendingOrder Then
-                Str += StrSep & " " & OrderAttribute.OrderAttributeString
+                strOrder += StrSep & " " & OrderAttribute.OrderAttributeString
             Else
-                Str += StrSep & " " & OrderAttribute.OrderAttributeString & " DESC"
+                strOrder += StrSep & " " & OrderAttribute.OrderAttributeString & " DESC"
             End If
             StrSep = ", "
         Next
-        Return Str
+        Return strOrder
     End Function
     Public Property MissingMappingAction() As System.Data.MissingMappingAction Implements System.Data.IDataAdapter.MissingMappingAction
         Get

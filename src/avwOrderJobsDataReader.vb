@@ -142,20 +142,20 @@ Public Class avwOrderJobsDataReader
     ''' Entries whose flag differs from AscendingOrder get DESC, and an empty list gives "".
     ''' </summary>
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
-        Dim Str As String = ""
+        Dim strOrder As String = ""
         Dim StrSep As String = ""
         If ListOrder.Count > 0 Then
             StrSep = " ORDER BY "
         End If
         For Each OrderAttribute As OrderAttribute In ListOrder
             If OrderAttribute.OrderAttributeAscending = AscendingOrder Then
-                Str += StrSep & " " & OrderAttribute.OrderAttributeString
+                strOrder += StrSep & " " & OrderAttribute.OrderAttributeString
             Else
-                Str += StrSep & " " & OrderAttribute.OrderAttributeString & " DESC"
+                strOrder += StrSep & " " & OrderAttribute.OrderAttributeString & " DESC"
             End If
             StrSep = ", "
         Next
-        Return Str
+        Return strOrder
     End Function
 
     Private Sub Init_order_Aorderjobs()

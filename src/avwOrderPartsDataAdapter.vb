@@ -55,21 +55,21 @@ Public Class avwOrderPartsDataAdapter
     ''' </summary>
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim resultString As String = ""
-        Dim TempString As String = ""
+        Dim sSep As String = ""
         Dim theOrderAttribute As OrderAttribute
 
         If (ListOrder.Count > 0) Then
-            TempString = " ORDER BY "
+            sSep = " ORDER BY "
         End If
 
         For Each theOrderAttribute In ListOrder
             ' Perform ascending or descending sort.
             If (theOrderAttribute.OrderAttributeAscending = AscendingOrder) Then
-                resultString = resultString & TempString & " " & theOrderAttribute.OrderAttributeString
+                resultString = resultString & sSep & " " & theOrderAttribute.OrderAttributeString
             Else
-                resultString = resultString & TempString & " " & theOrderAttribute.OrderAttributeString & " DESC"
+                resultString = resultString & sSep & " " & theOrderAttribute.OrderAttributeString & " DESC"
             End If
-            TempString = ", "
+            sSep = ", "
         Next
         Return resultString
     End Function
@@ -127,9 +127,9 @@ Public Class avwOrderPartsDataAdapter
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() _
     Implements System.Data.IDataAdapter.FillSchema
 
-        Dim dta(dataSet.Tables.Count - 1) As DataTable
-        dataSet.Tables.CopyTo(dta, 0)
-        Return dta
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     ''' <summary>
@@ -155,11 +155,11 @@ Public Class avwOrderPartsDataAdapter
     Implements IDataAdapter.GetFillParameters
 
         If fillDataParameters Is Nothing Then
-            Dim database As DbProviderFactory = DbProviderFactories.GetFactory("System.Data.SqlClient")
-            Dim lngOrderIDParam As DbParameter = database.CreateParameter()
+            Dim factory As DbProviderFactory = DbProviderFactories.GetFactory("System.Data.SqlClient")
+            Dim lngOrderIDParam As DbParameter = factory.CreateParameter()
             lngOrderIDParam.ParameterName = "lngOrderID"
             lngOrderIDParam.DbType = System.Data.DbType.Int64
-            Dim lngPartIDParam As DbParameter = database.CreateParameter()
+            Dim lngPartIDParam As DbParameter = factory.CreateParameter()
             lngPartIDParam.ParameterName = "lngPartID"
             lngPartIDParam.DbType = System.Data.DbType.Int64
             fillDataParameters = New DbParameter() {lngOrderIDParam, lngPartIDParam}

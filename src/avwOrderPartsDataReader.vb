@@ -165,18 +165,18 @@ Public Class avwOrderPartsDataReader
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim orderAttribute As OrderAttribute
         Dim strOrderString As String = ""
-        Dim quotedString As String = ""
+        Dim sSep As String = ""
 
         If ListOrder.Count > 0 Then
-            quotedString = " ORDER BY "
+            sSep = " ORDER BY "
         End If
         For Each orderAttribute In ListOrder
             If orderAttribute.OrderAttributeAscending = AscendingOrder Then
-                strOrderString = strOrderString & quotedString & " " & orderAttribute.OrderAttributeString
+                strOrderString = strOrderString & sSep & " " & orderAttribute.OrderAttributeString
             Else
-                strOrderString = strOrderString & quotedString & " " & orderAttribute.OrderAttributeString & " DESC"
+                strOrderString = strOrderString & sSep & " " & orderAttribute.OrderAttributeString & " DESC"
             End If
-            quotedString = ", "
+            sSep = ", "
         Next
         Return (strOrderString)
     End Function

@@ -419,11 +419,9 @@ Public Class avwOrderSuppliersDataAdapter
                 ' expression
 
                 '--------------------------------------
-                Dim sWherePrefix As String
-                sWherePrefix = m_WhereString
 
                 ' Choose correct separator, WHERE or AND
-                If (sWherePrefix.TrimEnd(CChar(" ")) = "".TrimEnd(CChar(" "))) Then
+                If (m_WhereString.TrimEnd(CChar(" ")) = "".TrimEnd(CChar(" "))) Then
                     sWhereSep = " WHERE "
                 Else
                     sWhereSep = " AND "
