@@ -152,8 +152,8 @@ Public Class avwOrdersBySupplierDataAdapter
 	''' </summary>
 	ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
 		Get
-			Dim collection As New System.Data.Common.DataTableMappingCollection()
-			Return collection
+			Dim mappings As New System.Data.Common.DataTableMappingCollection()
+			Return mappings
 		End Get
 	End Property
 

@@ -117,9 +117,9 @@ Public Class avwOrdersDataAdapter
     ''' schema is not changed.
     ''' </summary>
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim CopyTables(dataSet.Tables.Count - 1) As DataTable
-        dataSet.Tables.CopyTo(CopyTables, 0)
-        Return CopyTables
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
     ''' <summary>
     ''' This adapter only reads; Update always throws InvalidOperationException.
@@ -276,17 +276,17 @@ Public Class avwOrdersDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal strNumber As String, ByVal strDescription As String, ByVal blnComplete As Boolean) As Integer Implements IavwOrdersDataAdapter.GetRecordCount
 
-        Dim InternalGetRecordCount As Integer
+        Dim recordCount As Integer
 
         Try
             Me.SetFillParameters(strNumber, strDescription, blnComplete)
 
-            InternalGetRecordCount = GetInternalRecordCount(strNumber, strDescription, blnComplete)
+            recordCount = GetInternalRecordCount(strNumber, strDescription, blnComplete)
         Finally
             Me.Cleanup()
         End Try
 
-        Return InternalGetRecordCount
+        Return recordCount
 
     End Function
     Private Function GetInternalRecordCount(ByVal strNumber As String, ByVal strDescription As String, ByVal blnComplete As Boolean) As Integer

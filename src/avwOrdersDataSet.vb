@@ -490,8 +490,7 @@ Public Class avwOrdersDataSet
 		''' </summary>
 		Public Function AddaOrdersRow(ByVal orderID As Long, ByVal orderNumber As String, ByVal orderDescription As String, ByVal orderSupplierID As Long, ByVal orderDate As Date, ByVal orderComplete As Boolean) As aOrdersRow
 			Dim rowaOrdersRow As aOrdersRow = CType(Me.NewRow,aOrdersRow)
-			Dim columnValuesArray() As Object = New Object() {orderID, orderNumber, orderDescription, orderSupplierID, orderDate, orderComplete}
-			rowaOrdersRow.ItemArray = columnValuesArray
+			rowaOrdersRow.ItemArray = New Object() {orderID, orderNumber, orderDescription, orderSupplierID, orderDate, orderComplete}
 			Me.Rows.Add(rowaOrdersRow)
 			Return rowaOrdersRow
 		End Function

@@ -112,29 +112,29 @@ Public Class avwPartCategoryCheckDataAdapter
   Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, _
                                         ByVal AscendingOrder As Boolean) As String
     Dim Retstr As String
-    Dim res As String
-    Dim temp(4) As String
+    Dim separator As String
+    Dim parts(4) As String
     Dim o As OrderAttribute
 
     Retstr = ""
-    res = ""
+    separator = ""
     If ListOrder.Count > 0 Then
-      res = " ORDER BY "
+      separator = " ORDER BY "
     End If
 
     For Each o In ListOrder
       If o.OrderAttributeAscending = AscendingOrder Then
-        Retstr = Retstr & res & " " & o.OrderAttributeString
+        Retstr = Retstr & separator & " " & o.OrderAttributeString
       Else
-        temp(0) = Retstr
-        temp(1) = res
-        temp(2) = " "
-        temp(3) = o.OrderAttributeString
-        temp(4) = " DESC"
-        Retstr = String.Concat(temp)
+        parts(0) = Retstr
+        parts(1) = separator
+        parts(2) = " "
+        parts(3) = o.OrderAttributeString
+        parts(4) = " DESC"
+        Retstr = String.Concat(parts)
       End If
       ' Only the first item gets " ORDER BY "; every later item is joined with a comma.
-      res = ", "
+      separator = ", "
     Next
 
     Return Retstr
@@ -272,10 +272,10 @@ Public Class avwPartCategoryCheckDataAdapter
   Private Function GetInternalRecordCount(ByVal strDescription As String) As Integer
 
     connDefault = Me.dsDefault.GetReadWriteConnection(daCurrentTransaction)
-    Dim temp278 As String
+    Dim whereString As String
     ' The Filter and the description pattern apply here, as in the fill; Order does not.
-    temp278 = " WHERE " & filterString & "  [PartCategoryDescription] like @strDescription"
-    scmdbuf = "SELECT COUNT(*) FROM [aPartCategories] TM1" & temp278 & "  "
+    whereString = " WHERE " & filterString & "  [PartCategoryDescription] like @strDescription"
+    scmdbuf = "SELECT COUNT(*) FROM [aPartCategories] TM1" & whereString & "  "
     cmaPartCategoriesSelect1 = connDefault.GetCommand(scmdbuf, False)
     ' The parameter is added only when the command has none, so a command that already holds it
     ' does not get a second one.

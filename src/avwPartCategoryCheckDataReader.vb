@@ -154,28 +154,28 @@ Public Class avwPartCategoryCheckDataReader
   Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, _
                                         ByVal AscendingOrder As Boolean) As String
     Dim Retstr As String
-    Dim res As String
-    Dim temp(4) As String
+    Dim separator As String
+    Dim parts(4) As String
     Dim o As OrderAttribute
 
     Retstr = ""
-    res = ""
+    separator = ""
     If ListOrder.Count > 0 Then
-      res = " ORDER BY "
+      separator = " ORDER BY "
     End If
 
     For Each o In ListOrder
       If o.OrderAttributeAscending = AscendingOrder Then
-        Retstr = Retstr & res & " " & o.OrderAttributeString
+        Retstr = Retstr & separator & " " & o.OrderAttributeString
       Else
-        temp(0) = Retstr
-        temp(1) = res
-        temp(2) = " "
-        temp(3) = o.OrderAttributeString
-        temp(4) = " DESC"
-        Retstr = String.Concat(temp)
+        parts(0) = Retstr
+        parts(1) = separator
+        parts(2) = " "
+        parts(3) = o.OrderAttributeString
+        parts(4) = " DESC"
+        Retstr = String.Concat(parts)
       End If
-      res = ", "
+      separator = ", "
     Next
 
     Return Retstr

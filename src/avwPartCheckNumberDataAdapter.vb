@@ -135,24 +135,24 @@ Public Class avwPartCheckNumberDataAdapter
     End Property
 
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
-        Dim theString As String = ""
-        Dim theConnectString As String = ""
+        Dim strOrder As String = ""
+        Dim strSep As String = ""
         Dim curOrderElement As OrderAttribute
         ' An empty list gives "", so no ORDER BY is added. Passing False flips every element's
         ' direction. For example, one ascending PartID element gives " ORDER BY  TM1.[PartID]
         ' DESC".
-        If ListOrder.Count > 0 Then theConnectString = " ORDER BY "
+        If ListOrder.Count > 0 Then strSep = " ORDER BY "
         For Each curOrderElement In ListOrder
             If curOrderElement.OrderAttributeAscending = AscendingOrder Then
-                theString &= theConnectString & " " & curOrderElement.OrderAttributeString
+                strOrder &= strSep & " " & curOrderElement.OrderAttributeString
             Else
-                theString &= theConnectString & " " & curOrderElement.OrderAttributeString & " DESC"
+                strOrder &= strSep & " " & curOrderElement.OrderAttributeString & " DESC"
             End If
             ' Every element after the first is joined with a comma. For example, two elements give
             ' " ORDER BY  TM1.[PartID],  TM1.[PartID] DESC".
-            theConnectString = ", "
+            strSep = ", "
         Next
-        Return theString
+        Return strOrder
     End Function
 
 
@@ -345,7 +345,7 @@ Public Class avwPartCheckNumberDataAdapter
     End Function
 
     Public Sub executePrivate(ByVal startRow As Integer, ByVal maxRows As Integer)
-        Dim rowsAffected As Integer
+        Dim recordCount As Integer
         ' filterString goes straight in front of the LIKE test, so it must be empty or end in a
         ' connector that joins it to that condition.
         m_WhereString = " WHERE " & filterString & "  TM1.[PartNumber] like @strNumber"
@@ -366,12 +366,12 @@ Public Class avwPartCheckNumberDataAdapter
 
                 ' The page size depends on the total number of matches, so the count query runs
                 ' before the page query is built.
-                rowsAffected = GetInternalRecordCount(AV8strNumb)
+                recordCount = GetInternalRecordCount(AV8strNumb)
 
                 ' Works out how many rows the requested page can hold. With 25 matches, startRow
                 ' 20 and maxRows 10 it gives 5; with startRow 30 it gives 0.
-                m_TopRowCount = CInt(IIf((rowsAffected >= (startRow + maxRows)), maxRows, _
-                    IIf((rowsAffected >= startRow), rowsAffected - startRow, 0)))
+                m_TopRowCount = CInt(IIf((recordCount >= (startRow + maxRows)), maxRows, _
+                    IIf((recordCount >= startRow), recordCount - startRow, 0)))
                 ' When the page starts past the last match, no rows are added and no select is
                 ' run. The caller's Finally still runs Cleanup.
                 If (m_TopRowCount = 0) Then Return
@@ -409,8 +409,8 @@ Public Class avwPartCheckNumberDataAdapter
             m_PartNumber = dsDefault.Db.GetString(aPartsSelect2, 1, m__PartNumberIsNull)
 
             rowaParts = avwPartCheckNumberSet.aParts.NewaPartsRow
-            rowaParts.Item("PartID") = CType(IIf(m__PartIDIsNull, _
-            System.Convert.DBNull, m_PartID), Object)
+            rowaParts.Item("PartID") = IIf(m__PartIDIsNull, _
+            System.Convert.DBNull, m_PartID)
 
             AddRowAparts()
             count += 1
@@ -670,21 +670,21 @@ Public Class avwPartCheckNumberDataReader
     End Property
 
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
-        Dim theString As String = ""
-        Dim theConnectString As String = ""
+        Dim strOrder As String = ""
+        Dim strSep As String = ""
         Dim curOrderElement As OrderAttribute
         ' An empty list gives "", so no ORDER BY is added. Passing False flips every element's
         ' direction.
-        If ListOrder.Count > 0 Then theConnectString = " ORDER BY "
+        If ListOrder.Count > 0 Then strSep = " ORDER BY "
         For Each curOrderElement In ListOrder
             If curOrderElement.OrderAttributeAscending = AscendingOrder Then
-                theString &= theConnectString & " " & curOrderElement.OrderAttributeString
+                strOrder &= strSep & " " & curOrderElement.OrderAttributeString
             Else
-                theString &= theConnectString & " " & curOrderElement.OrderAttributeString & " DESC"
+                strOrder &= strSep & " " & curOrderElement.OrderAttributeString & " DESC"
             End If
-            theConnectString = ", "
+            strSep = ", "
         Next
-        Return theString
+        Return strOrder
     End Function
 
     '''<summary>

@@ -156,8 +156,8 @@ Public Class avwPartsDataAdapter
 	''' </summary>
 	Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
 		Get
-			Dim theCollection As System.Data.Common.DataTableMappingCollection = New System.Data.Common.DataTableMappingCollection
-			Return theCollection
+			Dim mappings As System.Data.Common.DataTableMappingCollection = New System.Data.Common.DataTableMappingCollection
+			Return mappings
 		End Get
 	End Property
 

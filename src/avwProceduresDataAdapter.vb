@@ -142,11 +142,11 @@ Public Class avwProceduresDataAdapter
     ''' </summary>
     Public ReadOnly Property TableMappings() As ITableMappingCollection Implements IDataAdapter.TableMappings
         Get
-            Dim tables As DataTableMappingCollection
-            tables = New DataTableMappingCollection
+            Dim mappings As DataTableMappingCollection
+            mappings = New DataTableMappingCollection
             'Since we are only filling a single table, ignore the generated table
             'name mappings as they are useless.
-            TableMappings = tables
+            TableMappings = mappings
         End Get
     End Property
 

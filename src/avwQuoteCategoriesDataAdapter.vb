@@ -368,7 +368,7 @@ End Sub
             End If
         End If
         ' The same zero-means-no-filter rule applies to each of the three values.
-        If Convert.ToDecimal(lngGroup) <> 0 Then
+        If lngGroup <> 0 Then
             If ("").TrimEnd(" "c) <> sWhereString.TrimEnd(" "c) Then
                 sWhereString = sWhereString & " and (" & "[QuoteGroup]" & " = " & StringUtil.Str(lngGroup, 11, 2) & ")"
             Else
@@ -474,7 +474,7 @@ End Sub
                 sWhereString = sWhereString & " (" & "TM1.[JobSectionID]" & " = " & StringUtil.Str(AV8lngJobS, 12, 0) & ")"
             End If
         End If
-        If Convert.ToDecimal(AV9lngGrou) <> 0 Then
+        If AV9lngGrou <> 0 Then
             If ("").TrimEnd(" "c) <> sWhereString.TrimEnd(" "c) Then
                 sWhereString = sWhereString & " and (" & "TM1.[QuoteGroup]" & " = " & StringUtil.Str(AV9lngGrou, 11, 2) & ")"
             Else
@@ -522,10 +522,10 @@ End Sub
 		cmaQuotesSelect2.ErrorMask = cmaQuotesSelect2.ErrorMask Or Deklarit.Data.ErrorMask.IgnoreNoRowsAffected
 		' HasMoreRows tells whether the first row exists. An empty result skips the loop.
 		aQuotesSelect2 = cmaQuotesSelect2.FetchData()
-        Dim cntAttributes As Integer = 0
+        Dim rowCount As Integer = 0
         ' Stopping at maxRows also caps the TOP form. With maxRows -1 the count never matches, so
         ' every fetched row is read. With maxRows 0 no row is added.
-        While (cmaQuotesSelect2.HasMoreRows AndAlso cntAttributes <> maxRows)
+        While (cmaQuotesSelect2.HasMoreRows AndAlso rowCount <> maxRows)
             m_QuoteID = dsDefault.Db.GetInt64(aQuotesSelect2, 0, m__QuoteIDIsNull)
             m_QuoteOrder = dsDefault.Db.GetDecimal(aQuotesSelect2, 1, m__QuoteOrderIsNull)
             m_QuoteDescription = dsDefault.Db.GetString(aQuotesSelect2, 2, m__QuoteDescriptionIsNull)
@@ -558,7 +558,7 @@ End Sub
             rowaQuotes("QuoteSectionID") = IIf(m__QuoteSectionIDIsNull, Convert.DBNull, m_QuoteSectionID)
             rowaQuotes("QuoteGroup") = IIf(m__QuoteGroupIsNull, Convert.DBNull, m_QuoteGroup)
             AddRowAquotes()
-            cntAttributes += 1
+            rowCount += 1
             ' The reader is advanced at the end of the loop because FetchData leaves HasMoreRows
             ' set for the first row.
             cmaQuotesSelect2.HasMoreRows = aQuotesSelect2.Read

@@ -178,17 +178,17 @@ Public Class avwQuoteCategoriesDataReader
   ''' </summary>
   Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
     Dim sResult As String = ""
-    Dim sTempOrderBy As String = ""
+    Dim sSep As String = ""
     Dim ordAttr As OrderAttribute
     If ListOrder.Count > 0 Then _
-      sTempOrderBy = " ORDER BY "
+      sSep = " ORDER BY "
 
     For Each ordAttr In ListOrder
       If ordAttr.OrderAttributeAscending = AscendingOrder Then _
-        sResult = sResult & sTempOrderBy & " " & ordAttr.OrderAttributeString _
+        sResult = sResult & sSep & " " & ordAttr.OrderAttributeString _
       Else _
-        sResult = sResult & sTempOrderBy & " " & ordAttr.OrderAttributeString & " DESC"
-      sTempOrderBy = ", "
+        sResult = sResult & sSep & " " & ordAttr.OrderAttributeString & " DESC"
+      sSep = ", "
     Next
 
     Return sResult

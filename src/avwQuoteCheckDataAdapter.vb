@@ -93,10 +93,10 @@ Public Class avwQuoteCheckDataAdapter
         If ListOrder.Count > 0 Then
             separator = " ORDER BY "
         End If
-        Dim enum1 As IEnumerator = ListOrder.GetEnumerator()
-        Do While enum1.MoveNext()
+        Dim enumerator As IEnumerator = ListOrder.GetEnumerator()
+        Do While enumerator.MoveNext()
             ' Every item in the list must be an OrderAttribute, or this cast throws.
-            Attr = CType(enum1.Current, OrderAttribute)
+            Attr = CType(enumerator.Current, OrderAttribute)
             If Attr.OrderAttributeAscending = AscendingOrder Then
                 res = res + separator + " " + Attr.OrderAttributeString
             Else
@@ -155,9 +155,9 @@ Public Class avwQuoteCheckDataAdapter
     ''' </summary>
     Public ReadOnly Property TableMappings() As ITableMappingCollection Implements IDataAdapter.TableMappings
         Get
-            Dim collection As System.Data.Common.DataTableMappingCollection = _
+            Dim mappings As System.Data.Common.DataTableMappingCollection = _
             New System.Data.Common.DataTableMappingCollection
-            Return collection
+            Return mappings
         End Get
     End Property
 

@@ -157,9 +157,9 @@ Public Class avwQuoteCheckDataReader
         If ListOrder.Count > 0 Then
             separator = " ORDER BY "
         End If
-        Dim enum1 As IEnumerator = ListOrder.GetEnumerator()
-        Do While enum1.MoveNext()
-            Attr = CType(enum1.Current, OrderAttribute)
+        Dim enumerator As IEnumerator = ListOrder.GetEnumerator()
+        Do While enumerator.MoveNext()
+            Attr = CType(enumerator.Current, OrderAttribute)
             If Attr.OrderAttributeAscending = AscendingOrder Then
                 res = res + separator + " " + Attr.OrderAttributeString
             Else

@@ -494,7 +494,7 @@ Public Class avwQuoteMaterialCheckDataAdapter
     End Sub
 
     Private Sub AddRowAquotematerials()
-        avwQuoteMaterialCheckSet.aQuoteMaterials.AddaQuoteMaterialsRow(CType(Me.rowaQuoteMaterials, avwQuoteMaterialCheckDataSet.aQuoteMaterialsRow))
+        avwQuoteMaterialCheckSet.aQuoteMaterials.AddaQuoteMaterialsRow(Me.rowaQuoteMaterials)
         ' AcceptChanges marks the row Unchanged, so the set does not treat filled rows as pending
         ' inserts.
         Me.rowaQuoteMaterials.AcceptChanges()

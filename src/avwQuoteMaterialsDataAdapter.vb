@@ -64,19 +64,19 @@ Public Class avwQuoteMaterialsDataAdapter
 
     ' GetRecordCount function
     Public Overridable Overloads Function GetRecordCount(ByVal lngJobSectionID As Long) As Integer Implements IavwQuoteMaterialsDataAdapter.GetRecordCount
-        Dim _res As Integer
+        Dim recordCount As Integer
 
         Try
             ' Creates the stored parameter if it does not exist yet, so a later Fill without
             ' an id can reuse this one.
             SetFillParameters(lngJobSectionID)
             ' DK.NET 2 Deklarit Compatibility
-            _res = Me.GetInternalRecordCount(lngJobSectionID)
+            recordCount = Me.GetInternalRecordCount(lngJobSectionID)
         Finally
             Cleanup()
         End Try
 
-        Return _res
+        Return recordCount
     End Function
     ''' <summary>
     ''' Runs without Initialize, so it uses only a transaction set on the Transaction property
@@ -507,22 +507,22 @@ Public Class avwQuoteMaterialsDataAdapter
     ''' </summary>
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim elem As OrderAttribute
-        Dim Temp As String
+        Dim strOrder As String
         Dim Sep As String
-        Temp = ""
+        strOrder = ""
         Sep = ""
         If ListOrder.Count > 0 Then
             Sep = " ORDER BY "
         End If
         For Each elem In ListOrder
             If elem.OrderAttributeAscending = AscendingOrder Then
-                Temp = Temp & Sep & " " & elem.OrderAttributeString
+                strOrder = strOrder & Sep & " " & elem.OrderAttributeString
             Else
-                Temp = Temp & Sep & " " & elem.OrderAttributeString & " DESC"
+                strOrder = strOrder & Sep & " " & elem.OrderAttributeString & " DESC"
             End If
             Sep = ", "
         Next
-        Return Temp
+        Return strOrder
     End Function
 
     Private Sub Initialize()

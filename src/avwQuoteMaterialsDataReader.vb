@@ -142,7 +142,7 @@ Public Class avwQuoteMaterialsDataReader
 
     ' Shared method provided for constructing ORDER BY clauses
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
-        Dim strCommand As String = ""
+        Dim strOrder As String = ""
         Dim strOrderByCondition As String = ""
         ' An empty list yields an empty string, so no ORDER BY is added.
         If ListOrder.Count > 0 Then
@@ -153,15 +153,15 @@ Public Class avwQuoteMaterialsDataReader
             ' False flips every column. For example, QuoteMaterialID with False gives " ORDER BY
             ' TM1.[QuoteMaterialID]".
             If itmOrder.OrderAttributeAscending = AscendingOrder Then
-                strCommand = strCommand & strOrderByCondition & " " & itmOrder.OrderAttributeString
+                strOrder = strOrder & strOrderByCondition & " " & itmOrder.OrderAttributeString
             Else
-                strCommand = strCommand & strOrderByCondition & " " & itmOrder.OrderAttributeString & " DESC"
+                strOrder = strOrder & strOrderByCondition & " " & itmOrder.OrderAttributeString & " DESC"
             End If
             ' Every column after the first is separated by ", ".
             strOrderByCondition = ", "
         Next
 
-        Return strCommand
+        Return strOrder
 
     End Function
 

@@ -82,9 +82,9 @@ Public Class avwQuoteSectionsDataAdapter
     ''' Returns the tables already in dataSet; nothing is read from the database.
     ''' </summary>
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements System.Data.IDataAdapter.FillSchema
-        Dim DtStruture(dataSet.Tables.Count - 1) As DataTable
-        dataSet.Tables.CopyTo(DtStruture, 0)
-        Return DtStruture
+        Dim tables(dataSet.Tables.Count - 1) As DataTable
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     ''' <summary>
@@ -239,7 +239,7 @@ Public Class avwQuoteSectionsDataAdapter
         If aQuoteSectionsSelect1.IsDBNull(0) Then
             m_RecordCount = 0
         Else
-            m_RecordCount = CInt(aQuoteSectionsSelect1.GetInt32(0))
+            m_RecordCount = aQuoteSectionsSelect1.GetInt32(0)
         End If
         aQuoteSectionsSelect1.Close()
         Return m_RecordCount

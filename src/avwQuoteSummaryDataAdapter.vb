@@ -107,9 +107,9 @@ Public Class avwQuoteSummaryDataAdapter
     ''' </summary>
     Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
         Get
-            Dim list As System.Data.Common.DataTableMappingCollection
-            list = New System.Data.Common.DataTableMappingCollection()
-            Return list
+            Dim mappings As System.Data.Common.DataTableMappingCollection
+            mappings = New System.Data.Common.DataTableMappingCollection()
+            Return mappings
         End Get
     End Property
 
@@ -456,19 +456,19 @@ Public Class avwQuoteSummaryDataAdapter
             Me.rowaQuoteSummary = avwQuoteSummarySet.aQuoteSummary.NewaQuoteSummaryRow()
             ' A null flag set by the read above turns into DBNull in the row. IIf evaluates
             ' both branches, which is harmless here because both are plain locals.
-            Me.rowaQuoteSummary.Item("QuoteSummaryID") = CType(IIf(m__QuoteSummaryIDIsNull, System.Convert.DBNull, m_QuoteSummaryID), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryAdministration") = CType(IIf(m__QuoteSummaryAdministrationIsNull, System.Convert.DBNull, m_QuoteSummaryAdministration), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryQualification") = CType(IIf(m__QuoteSummaryQualificationIsNull, System.Convert.DBNull, m_QuoteSummaryQualification), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryFacility") = CType(IIf(m__QuoteSummaryFacilityIsNull, System.Convert.DBNull, m_QuoteSummaryFacility), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryEquipment") = CType(IIf(m__QuoteSummaryEquipmentIsNull, System.Convert.DBNull, m_QuoteSummaryEquipment), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummarySiteFabrication") = CType(IIf(m__QuoteSummarySiteFabricationIsNull, System.Convert.DBNull, m_QuoteSummarySiteFabrication), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryShopFabrication") = CType(IIf(m__QuoteSummaryShopFabricationIsNull, System.Convert.DBNull, m_QuoteSummaryShopFabrication), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryDemobilisation") = CType(IIf(m__QuoteSummaryDemobilisationIsNull, System.Convert.DBNull, m_QuoteSummaryDemobilisation), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryMaterial") = CType(IIf(m__QuoteSummaryMaterialIsNull, System.Convert.DBNull, m_QuoteSummaryMaterial), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryAdmin") = CType(IIf(m__QuoteSummaryAdminIsNull, System.Convert.DBNull, m_QuoteSummaryAdmin), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryProfit") = CType(IIf(m__QuoteSummaryProfitIsNull, System.Convert.DBNull, m_QuoteSummaryProfit), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryContingency") = CType(IIf(m__QuoteSummaryContingencyIsNull, System.Convert.DBNull, m_QuoteSummaryContingency), Object)
-            Me.rowaQuoteSummary.Item("QuoteSummaryInsurance") = CType(IIf(m__QuoteSummaryInsuranceIsNull, System.Convert.DBNull, m_QuoteSummaryInsurance), Object)
+            Me.rowaQuoteSummary.Item("QuoteSummaryID") = IIf(m__QuoteSummaryIDIsNull, System.Convert.DBNull, m_QuoteSummaryID)
+            Me.rowaQuoteSummary.Item("QuoteSummaryAdministration") = IIf(m__QuoteSummaryAdministrationIsNull, System.Convert.DBNull, m_QuoteSummaryAdministration)
+            Me.rowaQuoteSummary.Item("QuoteSummaryQualification") = IIf(m__QuoteSummaryQualificationIsNull, System.Convert.DBNull, m_QuoteSummaryQualification)
+            Me.rowaQuoteSummary.Item("QuoteSummaryFacility") = IIf(m__QuoteSummaryFacilityIsNull, System.Convert.DBNull, m_QuoteSummaryFacility)
+            Me.rowaQuoteSummary.Item("QuoteSummaryEquipment") = IIf(m__QuoteSummaryEquipmentIsNull, System.Convert.DBNull, m_QuoteSummaryEquipment)
+            Me.rowaQuoteSummary.Item("QuoteSummarySiteFabrication") = IIf(m__QuoteSummarySiteFabricationIsNull, System.Convert.DBNull, m_QuoteSummarySiteFabrication)
+            Me.rowaQuoteSummary.Item("QuoteSummaryShopFabrication") = IIf(m__QuoteSummaryShopFabricationIsNull, System.Convert.DBNull, m_QuoteSummaryShopFabrication)
+            Me.rowaQuoteSummary.Item("QuoteSummaryDemobilisation") = IIf(m__QuoteSummaryDemobilisationIsNull, System.Convert.DBNull, m_QuoteSummaryDemobilisation)
+            Me.rowaQuoteSummary.Item("QuoteSummaryMaterial") = IIf(m__QuoteSummaryMaterialIsNull, System.Convert.DBNull, m_QuoteSummaryMaterial)
+            Me.rowaQuoteSummary.Item("QuoteSummaryAdmin") = IIf(m__QuoteSummaryAdminIsNull, System.Convert.DBNull, m_QuoteSummaryAdmin)
+            Me.rowaQuoteSummary.Item("QuoteSummaryProfit") = IIf(m__QuoteSummaryProfitIsNull, System.Convert.DBNull, m_QuoteSummaryProfit)
+            Me.rowaQuoteSummary.Item("QuoteSummaryContingency") = IIf(m__QuoteSummaryContingencyIsNull, System.Convert.DBNull, m_QuoteSummaryContingency)
+            Me.rowaQuoteSummary.Item("QuoteSummaryInsurance") = IIf(m__QuoteSummaryInsuranceIsNull, System.Convert.DBNull, m_QuoteSummaryInsurance)
             Me.AddRowAquotesummary()
             i = i + 1
             ' The loop expects FetchData to leave the reader on the first row, and it advances

@@ -183,7 +183,7 @@ Public Class avwQuoteSummaryDataReader
     Public Overloads Shared Function GetOrderString(ByVal ListOrder As ArrayList, _
                                     ByVal AscendingOrder As Boolean) As String
 
-        Dim ColumnOrder As New OrderAttribute(0, False)
+        Dim ColumnOrder As New OrderAttribute(Attribute.QuoteSummaryID, False)
         Dim sOrder As String = ""
         Dim sDelim As String = ""
 

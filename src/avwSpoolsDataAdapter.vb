@@ -90,7 +90,7 @@ Public Class avwSpoolsDataAdapter
             Return orderArray
         End Get
         Set(ByVal AData As ArrayList)
-            orderArray = CType(AData, ArrayList)
+            orderArray = AData
         End Set
     End Property
 
@@ -105,13 +105,13 @@ Public Class avwSpoolsDataAdapter
         Public Sub New(ByVal orderAttributeName As Attribute, ByVal orderAttributeAscending As Boolean)
             Me.OrderAttributeName = orderAttributeName
             Me.OrderAttributeAscending = orderAttributeAscending
-            Me.OrderAttributeString = attributeNames(CInt(CType(OrderAttributeName, Integer)))
+            Me.OrderAttributeString = attributeNames(CType(OrderAttributeName, Integer))
         End Sub
 
         Public Sub New(ByVal orderAttributeName As Attribute)
             Me.OrderAttributeName = orderAttributeName
             Me.OrderAttributeAscending = True
-            Me.OrderAttributeString = attributeNames(CInt(CType(OrderAttributeName, Integer)))
+            Me.OrderAttributeString = attributeNames(CType(OrderAttributeName, Integer))
         End Sub
     End Class
 
@@ -138,7 +138,7 @@ Public Class avwSpoolsDataAdapter
     ''' </summary>
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, _
             ByVal AscendingOrder As Boolean) As String
-        Dim iter As OrderAttribute
+        Dim orderAttr As OrderAttribute
         Dim orderString, comma As String
 
         orderString = ""
@@ -146,11 +146,11 @@ Public Class avwSpoolsDataAdapter
 
         If ListOrder.Count > 0 Then comma = " ORDER BY "
 
-        For Each iter In ListOrder
-            If iter.OrderAttributeAscending = AscendingOrder Then
-                orderString = orderString & comma & " " & iter.OrderAttributeString
+        For Each orderAttr In ListOrder
+            If orderAttr.OrderAttributeAscending = AscendingOrder Then
+                orderString = orderString & comma & " " & orderAttr.OrderAttributeString
             Else
-                orderString = orderString & comma & " " & iter.OrderAttributeString & " DESC"
+                orderString = orderString & comma & " " & orderAttr.OrderAttributeString & " DESC"
             End If
             ' The first entry follows " ORDER BY "; each later one follows a comma.
             comma = ", "
@@ -478,17 +478,17 @@ Public Class avwSpoolsDataAdapter
 
             rowaSpools = avwSpoolsSet.aSpools.NewaSpoolsRow
 
-            rowaSpools("SpoolID") = IIf(m__SpoolIDIsNull, CType(Convert.DBNull, Object), CType(m_SpoolID, Object))
+            rowaSpools("SpoolID") = IIf(m__SpoolIDIsNull, Convert.DBNull, CType(m_SpoolID, Object))
 
-            rowaSpools("SpoolDrawing") = IIf(m__SpoolDrawingIsNull, CType(Convert.DBNull, Object), CType(m_SpoolDrawing, Object))
+            rowaSpools("SpoolDrawing") = IIf(m__SpoolDrawingIsNull, Convert.DBNull, CType(m_SpoolDrawing, Object))
 
-            rowaSpools("SpoolNumber") = IIf(m__SpoolNumberIsNull, CType(Convert.DBNull, Object), CType(m_SpoolNumber, Object))
+            rowaSpools("SpoolNumber") = IIf(m__SpoolNumberIsNull, Convert.DBNull, CType(m_SpoolNumber, Object))
 
-            rowaSpools("SpoolDate") = IIf(m__SpoolDateIsNull, CType(Convert.DBNull, Object), CType(m_SpoolDate, Object))
+            rowaSpools("SpoolDate") = IIf(m__SpoolDateIsNull, Convert.DBNull, CType(m_SpoolDate, Object))
 
-            rowaSpools("SpoolRevision") = IIf(m__SpoolRevisionIsNull, CType(Convert.DBNull, Object), CType(m_SpoolRevision, Object))
+            rowaSpools("SpoolRevision") = IIf(m__SpoolRevisionIsNull, Convert.DBNull, CType(m_SpoolRevision, Object))
 
-            rowaSpools("SpoolStatusID") = IIf(m__SpoolStatusIDIsNull, CType(Convert.DBNull, Object), CType(m_SpoolStatusID, Object))
+            rowaSpools("SpoolStatusID") = IIf(m__SpoolStatusIDIsNull, Convert.DBNull, CType(m_SpoolStatusID, Object))
 
             AddRowAspools()
 
@@ -538,7 +538,7 @@ Public Class avwSpoolsDataAdapter
     End Sub
 
     Public Shared Function GetAttributeName(ByVal attribute As Attribute) As String
-        Return attributeNames(CInt(CType(attribute, Integer)))
+        Return attributeNames(CType(attribute, Integer))
     End Function
 
     ''' <summary>

@@ -202,17 +202,17 @@ Public Class avwSpoolsDataReader : Implements IDisposable
                                       ByVal AscendingOrder As Boolean) As String
         Dim strOrder As String = ""
         Dim strSeparator As String = ""
-        Dim st As OrderAttribute
+        Dim orderAttr As OrderAttribute
 
         If ListOrder.Count > 0 Then
             strSeparator = " ORDER BY "
         End If
 
-        For Each st In ListOrder
-            If st.OrderAttributeAscending = AscendingOrder Then
-                strOrder += strSeparator & " " & st.OrderAttributeString
+        For Each orderAttr In ListOrder
+            If orderAttr.OrderAttributeAscending = AscendingOrder Then
+                strOrder += strSeparator & " " & orderAttr.OrderAttributeString
             Else
-                strOrder += strSeparator & " " & st.OrderAttributeString & " DESC"
+                strOrder += strSeparator & " " & orderAttr.OrderAttributeString & " DESC"
             End If
             strSeparator = ", "
 

@@ -137,7 +137,7 @@ Public Class avwTestTypesDataAdapter
     ''' </summary>
     Shared Function GetOrderString(ByVal ListOrder As System.Collections.ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim Ord As OrderAttribute
-        Dim Order As String = ""
+        Dim strOrder As String = ""
         Dim OrderSep As String = ""
         ' An empty list yields "", so no ORDER BY is added. A list set to Nothing through Order
         ' fails here with NullReferenceException. For [Description ascending, ID descending] with
@@ -146,13 +146,13 @@ Public Class avwTestTypesDataAdapter
         If ListOrder.Count > 0 Then OrderSep = " ORDER BY "
         For Each Ord In ListOrder
             If Ord.OrderAttributeAscending = AscendingOrder Then
-                Order = Order & OrderSep & " " & Ord.OrderAttributeString
+                strOrder = strOrder & OrderSep & " " & Ord.OrderAttributeString
             Else
-                Order = Order & OrderSep & " " & Ord.OrderAttributeString & " DESC"
+                strOrder = strOrder & OrderSep & " " & Ord.OrderAttributeString & " DESC"
             End If
             OrderSep = ", "
         Next
-        Return Order
+        Return strOrder
     End Function
 
     '''<summary>
@@ -407,9 +407,7 @@ Public Class avwTestTypesDataAdapter
             If (startRow = 0) Then 'first page, using SQL TOP
                 Me.scmdbuf = "SELECT TOP " & (maxRows.ToString) & "  TM1.[TestTypeID], TM1.[TestTypeDescription] FROM [aTestTypes] TM1" & Me.m_WhereString & "" & (pageOrder) & ""
             Else 'sequence of TOPs
-                Dim sWhereString = Me.m_WhereString.TrimEnd(" "c)
-                Dim sEmpty = ""
-                If String.Compare(sWhereString, sEmpty.TrimEnd(" "c), False, System.Globalization.CultureInfo.CurrentCulture) = 0 Then
+                If String.Compare(Me.m_WhereString.TrimEnd(" "c), "".TrimEnd(" "c), False, System.Globalization.CultureInfo.CurrentCulture) = 0 Then
                     Me.sWhereSep = " WHERE "
                 Else
                     Me.sWhereSep = " AND "
@@ -696,18 +694,18 @@ Public Class avwTestTypesDataReader
     ''' </summary>
     Shared Function GetOrderString(ByVal ListOrder As System.Collections.ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim Ord As OrderAttribute
-        Dim Order As String = ""
+        Dim strOrder As String = ""
         Dim OrderSep As String = ""
         If ListOrder.Count > 0 Then OrderSep = " ORDER BY "
         For Each Ord In ListOrder
             If Ord.OrderAttributeAscending = AscendingOrder Then
-                Order = Order & OrderSep & " " & Ord.OrderAttributeString
+                strOrder = strOrder & OrderSep & " " & Ord.OrderAttributeString
             Else
-                Order = Order & OrderSep & " " & Ord.OrderAttributeString & " DESC"
+                strOrder = strOrder & OrderSep & " " & Ord.OrderAttributeString & " DESC"
             End If
             OrderSep = ", "
         Next
-        Return Order
+        Return strOrder
     End Function
 
 

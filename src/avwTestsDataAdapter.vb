@@ -265,15 +265,15 @@ Public Class avwTestsDataAdapter
                                                ByVal strDescription As System.String, _
                                                ByVal strType As System.String) As Integer Implements IavwTestsDataAdapter.GetRecordCount
 
-        Dim iResult As Integer
+        Dim recordCount As Integer
         Try
             ' This also seeds the cached parameters used by the parameterless Fill overloads.
             SetFillParameters(strDescription, strType)
-            iResult = GetInternalRecordCount(strDescription, strType)
+            recordCount = GetInternalRecordCount(strDescription, strType)
         Finally
             Cleanup()
         End Try
-        Return iResult
+        Return recordCount
     End Function
 
     Private Function GetInternalRecordCount(ByVal strDescription As System.String, _

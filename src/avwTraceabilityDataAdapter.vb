@@ -126,17 +126,17 @@ Public Class avwTraceabilityDataAdapter
 	Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
 		Dim item As OrderAttribute
 		Dim ReturnString = ""
-		Dim currentOrder As String = ""
+		Dim separator As String = ""
 		If ListOrder.Count > 0 Then
-			currentOrder = " ORDER BY "
+			separator = " ORDER BY "
 		End If
 		For Each item In ListOrder
 			If item.OrderAttributeAscending = AscendingOrder Then
-				ReturnString = ReturnString & currentOrder & " " & item.OrderAttributeString
+				ReturnString = ReturnString & separator & " " & item.OrderAttributeString
 			Else
-				ReturnString = ReturnString & currentOrder & " " & item.OrderAttributeString & " DESC"
+				ReturnString = ReturnString & separator & " " & item.OrderAttributeString & " DESC"
 			End If
-			currentOrder = ", "
+			separator = ", "
 		Next item
 		Return ReturnString
 	End Function

@@ -209,9 +209,9 @@ Public Class avwVariationDataAdapter
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim args(dataSet.Tables.Count - 1) As Data.DataTable
-        dataSet.Tables.CopyTo(args, 0)
-        Return args
+        Dim tables(dataSet.Tables.Count - 1) As Data.DataTable
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update
@@ -503,13 +503,13 @@ Public Class avwVariationDataAdapter
 
             ' IIf evaluates both branches, which is harmless here because both are plain values.
             ' The null flag decides whether DBNull is stored.
-            Me.rowaVariations("VariationID") = IIf(Me.m__VariationIDIsNull, CType(Convert.DBNull, Object), m_VariationID)
-            Me.rowaVariations("VariationNumber") = IIf(Me.m__VariationNumberIsNull, CType(Convert.DBNull, Object), m_VariationNumber)
-            Me.rowaVariations("VariationDate") = IIf(Me.m__VariationDateIsNull, CType(Convert.DBNull, Object), m_VariationDate)
-            Me.rowaVariations("VariationDescription") = IIf(Me.m__VariationDescriptionIsNull, CType(Convert.DBNull, Object), m_VariationDescription)
-            Me.rowaVariations("VariationQuantity") = IIf(Me.m__VariationQuantityIsNull, CType(Convert.DBNull, Object), m_VariationQuantity)
-            Me.rowaVariations("VariationName") = IIf(Me.m__VariationNameIsNull, CType(Convert.DBNull, Object), m_VariationName)
-            Me.rowaVariations("ChargeTypeDescription") = IIf(Me.m__ChargeTypeDescriptionIsNull, CType(Convert.DBNull, Object), m_ChargeTypeDescription)
+            Me.rowaVariations("VariationID") = IIf(Me.m__VariationIDIsNull, Convert.DBNull, m_VariationID)
+            Me.rowaVariations("VariationNumber") = IIf(Me.m__VariationNumberIsNull, Convert.DBNull, m_VariationNumber)
+            Me.rowaVariations("VariationDate") = IIf(Me.m__VariationDateIsNull, Convert.DBNull, m_VariationDate)
+            Me.rowaVariations("VariationDescription") = IIf(Me.m__VariationDescriptionIsNull, Convert.DBNull, m_VariationDescription)
+            Me.rowaVariations("VariationQuantity") = IIf(Me.m__VariationQuantityIsNull, Convert.DBNull, m_VariationQuantity)
+            Me.rowaVariations("VariationName") = IIf(Me.m__VariationNameIsNull, Convert.DBNull, m_VariationName)
+            Me.rowaVariations("ChargeTypeDescription") = IIf(Me.m__ChargeTypeDescriptionIsNull, Convert.DBNull, m_ChargeTypeDescription)
             Me.AddRowAvariations()
             j = j + 1
             Me.cmaVariationsSelect2.HasMoreRows = Me.aVariationsSelect2.Read()
