@@ -171,16 +171,16 @@ Public Class avwVariationGetNextNumberDataAdapter
        Get
            ' .NET Framework Data Provider for SQL Server will always
            ' return a DataSet with a single table named "Table".
-           Dim A As DataTableMappingCollection = New DataTableMappingCollection()
+           Dim mappings As DataTableMappingCollection = New DataTableMappingCollection()
            ' A new empty collection is built on every read, so mappings added to it are not kept.
-           Return A
+           Return mappings
        End Get
    End Property
 
    Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-       Dim AData(dataSet.Tables.Count - 1) As DataTable
-       dataSet.Tables.CopyTo(AData, 0)
-       Return AData
+       Dim tables(dataSet.Tables.Count - 1) As DataTable
+       dataSet.Tables.CopyTo(tables, 0)
+       Return tables
    End Function
 
    Public Overridable Function Update(ByVal dataSet As DataSet) As Integer Implements IDataAdapter.Update

@@ -175,12 +175,12 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
             Dim factory As DbProviderFactory
             factory = DbProviderFactories.GetFactory("System.Data.SqlClient")
 
-            Dim paramTmp As DbParameter
+            Dim parameter As DbParameter
 
-            paramTmp = factory.CreateParameter
-            paramTmp.ParameterName = "intID"
-            paramTmp.DbType = DbType.Int64
-            fillDataParameters = New DbParameter() {paramTmp}
+            parameter = factory.CreateParameter
+            parameter.ParameterName = "intID"
+            parameter.DbType = DbType.Int64
+            fillDataParameters = New DbParameter() {parameter}
         End If
         Return fillDataParameters
     End Function

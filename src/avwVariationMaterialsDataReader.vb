@@ -186,16 +186,16 @@ Public Class avwVariationMaterialsDataReader
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim it As OrderAttribute
         Dim OrderString As String = ""
-        Dim Explorer As String = ""
+        Dim separator As String = ""
         ' An empty list returns an empty string.
-        If ListOrder.Count > 0 Then Explorer = " ORDER BY "
+        If ListOrder.Count > 0 Then separator = " ORDER BY "
         For Each it In ListOrder
             If it.OrderAttributeAscending = AscendingOrder Then
-                OrderString = OrderString & Explorer & " " & it.OrderAttributeString
+                OrderString = OrderString & separator & " " & it.OrderAttributeString
             Else
-                OrderString = OrderString & Explorer & " " & it.OrderAttributeString & " DESC"
+                OrderString = OrderString & separator & " " & it.OrderAttributeString & " DESC"
             End If
-            Explorer = ", "
+            separator = ", "
         Next
         Return OrderString
     End Function

@@ -137,17 +137,17 @@ Public Class avwVariationSummaryDGDataReader
 	Public Shared Function GetOrderString(ByVal ListOrder As System.Collections.ArrayList, ByVal AscendingOrder As Boolean) As String
 		Dim attr As OrderAttribute
 		Dim strOrder As String = ""
-		Dim PreviousAttributes As String = ""
+		Dim strSeparator As String = ""
 		If (ListOrder.Count > 0) Then
-			PreviousAttributes = " ORDER BY "
+			strSeparator = " ORDER BY "
 		End If
 		For Each attr In ListOrder
 			If attr.OrderAttributeAscending = AscendingOrder Then
-				strOrder = strOrder & PreviousAttributes & " " & attr.OrderAttributeString
+				strOrder = strOrder & strSeparator & " " & attr.OrderAttributeString
 			Else
-				strOrder = strOrder & PreviousAttributes & " " & attr.OrderAttributeString & " DESC"
+				strOrder = strOrder & strSeparator & " " & attr.OrderAttributeString & " DESC"
 			End If
-			PreviousAttributes = ", "
+			strSeparator = ", "
 		Next
 		Return strOrder
 	End Function

@@ -411,9 +411,7 @@ Public Class avwVariationSummaryDGDataSet
         ''' is added.
         ''' </summary>
         Public Overloads Function NewaVariationsSummaryRow() As aVariationsSummaryRow
-            Dim rowaVariationsSummaryRow As aVariationsSummaryRow = _
-                CType(Me.NewRow, aVariationsSummaryRow)
-            Return rowaVariationsSummaryRow
+            Return CType(Me.NewRow, aVariationsSummaryRow)
         End Function
 
         ''' <summary>

@@ -221,10 +221,10 @@ Public Class avwVariationSummaryDataAdapter
 
     Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
 
-        Dim tempArray As System.Data.DataTable() = New System.Data.DataTable(dataSet.Tables.Count - 1) {}
+        Dim tables As System.Data.DataTable() = New System.Data.DataTable(dataSet.Tables.Count - 1) {}
 
-        dataSet.Tables.CopyTo(tempArray, 0)
-        Return tempArray
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     ''' <summary>

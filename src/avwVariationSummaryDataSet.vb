@@ -435,8 +435,7 @@ Public Class avwVariationSummaryDataSet
         ''' DefaultValue set in InitClass.
         ''' </summary>
         Public Function NewaVariationsSummaryRow() As aVariationsSummaryRow
-            Dim rowaVariationsSummaryRow As aVariationsSummaryRow = CType(Me.NewRow(), aVariationsSummaryRow)
-            Return rowaVariationsSummaryRow
+            Return CType(Me.NewRow(), aVariationsSummaryRow)
         End Function
 
         ''' <summary>

@@ -127,8 +127,8 @@ Public Class avwWeldEmployeeLinkDataAdapter
     ''' </summary>
     Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
         Get
-            Dim htmcTableMappings As New System.Data.Common.DataTableMappingCollection
-            Return htmcTableMappings
+            Dim mappings As New System.Data.Common.DataTableMappingCollection
+            Return mappings
         End Get
     End Property
 
@@ -154,11 +154,11 @@ Public Class avwWeldEmployeeLinkDataAdapter
     ''' </summary>
     Public Overridable Function GetFillParameters() As System.Data.IDataParameter() Implements System.Data.IDataAdapter.GetFillParameters
         If fillDataParameters Is Nothing Then
-            Dim oDPF As System.Data.Common.DbProviderFactory = System.Data.Common.DbProviderFactories.GetFactory("System.Data.SqlClient")
-            Dim oDP0 As System.Data.Common.DbParameter = oDPF.CreateParameter()
-            oDP0.ParameterName = "lngWeldID"
-            oDP0.DbType = System.Data.DbType.Int64
-            Me.fillDataParameters = New System.Data.Common.DbParameter() {oDP0}
+            Dim factory As System.Data.Common.DbProviderFactory = System.Data.Common.DbProviderFactories.GetFactory("System.Data.SqlClient")
+            Dim parameter As System.Data.Common.DbParameter = factory.CreateParameter()
+            parameter.ParameterName = "lngWeldID"
+            parameter.DbType = System.Data.DbType.Int64
+            Me.fillDataParameters = New System.Data.Common.DbParameter() {parameter}
         End If
         Return fillDataParameters
     End Function

@@ -375,8 +375,7 @@ Public Class avwWeldEmployeeLinkDataSet
         ''' AddaWeldEmployeeLinkRow.
         ''' </summary>
         Public Function NewaWeldEmployeeLinkRow() As aWeldEmployeeLinkRow
-            Dim rowaWeldEmployeeLinkRow As aWeldEmployeeLinkRow = CType(Me.NewRow, aWeldEmployeeLinkRow)
-            Return rowaWeldEmployeeLinkRow
+            Return CType(Me.NewRow, aWeldEmployeeLinkRow)
         End Function
 
         ''' <summary>

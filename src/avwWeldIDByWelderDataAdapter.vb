@@ -135,16 +135,16 @@ Public Class avwWeldIDDataAdapter
     ''' </summary>
     Public ReadOnly Property TableMappings() As ITableMappingCollection Implements IDataAdapter.TableMappings
         Get
-            Dim cols As System.Data.Common.DataTableMappingCollection = New System.Data.Common.DataTableMappingCollection()
+            Dim mappings As System.Data.Common.DataTableMappingCollection = New System.Data.Common.DataTableMappingCollection()
 
-            Return cols
+            Return mappings
         End Get
     End Property
 
     Public Overridable Function FillSchema(ByVal dataSet As DataSet, ByVal schemaType As System.Data.SchemaType) As DataTable() Implements IDataAdapter.FillSchema
-        Dim s As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
-        dataSet.Tables.CopyTo(s, 0)
-        Return s
+        Dim tables As DataTable() = New DataTable(dataSet.Tables.Count - 1) {}
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     ''' <summary>
@@ -247,7 +247,7 @@ Public Class avwWeldIDDataAdapter
   If aWeldsSelect1.IsDBNull(0)	 Then
     m_RecordCount = 0
   Else
-        m_RecordCount = CType(aWeldsSelect1.GetInt32(0), Integer)
+        m_RecordCount = aWeldsSelect1.GetInt32(0)
   End If
   aWeldsSelect1.Close()
 		Return m_RecordCount

@@ -188,19 +188,19 @@ Public Class avwWeldOrderDataReader
     ''' </summary>
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim orderAttributeString As String = ""
-        Dim orderString As String = ""
+        Dim separator As String = ""
         If ListOrder.Count > 0 Then
-            orderString = " ORDER BY "
+            separator = " ORDER BY "
         End If
         For Each o As OrderAttribute In ListOrder
             If o.OrderAttributeAscending = AscendingOrder Then
-                orderAttributeString = orderAttributeString & orderString & " " & o.OrderAttributeString
+                orderAttributeString = orderAttributeString & separator & " " & o.OrderAttributeString
             Else
-                orderAttributeString = orderAttributeString & orderString & " " & o.OrderAttributeString & " DESC"
+                orderAttributeString = orderAttributeString & separator & " " & o.OrderAttributeString & " DESC"
             End If
             ' After the first attribute, later attributes are joined with ", " instead of " ORDER
             ' BY ".
-            orderString = ", "
+            separator = ", "
         Next
         Return orderAttributeString
     End Function
@@ -336,17 +336,17 @@ Public Class avwWeldOrderDataAdapter
 
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
         Dim orderAttributeString As String = ""
-        Dim orderString As String = ""
+        Dim separator As String = ""
         If ListOrder.Count > 0 Then
-            orderString = " ORDER BY "
+            separator = " ORDER BY "
         End If
         For Each o As OrderAttribute In ListOrder
             If o.OrderAttributeAscending = AscendingOrder Then
-                orderAttributeString = orderAttributeString & orderString & " " & o.OrderAttributeString
+                orderAttributeString = orderAttributeString & separator & " " & o.OrderAttributeString
             Else
-                orderAttributeString = orderAttributeString & orderString & " " & o.OrderAttributeString & " DESC"
+                orderAttributeString = orderAttributeString & separator & " " & o.OrderAttributeString & " DESC"
             End If
-            orderString = ", "
+            separator = ", "
         Next
         Return orderAttributeString
     End Function
@@ -378,8 +378,8 @@ Public Class avwWeldOrderDataAdapter
     ''' </summary>
     Public ReadOnly Property TableMappings() As Data.ITableMappingCollection Implements Data.IDataAdapter.TableMappings
         Get
-            Dim ta As New DataTableMappingCollection()
-            Return ta
+            Dim mappings As New DataTableMappingCollection()
+            Return mappings
         End Get
     End Property
 

@@ -145,16 +145,16 @@ Public Class avwWeldTypeDataAdapter
 
 	ReadOnly Property TableMappings() As ITableMappingCollection Implements IDataAdapter.TableMappings
 		Get
-			Dim tz As DataTableMappingCollection
-			tz = New DataTableMappingCollection()
-			Return tz
+			Dim mappings As DataTableMappingCollection
+			mappings = New DataTableMappingCollection()
+			Return mappings
 		End Get
 	End Property
 
 	Overridable Public Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
-		Dim tt(dataSet.Tables.Count - 1) As DataTable
-		dataSet.Tables.CopyTo(tt, 0)
-		Return tt
+		Dim tables(dataSet.Tables.Count - 1) As DataTable
+		dataSet.Tables.CopyTo(tables, 0)
+		Return tables
 	End Function
 
 	Overridable Public Function Update(ByVal dataSet As System.Data.DataSet) As Integer Implements IDataAdapter.Update

@@ -60,20 +60,20 @@ Public Class avwWeldsDataAdapter
 	''' </summary>
 	Public Shared Function GetOrderString(ByVal ListOrder As ArrayList, ByVal AscendingOrder As Boolean) As String
 		Dim Order As String =  ""
-		Dim StrOrder As String =  ""
+		Dim separator As String =  ""
 		Dim thisAttribute As OrderAttribute
 		If (ListOrder.Count > 0) Then
-			StrOrder =  " ORDER BY "
+			separator =  " ORDER BY "
 		End If
 		Dim oneAttribute As Object
 		For Each oneAttribute in ListOrder
 			thisAttribute = DirectCast(oneAttribute, OrderAttribute)
 			If (thisAttribute.OrderAttributeAscending = AscendingOrder) Then
-				Order =  Order & StrOrder & " " & thisAttribute.OrderAttributeString
+				Order =  Order & separator & " " & thisAttribute.OrderAttributeString
 			Else
-				Order =  Order & StrOrder & " " & thisAttribute.OrderAttributeString & " DESC"
+				Order =  Order & separator & " " & thisAttribute.OrderAttributeString & " DESC"
 			End If
-			StrOrder =  ", "
+			separator =  ", "
 		Next
 		Return Order
 
@@ -164,8 +164,8 @@ Public Class avwWeldsDataAdapter
 	Public ReadOnly Property TableMappings() As ITableMappingCollection Implements IDataAdapter.TableMappings
 		Get
 			' A new empty collection is returned on each call, so added mappings are not kept.
-			Dim t As ITableMappingCollection = New DataTableMappingCollection()
-			Return t
+			Dim mappings As ITableMappingCollection = New DataTableMappingCollection()
+			Return mappings
 		End Get
 	End Property
 

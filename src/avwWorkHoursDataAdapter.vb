@@ -421,10 +421,10 @@ Public Class avwWorkHoursDataAdapter
      cmaWorkHoursSelect2 = connDefault.GetCommand(scmdbuf, False)
      cmaWorkHoursSelect2.ErrorMask = cmaWorkHoursSelect2.ErrorMask Or ErrorMask.DataReadErrorMask
      aWorkHoursSelect2 = cmaWorkHoursSelect2.FetchData()
-     Dim gxI1 As Integer = 0
+     Dim i As Integer = 0
      ' With maxRows -1 the counter never matches, since it starts at 0 and only grows, so only
      ' the end of the rows stops the loop.
-     Do While (cmaWorkHoursSelect2.HasMoreRows) AndAlso (gxI1 <> maxRows)
+     Do While (cmaWorkHoursSelect2.HasMoreRows) AndAlso (i <> maxRows)
        ' Each read sets its null flag. A set flag stores DBNull in the row instead of the default
        ' value.
        m_WorkHourID = dsDefault.Db.GetInt64(aWorkHoursSelect2, 0, m__WorkHourIDIsNull)
@@ -444,7 +444,7 @@ Public Class avwWorkHoursDataAdapter
        rowaWorkHours.Item("WorkHourQuantity") = CType(IIf(m__WorkHourQuantityIsNull, Convert.DBNull, m_WorkHourQuantity), Object)
        rowaWorkHours.Item("WorkHourName") = CType(IIf(m__WorkHourNameIsNull, Convert.DBNull, m_WorkHourName), Object)
        AddRowAworkhours()
-       gxI1 = gxI1 + 1
+       i = i + 1
        cmaWorkHoursSelect2.HasMoreRows = aWorkHoursSelect2.Read
      Loop
      aWorkHoursSelect2.Close()

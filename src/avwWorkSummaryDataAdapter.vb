@@ -195,18 +195,18 @@ Public Class avwWorkSummaryDataAdapter
         ' DESC" and, reversed, " ORDER BY  T2.[ChargeTypeRate] DESC,  TM1.[WorkSummaryID]". An
         ' empty list yields "".
         Dim retString As String = ""
-        Dim trailingString As String = ""
+        Dim separator As String = ""
         If ListOrder.Count > 0 Then
-            trailingString = " ORDER BY "
+            separator = " ORDER BY "
         End If
 
         For Each orderAttr As OrderAttribute In ListOrder
             If orderAttr.OrderAttributeAscending = AscendingOrder Then
-                retString += trailingString + " " + orderAttr.OrderAttributeString
+                retString += separator + " " + orderAttr.OrderAttributeString
             Else
-                retString += trailingString + " " + orderAttr.OrderAttributeString + " DESC"
+                retString += separator + " " + orderAttr.OrderAttributeString + " DESC"
             End If
-            trailingString = ", "
+            separator = ", "
         Next
 
         Return retString
@@ -240,8 +240,8 @@ Public Class avwWorkSummaryDataAdapter
         Get
             ' A new empty collection is returned on every call, so mappings added to it are not
             ' kept.
-            Dim col As New DataTableMappingCollection
-            Return col
+            Dim mappings As New DataTableMappingCollection
+            Return mappings
         End Get
     End Property
 
@@ -249,10 +249,10 @@ Public Class avwWorkSummaryDataAdapter
         ByVal schemaType As SchemaType) As DataTable() _
         Implements IDataAdapter.FillSchema
 
-        Dim a As DataTable()
-        ReDim a(dataSet.Tables.Count - 1)
-        dataSet.Tables.CopyTo(a, 0)
-        Return a
+        Dim tables As DataTable()
+        ReDim tables(dataSet.Tables.Count - 1)
+        dataSet.Tables.CopyTo(tables, 0)
+        Return tables
     End Function
 
     ''' <summary>

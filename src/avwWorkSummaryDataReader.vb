@@ -194,7 +194,7 @@ Public Class avwWorkSummaryDataReader
     ''' </summary>
     Public Shared Function GetOrderString(ByVal ListOrder As ArrayList,
              ByVal AscendingOrder As Boolean) As String
-        Dim sString As String = ""
+        Dim sResult As String = ""
         Dim objOrder As OrderAttribute
         Dim sSeparator As String = ""
 
@@ -202,13 +202,13 @@ Public Class avwWorkSummaryDataReader
         If ListOrder.Count > 0 Then sSeparator = " ORDER BY "
         For Each objOrder In ListOrder
             If objOrder.OrderAttributeAscending = AscendingOrder Then
-                sString = sString & sSeparator & " " & objOrder.OrderAttributeString
+                sResult = sResult & sSeparator & " " & objOrder.OrderAttributeString
             Else
-                sString = sString & sSeparator & " " & objOrder.OrderAttributeString & " DESC"
+                sResult = sResult & sSeparator & " " & objOrder.OrderAttributeString & " DESC"
             End If
             sSeparator = ", "
         Next
-        Return sString
+        Return sResult
     End Function
 
     Private Sub Init_order_Aworksummary()

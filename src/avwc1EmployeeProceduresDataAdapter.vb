@@ -143,8 +143,8 @@ Public Class avwc1EmployeeProceduresDataAdapter
 	''' </summary>
 	Public ReadOnly Property TableMappings() As System.Data.ITableMappingCollection Implements System.Data.IDataAdapter.TableMappings
 		Get
-			Dim dt As New System.Data.Common.DataTableMappingCollection
-			Return dt
+			Dim mappings As New System.Data.Common.DataTableMappingCollection
+			Return mappings
 		End Get
 	End Property
 	Public Overridable Function FillSchema(ByVal dataSet As System.Data.DataSet, ByVal schemaType As System.Data.SchemaType) As System.Data.DataTable() Implements System.Data.IDataAdapter.FillSchema
@@ -265,7 +265,7 @@ Public Class avwc1EmployeeProceduresDataAdapter
 	Public Overridable Function Fill(ByVal dataSet As System.Data.DataSet) As Integer Implements System.Data.IDataAdapter.Fill, Iavwc1EmployeeProceduresDataAdapter.Fill
 		avwc1EmployeeProceduresSet = TryCast(dataSet, avwc1EmployeeProceduresDataSet)
 		If Not avwc1EmployeeProceduresSet Is Nothing Then
-			Fill = Fill(CType(avwc1EmployeeProceduresSet, avwc1EmployeeProceduresDataSet))
+			Fill = Fill(avwc1EmployeeProceduresSet)
 		Else
 			avwc1EmployeeProceduresSet = New avwc1EmployeeProceduresDataSet
 			Fill(avwc1EmployeeProceduresSet)
@@ -277,7 +277,7 @@ Public Class avwc1EmployeeProceduresDataAdapter
 	Public Overridable Function FillPage(ByVal dataSet As System.Data.DataSet, ByVal startRow As Integer, ByVal maxRows As Integer) As Integer Implements Iavwc1EmployeeProceduresDataAdapter.FillPage
 		avwc1EmployeeProceduresSet = TryCast(dataSet, avwc1EmployeeProceduresDataSet)
 		If Not avwc1EmployeeProceduresSet Is Nothing Then
-			FillPage = FillPage(CType(avwc1EmployeeProceduresSet, avwc1EmployeeProceduresDataSet), startRow, maxRows)
+			FillPage = FillPage(avwc1EmployeeProceduresSet, startRow, maxRows)
 		Else
 			avwc1EmployeeProceduresSet = New avwc1EmployeeProceduresDataSet
 			FillPage(avwc1EmployeeProceduresSet, startRow, maxRows)

@@ -111,9 +111,9 @@ Public Class avwcEmployeeProceduresDataAdapter
 	''' </summary>
 	Public ReadOnly Property TableMappings() As ITableMappingCollection Implements IDataAdapter.TableMappings
 		Get
-			Dim ictColl As DataTableMappingCollection = New DataTableMappingCollection()
+			Dim mappings As DataTableMappingCollection = New DataTableMappingCollection()
 
-			Return ictColl
+			Return mappings
 		End Get
 	End Property
 

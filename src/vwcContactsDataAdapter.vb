@@ -350,7 +350,7 @@ Public Class vwcContactsDataAdapter
 	''' </summary>
 	Public Sub executePrivate(startRow As Integer,
 	maxRows As Integer)
-	Dim AV72GXV1 As Integer
+	Dim i As Integer
 
 		m_WhereString = "" 
 		sWhereString = "" 
@@ -398,10 +398,10 @@ Public Class vwcContactsDataAdapter
 		cmxContactsSelect2 = connDefault.GetCommand(scmdbuf, False)
 		cmxContactsSelect2.ErrorMask = cmxContactsSelect2.ErrorMask Or ErrorMask.ThrowOnRowNotPresent
 		xContactsSelect2 = cmxContactsSelect2.FetchData()
-		AV72GXV1 = 0
+		i = 0
 		' The counter also stops at maxRows. A negative maxRows never matches, so every row is
 		' read.
-		While cmxContactsSelect2.HasMoreRows AndAlso AV72GXV1 <> maxRows
+		While cmxContactsSelect2.HasMoreRows AndAlso i <> maxRows
 			m_ContactID = dsDefault.Db.GetInt64(xContactsSelect2, 0, m__ContactIDIsNull)
 			m_ContactFirstName = dsDefault.Db.GetString(xContactsSelect2, 1, m__ContactFirstNameIsNull)
 			m_ContactLastName = dsDefault.Db.GetString(xContactsSelect2, 2, m__ContactLastNameIsNull)
@@ -424,7 +424,7 @@ Public Class vwcContactsDataAdapter
 			rowxContacts("ContactEmail") = IIf(m__ContactEmailIsNull, Convert.DBNull, m_ContactEmail) 
 			' DepartmentID and CompanyID are read but not copied into the row.
 			AddRowXcontacts()
-			AV72GXV1 = AV72GXV1 + 1
+			i = i + 1
 			cmxContactsSelect2.HasMoreRows = xContactsSelect2.Read()
 		End While
 		xContactsSelect2.Close()
