@@ -342,8 +342,7 @@ Public Class aInvoicesDataSet
         Public Overloads Function NewaInvoicesRow() As aInvoicesRow
             ' The row is detached and already holds its next negative InvoiceID; it is not in the
             ' table until it is added.
-            Dim rowaInvoicesRow As aInvoicesRow = CType(Me.NewRow, aInvoicesRow)
-            Return rowaInvoicesRow
+            Return CType(Me.NewRow, aInvoicesRow)
         End Function
 
         Protected Overrides Function NewRowFromBuilder(ByVal builder As DataRowBuilder) As DataRow

@@ -523,8 +523,7 @@ Public Class aLocationsDataSet
         End Sub
 
         Public Function NewaLocationsRow() As aLocationsRow
-            Dim rowaLocationsRow As aLocationsRow = CType(Me.NewRow, aLocationsRow)
-            Return rowaLocationsRow
+            Return CType(Me.NewRow, aLocationsRow)
         End Function
 
         ''' <summary>

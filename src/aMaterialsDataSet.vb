@@ -311,8 +311,7 @@ Public Class aMaterialsDataSet
     End Sub
 
     Public Function NewaMaterialsRow() As aMaterialsRow
-      Dim rowaMaterialsRow As aMaterialsRow = CType(Me.NewRow, aMaterialsRow)
-      Return rowaMaterialsRow
+      Return CType(Me.NewRow, aMaterialsRow)
     End Function
 
     ''' <summary>

@@ -378,8 +378,7 @@ Public Class aPassesDataSet
         ''' not -1.
         ''' </summary>
         Public Function NewaPassesRow() As aPassesRow
-            Dim row As aPassesRow = CType(Me.NewRow, aPassesRow)
-            Return row
+            Return CType(Me.NewRow, aPassesRow)
         End Function
 
         Protected Overrides Function NewRowFromBuilder(ByVal builder As DataRowBuilder) As DataRow

@@ -335,8 +335,7 @@ Option Explicit On
         End Function
 
         Public Function NewaProcessesRow() As aProcessesRow
-            Dim rowaProcesses As aProcessesRow = CType(Me.NewRow, aProcessesRow)
-            Return rowaProcesses
+            Return CType(Me.NewRow, aProcessesRow)
         End Function
 
         ''' <summary>

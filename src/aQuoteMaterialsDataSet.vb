@@ -422,8 +422,7 @@ Public Class aQuoteMaterialsDataSet
         ''' AddaQuoteMaterialsRow, or the add fails on the first null column.
         ''' </summary>
         Public Function NewaQuoteMaterialsRow() As aQuoteMaterialsRow
-            Dim rowaQuoteMaterialsRow As aQuoteMaterialsRow = CType(Me.NewRow, aQuoteMaterialsRow)
-            Return rowaQuoteMaterialsRow
+            Return CType(Me.NewRow, aQuoteMaterialsRow)
         End Function
 
         ''' <summary>

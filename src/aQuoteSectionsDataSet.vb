@@ -360,8 +360,7 @@ Public Class aQuoteSectionsDataSet
         Public Function NewaQuoteSectionsRow() As aQuoteSectionsRow
             ' The row is detached and already holds its next negative ID. It joins the table only
             ' through AddaQuoteSectionsRow or Rows.Add.
-            Dim rowaQuoteSectionsRow As aQuoteSectionsRow = CType(Me.NewRow, aQuoteSectionsRow)
-            Return rowaQuoteSectionsRow
+            Return CType(Me.NewRow, aQuoteSectionsRow)
         End Function
 
         ''' <summary>

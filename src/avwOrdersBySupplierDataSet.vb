@@ -456,8 +456,7 @@ Public Class avwOrdersBySupplierDataSet
 
         Public Function NewaOrdersRow() As aOrdersRow
             ' The new row is detached and every column is DBNull until it is set and added.
-            Dim rowaOrdersRow As aOrdersRow = CType(Me.NewRow, aOrdersRow)
-            Return rowaOrdersRow
+            Return CType(Me.NewRow, aOrdersRow)
         End Function
 
         ''' <summary>

@@ -387,8 +387,7 @@ Public Class avwOrdersDataSet
 		''' through AddaOrdersRow.
 		''' </summary>
 		Public Function NewaOrdersRow() As aOrdersRow
-			Dim rowaOrdersRow As aOrdersRow = CType(Me.NewRow,aOrdersRow)
-			Return rowaOrdersRow
+			Return CType(Me.NewRow,aOrdersRow)
 		End Function
 		
 		''' <summary>

@@ -373,8 +373,7 @@ Public Class avwProcessesDataSet
         End Sub
 
         Public Function NewaProcessesRow() As aProcessesRow
-            Dim rowaProcessesRow As aProcessesRow = CType(Me.NewRow, aProcessesRow)
-            Return rowaProcessesRow
+            Return CType(Me.NewRow, aProcessesRow)
         End Function
 
         Protected Overrides Function NewRowFromBuilder(ByVal builder As DataRowBuilder) As DataRow
