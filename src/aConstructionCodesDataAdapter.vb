@@ -395,15 +395,15 @@ Public Class aConstructionCodesDataAdapter
 
         ' If the command already carries its parameter, no second one is added. The value is
         ' set on every call.
-        If CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Count = 0 Then
-            CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Add( _
+        If cmaConstructionCodes.IDbCommand.Parameters.Count = 0 Then
+            cmaConstructionCodes.IDbCommand.Parameters.Add( _
                 dsDefault.GetDbParameter("@ConstructionCodeID", DbType.Int64))
         End If
-        CType(cmaConstructionCodes, Deklarit.Data.Command).SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
+        cmaConstructionCodes.SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
 
         dr = cmaConstructionCodes.FetchData()
 
-        If CType(cmaConstructionCodes, Deklarit.Data.Command).HasMoreRows Then
+        If cmaConstructionCodes.HasMoreRows Then
             Me.RcdFound26 = 1
             rowaConstructionCodes.Item("ConstructionCodeID") = dsDefault.Db.GetInt64(dr, 0)
             rowaConstructionCodes.Item("ConstructionCodeDescription") = dsDefault.Db.GetString(dr, 1)
@@ -432,17 +432,17 @@ Public Class aConstructionCodesDataAdapter
             Dim cmaConstructionCodes As ReadWriteCommand = _
                 connDefault.GetCommand("SELECT [ConstructionCodeID], [ConstructionCodeDescription] FROM [aConstructionCodes] WITH (UPDLOCK) WHERE [ConstructionCodeID] = @ConstructionCodeID ", False)
 
-            If CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Count = 0 Then
-                CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Add( _
+            If cmaConstructionCodes.IDbCommand.Parameters.Count = 0 Then
+                cmaConstructionCodes.IDbCommand.Parameters.Add( _
                     dsDefault.GetDbParameter("@ConstructionCodeID", DbType.Int64))
             End If
-            CType(cmaConstructionCodes, Deklarit.Data.Command).SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
+            cmaConstructionCodes.SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
 
             Dim dr As IDataReader = cmaConstructionCodes.FetchData()
 
             ' The lock test comes before the comparison, so a locked row reports
             ' DataLockedException and not DataChangedException.
-            If CType(cmaConstructionCodes, Deklarit.Data.Command).Locked Then
+            If cmaConstructionCodes.Locked Then
                 dr.Close()
                 Throw New aConstructionCodesDataLockedException( _
                     String.Format( _
@@ -454,7 +454,7 @@ Public Class aConstructionCodesDataAdapter
             ' The write goes ahead only if the row still exists and its stored description
             ' equals the original one. A missing row and a changed description both raise
             ' DataChangedException. Only the description is compared.
-            If Not (CType(cmaConstructionCodes, Deklarit.Data.Command).HasMoreRows _
+            If Not (cmaConstructionCodes.HasMoreRows _
                 AndAlso StringUtil.ObjectStringEquals(Me.m__ConstructionCodeDescriptionOriginal, dsDefault.Db.GetString(dr, 1))) Then
 
                 dr.Close()
@@ -483,14 +483,14 @@ Public Class aConstructionCodesDataAdapter
         Dim cmaConstructionCodes As ReadWriteCommand = _
             connDefault.GetCommand("INSERT INTO [aConstructionCodes] ([ConstructionCodeDescription]) VALUES (@ConstructionCodeDescription); SELECT SCOPE_IDENTITY()", False)
 
-        If CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Count = 0 Then
-            CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Add( _
+        If cmaConstructionCodes.IDbCommand.Parameters.Count = 0 Then
+            cmaConstructionCodes.IDbCommand.Parameters.Add( _
                 dsDefault.GetDbParameter("@ConstructionCodeDescription", DbType.AnsiString, 100))
         End If
         ' The AlreadyExists bit is added to the command's error mask for the insert.
-        CType(cmaConstructionCodes, Deklarit.Data.Command).ErrorMask = _
-            CType(cmaConstructionCodes, Deklarit.Data.Command).ErrorMask Or ErrorMask.AlreadyExists
-        CType(cmaConstructionCodes, Deklarit.Data.Command).SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeDescription"))
+        cmaConstructionCodes.ErrorMask = _
+            cmaConstructionCodes.ErrorMask Or ErrorMask.AlreadyExists
+        cmaConstructionCodes.SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeDescription"))
 
         resultSet = cmaConstructionCodes.FetchData()
 
@@ -515,14 +515,14 @@ Public Class aConstructionCodesDataAdapter
         Dim cmaConstructionCodes As ReadWriteCommand = _
             connDefault.GetCommand("UPDATE [aConstructionCodes] SET [ConstructionCodeDescription]=@ConstructionCodeDescription  WHERE [ConstructionCodeID] = @ConstructionCodeID", False)
 
-        If CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Count = 0 Then
-            CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Add( _
+        If cmaConstructionCodes.IDbCommand.Parameters.Count = 0 Then
+            cmaConstructionCodes.IDbCommand.Parameters.Add( _
                 dsDefault.GetDbParameter("@ConstructionCodeDescription", DbType.AnsiString, 100))
-            CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Add( _
+            cmaConstructionCodes.IDbCommand.Parameters.Add( _
                 dsDefault.GetDbParameter("@ConstructionCodeID", DbType.Int64))
         End If
-        CType(cmaConstructionCodes, Deklarit.Data.Command).SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeDescription"))
-        CType(cmaConstructionCodes, Deklarit.Data.Command).SetParameter(1, rowaConstructionCodes.Item("ConstructionCodeID"))
+        cmaConstructionCodes.SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeDescription"))
+        cmaConstructionCodes.SetParameter(1, rowaConstructionCodes.Item("ConstructionCodeID"))
 
         cmaConstructionCodes.ExecuteStmt()
 
@@ -545,15 +545,15 @@ Public Class aConstructionCodesDataAdapter
         Dim cmaConstructionCodes As ReadWriteCommand = _
             connDefault.GetCommand("DELETE FROM [aConstructionCodes]  WHERE [ConstructionCodeID] = @ConstructionCodeID", False)
 
-        If CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Count = 0 Then
-            CType(cmaConstructionCodes, Deklarit.Data.Command).IDbCommand.Parameters.Add( _
+        If cmaConstructionCodes.IDbCommand.Parameters.Count = 0 Then
+            cmaConstructionCodes.IDbCommand.Parameters.Add( _
                 dsDefault.GetDbParameter("@ConstructionCodeID", DbType.Int64))
         End If
         ' The ForeignKey bit lets a delete blocked by a reference be reported through
         ' ForeignKeyError below.
-        CType(cmaConstructionCodes, Deklarit.Data.Command).ErrorMask = _
-            CType(cmaConstructionCodes, Deklarit.Data.Command).ErrorMask Or ErrorMask.ForeignKey
-        CType(cmaConstructionCodes, Deklarit.Data.Command).SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
+        cmaConstructionCodes.ErrorMask = _
+            cmaConstructionCodes.ErrorMask Or ErrorMask.ForeignKey
+        cmaConstructionCodes.SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
 
         cmaConstructionCodes.ExecuteStmt()
 
@@ -583,16 +583,16 @@ Public Class aConstructionCodesDataAdapter
         Dim cmaJobs As ReadWriteCommand = _
             connDefault.GetCommand("SELECT TOP 1 [JobID] FROM [aJobs] WITH (NOLOCK) WHERE [ConstructionCodeID] = @ConstructionCodeID ", False)
 
-        If CType(cmaJobs, Deklarit.Data.Command).IDbCommand.Parameters.Count = 0 Then
-            CType(cmaJobs, Deklarit.Data.Command).IDbCommand.Parameters.Add( _
+        If cmaJobs.IDbCommand.Parameters.Count = 0 Then
+            cmaJobs.IDbCommand.Parameters.Add( _
                 dsDefault.GetDbParameter("@ConstructionCodeID", DbType.Int64))
         End If
 
-        CType(cmaJobs, Deklarit.Data.Command).SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
+        cmaJobs.SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
 
         dr = cmaJobs.FetchData()
 
-        If CType(cmaJobs, Deklarit.Data.Command).HasMoreRows Then
+        If cmaJobs.HasMoreRows Then
             dr.Close()
             Throw New aJobsInvalidDeleteException( _
                 String.Format( _
@@ -650,11 +650,11 @@ Public Class aConstructionCodesDataAdapter
 
         cmaConstructionCodesSelect4 = connDefault.GetCommand(scmdbuf, False)
 
-        If CType(cmaConstructionCodesSelect4, Deklarit.Data.Command).IDbCommand.Parameters.Count = 0 Then
-            CType(cmaConstructionCodesSelect4, Deklarit.Data.Command).IDbCommand.Parameters.Add( _
+        If cmaConstructionCodesSelect4.IDbCommand.Parameters.Count = 0 Then
+            cmaConstructionCodesSelect4.IDbCommand.Parameters.Add( _
                 dsDefault.GetDbParameter("@ConstructionCodeID", DbType.Int64))
         End If
-        CType(cmaConstructionCodesSelect4, Deklarit.Data.Command).SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
+        cmaConstructionCodesSelect4.SetParameter(0, rowaConstructionCodes.Item("ConstructionCodeID"))
 
         aConstructionCodesSelect4 = cmaConstructionCodesSelect4.FetchData()
         RcdFound26 = 0
@@ -703,7 +703,7 @@ Public Class aConstructionCodesDataAdapter
 
         ' HasMoreRows must follow Read(), because ScanLoad decides from it whether a row was
         ' found.
-        CType(cmaConstructionCodesSelect4, Deklarit.Data.Command).HasMoreRows = aConstructionCodesSelect4.Read()
+        cmaConstructionCodesSelect4.HasMoreRows = aConstructionCodesSelect4.Read()
         RcdFound26 = 0
         ScanLoadAconstructioncodes()
 
@@ -712,7 +712,7 @@ Public Class aConstructionCodesDataAdapter
     Private Sub ScanLoadAconstructioncodes()
 
         Gx_mode = StatementType.Select
-        If CType(cmaConstructionCodesSelect4, Deklarit.Data.Command).HasMoreRows Then
+        If cmaConstructionCodesSelect4.HasMoreRows Then
             RcdFound26 = 1
 
             rowaConstructionCodes.Item("ConstructionCodeID") = dsDefault.Db.GetInt64(aConstructionCodesSelect4, 0)

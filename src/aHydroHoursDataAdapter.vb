@@ -142,7 +142,7 @@ Public Class aHydroHoursDataAdapter
 
   Public Overridable Overloads Function Fill(ByVal dataSet As aHydroHoursDataSet, ByVal hydroHourID As Long) As Integer Implements IaHydroHoursDataAdapter.Fill
     If (Not FillByHydroHourID(dataSet, hydroHourID)) Then
-      Throw New aHydroHoursNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), CObj(resourceManagerTables.GetString("aHydroHours"))))
+      Throw New aHydroHoursNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("aHydroHours")))
     End If
     Return 0
   End Function
@@ -497,7 +497,7 @@ Public Class aHydroHoursDataAdapter
     readers(0) = cmaChargeType.FetchData()
     If Not cmaChargeType.HasMoreRows Then
       readers(0).Close()
-      Throw New aChargeTypeForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), CObj(resourceManagerTables.GetString("aChargeType"))))
+      Throw New aChargeTypeForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("aChargeType")))
     End If
 
     readers(0).Close()
@@ -511,7 +511,7 @@ Public Class aHydroHoursDataAdapter
     readers(1) = cmaJobs.FetchData()
     If Not cmaJobs.HasMoreRows Then
       readers(1).Close()
-      Throw New aJobsForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), CObj(resourceManagerTables.GetString("aJobs"))))
+      Throw New aJobsForeignKeyNotFoundException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("inex"), resourceManagerTables.GetString("aJobs")))
     End If
 
     readers(1).Close()
@@ -561,7 +561,7 @@ Public Class aHydroHoursDataAdapter
       ' are compared.
       If cmaHydroHours.Locked Then
         reader.Close()
-        Throw New aHydroHoursDataLockedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("lock"), CObj(resourceManagerTables.GetString("aHydroHours"))))
+        Throw New aHydroHoursDataLockedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("lock"), resourceManagerTables.GetString("aHydroHours")))
       Else
         _Condition = False
         ' The UPDLOCK read takes an update lock on the stored row inside the batch transaction,
@@ -573,7 +573,7 @@ Public Class aHydroHoursDataAdapter
         End If
         If (_Condition) OrElse (m__ChargeTypeIDOriginal.Equals(dsDefault.Db.GetInt64(reader, 6)) = False) Then
           reader.Close()
-          Throw New aHydroHoursDataChangedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("waschg"), CObj(resourceManagerTables.GetString("aHydroHours"))))
+          Throw New aHydroHoursDataChangedException(String.Format(CultureInfo.InvariantCulture, resourceManager.GetString("waschg"), resourceManagerTables.GetString("aHydroHours")))
         End If
         reader.Close()
       End If

@@ -216,7 +216,7 @@ Public Class aReceivedOrderDataAdapter
         If cmaReceivedOrderSelect1.IDbCommand.Parameters.Count = 0 Then
             cmaReceivedOrderSelect1.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@OrderID", DbType.Int64))
         End If
-        CType(cmaReceivedOrderSelect1, Deklarit.Data.Command).SetParameter(0, orderID)
+        cmaReceivedOrderSelect1.SetParameter(0, orderID)
         aReceivedOrderSelect1 = cmaReceivedOrderSelect1.FetchData
         If aReceivedOrderSelect1.IsDBNull(0) Then
             recordCount = 0

@@ -76,8 +76,8 @@ Public Class aWeldEmployeeLinkDataReader
 
 		' The parameter is added only when the command has none. SetParameter(0) depends on it
 		' being the first one.
-		If CType(cmaWeldEmployeeLinkSelect6, Command).IDbCommand.Parameters.Count = 0 Then CType(cmaWeldEmployeeLinkSelect6, Command).IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@WeldEmployeeLinkID", DbType.Int64))
-		CType(cmaWeldEmployeeLinkSelect6, Command).SetParameter(0, weldEmployeeLinkID)
+		If cmaWeldEmployeeLinkSelect6.IDbCommand.Parameters.Count = 0 Then cmaWeldEmployeeLinkSelect6.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@WeldEmployeeLinkID", DbType.Int64))
+		cmaWeldEmployeeLinkSelect6.SetParameter(0, weldEmployeeLinkID)
 
 		aWeldEmployeeLinkSelect6 = cmaWeldEmployeeLinkSelect6.ExecuteReader(CType(IIf(daCurrentTransaction Is Nothing, Configuration.ReaderCommandBehavior, CommandBehavior.Default), Integer))
 
@@ -91,8 +91,8 @@ Public Class aWeldEmployeeLinkDataReader
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		cmaWeldEmployeeLinkSelect6 = connDefault.GetCommand("SELECT TM1.[WeldEmployeeLinkID], TM1.[WeldEmployeeLinkEmployeeID], TM1.[WeldEmployeeLinkProcessID], TM1.[WeldEmployeeLinkPassID], TM1.[WeldID] FROM [aWeldEmployeeLink] TM1 WITH (NOLOCK) WHERE TM1.[WeldID] = @WeldID ORDER BY TM1.[WeldEmployeeLinkID] ", False)
 
-		If CType(cmaWeldEmployeeLinkSelect6, Command).IDbCommand.Parameters.Count = 0 Then CType(cmaWeldEmployeeLinkSelect6, Command).IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@WeldID", DbType.Int64))
-		CType(cmaWeldEmployeeLinkSelect6, Command).SetParameter(0, weldID)
+		If cmaWeldEmployeeLinkSelect6.IDbCommand.Parameters.Count = 0 Then cmaWeldEmployeeLinkSelect6.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@WeldID", DbType.Int64))
+		cmaWeldEmployeeLinkSelect6.SetParameter(0, weldID)
 
 		aWeldEmployeeLinkSelect6 = cmaWeldEmployeeLinkSelect6.ExecuteReader(CType(IIf(daCurrentTransaction Is Nothing, Configuration.ReaderCommandBehavior, CommandBehavior.Default), Integer))
 
@@ -109,8 +109,8 @@ Public Class aWeldEmployeeLinkDataReader
 		connDefault = dsDefault.GetReadWriteConnection(daCurrentTransaction)
 		cmaWeldEmployeeLinkDelete2 = connDefault.GetCommand("DELETE FROM [aWeldEmployeeLink]  WHERE [WeldID] = @WeldID", False)
 
-		If CType(cmaWeldEmployeeLinkDelete2, Command).IDbCommand.Parameters.Count = 0 Then CType(cmaWeldEmployeeLinkDelete2, Command).IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@WeldID", DbType.Int64))
-		CType(cmaWeldEmployeeLinkDelete2, Command).SetParameter(0, weldID)
+		If cmaWeldEmployeeLinkDelete2.IDbCommand.Parameters.Count = 0 Then cmaWeldEmployeeLinkDelete2.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@WeldID", DbType.Int64))
+		cmaWeldEmployeeLinkDelete2.SetParameter(0, weldID)
 
 		iRows = cmaWeldEmployeeLinkDelete2.ExecuteStmt()
 

@@ -346,13 +346,13 @@ Public Class avwContactUserDataAdapter
             rowaContactUserLnk = avwContactUserSet.aContactUserLnk.NewaContactUserLnkRow()
             ' A NULL column is stored as DBNull. IIf evaluates both branches, which is harmless
             ' here because both are values already read.
-            rowaContactUserLnk("ContactID") = IIf(m__ContactIDIsNull, CType(System.Convert.DBNull, Object), m_ContactID)
-            rowaContactUserLnk("ContactFirstName") = IIf(m__ContactFirstNameIsNull, CType(System.Convert.DBNull, Object), m_ContactFirstName)
-            rowaContactUserLnk("ContactLastName") = IIf(m__ContactLastNameIsNull, CType(System.Convert.DBNull, Object), m_ContactLastName)
-            rowaContactUserLnk("ContactEmail") = IIf(m__ContactEmailIsNull, CType(System.Convert.DBNull, Object), m_ContactEmail)
-            rowaContactUserLnk("ContactPhone1") = IIf(m__ContactPhone1IsNull, CType(System.Convert.DBNull, Object), m_ContactPhone1)
-            rowaContactUserLnk("ContactFax") = IIf(m__ContactFaxIsNull, CType(System.Convert.DBNull, Object), m_ContactFax)
-            rowaContactUserLnk("ContactPosition") = IIf(m__ContactPositionIsNull, CType(System.Convert.DBNull, Object), m_ContactPosition)
+            rowaContactUserLnk("ContactID") = IIf(m__ContactIDIsNull, System.Convert.DBNull, m_ContactID)
+            rowaContactUserLnk("ContactFirstName") = IIf(m__ContactFirstNameIsNull, System.Convert.DBNull, m_ContactFirstName)
+            rowaContactUserLnk("ContactLastName") = IIf(m__ContactLastNameIsNull, System.Convert.DBNull, m_ContactLastName)
+            rowaContactUserLnk("ContactEmail") = IIf(m__ContactEmailIsNull, System.Convert.DBNull, m_ContactEmail)
+            rowaContactUserLnk("ContactPhone1") = IIf(m__ContactPhone1IsNull, System.Convert.DBNull, m_ContactPhone1)
+            rowaContactUserLnk("ContactFax") = IIf(m__ContactFaxIsNull, System.Convert.DBNull, m_ContactFax)
+            rowaContactUserLnk("ContactPosition") = IIf(m__ContactPositionIsNull, System.Convert.DBNull, m_ContactPosition)
             AddRowAcontactuserlnk()
             i = i + 1
             cmaContactUserLnkSelect2.HasMoreRows = aContactUserLnkSelect2.Read()

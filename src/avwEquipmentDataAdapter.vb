@@ -374,11 +374,11 @@ Public Class avwEquipmentDataAdapter
 			rowaEquipment = avwEquipmentSet.aEquipment.NewaEquipmentRow()
 			' IIf evaluates both branches. The null flag filled in by the Db getter decides
 			' whether DBNull or the value is stored.
-			rowaEquipment("EquipmentID") = CType(IIf(m__EquipmentIDIsNull, DBNull.Value, m_EquipmentID), Object)
-			rowaEquipment("EquipmentCode") = CType(IIf(m__EquipmentCodeIsNull, DBNull.Value, m_EquipmentCode), Object)
-			rowaEquipment("EquipmentDescription") = CType(IIf(m__EquipmentDescriptionIsNull, DBNull.Value, m_EquipmentDescription), Object)
-			rowaEquipment("EquipmentRate") = CType(IIf(m__EquipmentRateIsNull, DBNull.Value, m_EquipmentRate), Object)
-			rowaEquipment("EquipmentIsActive") = CType(IIf(m__EquipmentIsActiveIsNull, DBNull.Value, m_EquipmentIsActive), Object)
+			rowaEquipment("EquipmentID") = IIf(m__EquipmentIDIsNull, DBNull.Value, m_EquipmentID)
+			rowaEquipment("EquipmentCode") = IIf(m__EquipmentCodeIsNull, DBNull.Value, m_EquipmentCode)
+			rowaEquipment("EquipmentDescription") = IIf(m__EquipmentDescriptionIsNull, DBNull.Value, m_EquipmentDescription)
+			rowaEquipment("EquipmentRate") = IIf(m__EquipmentRateIsNull, DBNull.Value, m_EquipmentRate)
+			rowaEquipment("EquipmentIsActive") = IIf(m__EquipmentIsActiveIsNull, DBNull.Value, m_EquipmentIsActive)
 			AddRowAequipment()
 
 			i = i + 1

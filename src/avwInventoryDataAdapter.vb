@@ -385,15 +385,15 @@ Public Class avwInventoryDataAdapter
             rowaInventory = avwInventorySet.aInventory.NewaInventoryRow
             ' The IsNull flags from the reads above turn database nulls into DBNull in the row
             ' instead of the 0 or "" held in the fields.
-            rowaInventory("InventoryID") = IIf(m__InventoryIDIsNull, DBNull.Value, CType(m_InventoryID, Object))
-            rowaInventory("PartNumber") = IIf(m__PartNumberIsNull, DBNull.Value, CType(m_PartNumber, Object))
-            rowaInventory("PartCategoryID") = IIf(m__PartCategoryIDIsNull, DBNull.Value, CType(m_PartCategoryID, Object))
-            rowaInventory("InventoryQuantityOnHand") = IIf(m__InventoryQuantityOnHandIsNull, DBNull.Value, CType(m_InventoryQuantityOnHand, Object))
-            rowaInventory("InventoryMinimumLevel") = IIf(m__InventoryMinimumLevelIsNull, DBNull.Value, CType(m_InventoryMinimumLevel, Object))
-            rowaInventory("InventoryMaximumLevel") = IIf(m__InventoryMaximumLevelIsNull, DBNull.Value, CType(m_InventoryMaximumLevel, Object))
-            rowaInventory("PartID") = IIf(m__PartIDIsNull, DBNull.Value, CType(m_PartID, Object))
-            rowaInventory("InventoryHeatNo") = IIf(m__InventoryHeatNoIsNull, DBNull.Value, CType(m_InventoryHeatNo, Object))
-            rowaInventory("InventoryBatchNo") = IIf(m__InventoryBatchNoIsNull, DBNull.Value, CType(m_InventoryBatchNo, Object))
+            rowaInventory("InventoryID") = IIf(m__InventoryIDIsNull, DBNull.Value, m_InventoryID)
+            rowaInventory("PartNumber") = IIf(m__PartNumberIsNull, DBNull.Value, m_PartNumber)
+            rowaInventory("PartCategoryID") = IIf(m__PartCategoryIDIsNull, DBNull.Value, m_PartCategoryID)
+            rowaInventory("InventoryQuantityOnHand") = IIf(m__InventoryQuantityOnHandIsNull, DBNull.Value, m_InventoryQuantityOnHand)
+            rowaInventory("InventoryMinimumLevel") = IIf(m__InventoryMinimumLevelIsNull, DBNull.Value, m_InventoryMinimumLevel)
+            rowaInventory("InventoryMaximumLevel") = IIf(m__InventoryMaximumLevelIsNull, DBNull.Value, m_InventoryMaximumLevel)
+            rowaInventory("PartID") = IIf(m__PartIDIsNull, DBNull.Value, m_PartID)
+            rowaInventory("InventoryHeatNo") = IIf(m__InventoryHeatNoIsNull, DBNull.Value, m_InventoryHeatNo)
+            rowaInventory("InventoryBatchNo") = IIf(m__InventoryBatchNoIsNull, DBNull.Value, m_InventoryBatchNo)
             ' Add Row
             AddRowAinventory()
             count += 1

@@ -403,13 +403,13 @@ Public Class avwJobsDataAdapter
 
             rowaJobs = Me.aJobsSet.aJobs.NewaJobsRow()
 
-            rowaJobs.Item("JobID") = CObj(IIf(m__JobIDIsNull, System.Convert.DBNull, m_JobID))
-            rowaJobs.Item("JobNumber") = CObj(IIf(m__JobNumberIsNull, System.Convert.DBNull, m_JobNumber))
-            rowaJobs.Item("JobRevision") = CObj(IIf(m__JobRevisionIsNull, System.Convert.DBNull, m_JobRevision))
-            rowaJobs.Item("JobDescription") = CObj(IIf(m__JobDescriptionIsNull, System.Convert.DBNull, m_JobDescription))
-            rowaJobs.Item("JobDate") = CObj(IIf(m__JobDateIsNull, System.Convert.DBNull, m_JobDate))
-            rowaJobs.Item("CompanyName") = CObj(IIf(m__CompanyNameIsNull, System.Convert.DBNull, m_CompanyName))
-            rowaJobs.Item("StatusName") = CObj(IIf(m__StatusNameIsNull, System.Convert.DBNull, m_StatusName))
+            rowaJobs.Item("JobID") = IIf(m__JobIDIsNull, System.Convert.DBNull, m_JobID)
+            rowaJobs.Item("JobNumber") = IIf(m__JobNumberIsNull, System.Convert.DBNull, m_JobNumber)
+            rowaJobs.Item("JobRevision") = IIf(m__JobRevisionIsNull, System.Convert.DBNull, m_JobRevision)
+            rowaJobs.Item("JobDescription") = IIf(m__JobDescriptionIsNull, System.Convert.DBNull, m_JobDescription)
+            rowaJobs.Item("JobDate") = IIf(m__JobDateIsNull, System.Convert.DBNull, m_JobDate)
+            rowaJobs.Item("CompanyName") = IIf(m__CompanyNameIsNull, System.Convert.DBNull, m_CompanyName)
+            rowaJobs.Item("StatusName") = IIf(m__StatusNameIsNull, System.Convert.DBNull, m_StatusName)
 
             ' The row is added and accepted, so loaded rows are in the Unchanged state.
             Me.AddRowAjobs()

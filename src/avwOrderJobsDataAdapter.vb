@@ -409,13 +409,13 @@ Public Class avwOrderJobsDataAdapter
             rowaOrderJobs = avwOrderJobsSet.aOrderJobs.NewaOrderJobsRow()
             ' Each getter above sets the matching IsNull flag. That flag decides whether the
             ' column gets DBNull or the value that was read.
-            rowaOrderJobs.Item("OrderJobsID") = IIf(Me.m__OrderJobsIDIsNull, CObj(Convert.DBNull), CObj(m_OrderJobsID))
-            rowaOrderJobs.Item("JobNumber") = IIf(Me.m__JobNumberIsNull, CObj(Convert.DBNull), CObj(m_JobNumber))
-            rowaOrderJobs.Item("JobDescription") = IIf(Me.m__JobDescriptionIsNull, CObj(Convert.DBNull), CObj(m_JobDescription))
-            rowaOrderJobs.Item("JobDate") = IIf(Me.m__JobDateIsNull, CObj(Convert.DBNull), CObj(m_JobDate))
-            rowaOrderJobs.Item("CompanyName") = IIf(Me.m__CompanyNameIsNull, CObj(Convert.DBNull), CObj(m_CompanyName))
-            rowaOrderJobs.Item("JobID") = IIf(Me.m__JobIDIsNull, CObj(Convert.DBNull), CObj(m_JobID))
-            rowaOrderJobs.Item("OrderID") = IIf(Me.m__OrderIDIsNull, CObj(Convert.DBNull), CObj(m_OrderID))
+            rowaOrderJobs.Item("OrderJobsID") = IIf(Me.m__OrderJobsIDIsNull, Convert.DBNull, m_OrderJobsID)
+            rowaOrderJobs.Item("JobNumber") = IIf(Me.m__JobNumberIsNull, Convert.DBNull, m_JobNumber)
+            rowaOrderJobs.Item("JobDescription") = IIf(Me.m__JobDescriptionIsNull, Convert.DBNull, m_JobDescription)
+            rowaOrderJobs.Item("JobDate") = IIf(Me.m__JobDateIsNull, Convert.DBNull, m_JobDate)
+            rowaOrderJobs.Item("CompanyName") = IIf(Me.m__CompanyNameIsNull, Convert.DBNull, m_CompanyName)
+            rowaOrderJobs.Item("JobID") = IIf(Me.m__JobIDIsNull, Convert.DBNull, m_JobID)
+            rowaOrderJobs.Item("OrderID") = IIf(Me.m__OrderIDIsNull, Convert.DBNull, m_OrderID)
             Me.AddRowAorderjobs()
             j = j + 1
             cmaOrderJobsSelect2.HasMoreRows = aOrderJobsSelect2.Read()

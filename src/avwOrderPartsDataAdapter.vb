@@ -543,21 +543,21 @@ Public Class avwOrderPartsDataAdapter
 
             ' A NULL column is stored as DBNull. Otherwise the value read from the reader is
             ' stored.
-            rowaOrderParts("OrderPartID") = IIf(m__OrderPartIDIsNull, DBNull.Value, CType(m_OrderPartID, Object))
+            rowaOrderParts("OrderPartID") = IIf(m__OrderPartIDIsNull, DBNull.Value, m_OrderPartID)
 
-            rowaOrderParts("PartDescription") = IIf(m__PartDescriptionIsNull, DBNull.Value, CType(m_PartDescription, Object))
+            rowaOrderParts("PartDescription") = IIf(m__PartDescriptionIsNull, DBNull.Value, m_PartDescription)
 
-            rowaOrderParts("PartNumber") = IIf(m__PartNumberIsNull, DBNull.Value, CType(m_PartNumber, Object))
+            rowaOrderParts("PartNumber") = IIf(m__PartNumberIsNull, DBNull.Value, m_PartNumber)
 
-            rowaOrderParts("OrderPartQuantity") = IIf(m__OrderPartQuantityIsNull, DBNull.Value, CType(m_OrderPartQuantity, Object))
+            rowaOrderParts("OrderPartQuantity") = IIf(m__OrderPartQuantityIsNull, DBNull.Value, m_OrderPartQuantity)
 
-            rowaOrderParts("OrderID") = IIf(m__OrderIDIsNull, DBNull.Value, CType(m_OrderID, Object))
+            rowaOrderParts("OrderID") = IIf(m__OrderIDIsNull, DBNull.Value, m_OrderID)
 
-            rowaOrderParts("PartID") = IIf(m__PartIDIsNull, DBNull.Value, CType(m_PartID, Object))
+            rowaOrderParts("PartID") = IIf(m__PartIDIsNull, DBNull.Value, m_PartID)
 
-            rowaOrderParts("OrderPartReceiveQuantity") = IIf(m__OrderPartReceiveQuantityIsNull, DBNull.Value, CType(m_OrderPartReceiveQuantity, Object))
+            rowaOrderParts("OrderPartReceiveQuantity") = IIf(m__OrderPartReceiveQuantityIsNull, DBNull.Value, m_OrderPartReceiveQuantity)
 
-            rowaOrderParts("OrderPartBackOrderQuantity") = IIf(m__OrderPartBackOrderQuantityIsNull, DBNull.Value, CType(m_OrderPartBackOrderQuantity, Object))
+            rowaOrderParts("OrderPartBackOrderQuantity") = IIf(m__OrderPartBackOrderQuantityIsNull, DBNull.Value, m_OrderPartBackOrderQuantity)
 
             AddRowAorderparts()
             count += 1

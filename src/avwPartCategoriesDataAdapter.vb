@@ -485,8 +485,8 @@ Public Class avwPartCategoriesDataAdapter
             m_PartCategoryDescription = dsDefault.Db.GetString(aPartCategoriesSelect2, 1, m__PartCategoryDescriptionIsNull)
 
             rowaPartCategories = avwPartCategoriesSet.aPartCategories.NewaPartCategoriesRow()
-            rowaPartCategories("PartCategoryID") = IIf(m__PartCategoryIDIsNull, DBNull.Value, CType(m_PartCategoryID, Object))
-            rowaPartCategories("PartCategoryDescription") = IIf(m__PartCategoryDescriptionIsNull, DBNull.Value, CType(m_PartCategoryDescription, Object))
+            rowaPartCategories("PartCategoryID") = IIf(m__PartCategoryIDIsNull, DBNull.Value, m_PartCategoryID)
+            rowaPartCategories("PartCategoryDescription") = IIf(m__PartCategoryDescriptionIsNull, DBNull.Value, m_PartCategoryDescription)
 
             AddRowApartcategories()
             iLoop = iLoop + 1

@@ -478,17 +478,17 @@ Public Class avwSpoolsDataAdapter
 
             rowaSpools = avwSpoolsSet.aSpools.NewaSpoolsRow
 
-            rowaSpools("SpoolID") = IIf(m__SpoolIDIsNull, Convert.DBNull, CType(m_SpoolID, Object))
+            rowaSpools("SpoolID") = IIf(m__SpoolIDIsNull, Convert.DBNull, m_SpoolID)
 
-            rowaSpools("SpoolDrawing") = IIf(m__SpoolDrawingIsNull, Convert.DBNull, CType(m_SpoolDrawing, Object))
+            rowaSpools("SpoolDrawing") = IIf(m__SpoolDrawingIsNull, Convert.DBNull, m_SpoolDrawing)
 
-            rowaSpools("SpoolNumber") = IIf(m__SpoolNumberIsNull, Convert.DBNull, CType(m_SpoolNumber, Object))
+            rowaSpools("SpoolNumber") = IIf(m__SpoolNumberIsNull, Convert.DBNull, m_SpoolNumber)
 
-            rowaSpools("SpoolDate") = IIf(m__SpoolDateIsNull, Convert.DBNull, CType(m_SpoolDate, Object))
+            rowaSpools("SpoolDate") = IIf(m__SpoolDateIsNull, Convert.DBNull, m_SpoolDate)
 
-            rowaSpools("SpoolRevision") = IIf(m__SpoolRevisionIsNull, Convert.DBNull, CType(m_SpoolRevision, Object))
+            rowaSpools("SpoolRevision") = IIf(m__SpoolRevisionIsNull, Convert.DBNull, m_SpoolRevision)
 
-            rowaSpools("SpoolStatusID") = IIf(m__SpoolStatusIDIsNull, Convert.DBNull, CType(m_SpoolStatusID, Object))
+            rowaSpools("SpoolStatusID") = IIf(m__SpoolStatusIDIsNull, Convert.DBNull, m_SpoolStatusID)
 
             AddRowAspools()
 

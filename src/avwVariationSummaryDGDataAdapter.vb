@@ -544,18 +544,18 @@ Public Class avwVariationSummaryDGDataAdapter : Implements System.Data.IDataAdap
 		
 					' Each null flag set by the reader becomes DBNull in the row instead of the
 					' zero or empty value left in the field.
-					rowaVariationsSummary.Item("VariationSummaryID") = CType(IIf( m__VariationSummaryIDIsNull, System.Convert.DBNull, m_VariationSummaryID), Object)
-					rowaVariationsSummary.Item("VariationSummaryNumber") = CType(IIf( m__VariationSummaryNumberIsNull, System.Convert.DBNull, m_VariationSummaryNumber), Object)
-					rowaVariationsSummary.Item("ChargeTypeDescription") = CType(IIf( m__ChargeTypeDescriptionIsNull, System.Convert.DBNull, m_ChargeTypeDescription), Object)
-					rowaVariationsSummary.Item("ChargeTypeRate") = CType(IIf( m__ChargeTypeRateIsNull, System.Convert.DBNull, m_ChargeTypeRate), Object)
-					rowaVariationsSummary.Item("VariationSummaryQuantity") = CType(IIf( m__VariationSummaryQuantityIsNull, System.Convert.DBNull, m_VariationSummaryQuantity), Object)
-					rowaVariationsSummary.Item("VariationSummaryQuoted") = CType(IIf( m__VariationSummaryQuotedIsNull, System.Convert.DBNull, m_VariationSummaryQuoted), Object)
-					rowaVariationsSummary.Item("VariationSummaryVariance") = CType(IIf( m__VariationSummaryVarianceIsNull, System.Convert.DBNull, m_VariationSummaryVariance), Object)
-					rowaVariationsSummary.Item("VariationSummaryTotal") = CType(IIf( m__VariationSummaryTotalIsNull, System.Convert.DBNull, m_VariationSummaryTotal), Object)
-					rowaVariationsSummary.Item("VariationSummaryVarianceTotal") = CType(IIf( m__VariationSummaryVarianceTotalIsNull, System.Convert.DBNull, m_VariationSummaryVarianceTotal), Object)
-					rowaVariationsSummary.Item("JobID") = CType(IIf( m__JobIDIsNull, System.Convert.DBNull, m_JobID), Object)
-					rowaVariationsSummary.Item("ChargeTypeGroup") = CType(IIf( m__ChargeTypeGroupIsNull, System.Convert.DBNull, m_ChargeTypeGroup), Object)
-					rowaVariationsSummary.Item("ChargeTypeOrder") = CType(IIf( m__ChargeTypeOrderIsNull, System.Convert.DBNull, m_ChargeTypeOrder), Object)
+					rowaVariationsSummary.Item("VariationSummaryID") = IIf( m__VariationSummaryIDIsNull, System.Convert.DBNull, m_VariationSummaryID)
+					rowaVariationsSummary.Item("VariationSummaryNumber") = IIf( m__VariationSummaryNumberIsNull, System.Convert.DBNull, m_VariationSummaryNumber)
+					rowaVariationsSummary.Item("ChargeTypeDescription") = IIf( m__ChargeTypeDescriptionIsNull, System.Convert.DBNull, m_ChargeTypeDescription)
+					rowaVariationsSummary.Item("ChargeTypeRate") = IIf( m__ChargeTypeRateIsNull, System.Convert.DBNull, m_ChargeTypeRate)
+					rowaVariationsSummary.Item("VariationSummaryQuantity") = IIf( m__VariationSummaryQuantityIsNull, System.Convert.DBNull, m_VariationSummaryQuantity)
+					rowaVariationsSummary.Item("VariationSummaryQuoted") = IIf( m__VariationSummaryQuotedIsNull, System.Convert.DBNull, m_VariationSummaryQuoted)
+					rowaVariationsSummary.Item("VariationSummaryVariance") = IIf( m__VariationSummaryVarianceIsNull, System.Convert.DBNull, m_VariationSummaryVariance)
+					rowaVariationsSummary.Item("VariationSummaryTotal") = IIf( m__VariationSummaryTotalIsNull, System.Convert.DBNull, m_VariationSummaryTotal)
+					rowaVariationsSummary.Item("VariationSummaryVarianceTotal") = IIf( m__VariationSummaryVarianceTotalIsNull, System.Convert.DBNull, m_VariationSummaryVarianceTotal)
+					rowaVariationsSummary.Item("JobID") = IIf( m__JobIDIsNull, System.Convert.DBNull, m_JobID)
+					rowaVariationsSummary.Item("ChargeTypeGroup") = IIf( m__ChargeTypeGroupIsNull, System.Convert.DBNull, m_ChargeTypeGroup)
+					rowaVariationsSummary.Item("ChargeTypeOrder") = IIf( m__ChargeTypeOrderIsNull, System.Convert.DBNull, m_ChargeTypeOrder)
 					
 				AddRowAvariationssummary()
 

@@ -496,11 +496,11 @@ Public Class avwWeldNumberDataAdapter
             m_WeldIsActive = dsDefault.Db.GetBoolean(aWeldsSelect2, 4, m__WeldIsActiveIsNull)
             rowaWelds = avwWeldNumberSet.aWelds.NewaWeldsRow
             '***Begin copy variables to dataset***
-            rowaWelds.Item("WeldID") = IIf(m__WeldIDIsNull, DBNull.Value, CType(m_WeldID, Object))
-            rowaWelds.Item("SpoolID") = IIf(m__SpoolIDIsNull, DBNull.Value, CType(m_SpoolID, Object))
-            rowaWelds.Item("WeldNumber") = IIf(m__WeldNumberIsNull, DBNull.Value, CType(m_WeldNumber, Object))
-            rowaWelds.Item("WeldOrder") = IIf(m__WeldOrderIsNull, DBNull.Value, CType(m_WeldOrder, Object))
-            rowaWelds.Item("WeldIsActive") = IIf(m__WeldIsActiveIsNull, DBNull.Value, CType(m_WeldIsActive, Object))
+            rowaWelds.Item("WeldID") = IIf(m__WeldIDIsNull, DBNull.Value, m_WeldID)
+            rowaWelds.Item("SpoolID") = IIf(m__SpoolIDIsNull, DBNull.Value, m_SpoolID)
+            rowaWelds.Item("WeldNumber") = IIf(m__WeldNumberIsNull, DBNull.Value, m_WeldNumber)
+            rowaWelds.Item("WeldOrder") = IIf(m__WeldOrderIsNull, DBNull.Value, m_WeldOrder)
+            rowaWelds.Item("WeldIsActive") = IIf(m__WeldIsActiveIsNull, DBNull.Value, m_WeldIsActive)
             AddRowAwelds()
             iCount += 1
             cmaWeldsSelect2.HasMoreRows = aWeldsSelect2.Read()

@@ -370,8 +370,8 @@ Public Class avwWeldTypeDataAdapter
 
 			' The IsNull flags set by GetInt64 and GetString turn database nulls into DBNull in
 			' the row.
-			rowaWeldTypes("WeldTypeID") = CType(IIf(Me.m__WeldTypeIDIsNull, System.Convert.DBNull, m_WeldTypeID), Object)
-			rowaWeldTypes("WeldTypeDescription") = CType(IIf(Me.m__WeldTypeDescriptionIsNull, System.Convert.DBNull, m_WeldTypeDescription), Object)
+			rowaWeldTypes("WeldTypeID") = IIf(Me.m__WeldTypeIDIsNull, System.Convert.DBNull, m_WeldTypeID)
+			rowaWeldTypes("WeldTypeDescription") = IIf(Me.m__WeldTypeDescriptionIsNull, System.Convert.DBNull, m_WeldTypeDescription)
 			Me.AddRowAweldtypes()
 			nextRow = nextRow + 1
 			cmaWeldTypesSelect2.HasMoreRows = aWeldTypesSelect2.Read()

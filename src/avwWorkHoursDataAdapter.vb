@@ -437,12 +437,12 @@ Public Class avwWorkHoursDataAdapter
        m_JobID = dsDefault.Db.GetInt64(aWorkHoursSelect2, 7, m__JobIDIsNull)
        m_ChargeTypeDescription = dsDefault.Db.GetString(aWorkHoursSelect2, 3, m__ChargeTypeDescriptionIsNull)
        rowaWorkHours = avwWorkHoursSet.aWorkHours.NewaWorkHoursRow
-       rowaWorkHours.Item("WorkHourID") = CType(IIf(m__WorkHourIDIsNull, Convert.DBNull, m_WorkHourID), Object)
-       rowaWorkHours.Item("WorkHourDate") = CType(IIf(m__WorkHourDateIsNull, Convert.DBNull, m_WorkHourDate), Object)
-       rowaWorkHours.Item("WorkHourTask") = CType(IIf(m__WorkHourTaskIsNull, Convert.DBNull, m_WorkHourTask), Object)
-       rowaWorkHours.Item("ChargeTypeDescription") = CType(IIf(m__ChargeTypeDescriptionIsNull, Convert.DBNull, m_ChargeTypeDescription), Object)
-       rowaWorkHours.Item("WorkHourQuantity") = CType(IIf(m__WorkHourQuantityIsNull, Convert.DBNull, m_WorkHourQuantity), Object)
-       rowaWorkHours.Item("WorkHourName") = CType(IIf(m__WorkHourNameIsNull, Convert.DBNull, m_WorkHourName), Object)
+       rowaWorkHours.Item("WorkHourID") = IIf(m__WorkHourIDIsNull, Convert.DBNull, m_WorkHourID)
+       rowaWorkHours.Item("WorkHourDate") = IIf(m__WorkHourDateIsNull, Convert.DBNull, m_WorkHourDate)
+       rowaWorkHours.Item("WorkHourTask") = IIf(m__WorkHourTaskIsNull, Convert.DBNull, m_WorkHourTask)
+       rowaWorkHours.Item("ChargeTypeDescription") = IIf(m__ChargeTypeDescriptionIsNull, Convert.DBNull, m_ChargeTypeDescription)
+       rowaWorkHours.Item("WorkHourQuantity") = IIf(m__WorkHourQuantityIsNull, Convert.DBNull, m_WorkHourQuantity)
+       rowaWorkHours.Item("WorkHourName") = IIf(m__WorkHourNameIsNull, Convert.DBNull, m_WorkHourName)
        AddRowAworkhours()
        i = i + 1
        cmaWorkHoursSelect2.HasMoreRows = aWorkHoursSelect2.Read
