@@ -555,8 +555,8 @@ Public Class aTestsDataAdapter
     End Sub
     Private Sub CheckDeleteErrorsAtests()
 
+        Dim readerref34 As System.Data.IDataReader
         Dim readerref35 As System.Data.IDataReader
-        Dim reader34 As System.Data.IDataReader
         Dim cmaTestsCommand35 As Deklarit.Data.ReadWriteCommand
         ' Only existence matters here, so TOP 1 is enough. Spool tests are checked before job
         ' tests, so a test used by both reports the spool test exception.
@@ -565,23 +565,23 @@ Public Class aTestsDataAdapter
             cmaTestsCommand34.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@TestID", System.Data.DbType.Int64))
         End If
         cmaTestsCommand34.SetParameter(0, rowaTests("TestID"))
-        readerref35 = cmaTestsCommand34.FetchData()
+        readerref34 = cmaTestsCommand34.FetchData()
         If (cmaTestsCommand34.HasMoreRows) Then
-            readerref35.Close()
+            readerref34.Close()
             Throw New aSpoolTestsInvalidDeleteException(String.Format(resourceManager.GetString("del"), "aSpoolTests"))
         End If
-        readerref35.Close()
+        readerref34.Close()
         cmaTestsCommand35 = connDefault.GetCommand("SELECT TOP 1 [JobTestID] FROM [aJobTests] WITH (NOLOCK) WHERE [TestID] = @TestID ", False)
         If cmaTestsCommand35.IDbCommand.Parameters.Count = 0 Then
             cmaTestsCommand35.IDbCommand.Parameters.Add(dsDefault.GetDbParameter("@TestID", System.Data.DbType.Int64))
         End If
         cmaTestsCommand35.SetParameter(0, rowaTests("TestID"))
-        reader34 = cmaTestsCommand35.FetchData()
+        readerref35 = cmaTestsCommand35.FetchData()
         If (cmaTestsCommand35.HasMoreRows) Then
-            reader34.Close()
+            readerref35.Close()
             Throw New aJobTestsInvalidDeleteException(String.Format(resourceManager.GetString("del"), "aJobTests"))
         End If
-        reader34.Close()
+        readerref35.Close()
 
     End Sub
     Private Sub EndLevelAtests()
