@@ -228,6 +228,7 @@ Public Class avwChargeTypeDataAdapter
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal strDescription As String, ByVal strCategory As String) As Integer Implements IavwChargeTypeDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(strDescription, strCategory)
 			GetRecordCount = GetInternalRecordCount(strDescription, strCategory)
 		Finally

@@ -223,6 +223,7 @@ Public Class avwClientSupplyDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal intJobID As Long, ByVal strPartNumber As String, ByVal strPartDescription As String) As Integer Implements IavwClientSupplyDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(intJobID, strPartNumber, strPartDescription)
             Return GetInternalRecordCount(intJobID, strPartNumber, strPartDescription)
         Finally

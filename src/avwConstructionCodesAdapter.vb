@@ -301,6 +301,7 @@ Public Class avwConstructionCodesDataAdapter
 	''' -----------------------------------------------------------------------------
 	Public Overridable Function GetRecordCount(ByVal strDescription As String) As Integer Implements IavwConstructionCodesDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(strDescription)
 
 			GetRecordCount = GetInternalRecordCount(strDescription)

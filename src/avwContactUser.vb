@@ -196,6 +196,7 @@ Public Class avwContactUserDataAdapter
 	Public Overridable Function GetRecordCount(ByVal lngUserID As Long) As Integer Implements IavwContactUserDataAdapter.GetRecordCount
 		Dim nRecordCount As Integer
 		Try
+			Initialize()
 			SetFillParameters(lngUserID)
 			nRecordCount = GetInternalRecordCount(lngUserID)
 		Finally

@@ -277,6 +277,7 @@ Public Class avwEmployeeProceduresDataAdapter
         Dim nReturnValue As Integer
 
         Try
+            Initialize()
             SetFillParameters(intContactID)
             nReturnValue = GetInternalRecordCount(intContactID)
         Finally
@@ -562,8 +563,6 @@ Public Class avwEmployeeProceduresDataAdapter
 
         ' Use the current thread's active transaction, if none is set.
         If Me.Transaction Is Nothing OrElse m_TransactionFromSlot Then
-            ' Only Fill and FillPage call Initialize. GetRecordCount runs with whatever
-            ' Transaction already holds, or none.
             Me.Transaction = DirectCast(System.Threading.Thread.GetData(System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)), System.Data.IDbTransaction)
             m_TransactionFromSlot = True
         End If

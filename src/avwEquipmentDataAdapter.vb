@@ -219,6 +219,7 @@ Public Class avwEquipmentDataAdapter
 	''' </summary>
 	Public Overridable Overloads Function GetRecordCount(ByVal strCode As String, ByVal strDescription As String, ByVal blnIsActive As Boolean) As Integer Implements IavwEquipmentDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(strCode, strDescription, blnIsActive)
 			Return GetInternalRecordCount(strCode, strDescription, blnIsActive)
 		Finally

@@ -283,6 +283,7 @@ Public Class avwHydroHoursDataAdapter
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal intJobID As Long) As Integer Implements IavwHydroHoursDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(intJobID)
 			Return GetInternalRecordCount(intJobID)
 		Finally

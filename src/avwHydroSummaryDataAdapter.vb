@@ -273,6 +273,7 @@ Public Class avwHydroSummaryDataAdapter
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal lngJobID As Long) As Integer Implements IavwHydroSummaryDataAdapter.GetRecordCount
 		Try
+			Me.Initialize()
 			Me.SetFillParameters(lngJobID)
 			Return GetInternalRecordCount(lngJobID)
 		Finally

@@ -256,6 +256,7 @@ Public Class avwHydroSummaryGetIDDataAdapter
     Public Overridable Function GetRecordCount(ByVal lngJobID As Long, ByVal lngTypeID As Long) As Integer Implements IavwHydroSummaryGetIDDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             SetFillParameters(lngJobID, lngTypeID)
             GetRecordCount = GetInternalRecordCount(lngJobID, lngTypeID)
         Finally

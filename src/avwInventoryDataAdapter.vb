@@ -215,12 +215,9 @@ Public Class avwInventoryDataAdapter
         End Try
         Return 0
     End Function
-    ''' <summary>
-    ''' Unlike Fill, this does not call Initialize, so only a Transaction set on this adapter is
-    ''' used.
-    ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngPartID As Long, ByVal lngCategoryID As Long, ByVal strPartNumber As String) As Integer Implements IavwInventoryDataAdapter.GetRecordCount
         Try
+            Me.Initialize()
             Me.SetFillParameters(lngPartID, lngCategoryID, strPartNumber)
             Return Me.GetInternalRecordCount(lngPartID, lngCategoryID, strPartNumber)
         Finally

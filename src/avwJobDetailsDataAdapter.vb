@@ -257,6 +257,7 @@ Public Class avwJobDetailsDataAdapter
     Public Overridable Function GetRecordCount(ByVal lngJobID As Long) As Integer Implements IavwJobDetailsDataAdapter.GetRecordCount
 
 		Try
+			Initialize()
 			SetFillParameters(lngJobID)
 			'execute private size
 			Return (Me.GetInternalRecordCount(lngJobID))

@@ -207,6 +207,7 @@ Public Class avwJobPartsDataAdapter
     Public Overridable Function GetRecordCount(ByVal lngJobID As Long, ByVal lngPartID As Long) As Integer Implements IavwJobPartsDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             Me.SetFillParameters(lngJobID, lngPartID)
             Return GetInternalRecordCount(lngJobID, lngPartID)
         Finally

@@ -244,6 +244,7 @@ End Enum
 
 		
 		Try
+			Initialize()
 			SetFillParameters(lngJobID)
 			GetRecordCount = GetInternalRecordCount(lngJobID)
 	

@@ -266,6 +266,7 @@ Public Class avwJobTestsDataAdapter
 		Dim recordCount As Int32
 		
 		Try
+			Initialize()
 			SetFillParameters(intJobID, intTestID)
 			recordCount = GetInternalRecordCount(intJobID, intTestID)
 		Finally

@@ -243,6 +243,7 @@ Public Class avwJobsDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal strJobNumber As String, ByVal strDescription As String, ByVal lngStatusID As Long) As Integer Implements IavwJobsDataAdapter.GetRecordCount
         Try
+            Initialize()
             Me.SetFillParameters(strJobNumber, strDescription, lngStatusID)
             Return GetInternalRecordCount(strJobNumber, strDescription, lngStatusID)
         Finally

@@ -260,9 +260,8 @@ Private aLocationsSelect2 As IDataReader
     Public Overridable Function GetRecordCount(ByVal strDescription As String) As Integer Implements IavwLocationsDataAdapter.GetRecordCount
 
 
-        ' GetRecordCount does not call Initialize, so it uses only a Transaction set on this
-        ' adapter.
         Try
+            Initialize()
 
             ' Set the data parameters
             SetFillParameters(strDescription)

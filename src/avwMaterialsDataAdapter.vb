@@ -279,6 +279,7 @@ Public Class avwMaterialsDataAdapter
     Public Overridable Function GetRecordCount(ByVal strMaterial As String) As Integer Implements IavwMaterialsDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             SetFillParameters(strMaterial)
             GetRecordCount = GetInternalRecordCount(strMaterial)
         Finally

@@ -185,6 +185,7 @@ Public Class avwMeasureUnitsDataAdapter
 	Public Overridable Function GetRecordCount(ByVal strDescription As String) As Integer Implements IavwMeasureUnitsDataAdapter.GetRecordCount
 		Dim returnValue As Integer
 		Try
+			Initialize()
 			SetFillParameters(strDescription)
 			returnValue = GetInternalRecordCount(strDescription)
 		Finally

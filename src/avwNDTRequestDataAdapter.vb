@@ -277,12 +277,12 @@ Public Class avwNDTRequestDataAdapter
  End Function
 
  ''' <summary>
- ''' Unlike Fill, this does not call Initialize. It uses whatever Transaction is already set, and
- ''' it also stores the values as the fill parameters.
+ ''' It stores the values as the fill parameters.
  ''' </summary>
  Public Overridable Function GetRecordCount(ByVal lngWeldID As Long, ByVal blnIsComplete As Boolean, ByVal blnIsCancelled As Boolean, ByVal lngJobID As Long) As Integer Implements IavwNDTRequestDataAdapter.GetRecordCount
   Dim recordCount As Integer
   Try
+   Me.Initialize()
    SetFillParameters(lngWeldID, blnIsComplete, blnIsCancelled, lngJobID)
    recordCount = GetInternalRecordCount(lngWeldID, blnIsComplete, blnIsCancelled, lngJobID)
   Finally

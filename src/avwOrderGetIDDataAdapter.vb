@@ -270,6 +270,7 @@ Implements System.Data.IDataAdapter, IavwOrderGetIDDataAdapter
     Public Overridable Function GetRecordCount(ByVal strNumber As String, ByVal strDescription As String) As Int32 Implements IavwOrderGetIDDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             SetFillParameters(strNumber, strDescription)
             Return GetInternalRecordCount(strNumber, strDescription)
         Finally

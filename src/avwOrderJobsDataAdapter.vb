@@ -249,6 +249,7 @@ Public Class avwOrderJobsDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal lngOrderID As Long, ByVal lngJobID As Long) As Integer Implements IavwOrderJobsDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(lngOrderID, lngJobID)
             Return GetInternalRecordCount(lngOrderID, lngJobID)
         Finally

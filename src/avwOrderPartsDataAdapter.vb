@@ -249,14 +249,11 @@ Public Class avwOrderPartsDataAdapter
     End Function
 
 
-    ''' <summary>
-    ''' Unlike Fill, this does not call Initialize, so it relies on the Transaction property
-    ''' already holding any transaction.
-    ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngOrderID As Int64, ByVal lngPartID As Int64) As Integer _
     Implements IavwOrderPartsDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             SetFillParameters(lngOrderID, lngPartID)
 
             ' Get the record count.

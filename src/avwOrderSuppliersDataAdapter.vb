@@ -274,14 +274,11 @@ Public Class avwOrderSuppliersDataAdapter
     End Function
 
 
-    ''' <summary>
-    ''' Unlike Fill, this does not call Initialize. A transaction from the thread slot is used here
-    ''' only if an earlier call already picked it up.
-    ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngOrderID As Long, ByVal lngSupplierID As Long) As Integer Implements IavwOrderSuppliersDataAdapter.GetRecordCount
         Dim count As Integer
 
         Try
+            Initialize()
             SetFillParameters(lngOrderID, lngSupplierID)
 
             count = GetInternalRecordCount(lngOrderID, lngSupplierID)

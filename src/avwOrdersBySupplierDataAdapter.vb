@@ -248,12 +248,9 @@ Public Class avwOrdersBySupplierDataAdapter
 		Return 0
 	End Function
 
-	''' <summary>
-	''' Initialize is not called on this path, so Transaction is not read from the thread slot
-	''' here.
-	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal lngSupplierID As Int64, ByVal blnComplete As Boolean) As Integer Implements IavwOrdersBySupplierDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(lngSupplierID, blnComplete)
 			GetRecordCount = GetInternalRecordCount(lngSupplierID, blnComplete)
 		Finally

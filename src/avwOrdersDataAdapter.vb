@@ -279,6 +279,7 @@ Public Class avwOrdersDataAdapter
         Dim recordCount As Integer
 
         Try
+            Initialize()
             Me.SetFillParameters(strNumber, strDescription, blnComplete)
 
             recordCount = GetInternalRecordCount(strNumber, strDescription, blnComplete)

@@ -277,11 +277,11 @@ Public Class avwPartCategoriesDataAdapter
     End Function
 
     ''' <summary>
-    ''' Runs its own count query, then disposes the DataStore through Cleanup. It does not call
-    ''' Initialize, so the thread-slot transaction is not picked up here.
+    ''' Runs its own count query, then disposes the DataStore through Cleanup.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal strDescription As String) As Integer Implements IavwPartCategoriesDataAdapter.GetRecordCount
         Try
+            Initialize()
             Me.SetFillParameters(strDescription)
             Return GetInternalRecordCount(strDescription)
         Finally

@@ -261,6 +261,7 @@ Public Class avwPartCategoryCheckDataAdapter
   Public Overridable Overloads Function GetRecordCount(ByVal strDescription As String) As Integer Implements IavwPartCategoryCheckDataAdapter.GetRecordCount
 
     Try
+      Initialize()
       SetFillParameters(strDescription)
       Return GetInternalRecordCount(strDescription)
     Finally

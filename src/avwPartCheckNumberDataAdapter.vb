@@ -261,6 +261,7 @@ Public Class avwPartCheckNumberDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal strNumber As String) As Integer Implements IavwPartCheckNumberDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strNumber)
             Return GetInternalRecordCount(strNumber)
         Finally

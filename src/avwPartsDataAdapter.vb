@@ -279,6 +279,7 @@ Public Class avwPartsDataAdapter
 	Public Overridable Function GetRecordCount(ByVal strPartNumber As String, ByVal lngCategoryID As Long) As Integer Implements IavwPartsDataAdapter.GetRecordCount ' Returns number of records in the read cursor.
 
 		Try
+			Call Initialize()
 			SetFillParameters(strPartNumber, lngCategoryID)
 
 			Return GetInternalRecordCount(strPartNumber, lngCategoryID)

@@ -279,6 +279,7 @@ Public Class avwPassesDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal strDescription As String) As Integer Implements IavwPassesDataAdapter.GetRecordCount
         Try
+            Initialize()
             ' Keeps the description for a later parameterless Fill or FillPage.
             SetFillParameters(strDescription)
             ' Call the internal version to avoid a second call to Initialize in Fill

@@ -252,6 +252,7 @@ Public Class avwProceduresDataAdapter
     Public Overridable Function GetRecordCount(ByVal strDescription As String) As Integer Implements IavwProceduresDataAdapter.GetRecordCount
         Dim recordCount As Integer
         Try
+            Call Initialize()
             Call SetFillParameters(strDescription)
             recordCount = GetInternalRecordCount(strDescription)
         Finally

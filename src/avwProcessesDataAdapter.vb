@@ -204,12 +204,9 @@ Public Class avwProcessesDataAdapter
         Return 0
     End Function
 
-    ''' <summary>
-    ''' Unlike Fill, this does not call Initialize, so an unset Transaction is not taken from
-    ''' the thread slot here.
-    ''' </summary>
     Public Overridable Function GetRecordCount(strDescription As String) As Integer Implements IavwProcessesDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(strDescription)
             Return GetInternalRecordCount(strDescription)
         Finally

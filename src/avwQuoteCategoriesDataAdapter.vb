@@ -337,13 +337,10 @@ End Sub
         Return 0
     End Function
 
-    ''' <summary>
-    ''' This method does not call Initialize, so it uses only a transaction already set on the
-    ''' adapter.
-    ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngJobSectionID As Long, ByVal lngGroup As Decimal, ByVal lngSectionID As Long) As Integer Implements IavwQuoteCategoriesDataAdapter.GetRecordCount
 	    Dim RecCount As Integer
         Try
+            Initialize()
             SetFillParameters(lngJobSectionID, lngGroup, lngSectionID)
             RecCount = GetInternalRecordCount(lngJobSectionID, lngGroup, lngSectionID)
         Finally

@@ -255,6 +255,7 @@ Public Class avwQuoteCheckDataAdapter
     Public Overridable Function GetRecordCount(ByVal lngSectionID As Int64) As Integer Implements IavwQuoteCheckDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             SetFillParameters(lngSectionID)
             Return GetInternalRecordCount(lngSectionID)
         Finally

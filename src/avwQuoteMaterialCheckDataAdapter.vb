@@ -270,12 +270,11 @@ Public Class avwQuoteMaterialCheckDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts rows with the same filters as Fill, where 0 means that column is not filtered. This
-    ''' does not call Initialize, so the thread-slot transaction is used only if Transaction was
-    ''' already set.
+    ''' Counts rows with the same filters as Fill, where 0 means that column is not filtered.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngJobSectionID As Long, ByVal lngPartID As Long) As Integer Implements IavwQuoteMaterialCheckDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(lngJobSectionID, lngPartID)
             GetRecordCount = Me.GetInternalRecordCount(lngJobSectionID, lngPartID)
         Finally

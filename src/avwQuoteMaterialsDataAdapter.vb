@@ -67,6 +67,7 @@ Public Class avwQuoteMaterialsDataAdapter
         Dim recordCount As Integer
 
         Try
+            Initialize()
             ' Creates the stored parameter if it does not exist yet, so a later Fill without
             ' an id can reuse this one.
             SetFillParameters(lngJobSectionID)

@@ -191,8 +191,7 @@ Public Class avwQuoteSectionsDataAdapter
 
     Public Overridable Function GetRecordCount(strDescription As String) As Integer Implements IavwQuoteSectionsDataAdapter.GetRecordCount
         Try
-            ' Unlike Fill, this does not call Initialize, so it uses whatever transaction
-            ' Transaction already holds.
+            Initialize()
             SetFillParameters(strDescription)
             Return GetInternalRecordCount(strDescription)
         Finally

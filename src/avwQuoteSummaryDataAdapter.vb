@@ -202,11 +202,11 @@ Public Class avwQuoteSummaryDataAdapter
 
 
     ''' <summary>
-    ''' The count ignores Order and paging. Initialize is not called, so the transaction is the
-    ''' one already set on this adapter.
+    ''' The count ignores Order and paging.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngSectionJobID As Long) As Integer Implements IavwQuoteSummaryDataAdapter.GetRecordCount
         Try
+            Initialize()
             Me.SetFillParameters(lngSectionJobID)
             Return GetInternalRecordCount(lngSectionJobID)
         Finally

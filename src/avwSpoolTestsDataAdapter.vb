@@ -265,12 +265,9 @@ Public Class avwSpoolTestsDataAdapter
         Return 0
     End Function
 
-    ''' <summary>
-    ''' Unlike Fill, this does not call Initialize. It uses whatever transaction is already set on
-    ''' the adapter.
-    ''' </summary>
     Public Overridable Overloads Function GetRecordCount(ByVal lngSpoolID As Int64, ByVal lngTestID As Int64) As Integer Implements IavwSpoolTestsDataAdapter.GetRecordCount
         Try
+            Initialize()
             Me.SetFillParameters(lngSpoolID, lngTestID)
             Return GetInternalRecordCount(lngSpoolID, lngTestID)
         Finally

@@ -295,6 +295,7 @@ Public Class avwSpoolsDataAdapter
     End Function
     Public Overridable Function GetRecordCount(ByVal lngJobID As Long, ByVal strNumber As String, ByVal strDrawing As String) As Integer Implements IavwSpoolsDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(lngJobID, strNumber, strDrawing)
             GetRecordCount = GetInternalRecordCount(lngJobID, strNumber, strDrawing)
         Finally

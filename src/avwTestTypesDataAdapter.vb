@@ -295,9 +295,8 @@ Public Class avwTestTypesDataAdapter
     Public Overridable Function GetRecordCount(ByVal strType As String) As Integer Implements IavwTestTypesDataAdapter.GetRecordCount
         Dim RecordCount As Integer
         Try
+            Initialize()
             SetFillParameters(strType)
-            ' Initialize is not called on this path, so the count uses whatever Transaction holds
-            ' at the time.
             RecordCount = GetInternalRecordCount(strType)
         Finally
             Cleanup()

@@ -267,6 +267,7 @@ Public Class avwTestsDataAdapter
 
         Dim recordCount As Integer
         Try
+            Initialize()
             ' This also seeds the cached parameters used by the parameterless Fill overloads.
             SetFillParameters(strDescription, strType)
             recordCount = GetInternalRecordCount(strDescription, strType)

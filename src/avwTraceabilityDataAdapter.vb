@@ -260,6 +260,7 @@ Public Class avwTraceabilityDataAdapter
 	End Function
 	Public Overridable Function GetRecordCount(ByVal lngJobID As Long) As Integer Implements IavwTraceabilityDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(lngJobID)
 			Return GetInternalRecordCount(lngJobID)
 		Finally

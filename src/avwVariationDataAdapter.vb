@@ -300,11 +300,11 @@ Public Class avwVariationDataAdapter
     End Function
 
     ''' <summary>
-    ''' Initialize is not called here, so the Transaction already set on this instance is used. A
-    ''' job ID of 0 counts every job.
+    ''' A job ID of 0 counts every job.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngJobID As Long) As Integer Implements IavwVariationDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(lngJobID)
             Return GetInternalRecordCount(lngJobID)
         Finally

@@ -284,13 +284,10 @@ Public Class avwVariationGetNextNumberDataAdapter
        Return 0
    End Function
 
-   ''' <summary>
-   ''' Unlike Fill, this does not call Initialize, so the thread-slot transaction is used only if
-   ''' Transaction was already set.
-   ''' </summary>
    Public Overridable Function GetRecordCount(ByVal lngJobID As Long) As Integer Implements IavwVariationGetNextNumberDataAdapter.GetRecordCount
        Dim reccount As Integer
        Try
+           Initialize()
            SetFillParameters(lngJobID)
            reccount = GetInternalRecordCount(lngJobID)
        Finally

@@ -269,6 +269,7 @@ Public Class avwVariationMaterialCalcAmountDataAdapter
             intID As Int64) As Integer Implements IavwVariationMaterialCalcAmountDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             Dim localCount As Integer
             SetFillParameters(intID)
 

@@ -203,6 +203,7 @@ Public Class avwVariationMaterialsDataAdapter
 
        Public Overridable Function GetRecordCount(ByVal intJobID As Long) As Integer Implements IavwVariationMaterialsDataAdapter.GetRecordCount
            Try
+               Initialize()
                SetFillParameters(intJobID)
                GetRecordCount = GetInternalRecordCount(intJobID)
            Finally

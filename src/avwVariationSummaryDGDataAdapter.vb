@@ -328,12 +328,12 @@ Public Class avwVariationSummaryDGDataAdapter : Implements System.Data.IDataAdap
 		reverseOrderString = GetOrderString(Order, False)
 	End Sub
 	''' <summary>
-	''' Unlike Fill, this does not run Initialize first. It opens its own connection and cleans up
-	''' in every case.
+	''' It opens its own connection and cleans up in every case.
 	''' </summary>
 	Public Overridable Function GetRecordCount(ByVal lngJobID as Integer, ByVal intVariationNumber as Integer) as Integer _
 		Implements IavwVariationSummaryDGDataAdapter.GetRecordCount
 		Try
+			Initialize
 			Me.SetFillParameters(lngJobID, intVariationNumber)
 			Return Me.GetInternalRecordCount(lngJobID, intVariationNumber)
 		Finally

@@ -330,10 +330,11 @@ Public Class avwVariationSummaryDataAdapter
     End Function
 
     ''' <summary>
-    ''' Does not call Initialize. The filters come straight from the arguments.
+    ''' The filters come straight from the arguments.
     ''' </summary>
     Public Overridable Function GetRecordCount(ByVal lngJobID As Int64, ByVal intVariationNumber As Int32) As Integer Implements IavwVariationSummaryDataAdapter.GetRecordCount
         Try
+            Me.Initialize()
             SetFillParameters(lngJobID, intVariationNumber)
             Return Me.GetInternalRecordCount(lngJobID, intVariationNumber)
         Finally

@@ -241,6 +241,7 @@ Public Class avwVariationSummaryGetIDDataAdapter
 
     Public Overridable Function GetRecordCount(ByVal lngJobID As Long, ByVal lngTypeID As Long, ByVal lintVarNumber As Integer) As Integer Implements IavwVariationSummaryGetIDDataAdapter.GetRecordCount
         Try
+            Initialize()
             SetFillParameters(lngJobID, lngTypeID, lintVarNumber)
             GetRecordCount = GetInternalRecordCount(lngJobID, lngTypeID, lintVarNumber)
         Finally

@@ -243,6 +243,7 @@ Public Class avwWeldEmployeeLinkDataAdapter
     Public Overridable Function GetRecordCount(ByVal lngWeldID As Long) As Integer Implements IavwWeldEmployeeLinkDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             SetFillParameters(lngWeldID)
             Return GetInternalRecordCount(lngWeldID)
         Finally

@@ -217,6 +217,7 @@ Public Class avwWeldIDDataAdapter
   Public Overridable Function GetRecordCount(ByVal lngSpoolID As System.Int64, ByVal strWeldNumber As System.String) As Integer Implements IavwWeldIDDataAdapter.GetRecordCount
     Dim recordCount As Integer
     Try
+        Initialize()
         SetFillParameters(lngSpoolID, strWeldNumber)
         recordCount = GetInternalRecordCount(lngSpoolID, strWeldNumber)
     Finally

@@ -527,6 +527,7 @@ Public Class avwWeldOrderDataAdapter
         Dim intGetRecordCount As Integer
 
         Try
+            Call Initialize()
             SetFillParameters(lngSpoolID, _
                               lngWeldID, _
                               strWeldNumber)

@@ -281,6 +281,7 @@ Public Class avwWeldTestsDataAdapter
         Dim intRecordCount As Integer
 
         Try
+            Initialize()
             SetFillParameters(lngWeldID, lngTestID)
 
             intRecordCount = GetInternalRecordCount(lngWeldID, lngTestID)

@@ -235,6 +235,7 @@ Public Class avwWeldTypeDataAdapter
 	Overridable Public Function GetRecordCount(ByVal strType As String) As Integer Implements IavwWeldTypeDataAdapter.GetRecordCount
 		Dim iResult As Integer
 		Try
+			Initialize()
 			SetFillParameters(strType)
 			iResult = GetInternalRecordCount(strType)
 		Finally

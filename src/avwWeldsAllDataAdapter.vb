@@ -209,13 +209,13 @@ Public Class avwWeldsAllDataAdapter
     End Function
 
     ''' <summary>
-    ''' Counts by spool id and Filter, as Fill does. Initialize is not called here, so
-    ''' Transaction is used as it stands.
+    ''' Counts by spool id and Filter, as Fill does.
     ''' </summary>
     Public Overridable Function GetRecordCount( _
         ByVal lngSpoolID As Int64) As Integer Implements IavwWeldsAllDataAdapter.GetRecordCount
         Dim count As Integer
         Try
+            Initialize()
             SetFillParameters(lngSpoolID)
             count = GetInternalRecordCount( _
                 lngSpoolID)

@@ -264,6 +264,7 @@ Public Class avwWeldsDataAdapter
 
 	Public Overridable Function GetRecordCount(ByVal lngSpoolID As Integer, ByVal blnIsActive As Boolean) As Integer Implements IavwWeldsDataAdapter.GetRecordCount
 		Try
+			Initialize
 			SetFillParameters(lngSpoolID, blnIsActive)
 			Return GetInternalRecordCount(lngSpoolID, blnIsActive)
 		Finally

@@ -285,6 +285,7 @@ Public Class avwWorkHoursDataAdapter
 	Public Overridable Function GetRecordCount(ByVal lngJobID As Long) As Integer Implements IavwWorkHoursDataAdapter.GetRecordCount
 		Dim rows As Integer
 		Try
+			Initialize()
 			SetFillParameters(lngJobID)
 			rows = GetInternalRecordCount(lngJobID)
 		Finally

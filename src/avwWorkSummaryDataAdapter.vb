@@ -353,6 +353,7 @@ Public Class avwWorkSummaryDataAdapter
         Implements IavwWorkSummaryDataAdapter.GetRecordCount
 
         Try
+            Initialize()
             SetFillParameters(lngJobID)
             Return GetInternalRecordCount(lngJobID)
         Finally
@@ -362,8 +363,6 @@ Public Class avwWorkSummaryDataAdapter
 
     Private Function GetInternalRecordCount(ByVal lngJobID As Long) As Integer
 
-        ' GetRecordCount does not call Initialize, so this uses whatever Transaction already
-        ' holds.
         connDefault = _
        dsDefault.GetReadWriteConnection(daCurrentTransaction)
 

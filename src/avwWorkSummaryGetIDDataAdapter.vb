@@ -358,6 +358,7 @@ Public Class avwWorkSummaryGetIDDataAdapter
 
         Dim cnt As Integer
         Try
+            Initialize()
             SetFillParameters(lngJobID, lngTypeID)
             cnt = GetInternalRecordCount(lngJobID, lngTypeID)
         Finally

@@ -221,6 +221,7 @@ Public Class avwc1EmployeeProceduresDataAdapter
 
 	Public Overridable Function GetRecordCount(ByVal lngID As Long) As Integer Implements Iavwc1EmployeeProceduresDataAdapter.GetRecordCount
 		Try
+			Initialize()
 			SetFillParameters(lngID)
 			GetRecordCount = GetInternalRecordCount(lngID)
 		Finally

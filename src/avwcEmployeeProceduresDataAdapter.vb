@@ -212,6 +212,7 @@ Public Class avwcEmployeeProceduresDataAdapter
 
 
 		Try
+			Me.Initialize()
 			Me.SetFillParameters(intContactID, intProcedureID)
 
 			count = Me.GetInternalRecordCount(intContactID, intProcedureID)

@@ -260,6 +260,7 @@ Public Class vwcContactsDataAdapter
 	''' </summary>
 	Public Overridable Function GetRecordCount(intCompanyID As Int64) As Integer 
 		Try
+			Initialize()
 			SetFillParameters(intCompanyID)
 			GetRecordCount = GetInternalRecordCount(intCompanyID) 
 		Finally

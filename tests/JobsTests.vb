@@ -171,7 +171,7 @@ Public Class JobsTableTests
     Public Sub ReaderAndAdapterWorkAgainAfterTheThreadTransactionEnds()
         JobsSeed.ThreeJobs()
         Dim slot As LocalDataStoreSlot = System.Threading.Thread.GetNamedDataSlot(DeklaritTransaction.TransactionSlotName)
-        Dim reader As New aJobsDataReader(), adapter As New aJobsDataAdapter()
+        Dim reader As New aJobsDataReader(), adapter As New aJobsDataAdapter(), query As New avwJobsDataAdapter()
         Using connection As New Microsoft.Data.Sqlite.SqliteConnection(RalroLix.Configuration.ConnectionString)
             connection.Open()
             Dim transaction As IDbTransaction = connection.BeginTransaction()
@@ -180,6 +180,7 @@ Public Class JobsTableTests
                 Assert.Equal(3, TestDatabase.ReadColumn(reader.Open(), "JobNumber").Count)
                 reader.Close()
                 adapter.Fill(New aJobsDataSet())
+                query.Fill(New avwJobsDataSet(), "", "", 9L)
                 transaction.Commit()
             Finally
                 System.Threading.Thread.SetData(slot, Nothing)
@@ -191,6 +192,7 @@ Public Class JobsTableTests
         Dim all As New aJobsDataSet()
         adapter.Fill(all)
         Assert.Equal(3, all.aJobs.Count)
+        Assert.Equal(3, query.GetRecordCount("", "", 9L))
     End Sub
 
     <Fact>
